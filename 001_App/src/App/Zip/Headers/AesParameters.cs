@@ -1,0 +1,42 @@
+namespace  App.Zip.Headers
+{
+	internal class  AesParameters
+	{
+		internal int AesHeaderId;
+		internal int AesVersion;
+		internal int AesStrength;
+		internal byte[] VendorId;
+		internal int SaltLength;
+		internal int KeyLength;
+		internal byte[] KeyBuffer;
+		internal byte[] PasswordVerifier;
+		internal byte[] AuthenticationCode;
+
+        internal AesParameters()
+        {
+            InitializeBuffers();
+        }
+
+		internal AesParameters(int strength)
+		{
+            InitializeBuffers();
+			this.KeyBuffer = new byte[strength == 1 ? 8 : (strength == 2 ? 12 : 16)];
+			SetDefaults();
+		}
+
+		private void InitializeBuffers()
+		{
+			this.PasswordVerifier = new byte[2];
+			this.AuthenticationCode = new byte[10];
+			this.VendorId = new byte[2];
+		}
+
+		private void SetDefaults()
+		{
+			this.AesHeaderId = 39169;
+			this.AesVersion = 7;
+			this.AesStrength = 2;
+			this.VendorId = ZipConstants.AesVendorId;
+		}
+	}
+}

@@ -1,0 +1,9 @@
+namespace App.Zip.Headers
+{
+	internal class StubHeader : EntryHeader
+	{
+		public StubHeader()
+		{
+		}
+	}
+}

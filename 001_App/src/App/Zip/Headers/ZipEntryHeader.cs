@@ -1,0 +1,1134 @@
+using System;
+using System.IO;
+
+namespace App.Zip.Headers
+{
+	internal class ZipEntryHeader : EntryHeader
+	{
+		private const FileAttributes VolumeLabelAttributes = (FileAttributes)0x28;
+
+		protected Briderix.CalriTo.Zip.HeaderType HeaderKind;
+		protected string ItemCommentText;
+		protected string ArchiveCommentText;
+		protected int VolumeIndex;
+		protected Briderix.CalriTo.Zip.Encryption EncryptionMode;
+
+		protected Zip64EndRecord EndRecord;
+		protected LocalFileHeader CentralEntry;
+		protected CentralDirectoryHeader LocalHeader;
+		protected AesParameters AesData;
+		private string volumeLabel;
+
+
+		public Briderix.CalriTo.Zip.HeaderType HeaderType
+		{
+			get { return HeaderKind; }
+			set
+			{
+				HeaderKind = value;
+				switch (HeaderKind)
+				{
+					case Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord:
+						if (EndRecord == null)
+						{
+							EndRecord = new Zip64EndRecord();
+						}
+						break;
+
+					case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
+						if (CentralEntry == null)
+						{
+							CentralEntry = new LocalFileHeader();
+						}
+						break;
+
+					case Briderix.CalriTo.Zip.HeaderType.Local:
+						if (LocalHeader == null)
+						{
+							LocalHeader = new CentralDirectoryHeader();
+						}
+						break;
+
+					default:
+						break;
+				}
+			}
+		}
+
+		internal int HeaderSize
+		{
+			get
+			{
+				int h = 0;
+
+				switch (HeaderKind)
+				{
+					case Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord:
+						if (ArchiveCommentText != null)
+							h = ArchiveCommentText.Length;
+						if (EndRecord.ExtensibleDataSize > 4294967295 || EndRecord.CentralDirectorySize >= 65536 || jj)
+							h += 76;
+						return 22 + h;
+
+					case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
+						if (Name != null)
+							h = Name.Length;
+						if (Path != null)
+							h += Path.Length;
+						if (ItemCommentText != null)
+							h += ItemCommentText.Length;
+						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+							h += 11;
+						if (ji)
+							h += 12 + Name.Length * 2 + Path.Length * 2;
+						int z = 0;
+						if (CentralEntry.RelativeOffset > 4294967295)
+							z += 8;
+						if (CentralEntry.UncompressedSize > 4294967295)
+							z += 8;
+						if (CentralEntry.HeaderOffset > 4294967295)
+							z += 8;
+						if (jj)
+							z = 24;
+						if (z > 0)
+							h += z + 4;
+
+						return 46 + h;
+					case Briderix.CalriTo.Zip.HeaderType.Local:
+						if (Name != null)
+							h = Name.Length;
+						if (Path != null)
+							h += Path.Length;
+						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+							h += 11;
+						if (ji)
+							h += 10 + Name.Length * 2 + Path.Length * 2;
+						if (Size > 4294967295 || CompressedSize > 4294967295 || jj)
+							h += 20;
+						return h + 30;
+
+					default:
+						return 0;
+				}
+			}
+		}
+
+		public string ItemComment
+		{
+			get { return ItemCommentText; }
+			set { ItemCommentText = value; }
+		}
+
+		internal string ArchiveComment
+		{
+			get { return ArchiveCommentText; }
+			set { ArchiveCommentText = value; }
+		}
+
+		public int VolumeNumber
+		{
+			get { return VolumeIndex; }
+			set { VolumeIndex = value; }
+		}
+
+		internal Briderix.CalriTo.Zip.Encryption Encryption
+		{
+			get { return EncryptionMode; }
+			set
+			{
+				EncryptionMode = value;
+				if (AesData == null && (int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+				{
+					AesData = new AesParameters();
+				}
+			}
+		}
+
+		internal Zip64EndRecord CDEndRecord
+		{
+			get { return EndRecord; }
+			set { EndRecord = value; }
+		}
+
+		internal LocalFileHeader CurrCDEntry
+		{
+			get { return CentralEntry; }
+			set { CentralEntry = value; }
+		}
+
+		internal CentralDirectoryHeader CurrLocalHeader
+		{
+			get { return LocalHeader; }
+			set { LocalHeader = value; }
+		}
+
+		internal AesParameters AESInfo
+		{
+			get { return AesData; }
+			set { AesData = value; }
+		}
+
+		internal string VolumeLabel
+		{
+			get { return volumeLabel; }
+			set { volumeLabel = value; }
+		}
+
+
+		internal ZipEntryHeader()
+		{
+			LocalHeader = null;
+			CentralEntry = null;
+			EndRecord = null;
+			ItemCommentText = "";
+			ArchiveCommentText = "";
+			jq = 0;
+			VolumeIndex = -1;
+			EncryptionMode = Briderix.CalriTo.Zip.Encryption.None;
+			volumeLabel = "";
+			AesData = null;
+		}
+
+		public override void Build(System.IO.Stream headerStream)
+		{
+			bool iHeadersUsed = false;
+
+			switch (HeaderKind)
+			{
+				case Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord:
+				{
+					int hSize = HeaderSize;
+					byte[] record = new byte[hSize];
+					int i = 0;
+					if (EndRecord.ExtensibleDataSize > 4294967295 || EndRecord.CentralDirectorySize >= 65536 || jj)
+					{
+						iHeadersUsed = true;
+
+						// Write the Zip64 End Of Central Directory Record Signature.
+						PathUtil.nj(record, ref i, 0x06064b50L);
+
+						// Write the size of the Zip64 End Of Central Directory Record.
+						PathUtil.nl(record, ref i, 44L);
+
+						// Write Version made by and Version needed to extract.
+						PathUtil.nj(record, ref i, 10);
+						PathUtil.nj(record, ref i, 10);
+
+						// Write Number of this disk.
+						PathUtil.nj(record, ref i, (long)EndRecord.DiskNumber);
+
+						// Write Number of the disk with the start of the central directory.
+						PathUtil.nj(record, ref i, (long)EndRecord.VersionNeeded);
+
+						// Write Total number of entries in the central directory on this disk.
+						PathUtil.nl(record, ref i, EndRecord.EntryCount);
+
+						// Write Total number of entries in the central directory.
+						PathUtil.nl(record, ref i, EndRecord.CentralDirectorySize);
+
+						// Write Size of the central directory.
+						PathUtil.nl(record, ref i, EndRecord.CentralDirectoryOffset);
+
+						// Write Offset of the start of the central directory.
+						PathUtil.nl(record, ref i, EndRecord.ExtensibleDataSize);
+
+						// Write the Zip64 End Of Central Directory Locator Signature.
+						PathUtil.nj(record, ref i, 0x07064b50L);
+
+						// Write Number of the disk with the start of the Zip64 end record.
+						PathUtil.nj(record, ref i, (long)EndRecord.VersionNeeded);
+
+						// Write Offset of the Zip64 End Of Central Directory Record, 8 bytes.
+						PathUtil.nl(record, ref i, EndRecord.ExtensibleDataSize + EndRecord.CentralDirectoryOffset);
+
+						// Write Total number of disks.
+						PathUtil.nj(record, ref i, (long)EndRecord.DiskNumber);
+					}
+
+					// Write End Of Central Directory Record Signature.
+					PathUtil.nj(record, ref i, 0x06054b50L);
+
+					// Write Disk Number: This is the number of this disk.
+					PathUtil.nj(record, ref i, EndRecord.DiskNumber);
+
+					// Write Central Dir Disk Num.
+					PathUtil.nj(record, ref i, EndRecord.VersionNeeded);
+
+					// Write Number of entries this disk.
+					PathUtil.nj(record, ref i, (int)EndRecord.EntryCount);
+
+					// Write total number Central Dir entries.
+					PathUtil.nj(record, ref i, (int)EndRecord.CentralDirectorySize);
+
+					// Write Central dir size.
+					PathUtil.nj(record, ref i, EndRecord.CentralDirectoryOffset);
+
+					// Write offset to start of Central Dir.
+					if (iHeadersUsed)
+						PathUtil.nj(record, ref i, 0xffffffffL); // If Zip64 records are used write -1.
+					else
+						PathUtil.nj(record, ref i, EndRecord.ExtensibleDataSize);
+
+					int commentLen = ArchiveCommentText.Length;
+
+					PathUtil.nj(record, ref i, commentLen);
+
+					if (commentLen > 0)
+						PathUtil.nj(record, ref i, ArchiveCommentText, commentLen);
+					headerStream.Write(record, 0, hSize);
+					break;
+				}
+
+				case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
+				{
+					bool encryptionActive;
+					if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+						encryptionActive = true;
+					else
+						encryptionActive = false;
+					if (encryptionActive)
+						AesData.SaltLength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
+
+					int I = HeaderSize;
+					byte[] cda = new byte[I];
+
+					int programVersion = 10;
+					int softwareVersion = 10;
+					int j = 0;
+
+					// Write the Central Dir entry signature.
+					PathUtil.nj(cda, ref j, 0x02014b50L);
+
+					// Write this program version.
+					PathUtil.nj(cda, ref j, programVersion);
+
+					// Write the software version needed.
+					PathUtil.nj(cda, ref j, softwareVersion);
+
+					// Write the general purpose bit flag.
+					// if filesize is zero then there is no point in compressing it.
+					int BitFlag = 4;
+					if (CentralEntry.RelativeOffset == 0)  // this is an uncompressed file, don't give it the streaming flag.
+						BitFlag = 0;
+					if ((int)EncryptionMode != 0)
+						BitFlag += 1;
+					PathUtil.nj(cda, ref j, BitFlag);
+
+					// Write the CompressedDataMethod
+					int CompressionMethod = CentralEntry.LastModTime;
+					if (CentralEntry.RelativeOffset == 0)
+						CompressionMethod = 0;  // No method
+					if (encryptionActive)
+					{
+						AesData.KeyLength = CompressionMethod;
+						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
+					}
+					PathUtil.nj(cda, ref j, CompressionMethod);
+
+					int iModifiedTime = 0;
+					int iModifiedDate = 0;
+
+					if (FileAttribute == VolumeLabelAttributes)
+					{
+						iModifiedTime = 0;
+						iModifiedDate = 0;
+					}
+					else
+					{
+						PathUtil.nj(LastModified, ref iModifiedDate, ref iModifiedTime);
+					}
+
+					//Write date and time.
+					PathUtil.nj(cda, ref j, iModifiedTime);
+					PathUtil.nj(cda, ref j, iModifiedDate);
+					long crc32 = CentralEntry.CompressedSize;
+					if (encryptionActive)
+						crc32 = 0;
+					// Write Checksum.
+					PathUtil.nj(cda, ref j, crc32);
+
+					// Write Compressed Size.
+					if (CentralEntry.UncompressedSize > 4294967295 || jj)
+					{
+						PathUtil.nj(cda, ref j, 0xffffffffL);
+						iHeadersUsed = true;
+					}
+					else
+						PathUtil.nj(cda, ref j, CentralEntry.UncompressedSize);
+
+					// Write Actual Size.
+					if (CentralEntry.RelativeOffset > 4294967295 || jj)
+					{
+						PathUtil.nj(cda, ref j, 0xffffffffL);
+						iHeadersUsed = true;
+					}
+					else
+						PathUtil.nj(cda, ref j, CentralEntry.RelativeOffset);
+
+					// Write Name length.
+					int filenameLength = Name.Length + Path.Length;
+					PathUtil.nj(cda, ref j, filenameLength);
+
+					// Write Extra Field Length.
+					int ExtraFieldLength = 0;
+					if (encryptionActive)
+					{
+						ExtraFieldLength = 11;
+					}
+					if (ji)
+					{
+						ExtraFieldLength += 12 + filenameLength * 2;
+
+					}
+
+					int zip64HeaderLength = 0;
+					if (CentralEntry.HeaderOffset > 4294967295 || jj)
+						zip64HeaderLength += 8;
+					if (CentralEntry.UncompressedSize > 4294967295 || jj)
+						zip64HeaderLength += 8;
+					if (CentralEntry.RelativeOffset > 4294967295 || jj)
+						zip64HeaderLength += 8;
+					if (zip64HeaderLength != 0)
+						ExtraFieldLength += zip64HeaderLength + 4;
+					PathUtil.nj(cda, ref j, ExtraFieldLength);
+
+					// Write Comment Length.
+					PathUtil.nj(cda, ref j, ItemCommentText.Length);
+
+					//Write the starting Disk Number : Disk Where the File Resides in a multi-part zip file
+					PathUtil.nj(cda, ref j, CentralEntry.DiskNumber);
+
+					// Write Internal File Attributes.
+					PathUtil.nj(cda, ref j, 0x00);
+
+					// Write External File Attributes.
+					int externalAttributFiles = 0;
+					int externalMSAttributFiles = 33024;
+
+					if ((FileAttribute & FileAttributes.ReadOnly) == FileAttributes.ReadOnly)
+					{
+						externalAttributFiles += 0x1;
+
+						externalMSAttributFiles = 33024 + 182;
+					}
+					else
+						externalMSAttributFiles = 33024 + 36;
+
+					if ((FileAttribute & FileAttributes.Hidden) == FileAttributes.Hidden)
+						externalAttributFiles = externalAttributFiles + 0x2;
+
+					if ((FileAttribute & FileAttributes.System) == FileAttributes.System)
+						externalAttributFiles = externalAttributFiles + 0x4;
+
+					if ((FileAttribute & FileAttributes.Archive) == FileAttributes.Archive)
+						externalAttributFiles = externalAttributFiles + 0x20;
+
+					if ((FileAttribute & FileAttributes.Directory) == FileAttributes.Directory)
+					{
+						externalAttributFiles = 0x10;
+						externalMSAttributFiles = 0x00;  // reset it.
+					}
+					if (FileAttribute == VolumeLabelAttributes)
+					{
+						externalAttributFiles = 0x28;
+						externalMSAttributFiles = 0x00;  // reset it.
+					}
+					PathUtil.nj(cda, ref j, externalAttributFiles);
+					PathUtil.nj(cda, ref j, externalMSAttributFiles);
+
+					// Write Local Header Relative Offset as 4 bytes.
+					if (CentralEntry.HeaderOffset > 4294967295 || jj)
+					{
+						PathUtil.nj(cda, ref j, 0xffffffffL);
+						iHeadersUsed = true;
+					}
+					else
+						PathUtil.nj(cda, ref j, CentralEntry.HeaderOffset);
+
+					// Write File Name.
+
+					PathUtil.nj(cda, ref j, Path + jk, filenameLength);
+
+					if (encryptionActive)
+					{
+						WriteAESExtraDataField(cda, ref j);
+					}
+
+					if (ji)
+					{
+						PathUtil.nj(cda, ref j, 0x554E);   // 2 bytes header id
+						PathUtil.nj(cda, ref j, 8 + filenameLength * 2);  // 2 bytes data size following
+
+						PathUtil.nj(cda, ref j, 0x5843554EL);  // 4 bytes signature
+
+						PathUtil.nj(cda, ref j, (long)filenameLength);  // Name unicode chars length
+						PathUtil.nl(cda, ref j, Path + jk, filenameLength);
+					}
+					if (iHeadersUsed)
+					{
+						PathUtil.nj(cda, ref j, 0x0001);
+						PathUtil.nj(cda, ref j, zip64HeaderLength);
+						if (CentralEntry.RelativeOffset > 4294967295 || jj)
+							PathUtil.nl(cda, ref j, CentralEntry.RelativeOffset);
+						if (CentralEntry.UncompressedSize > 4294967295 || jj)
+							PathUtil.nl(cda, ref j, CentralEntry.UncompressedSize);
+						if (CentralEntry.HeaderOffset > 4294967295 || jj)
+							PathUtil.nl(cda, ref j, CentralEntry.HeaderOffset);
+					}
+					if (ItemComment != null && ItemComment.Length > 0)
+						PathUtil.nj(cda, ref j, ItemComment, ItemComment.Length);
+
+					headerStream.Write(cda, 0, I);// write the byte[] to the physical file.
+
+					break;
+				}
+				case Briderix.CalriTo.Zip.HeaderType.Local:
+				{
+					bool encryptionActive2;
+					if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+						encryptionActive2 = true;
+					else
+						encryptionActive2 = false;
+					if (encryptionActive2)
+						AesData.SaltLength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
+					int hcSize = HeaderSize;
+					byte[] hc = new byte[hcSize];
+					int programVersionNeeded = 10;
+					int ptr = 0;
+
+					PathUtil.nj(hc, ref ptr, 0x04034b50L);
+					PathUtil.nj(hc, ref ptr, programVersionNeeded);
+
+					int BitFlag = 4;
+					if (Size == 0)  // this is an uncompressed file, don't give it the streaming flag.
+						BitFlag = 0;
+
+					if ((int)EncryptionMode != 0)
+						BitFlag += 1;
+					PathUtil.nj(hc, ref ptr, BitFlag);
+
+					int CompressionMethod = LocalHeader.Flags;
+					if (Size == 0)
+						CompressionMethod = 0;
+
+					if (encryptionActive2)
+					{
+						AesData.KeyLength = CompressionMethod;
+						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
+					}
+					PathUtil.nj(hc, ref ptr, CompressionMethod);
+
+					int iModifiedDate = 0;
+					int iModifiedTime = 0;
+
+					PathUtil.nj(LastModified, ref iModifiedTime, ref iModifiedDate);
+
+					//Write date and time.
+					PathUtil.nj(hc, ref ptr, iModifiedDate);
+					PathUtil.nj(hc, ref ptr, iModifiedTime);
+
+					long crc32 = jq;
+					if (encryptionActive2)
+						crc32 = 0;
+					PathUtil.nj(hc, ref ptr, crc32);
+
+					if (CompressedSize > 4294967295 || jj)
+					{
+						PathUtil.nj(hc, ref ptr, 0xffffffffL);
+						iHeadersUsed = true;
+					}
+					else
+						PathUtil.nj(hc, ref ptr, CompressedSize);// Write compressed size as 4 bytes.
+
+					if (Size > 4294967295 || jj)
+					{
+						PathUtil.nj(hc, ref ptr, 0xffffffffL);
+						iHeadersUsed = true;
+					}
+					else
+						PathUtil.nj(hc, ref ptr, Size); // Write actual size as 4 bytes.
+
+					int filenameLength = Name.Length + Path.Length;
+
+					PathUtil.nj(hc, ref ptr, filenameLength); // Write file name length as 2 bytes.
+
+					// Write Extra Field Length.
+					int ExtraFieldLength = 0;
+
+					if (encryptionActive2)
+					{
+						ExtraFieldLength = 11;
+					}
+					if (ji)
+					{
+						ExtraFieldLength += 10 + Name.Length * 2 + Path.Length * 2;
+
+					}
+					if (iHeadersUsed)
+					{
+						ExtraFieldLength += 20;
+					}
+					PathUtil.nj(hc, ref ptr, ExtraFieldLength); // Write extra field length 2 bytes.
+
+					PathUtil.nj(hc, ref ptr, Path + jk, filenameLength); // Write file name.
+
+					if (encryptionActive2)
+						WriteAESExtraDataField(hc, ref ptr);
+
+					if (ji)
+					{
+						PathUtil.nj(hc, ref ptr, 0x554E);   // 2 bytes header id
+
+						PathUtil.nj(hc, ref ptr, 6 + filenameLength * 2);  // 2 bytes data size following
+
+						PathUtil.nj(hc, ref ptr, 0x5843554EL);  // 4 bytes signature
+
+						PathUtil.nj(hc, ref ptr, filenameLength);  // Name unicode chars length
+						PathUtil.nl(hc, ref ptr, Path + jk, filenameLength);
+					}
+
+					if (iHeadersUsed)
+					{
+						PathUtil.nj(hc, ref ptr, 0x0001);
+						PathUtil.nj(hc, ref ptr, 16);
+						PathUtil.nl(hc, ref ptr, Size);
+						PathUtil.nl(hc, ref ptr, CompressedSize);
+					}
+					headerStream.Write(hc, 0, hcSize);
+					break;
+				}
+
+				default:
+					break;
+			}
+		}
+
+		private void WriteAESExtraDataField(byte[] buffer, ref int position)
+		{
+			AesData.AesHeaderId = 0x9901;
+			AesData.AesVersion = 7;
+			AesData.AesStrength = 2;   // Vendor version AE-2.
+			System.Array.Copy(ZipConstants.AesVendorId, 0, AesData.VendorId, 0, 2);  // "AE" vendor ID
+
+			PathUtil.nj(buffer, ref position, AesData.AesHeaderId);	// Heading ID
+			PathUtil.nj(buffer, ref position, AesData.AesVersion);		//  "0x0007" the WinZip documentation specifies 7 bytes as data size here, even though there are 11 bytes for the AES extra data field.
+			PathUtil.nj(buffer, ref position, AesData.AesStrength);		// Vendor Version [1, 2 ] --> [ "AE-1", "AE-2" ]
+			System.Array.Copy(AesData.VendorId, 0, buffer, position, 2);		// "AE" Vendor ID
+			position = position + 2;
+			buffer[position++] = (byte)AesData.SaltLength; 	// Encryption Strength [1,2,3] --> [128, 192, 256]
+			PathUtil.nj(buffer, ref position, AesData.KeyLength);		// Actual compression method
+		}
+
+		public override bool Load(Stream srcStream)
+		{
+			bool blWasReadSuccessful = false;
+
+			switch (HeaderKind)
+			{
+				case Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord:
+				{
+					long len = srcStream.Length;//Current Stream length
+					long rlen = 65536 + 22;
+					if (len < 65536)
+					{
+						srcStream.Position = 0;
+						rlen = len;//Total bytes that will be read from current file being read.
+					}
+					else
+					{
+						srcStream.Position = len - 65536;
+					}
+					byte[] buffer = new byte[rlen];
+					srcStream.Read(buffer, 0, (int)rlen);
+					/* now to find where the Central Dir end record starts we need to find its signature.  */
+					int ptr = FindSignatureOffset(buffer, (int)(rlen - (22 - 4)), 0x06054b50);
+
+					if (ptr != -1)
+					{
+						int offset = ptr;
+						blWasReadSuccessful = true;
+
+						// Skip Archive signature.
+						ptr += 4;
+
+						// Read Number of this disk.
+						EndRecord.DiskNumber = PathUtil.nj(buffer, ref ptr);
+
+
+						// Read Number of the disk with the start of the central directory.
+						EndRecord.VersionNeeded = PathUtil.nj(buffer, ref ptr);
+
+
+						// Read Total number of entries in the central directory this disk.
+						EndRecord.EntryCount = PathUtil.nj(buffer, ref ptr);
+
+
+						// Read Total number of entries in the central directory.
+						EndRecord.CentralDirectorySize = PathUtil.nj(buffer, ref ptr);
+
+
+						// Read Size of the central directory.
+						EndRecord.CentralDirectoryOffset = PathUtil.zd(buffer, ref ptr);
+
+
+						// Read Offset from the start of the first disk number to the start of the Central Dir.
+						EndRecord.ExtensibleDataSize = PathUtil.zd(buffer, ref ptr);
+
+
+						// Read ZipFile comment
+						int iCommentLen = PathUtil.nj(buffer, ref ptr);
+						if (iCommentLen > 0)
+							ArchiveCommentText = PathUtil.nl(buffer, ref ptr, iCommentLen);
+
+						// This is a zip64 archive we need to figure out it's [Central Dir] record
+						if (EndRecord.ExtensibleDataSize == 0xffffffff)
+						{
+							// Read Locator signature.
+							ptr = offset - 20;
+							int TestCentralDirSig64Pos = PathUtil.nl(buffer, ref ptr);
+							if (TestCentralDirSig64Pos != 0x07064b50)
+								throw new System.Exception("Proper Zip64 Central Directory Locator signature not found where it was expected.");
+
+							// Read the number of the disk with the start of the Zip64 end record.
+							int iZip64EndofCentralDirectoryLocatorNumberOfDisk = PathUtil.nl(buffer, ref ptr);
+
+							// Read Relative offset of the zip64 end-of-central-directory record:
+							long Zip64EndOfCentralDirectoryRecordRelativeOffset = PathUtil.ze(buffer, ref ptr);
+
+							// Read the total number of disks.
+							int TotalZipDisks = PathUtil.nl(buffer, ref ptr);
+
+							// set the file pointer to the Zip64 End Of Central Directory Record
+							srcStream.Position = Zip64EndOfCentralDirectoryRecordRelativeOffset;
+
+							// Read the signature and the size of the Zip64 End Of Central Directory Record.
+							ptr = 0;
+							int buffsize = 12;
+							srcStream.Read(buffer, ptr, buffsize);
+
+
+							// Read Archive signature.
+							TestCentralDirSig64Pos = PathUtil.nl(buffer, ref ptr);
+							if (TestCentralDirSig64Pos != 0x06064b50)
+								throw new System.Exception("Proper Zip64 Central Directory End signature not found where it was expected.");
+
+							// Read the size of the remaining record.
+							Zip64EndOfCentralDirectoryRecordRelativeOffset = PathUtil.ze(buffer, ref ptr);
+							if (Zip64EndOfCentralDirectoryRecordRelativeOffset < 44 || Zip64EndOfCentralDirectoryRecordRelativeOffset > srcStream.Length - srcStream.Position)
+								throw new System.Exception("Zip64 Central Directory End record size is not valid.");
+
+							// now change the buffer to accomodate it's new size.
+							buffer = new byte[Zip64EndOfCentralDirectoryRecordRelativeOffset];
+							srcStream.Read(buffer, 0, (int)Zip64EndOfCentralDirectoryRecordRelativeOffset);
+
+
+							// Read Version made by.
+							ptr = 0;
+							int us = PathUtil.nj(buffer, ref ptr);
+
+							// Read Version needed to extract.
+							us = PathUtil.nj(buffer, ref ptr);
+
+							// Read Number of this disk.
+							EndRecord.DiskNumber = PathUtil.nl(buffer, ref ptr);
+
+							// Read Number of the disk with the start of the central directory.
+							EndRecord.VersionNeeded = PathUtil.nl(buffer, ref ptr);
+
+							// Read Total entries for this disk.
+							EndRecord.EntryCount = PathUtil.ze(buffer, ref ptr);
+
+							// Read Total entries for central directory..
+							EndRecord.CentralDirectorySize = PathUtil.ze(buffer, ref ptr);
+
+							// Read the size of the Central Directory.
+							EndRecord.CentralDirectoryOffset = PathUtil.ze(buffer, ref ptr);
+
+							// Read Offset of the start of the Central Directory.
+							EndRecord.ExtensibleDataSize = PathUtil.ze(buffer, ref ptr);
+						}
+					}
+					break;
+				}
+
+				case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
+				{
+					// First buffer of the CEntry until the end of the Central Dir filename etc comes into play.
+					byte[] buffer = new byte[46];
+					srcStream.Read(buffer, 0, 46);
+					int ptr = 0;
+
+					// Read the CentralDir Signature.
+					if (PathUtil.nl(buffer, ref ptr) == 0x02014b50)
+					{
+						// fill the CEntry buffer entry here.
+						blWasReadSuccessful = true;
+						CentralEntry.VersionNeeded = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.Flags = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.CompressionMethod = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.LastModTime = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.LastModDate = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.Crc32 = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.CompressedSize = PathUtil.zd(buffer, ref ptr);
+						CentralEntry.UncompressedSize = PathUtil.zd(buffer, ref ptr);
+						CentralEntry.RelativeOffset = PathUtil.zd(buffer, ref ptr);
+						CentralEntry.FileNameLength = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.ExtraFieldLength = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.CommentLength = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.DiskNumber = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.InternalAttributes = PathUtil.nj(buffer, ref ptr);
+						CentralEntry.ExternalAttributes = (int)PathUtil.nl(buffer, ref ptr);
+
+						int extAttributes = CentralEntry.ExternalAttributes;
+
+						FileAttribute = 0;
+
+						if ((extAttributes & 0x1) != 0)
+							FileAttribute = FileAttribute | FileAttributes.ReadOnly;
+						if ((extAttributes & 2) != 0)
+							FileAttribute = FileAttribute | FileAttributes.Hidden;
+						if ((extAttributes & 0x20) != 0)
+							FileAttribute = FileAttribute | FileAttributes.Archive;
+						if ((extAttributes & 4) != 0)
+							FileAttribute = FileAttribute | FileAttributes.System;
+
+						// Read lHeaderRelativeOffset.
+						CentralEntry.HeaderOffset = PathUtil.zd(buffer, ref ptr);
+
+						// Read the Variable data.
+						// This will buffer the Filename, Extra Field, and File Comment.
+						//
+						int buffsize = CentralEntry.FileNameLength + CentralEntry.ExtraFieldLength + CentralEntry.CommentLength;
+						buffer = new byte[buffsize];
+						srcStream.Read(buffer, 0, buffsize);
+						ptr = 0;
+
+						// Read [Filename] buffer.
+						CentralEntry.FileName = PathUtil.nl(buffer, ref ptr, CentralEntry.FileNameLength);
+						// Read [Extra Field] buffer.
+						CentralEntry.ExtraField = new byte[CentralEntry.ExtraFieldLength];
+						System.Array.Copy(buffer, ptr, CentralEntry.ExtraField, 0, CentralEntry.ExtraFieldLength);
+						ptr = ptr + CentralEntry.ExtraFieldLength;
+						// Read [Comment Buffer] buffer.
+						CentralEntry.Comment = PathUtil.nl(buffer, ref ptr, CentralEntry.CommentLength);
+
+						if ((extAttributes & 0x28) != 0 & CentralEntry.LastModDate == 0 & CentralEntry.Crc32 == 0)
+						{
+							volumeLabel = CentralEntry.FileName; // volume labels dont follow the Zip FileName style for directories so don't preappend.
+						}
+						else
+						{
+							PathUtil.nj(CentralEntry.FileName, ref jk, ref jl);// Assign [jk = PureFilename] , [jl = Path]
+
+							// Check for encryption and for the headers in [Extra Data Fields]
+							if ((int)(CentralEntry.CompressionMethod & 1) > 0)
+							{
+								EncryptionMode = Briderix.CalriTo.Zip.Encryption.Standard;
+							}
+
+							int iTotalDataSize = 0;
+							for (int ll = 0; ll < CentralEntry.ExtraFieldLength; ll += iTotalDataSize)
+							{
+								// Read the header.
+								int iHeader = PathUtil.nj(CentralEntry.ExtraField, ref ll);
+								iTotalDataSize = PathUtil.nj(CentralEntry.ExtraField, ref ll);
+								if (ll + iTotalDataSize > CentralEntry.ExtraFieldLength)
+									break;
+
+								//
+								// buffer [Extra Info Field header]
+								byte[] ExtraInfo = new byte[iTotalDataSize];
+								System.Array.Copy(CentralEntry.ExtraField, ll, ExtraInfo, 0, iTotalDataSize);
+								int InnerPtr = 0;
+
+								switch (iHeader)
+								{
+									case 0x554E:
+										// Unicode filename header.
+										InnerPtr = InnerPtr + 4;
+										int size = PathUtil.nl(ExtraInfo, ref InnerPtr);
+										CentralEntry.FileName = PathUtil.zf(ExtraInfo, ref InnerPtr, size);
+										PathUtil.nj(CentralEntry.FileName, ref jk, ref jl);
+										break;
+									case 0x9901: // Get the AES data if present.
+										if (AesData == null)
+											AesData = new AesParameters();
+										ReadAESExtraDataField(ExtraInfo, ExtraInfo.Length);
+
+										EncryptionMode = (Briderix.CalriTo.Zip.Encryption)((AesData.SaltLength == 0x01) ? 2 : (AesData.SaltLength == 0x02) ? 3 : 4);
+
+										break;
+									case 0x0001: // Zip64
+										// Only fields too large will be present in the order of
+										// 1. Original Size, 2. Compressed Size, 3. Local File Header Relative offset.
+
+										if (CentralEntry.RelativeOffset == 0xffffffff)
+										{
+											if (iTotalDataSize == 0)
+											{
+												ExtraInfo = new byte[8];
+												srcStream.Read(ExtraInfo, 0, 8);
+											}
+											CentralEntry.RelativeOffset = PathUtil.ze(ExtraInfo, ref InnerPtr);
+										}
+										if (CentralEntry.UncompressedSize == 0xffffffff)
+										{
+											if (iTotalDataSize == 8)
+											{
+												ExtraInfo = new byte[8];
+												srcStream.Read(ExtraInfo, 0, 8);
+												InnerPtr = 0;
+											}
+											CentralEntry.UncompressedSize = PathUtil.ze(ExtraInfo, ref InnerPtr);
+										}
+										if (CentralEntry.HeaderOffset == 0xffffffff)
+										{
+											CentralEntry.HeaderOffset = PathUtil.ze(ExtraInfo, ref InnerPtr);
+										}
+										if (CentralEntry.DiskNumber == 0xffff)
+										{
+											CentralEntry.DiskNumber = PathUtil.nl(ExtraInfo, ref InnerPtr);
+										}
+										break;
+									default:
+										break;
+								}
+							}
+
+							// Get the Actual size
+							Size = CentralEntry.RelativeOffset;
+							// Get the Actual Compression size.
+							CompressedSize = CentralEntry.UncompressedSize;
+
+							// Get the Crc32.
+							jq = CentralEntry.CompressedSize;
+							// Get The Disk#
+							VolumeIndex = CentralEntry.DiskNumber;
+
+							// Get Last Modified Date and Time.
+							LastModified = PathUtil.nj((int)CentralEntry.Crc32, (int)CentralEntry.LastModDate);
+
+							if (Name.Length == 0 & Size == 0 && jq == 0)
+							{
+								FileAttribute = FileAttribute | FileAttributes.Directory;
+							}
+						}
+					}
+
+					break;
+				}
+
+				case Briderix.CalriTo.Zip.HeaderType.Local:
+				{
+					int ptr = 0;
+					byte[] b = null;
+					int HeaderSize = 30;//HeaderSize is now the BufferSize
+					byte[] buffer = null;
+					buffer = new byte[HeaderSize];
+					int r1 = srcStream.Read(buffer, 0, HeaderSize);
+					if (r1 != HeaderSize)
+					{
+						return false;
+					}
+					if (PathUtil.nl(buffer, ref ptr) == 0x04034b50)
+					{
+						blWasReadSuccessful = true;
+
+						// Start reading the description and assigning it to the local header file.
+						LocalHeader.VersionMadeBy = PathUtil.nj(buffer, ref ptr);
+						LocalHeader.VersionNeeded = PathUtil.nj(buffer, ref ptr);
+						LocalHeader.Flags = PathUtil.nj(buffer, ref ptr);
+						LocalHeader.CompressionMethod = PathUtil.nj(buffer, ref ptr);
+						LocalHeader.LastModDate = PathUtil.nj(buffer, ref ptr);
+						LocalHeader.CompressedSize = PathUtil.zd(buffer, ref ptr);
+						LocalHeader.UncompressedSize = PathUtil.zd(buffer, ref ptr);
+						LocalHeader.LocalHeaderOffset = PathUtil.zd(buffer, ref ptr);
+						LocalHeader.FileNameLength = PathUtil.nj(buffer, ref ptr);
+						LocalHeader.ExtraFieldLength = PathUtil.nj(buffer, ref ptr);
+
+						//
+						// read the remainder of the local header.
+						//
+						int VariableLength = LocalHeader.FileNameLength + LocalHeader.ExtraFieldLength;
+						b = null;
+						b = new byte[VariableLength];
+						r1 = srcStream.Read(b, 0, VariableLength);
+						if (r1 != VariableLength)
+						{
+							return false;
+						}
+						//
+						ptr = 0;
+
+						//
+						// Assign filename and extra field.
+						//
+
+						LocalHeader.FileName = PathUtil.nl(b, ref ptr, LocalHeader.FileNameLength);
+						LocalHeader.ExtraField = new byte[LocalHeader.ExtraFieldLength];
+						Array.Copy(b, ptr, LocalHeader.ExtraField, 0, LocalHeader.ExtraFieldLength);
+						ptr = ptr + LocalHeader.ExtraFieldLength;
+
+						PathUtil.nj(LocalHeader.FileName, ref jk, ref jl);// Assign [jk = PureFilename    ,   jl=Path]
+
+						int OffsetPtr = 0;
+						while (OffsetPtr < LocalHeader.ExtraFieldLength)
+						{
+							// Read a Value and data block length.
+							int Header = PathUtil.nj(LocalHeader.ExtraField, ref OffsetPtr);
+							int HeaderLength = PathUtil.nj(LocalHeader.ExtraField, ref OffsetPtr);
+							if (OffsetPtr + HeaderLength > LocalHeader.ExtraFieldLength)
+								break;
+							// buffer [Extra Info Field header]
+							byte[] ExtraInfo = new byte[HeaderLength];
+							Array.Copy(LocalHeader.ExtraField, OffsetPtr, ExtraInfo, 0, HeaderLength);
+							int InnerPtr = 0;
+
+							switch (Header)
+							{
+								case 0x554E:
+									// Unicode filename header.
+									InnerPtr = InnerPtr + 4;
+									int size = PathUtil.nj(ExtraInfo, ref InnerPtr);
+									LocalHeader.FileName = PathUtil.zf(ExtraInfo, ref InnerPtr, size);
+									PathUtil.nj(LocalHeader.FileName, ref jk, ref jl);
+									break;
+
+								case 1:
+									// Zip64 sizes.
+									if (LocalHeader.LocalHeaderOffset == 0xffffffff)
+										LocalHeader.LocalHeaderOffset = PathUtil.ze(ExtraInfo, ref InnerPtr);
+									if (LocalHeader.UncompressedSize == 0xffffffff || LocalHeader.UncompressedSize == 0x7fffffff)
+									{
+										try
+										{
+											LocalHeader.UncompressedSize = PathUtil.ze(ExtraInfo, ref InnerPtr);
+										}
+										catch
+										{
+										}
+									}
+									break;
+
+								default:
+									break;
+							}
+							OffsetPtr = OffsetPtr + HeaderLength;
+						}
+
+						Size = LocalHeader.LocalHeaderOffset; // Actual size is assigned here.
+						CompressedSize = LocalHeader.UncompressedSize; // Compressed size assigned here.
+						jq = LocalHeader.CompressedSize; // 4 bytes Crc32 verification checksum.
+
+						LastModified = PathUtil.nj(LocalHeader.LastModDate, LocalHeader.CompressionMethod); // this takes the Datetime shorts and returns the date/time of the last modification in Datetime format.
+
+						if ((Name.Length == 0) & (Size == 0) & (jq == 0))
+						{
+							FileAttribute = FileAttribute | FileAttributes.Directory;
+						}
+					}
+					break;
+				}
+				default:
+					break;
+			}
+			return blWasReadSuccessful;
+		}
+
+		private void ReadAESExtraDataField(byte[] data, int length)
+		{
+			// WinZip AES Extra Data Field
+			int ptr = 0;
+			AesData.AesHeaderId = 0x9901;
+			AesData.AesVersion = length;  // Byte count for the next portion of the extra field  7 bytes.
+			if (AesData.AesVersion != 7)
+			{
+				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
+			}
+			AesData.AesStrength = PathUtil.nj(data, ref ptr);
+			if (AesData.AesStrength != 1 && AesData.AesStrength != 2)
+			{
+				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
+			}
+			System.Array.Copy(data, ptr, AesData.VendorId, 0, 2);  // the "AE" Vendor ID.
+			ptr = ptr + 2;
+			if (AesData.VendorId[0] != ZipConstants.AesVendorId[0] || AesData.VendorId[1] != ZipConstants.AesVendorId[1])
+				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
+
+			AesData.SaltLength = data[ptr++];
+			if (AesData.SaltLength < 0x01 || AesData.SaltLength > 0x03)
+				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
+
+			AesData.KeyLength = PathUtil.nj(data, ref ptr);  // Return the Compression ID
+		}
+
+		internal void WriteHeaderFields(Stream stream, int diskNumber, int entryCount, int startDisk, long centralDirOffset)
+		{
+			// Write the remainder of the End Of Central dir information.
+			byte[] b = new byte[4];
+			int ptr = 0;
+			stream.Position = stream.Position + 4;
+			PathUtil.nj(b, ref ptr, diskNumber);	//  DiskNumber
+			stream.Write(b, 0, 2);
+			ptr = 0;
+			PathUtil.nj(b, ref ptr, startDisk);	//  CentralDirectoryDiskNumberStart
+			stream.Write(b, 0, 2);
+			ptr = 0;
+			PathUtil.nj(b, ref ptr, entryCount);	//  NumberOfEntriesThisDisk
+			stream.Write(b, 0, 2);
+			ptr = 0;
+			stream.Position = stream.Position + 6;
+			PathUtil.nj(b, ref ptr, centralDirOffset);	//  StartOffsetOfTheCentDir32
+			stream.Write(b, 0, 4);
+		}
+
+		// This reads the central dir end at the end of the zip file and sees if there are any vol's after it.
+		internal bool HasSplitMarker(Stream stream)
+		{
+			bool isVol = false;
+			long savedPos = stream.Position;
+			if (EndRecord == null)
+			{
+				HeaderType = Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord;
+				Load(stream);
+			}
+
+			int CCount = EndRecord.DiskNumber;
+			if (CCount > 0)
+				return true;
+
+			byte[] _misc = new byte[4];
+			stream.Position = EndRecord.ExtensibleDataSize + 42;
+			stream.Read(_misc, 0, 4);
+			int p = 0;
+			stream.Position = PathUtil.zd(_misc, ref p);
+			if (stream.Position >= 4)
+			{
+				stream.Position = stream.Position - 4;
+				stream.Read(_misc, 0, 4);
+				p = 0;
+				int sig = PathUtil.nl(_misc, ref p);
+				if ((sig == 0x08074B50) || (sig == 0x30304B50))
+					isVol = true;
+			}
+			stream.Position = savedPos;
+			return isVol;
+		}
+
+		// This will find a signature in a buffer, searching backwards from the given index.
+		internal int FindSignatureOffset(byte[] buffer, int startIndex, int signature)
+		{
+			int ptr = -1;
+			for (int i = startIndex; i >= 0; i--)
+			{
+				ptr = i;
+				if (PathUtil.nl(buffer, ref ptr) == signature)
+				{
+					ptr = i;
+					return ptr;
+				}
+			}
+			return -1;
+		}
+	}
+}

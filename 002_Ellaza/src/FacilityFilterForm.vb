@@ -1,0 +1,429 @@
+''' <summary>
+''' Edits the shared FacilityFilter. Each list's choice is stored as "/item/" entries joined
+''' together, e.g. "/NY Queens//NY Bronx/". An empty string means no filter has been saved yet, so
+''' every item in that list starts checked.
+''' </summary>
+Public Class FacilityFilterForm
+
+    ''' <summary>
+    ''' LoadingForm is True while Load fills the controls, so the check handlers neither switch to
+    ''' "List SELECTED" nor mass-toggle the lists.
+    ''' </summary>
+    Dim LoadingForm As Boolean
+    ''' <summary>
+    ''' UserIsChecking is set around code-driven changes to a Select All box, so that box's handler
+    ''' does not then check or uncheck every item.
+    ''' </summary>
+    Dim UserIsChecking As Boolean
+
+    Private Sub FacilityFilterForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Dim i As Short
+        Dim S1 As Short
+        Dim o1 As Short
+        Dim AddedJurisdictions As String = ""
+        Dim Jurisdiction As String = ""
+        Dim AddedOwners As String = ""
+        Dim Owner As String = ""
+        Dim Type As String = ""
+        Dim TypeString As String = ""
+        Dim HazardString As String = ""
+
+        LoadingForm = True
+
+        JurisdictionListBox.Items.Clear()
+        OwnerListBox.Items.Clear()
+        FacilityTypeListBox.Items.Clear()
+
+        ' Sorting stays off during the fill so that Items.Count - 1 is the index of the item just
+        ' added. With sorting on, Add inserts in order and the wrong row would get checked.
+        JurisdictionListBox.Sorted = False
+        OwnerListBox.Sorted = False
+        FacilityTypeListBox.Sorted = False
+
+        If Not FacilityFilter.ListSelectedOnly Then Me.UseAllButton.Checked = True
+        If FacilityFilter.ListSelectedOnly Then Me.UseSelectedButton.Checked = True
+
+        ' i is Short, so this relies on TotalFacilities staying at or below 32767.
+        For i = 1 To TotalFacilities
+            Jurisdiction = Trim(FacilityData(i - 1).StateAbbrev) & " " & Trim(FacilityData(i - 1).County)
+            ' Slashes on both sides keep a name from matching a longer one: "/NY Kings/" is not
+            ' found in "/NY Kingston/".
+            If InStr(AddedJurisdictions, "/" & Jurisdiction & "/") > 0 Then GoTo JurisdictionAlreadyAdded
+            AddedJurisdictions = AddedJurisdictions & "/" & Jurisdiction & "/"
+            JurisdictionListBox.Items.Add(Jurisdiction)
+            o1 = o1 + 1
+            ' An empty saved filter checks every jurisdiction.
+            If InStr(FacilityFilter.SelectedJurisdiction, "/" & Jurisdiction & "/") > 0 Or FacilityFilter.SelectedJurisdiction = "" Then
+                Me.JurisdictionListBox.SetItemChecked(JurisdictionListBox.Items.Count - 1, True)
+                S1 = S1 + 1
+            End If
+JurisdictionAlreadyAdded:
+        Next i
+
+        ' With no facilities both counts are 0, so Select All starts checked.
+        If S1 = o1 Then
+            Me.SelectAllJurisdictions.Checked = True
+        Else
+            Me.SelectAllJurisdictions.Checked = False
+        End If
+
+        Dim S2 As Short
+        Dim o2 As Short
+        Dim AddedO1 As String = ""
+
+        For i = 1 To TotalFacilities
+            Owner = Trim(FacilityData(i - 1).OwnerUsageName)
+            AddedO1 = Trim(FacilityData(i - 1).OwnerUsageName)
+            If InStr(AddedOwners, "/" & Owner & "/") > 0 Then GoTo OwnerAlreadyAdded
+            AddedOwners = AddedOwners & "/" & Owner & "/"
+            OwnerListBox.Items.Add(AddedO1)
+            o2 = o2 + 1
+            If InStr(FacilityFilter.SelectedOwner, "/" & Owner & "/") > 0 Or FacilityFilter.SelectedOwner = "" Then
+                Me.OwnerListBox.SetItemChecked(OwnerListBox.Items.Count - 1, True)
+                S2 = S2 + 1
+            End If
+OwnerAlreadyAdded:
+        Next
+
+        If S2 = o2 Then
+            Me.SelectAllOwners.Checked = True
+        Else
+            Me.SelectAllOwners.Checked = False
+        End If
+
+        Dim S3 As Short
+        Dim o3 As Short
+
+        For i = 1 To TotalFacilities
+            Type = Trim(FacilityData(i - 1).TypeAbbrev)
+            If InStr(TypeString, "/" & Type & "/") > 0 Then GoTo TypeAlreadyAdded
+            TypeString = TypeString & "/" & Type & "/"
+            FacilityTypeListBox.Items.Add(Type)
+            o3 = o3 + 1
+            If InStr(FacilityFilter.SelectedFacilityType, "/" & Type & "/") > 0 Or FacilityFilter.SelectedFacilityType = "" Then
+                Me.FacilityTypeListBox.SetItemChecked(FacilityTypeListBox.Items.Count - 1, True)
+                S3 = S3 + 1
+            End If
+TypeAlreadyAdded:
+        Next i
+
+        If S3 = o3 Then
+            Me.SelectAllTypes.Checked = True
+        Else
+            Me.SelectAllTypes.Checked = False
+        End If
+
+        JurisdictionListBox.Sorted = True
+        OwnerListBox.Sorted = True
+        FacilityTypeListBox.Sorted = True
+
+        ' The hazard is matched by substring. An empty value checks both boxes, as before any
+        ' filter is applied.
+        If InStr(UCase(Trim(FacilityFilter.SelectedHazardType)), "FLOOD") > 0 Then
+            Me.FloodAffectedCheckBox.Checked = True
+        Else
+            Me.FloodAffectedCheckBox.Checked = False
+        End If
+
+        If InStr(UCase(Trim(FacilityFilter.SelectedHazardType)), "WIND") > 0 Then
+            Me.WindAffectedCheckBox.Checked = True
+        Else
+            Me.WindAffectedCheckBox.Checked = False
+        End If
+
+        If UCase(Trim(FacilityFilter.SelectedHazardType)) = "" Then
+            Me.WindAffectedCheckBox.Checked = True
+            Me.FloodAffectedCheckBox.Checked = True
+        End If
+
+        LoadingForm = False
+
+    End Sub
+
+    Private Sub ApplyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
+
+        Dim i As Short
+        Dim Value As String
+        Dim Items As String = ""
+        Dim ItemChecked As Boolean
+        Dim AtLeastOneIsChecked As Boolean
+
+        Dim Jurisdiction As String = ""
+        Dim Owner As String = ""
+        Dim Unchecked As Boolean
+        Dim Answer As MsgBoxResult
+        Dim Type As String = ""
+        Dim TypeString As String = ""
+        Dim HazardString As String = ""
+        Dim HazardTypeList As String = ""
+
+        ' AtLeastOneIsChecked reads inverted. It stays True only while no item in any of the three
+        ' lists is checked, and only that case prompts below.
+        AtLeastOneIsChecked = True
+
+        For i = 1 To JurisdictionListBox.Items.Count
+            ItemChecked = JurisdictionListBox.GetItemChecked(i - 1)
+            If ItemChecked = True Then
+                Items = Items + ("/" + JurisdictionListBox.Items(i - 1) + "/")
+                AtLeastOneIsChecked = False
+            Else
+                Unchecked = True
+            End If
+        Next i
+
+        FacilityFilter.SelectedJurisdiction = Items
+        Items = ""
+
+        For i = 1 To OwnerListBox.Items.Count
+            ItemChecked = OwnerListBox.GetItemChecked(i - 1)
+            If ItemChecked = True Then
+                Items = Items + ("/" + OwnerListBox.Items(i - 1) + "/")
+                AtLeastOneIsChecked = False
+            Else
+                Unchecked = True
+            End If
+        Next i
+
+        FacilityFilter.SelectedOwner = Items
+        Items = ""
+
+        For i = 1 To FacilityTypeListBox.Items.Count
+            ItemChecked = FacilityTypeListBox.GetItemChecked(i - 1)
+            If ItemChecked = True Then
+                Items = Items + ("/" + FacilityTypeListBox.Items(i - 1) + "/")
+                AtLeastOneIsChecked = False
+            Else
+                Unchecked = True
+            End If
+        Next i
+
+        If Me.WindAffectedCheckBox.Checked = False Then
+            Unchecked = True
+        End If
+
+        If Me.FloodAffectedCheckBox.Checked = False Then
+            Unchecked = True
+        End If
+
+        ' When every item and both hazards are checked, the filter excludes nothing, so it is
+        ' saved as List ALL.
+        If Unchecked = False Then Me.UseAllButton.Checked = True
+
+        If AtLeastOneIsChecked = True Then
+            Value = "No items are checked...continue?"
+            Answer = MsgBox(Value, MsgBoxStyle.YesNo)
+            If Answer = MsgBoxResult.No Then Exit Sub
+        End If
+
+        FacilityFilter.SelectedFacilityType = Items
+        Items = ""
+
+        If Me.FloodAffectedCheckBox.Checked Then
+            ' With both boxes checked this stores "/FLOOD//WIND/", which Load reads back by
+            ' substring.
+            Items = Items & "/FLOOD/"
+        End If
+
+        If Me.WindAffectedCheckBox.Checked Then
+            Items = Items & "/WIND/"
+        End If
+
+        FacilityFilter.SelectedHazardType = Items
+
+        If UseAllButton.Checked Then FacilityFilter.ListSelectedOnly = False
+        If UseSelectedButton.Checked Then FacilityFilter.ListSelectedOnly = True
+
+        Me.Close()
+
+    End Sub
+
+    Private Sub CancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelBtn.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' ItemCheck fires before the state changes, so GetItemChecked returns the old value. True
+    ''' means the item is being unchecked, which clears Select All without its handler unchecking
+    ''' every other item.
+    ''' </summary>
+    Private Sub JurisdictionListBox_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles JurisdictionListBox.ItemCheck
+        If Not LoadingForm Then
+            ' Any item change, including those made by the Select All and NYC Metro loops,
+            ' switches the dialog to List SELECTED.
+            Me.UseSelectedButton.Checked = True
+            If Me.JurisdictionListBox.GetItemChecked(e.Index) Then
+                UserIsChecking = True
+                Me.SelectAllJurisdictions.Checked = False
+                UserIsChecking = False
+            End If
+        End If
+    End Sub
+
+    Private Sub FacilityTypeListBox_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles FacilityTypeListBox.ItemCheck
+        If Not LoadingForm Then
+            Me.UseSelectedButton.Checked = True
+            If Me.FacilityTypeListBox.GetItemChecked(e.Index) Then
+                UserIsChecking = True
+                Me.SelectAllTypes.Checked = False
+                UserIsChecking = False
+            End If
+        End If
+    End Sub
+
+    Private Sub FloodAffectedCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FloodAffectedCheckBox.CheckedChanged
+        If Not LoadingForm Then
+            Me.UseSelectedButton.Checked = True
+        End If
+    End Sub
+
+
+    Private Sub OwnerListBox_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles OwnerListBox.ItemCheck
+        If Not LoadingForm Then
+            Me.UseSelectedButton.Checked = True
+            If Me.OwnerListBox.GetItemChecked(e.Index) Then
+                UserIsChecking = True
+                Me.SelectAllOwners.Checked = False
+                UserIsChecking = False
+            End If
+        End If
+    End Sub
+
+    Private Sub WindAffectedCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WindAffectedCheckBox.CheckedChanged
+        If Not LoadingForm Then
+            Me.UseSelectedButton.Checked = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Checking or clearing this sets every jurisdiction to match. Each item raises ItemCheck,
+    ''' which selects "List SELECTED".
+    ''' </summary>
+    Private Sub SelectAllJurisdictions_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllJurisdictions.CheckedChanged
+
+        If UserIsChecking Then Exit Sub
+
+        If Not LoadingForm Then
+            Dim i As Short
+            If Me.SelectAllJurisdictions.Checked Then
+                For i = 0 To JurisdictionListBox.Items.Count - 1
+                    Me.JurisdictionListBox.SetItemChecked(i, True)
+                Next i
+                ' Keeps NYC Metro in step. If its value changes, its own handler runs and
+                ' re-applies the boroughs, which are already set.
+                SelectNYCMetro.Checked = True
+            Else
+                For i = 0 To JurisdictionListBox.Items.Count - 1
+                    Me.JurisdictionListBox.SetItemChecked(i, False)
+                Next i
+                SelectNYCMetro.Checked = False
+            End If
+        End If
+
+    End Sub
+
+    Private Sub SelectAllOwners_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllOwners.CheckedChanged
+        If UserIsChecking Then Exit Sub
+        If Not LoadingForm Then
+            Dim i As Short
+            If Me.SelectAllOwners.Checked Then
+                For i = 0 To OwnerListBox.Items.Count - 1
+                    Me.OwnerListBox.SetItemChecked(i, True)
+                Next i
+            Else
+                For i = 0 To OwnerListBox.Items.Count - 1
+                    Me.OwnerListBox.SetItemChecked(i, False)
+                Next i
+            End If
+        End If
+    End Sub
+
+    Private Sub SelectAllTypes_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllTypes.CheckedChanged
+
+        If UserIsChecking Then Exit Sub
+
+        If Not LoadingForm Then
+            Dim i As Short
+            If Me.SelectAllTypes.Checked Then
+                For i = 0 To FacilityTypeListBox.Items.Count - 1
+                    Me.FacilityTypeListBox.SetItemChecked(i, True)
+                Next i
+            Else
+                For i = 0 To FacilityTypeListBox.Items.Count - 1
+                    Me.FacilityTypeListBox.SetItemChecked(i, False)
+                Next i
+            End If
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Sets Select All to match whether every jurisdiction is checked. UserIsChecking is held so
+    ''' the list itself is left as is.
+    ''' </summary>
+    Sub DoCheckBox()
+
+        Dim i As Short
+        Dim Unchecked As Boolean
+
+        For i = 0 To JurisdictionListBox.Items.Count - 1
+            If Not Me.JurisdictionListBox.GetItemChecked(i) Then
+                Unchecked = True
+            End If
+        Next
+
+        If Unchecked Then
+            UserIsChecking = True
+            Me.SelectAllJurisdictions.Checked = False
+            UserIsChecking = False
+        Else
+            UserIsChecking = True
+            Me.SelectAllJurisdictions.Checked = True
+            UserIsChecking = False
+        End If
+
+    End Sub
+    Private Sub SelectNYCMetro_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SelectNYCMetro.CheckedChanged
+
+        If UserIsChecking Then Exit Sub
+
+        If Not LoadingForm Then
+            Dim i As Short
+            If Me.SelectNYCMetro.Checked Then
+                For i = 0 To JurisdictionListBox.Items.Count - 1
+                    ' An item matches when its whole text appears in this literal. Items must
+                    ' therefore be in the "NY County" form built in Load, e.g. "NY Queens".
+                    If (InStr("NY Manhattan NY Queens NY Bronx NY Staten Island NY Brooklyn", CStr(JurisdictionListBox.Items(i))) > 0) Then
+                        Me.JurisdictionListBox.SetItemChecked(i, True)
+                    End If
+                Next i
+            Else
+                For i = 0 To JurisdictionListBox.Items.Count - 1
+                    If (InStr("NY Manhattan NY Queens NY Bronx NY Staten Island NY Brooklyn", CStr(JurisdictionListBox.Items(i))) > 0) Then
+                        Me.JurisdictionListBox.SetItemChecked(i, False)
+                    End If
+                Next i
+            End If
+
+            Dim iIndex As Short
+            Dim isChecked As Boolean
+            Dim ShouldUncheck As Boolean
+            ' After the boroughs change, Select All is turned on if every jurisdiction is now
+            ' checked. Turning it off is left to the ItemCheck handlers.
+            For iIndex = 1 To JurisdictionListBox.Items.Count
+                isChecked = JurisdictionListBox.GetItemChecked(iIndex - 1)
+                If Not isChecked Then
+                    ShouldUncheck = True
+                    Exit For
+                End If
+            Next
+
+            If Not ShouldUncheck Then
+                SelectAllJurisdictions.Checked = True
+            End If
+
+        End If
+
+    End Sub
+
+End Class
