@@ -394,7 +394,7 @@ Public Class Advisory
                     Select Case AlternateStormType
                         Case NHCProduct.AlternateStormTypes.PostTropicalCyclone
                             stormPrefix = "Post-Tropical Cyclone "
-                        Case NHCProduct.AlternateStormTypes.Remnants
+                        Case NHCProduct.AlternateStormTypes.RemnantsOf
                             stormPrefix = "Remnants of "
                         Case NHCProduct.AlternateStormTypes.SubTropicalDepression
                             stormPrefix = "Subtropical Depression "
@@ -597,7 +597,7 @@ Public Class Advisory
                     stormNameString = "(" & Storm.StormFileName.Substring(1, 2)
 
                     Select Case A_PublicSubs.SelectedStorm.BasinID
-                        Case A_PublicSubs.StormBasin.HWEN
+                        Case A_PublicSubs.StormBasin.WestPac
                             If Storm.StormFileName.ToUpper().StartsWith("T") Then
                                 stormNameString &= "W"
                             ElseIf A_PublicSubs.Advisory1(1).InitLon > 180 Then
@@ -607,7 +607,7 @@ Public Class Advisory
                                     stormNameString &= "A"
                                 End If
                             End If
-                        Case A_PublicSubs.StormBasin.SHEM
+                        Case A_PublicSubs.StormBasin.SouthPac
                             If Storm.StormFileName.ToUpper().StartsWith("T") Then
                                 stormNameString &= "P"
                             Else
@@ -919,7 +919,7 @@ Public Class Advisory
     ''' throws a cast error.
     ''' </summary>
     Public Sub SetBoundryArray(ByVal thePoints As Array)
-        Dim pnt As Ellaza.A_PublicSubs.LatLon
+        Dim pnt As Global.Ellaza.A_PublicSubs.LatLon
 
         _boundryArray = New LatLonPointCollection
 
@@ -930,7 +930,7 @@ Public Class Advisory
     End Sub
 
     Public Sub SetBoundryExtArray(ByVal thePoints As Array)
-        Dim pnt As Ellaza.A_PublicSubs.LatLon
+        Dim pnt As Global.Ellaza.A_PublicSubs.LatLon
        
         _boundryExtArray = New LatLonPointCollection
 
@@ -941,7 +941,7 @@ Public Class Advisory
     End Sub
 
     Public Sub SetBoundryPuls34kArray(ByVal thePoints As Array)
-        Dim pnt As Ellaza.A_PublicSubs.LatLon
+        Dim pnt As Global.Ellaza.A_PublicSubs.LatLon
 
         _boundryPlus34kArray = New LatLonPointCollection
 

@@ -395,9 +395,9 @@ Public Class AdvisorySplitter
         ' The basin comes from the shared SelectedStorm, not from the Storm passed to the
         ' constructor.
         Select Case SelectedStorm.BasinID
-            Case A_PublicSubs.StormBasin.Atlantic, A_PublicSubs.StormBasin.EastPacific
+            Case A_PublicSubs.StormBasin.Atlantic, A_PublicSubs.StormBasin.EastPac
                 sb.Append("National Hurricane Center Forecast Advisory #")
-            Case A_PublicSubs.StormBasin.CentralPacific
+            Case A_PublicSubs.StormBasin.CentPac
                 sb.Append("Central Pacific Hurricane Center Forecast Advisory #")
             Case Else
                 sb.Append("Joint Typhoon Warning Center Forecast Advisory #")
@@ -420,7 +420,7 @@ Public Class AdvisorySplitter
         ' "super ", except for cyclones.
         If StormCategory > 2 Then
             Select Case SelectedStorm.BasinID
-                Case A_PublicSubs.StormBasin.Atlantic, A_PublicSubs.StormBasin.CentralPacific, A_PublicSubs.StormBasin.EastPacific
+                Case A_PublicSubs.StormBasin.Atlantic, A_PublicSubs.StormBasin.CentPac, A_PublicSubs.StormBasin.EastPac
                     Return "major "
                 Case Else
                     ' StormCategroyDesc ends with a space, so Trim is needed for the comparison to
@@ -798,13 +798,13 @@ Public Class AdvisorySplitter
         Select Case theStorm.BasinID
             Case A_PublicSubs.StormBasin.Atlantic
                 Return "Atlantic"
-            Case A_PublicSubs.StormBasin.CentralPacific
+            Case A_PublicSubs.StormBasin.CentPac
                 Return "Central Pacific"
-            Case A_PublicSubs.StormBasin.EastPacific
+            Case A_PublicSubs.StormBasin.EastPac
                 Return "East Pacific"
-            Case A_PublicSubs.StormBasin.South_Indian_Ocean
+            Case A_PublicSubs.StormBasin.SouthPac
                 Return "South Pacific"
-            Case A_PublicSubs.StormBasin.West_Pacific
+            Case A_PublicSubs.StormBasin.WestPac
                 Return "West Pacific"
             Case Else
                 Return String.Empty

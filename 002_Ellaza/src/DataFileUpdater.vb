@@ -29,7 +29,7 @@ Public Class DataFileUpdater
     ''' </summary>
     Public Function DownloadFileLatestVersionPW(ByVal fileLocation As String, ByVal fileName As String) As Boolean
         Dim client As WebClient = New WebClient()
-        client.Credentials = New NetworkCredential(_settings.UserName, _settings.Item(_key))
+        client.Credentials = New NetworkCredential(_settings.UserName, _settings.Password(_key))
         Try
             Dim remoteFileDate As DateTime
             ' The stream is opened only to get the response headers.

@@ -495,4 +495,64 @@ Partial Public Class Ellaza
         ' This is the shared redraw for every branch that did not exit early.
         Call FinalizeMap()
     End Sub
+
+    ''' <summary>
+    ''' The settings trees' clickable items (AfterSelect): each opens what its text names. Items
+    ''' with check boxes or option buttons are handled by GetActiveCheckSettings; the WEB RESOURCES
+    ''' links are opened by ActiveSettingsTreeView_AfterSelect itself.
+    ''' </summary>
+    Private Sub GetActiveSettings(sender As Object, e As System.EventArgs)
+        Dim clickedNode As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = CType(sender, Syncfusion.Windows.Forms.Tools.TreeViewAdv).SelectedNode
+        If clickedNode Is Nothing Then Exit Sub
+        Select Case clickedNode.Text.Trim.ToLower
+            Case "manual edit..."
+                ManualEntryForm.ShowDialog()
+            Case "advy decoder..."
+                DecodeForm.ShowDialog()
+            Case "exercise wizard"
+                ShowExerciseWizard()
+            Case "export plot (.stm)..."
+                ExportSTMFile()
+            Case "import plot (.stm)..."
+                ImportSTMFile()
+            Case "export to gis..."
+                GISFileForm.ShowDialog()
+            Case "set evac options..."
+                EvacOptionsForm.ShowDialog()
+            Case "arc setup..."
+                ' As for Toggle Arc: a drawn arc is recomputed for the location picked.
+                If TotalEvacScenarios = 0 Then
+                    MsgBox("There were no evacuation data files found..check Setup | Plugins")
+                    Exit Sub
+                End If
+                EvacScenarioSelectForm.ShowDialog()
+                If EvacScenarioSelectForm.DialogResult = Windows.Forms.DialogResult.Cancel Then Exit Sub
+                If DecisionArcsOn Then Call DoAnalysisPlot()
+                FinalizeMap(False)
+            Case "adjust speed..."
+                If DecArcSpeedForm.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
+                If DecisionArcsOn Then Call DoAnalysisPlot()
+                FinalizeMap(False)
+            Case "evac clearance..."
+                ' The browser stays open beside the map while counties are picked on it.
+                ClearanceTimeBrowserForm.Show()
+                ClearanceTimeBrowserForm.TopMost = True
+            Case "setup..."
+                ' Advisory Labels setup, as the Labels button's right click.
+                AdvisoryLabelSetupForm.ShowDialog()
+                If activeStorms.Display AndAlso activeStorms.HasSelectedStorm Then
+                    _mapMaster.RemoveForecastLabels(activeStorms.SelectedStorm.SelectedAdvisory)
+                End If
+                If archiveStorms.Display AndAlso archiveStorms.HasSelectedStorm Then
+                    _mapMaster.RemoveForecastLabels(archiveStorms.SelectedStorm.SelectedAdvisory)
+                End If
+                FinalizeMap(False)
+            Case Else
+                ' BROWSERS items hold their web address in Tag.
+                If clickedNode.Parent IsNot Nothing AndAlso clickedNode.Parent.Text.Trim.ToLower = "browsers" AndAlso clickedNode.Tag IsNot Nothing Then
+                    NavigateWebSite(clickedNode.Tag.ToString(), clickedNode.Text.Trim)
+                End If
+        End Select
+    End Sub
+
 End Class

@@ -116,7 +116,7 @@ Partial Public Class Ellaza
         WaitCursorIsOn = True
     End Sub
 
-    Private Sub FinalizeMap(ByVal record As Boolean)
+    Private Sub FinalizeMap(Optional ByVal record As Boolean = False)
         ' Guards against re-entry: a nested call while a redraw is under way returns at once and
         ' does nothing. The flag is set before any work and cleared only near the end.
         If _inFinalize Then Exit Sub
@@ -152,7 +152,7 @@ Partial Public Class Ellaza
                         _basicItemsStorm.HideAllStormFeatures()
                         _basicItemsStorm.HideLegends(Nothing)
 
-                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, Me.activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, Me.CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
+                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
 
                         _basicItemsStorm.ReDrawBoarders()
 
@@ -163,7 +163,7 @@ Partial Public Class Ellaza
                         activeStorms.SelectedStorm.HideAllStormFeatures()
                         _basicItemsStorm.HideLegends(Nothing)
 
-                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, Me.CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
+                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
 
                         _basicItemsStorm.ReDrawBoarders()
 
@@ -174,7 +174,7 @@ Partial Public Class Ellaza
                         activeStorms.SelectedStorm.HideAllStormFeatures()
                         activeStorms.SelectedStorm.HideLegends(activeStorms.SelectedStorm.SelectedAdvisory)
 
-                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, Me.activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, Me.CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
+                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
 
                         _basicItemsStorm.ReDrawBoarders()
 
@@ -186,7 +186,7 @@ Partial Public Class Ellaza
                         activeStorms.SelectedStorm.ReDrawStormPolygons(activeStorms.SelectedStorm.SelectedAdvisory, CurrentSetupSettings.WindTagsActive, CurrentSetupSettings.Range_Mark, activeStorms.CurrentWindProbabilitiesSelected, String.Empty)
                         _basicItemsStorm.ReDrawBoarders()
 
-                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, Me.activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, activeStorms.SelectedStorm.SelectedAdvisory, Me.CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
+                        _basicItemsStorm.ReDrawGages(Me._flood, True, Me._rain, True, True, activeStorms.CurrentWindProbabilitiesSelected, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, activeStorms.SelectedStorm.SelectedAdvisory, CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
 
                         ShowInactiveStormTracks()
                         activeStorms.SelectedStorm.ReDrawStormTracks(activeStorms.SelectedStorm.SelectedAdvisory)
@@ -207,7 +207,7 @@ Partial Public Class Ellaza
                         Me._basicItemsStorm.HideAllStormFeatures()
                         Me._basicItemsStorm.HideLegends(Nothing)
 
-                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, Me.archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, Nothing, Me.CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
+                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, Nothing, CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
                         Me._basicItemsStorm.ShowLegends(Nothing, False)
                         Me._basicItemsStorm.ReDrawBoarders()
 
@@ -216,7 +216,7 @@ Partial Public Class Ellaza
                         archiveStorms.SelectedStorm.HideAllStormFeatures()
                         Me._basicItemsStorm.HideLegends(Nothing)
 
-                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, Me.archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, Nothing, Me.CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
+                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, Nothing, CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
                         Me._basicItemsStorm.ShowLegends(Nothing, False)
                         Me._basicItemsStorm.ReDrawBoarders()
 
@@ -225,7 +225,7 @@ Partial Public Class Ellaza
                         archiveStorms.SelectedStorm.HideAllStormFeatures()
                         archiveStorms.SelectedStorm.HideLegends(archiveStorms.SelectedStorm.SelectedAdvisory)
 
-                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, Me.archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, Nothing, Me.CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
+                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, Nothing, CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
                         Me._basicItemsStorm.ShowLegends(Nothing, False)
                         Me._basicItemsStorm.ReDrawBoarders()
 
@@ -236,7 +236,7 @@ Partial Public Class Ellaza
                         archiveStorms.SelectedStorm.ReDrawStormPolygons(archiveStorms.SelectedStorm.SelectedAdvisory, CurrentSetupSettings.WindTagsArchive, CurrentSetupSettings.Range_Mark, archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation)
                         Me._basicItemsStorm.ReDrawBoarders()
 
-                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, Me.archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, archiveStorms.SelectedStorm.SelectedAdvisory, Me.CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
+                        Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, archiveStorms.CurrentWindProbabilitiesSelected, _basicItemsStorm.ArchivedWindProbsLocation, False, archiveStorms.SelectedStorm.SelectedAdvisory, CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
                         ShowInactiveArchivedStormTracks()
                         archiveStorms.SelectedStorm.ReDrawStormTracks(archiveStorms.SelectedStorm.SelectedAdvisory)
                         Me._basicItemsStorm.ShowLegends(archiveStorms.SelectedStorm.SelectedAdvisory, False)
@@ -257,7 +257,7 @@ Partial Public Class Ellaza
                 If Me.ActiveAndArchiveTab.SelectedIndex = 0 Then
                     ' Only these three values are copied. Any other value leaves curProb at the
                     ' enum's default.
-                    Select Case Me.activeStorms.CurrentWindProbabilitiesSelected
+                    Select Case activeStorms.CurrentWindProbabilitiesSelected
                         Case NHCProduct.WindStrenghKts.TropicalStorm
                             curProb = NHCProduct.WindStrenghKts.TropicalStorm
                         Case NHCProduct.WindStrenghKts.StrongTropicalStorm
@@ -265,10 +265,10 @@ Partial Public Class Ellaza
                         Case NHCProduct.WindStrenghKts.Hurricane
                             curProb = NHCProduct.WindStrenghKts.Hurricane
                     End Select
-                    Me._basicItemsStorm.ReDrawGages(Me._flood, False, Me._rain, True, False, curProb, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, Me.CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
+                    Me._basicItemsStorm.ReDrawGages(Me._flood, False, Me._rain, True, False, curProb, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", True, Nothing, CurrentSetupSettings.WindTagsActive, Me._riverGages, True)
                     Me._basicItemsStorm.ShowLegends(Nothing, True)
                 Else
-                    Select Case Me.archiveStorms.CurrentWindProbabilitiesSelected
+                    Select Case archiveStorms.CurrentWindProbabilitiesSelected
                         Case NHCProduct.WindStrenghKts.TropicalStorm
                             curProb = NHCProduct.WindStrenghKts.TropicalStorm
                         Case NHCProduct.WindStrenghKts.StrongTropicalStorm
@@ -277,7 +277,7 @@ Partial Public Class Ellaza
                             curProb = NHCProduct.WindStrenghKts.Hurricane
                     End Select
 
-                    Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, NHCProduct.WindStrenghKts.TropicalStorm, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", False, Nothing, Me.CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
+                    Me._basicItemsStorm.ReDrawGages(Me._oldFlood, False, Me._oldRain, False, False, NHCProduct.WindStrenghKts.TropicalStorm, Folders.WindProbabilitiesDirectory & "\Latest_34k.csv", False, Nothing, CurrentSetupSettings.WindTagsArchive, Me._oldRiverGages, True)
                     Me._basicItemsStorm.ShowLegends(Nothing, False)
                 End If
 

@@ -679,8 +679,8 @@ Partial Public Class Ellaza
                                 ' Date field, two-digit year and hour; for example, YN 2 in 2005
                                 ' gives /05 12.
                                 PastDateTimeGroup = Mid(FileRecord, 7, 5) & "/" & _
-                                Right(Trim(Str(PlotYear)), 2) & " " & _
-                                                    Right("0" & (LTrim(Str(YN * 6))), 2)
+                                Strings.Right(Trim(Str(PlotYear)), 2) & " " & _
+                                                    Strings.Right("0" & (LTrim(Str(YN * 6))), 2)
                                 YearlyPlot(HurrCnt).PastDTG(k) = PastDateTimeGroup
                                 YearlyPlot(HurrCnt).PastLat(k) = Latitude
                                 YearlyPlot(HurrCnt).PastLon(k) = Longitude

@@ -82,7 +82,7 @@ Partial Public Class Ellaza
                     For i = Len(TempFileSizeEntry) To 1 Step -1
                         'this code is here to locate the beginning of the stormname
                         If Mid(TempFileSizeEntry, i, 1) = " " Then
-                            StormNameArray(ThisStorm) = UCase(Right(TempFileSizeEntry, Len(TempFileSizeEntry) - i))
+                            StormNameArray(ThisStorm) = UCase(Strings.Right(TempFileSizeEntry, Len(TempFileSizeEntry) - i))
                             Exit For
                         End If
                     Next
@@ -130,7 +130,7 @@ Partial Public Class Ellaza
 
             For i = 1 To NumberActiveStorms
 
-                Basin = Left(UCase(StormFileName(i)), 3)
+                Basin = Strings.Left(UCase(StormFileName(i)), 3)
 
                 StormStats(i).Basin = Basin
                 StormStats(i).StormName = StormNameArray(i)
@@ -384,7 +384,7 @@ Partial Public Class Ellaza
                         If A2 = 0 Then
                             TempFileName = TempFileName & "." & Extension
                         Else
-                            TempFileName = Left(TempFileName, A2 - 1) & "." & Extension
+                            TempFileName = Strings.Left(TempFileName, A2 - 1) & "." & Extension
                         End If
 
                         'Note: we assume that the files are unique for drive,directory, and the file name within the directory

@@ -71,13 +71,13 @@ Partial Public Class Ellaza
         ValHold = Asc(Mid(ThisAdvisoryLine, 4, 1)) - 32
         ' Pads the value to two digits, so 7 becomes "07". The day and hour fields below are
         ' padded the same way.
-        MoHold = Right("0" & Trim(Str(ValHold)), 2)
+        MoHold = Strings.Right("0" & Trim(Str(ValHold)), 2)
 
         ValHold = Asc(Mid(ThisAdvisoryLine, 5, 1)) - 32
-        DayHold = Right("0" & Trim(Str(ValHold)), 2)
+        DayHold = Strings.Right("0" & Trim(Str(ValHold)), 2)
 
         ValHold = Asc(Mid(ThisAdvisoryLine, 6, 1)) - 32
-        HrHold = Right("0" & Trim(Str(ValHold)), 2)
+        HrHold = Strings.Right("0" & Trim(Str(ValHold)), 2)
 
         ' The year is the two characters just before ".stm" in the file name, so "xx10.stm" gives
         ' "10". Without ".stm" in the name, YrHold stays empty and the DateTime built below cannot

@@ -272,7 +272,7 @@ Partial Public Class Ellaza
         ' Str adds a leading space, so Trim and then Right pad to two digits. Month 3 gives "03"
         ' and month 12 gives "12". Month 3, day 5, hour 14 makes a dated name starting "030514z_".
         Dim Cmonth As String = Strings.Right("0" + Trim(Str(Month(Now))), 2)
-        Dim Cdays As String = Strings.Right("0" + Trim(Str(Day(Now))), 2)
+        Dim Cdays As String = Strings.Right("0" + Trim(Str(DateAndTime.Day(Now))), 2)
         Dim Chour As String = Strings.Right("0" + Trim(Str(Hour(Now))), 2)
         Dim Yr As String = Trim(Str(Year(Now)))
 

@@ -62,10 +62,10 @@ Public Class EvacOptionsForm
                 ' Str puts a leading space before a positive number, and LTrim removes it.
                 ' Right("00" & n, 2) then pads to two digits: 7 shows "07", and 123 shows "23".
                 MsgToDisplay = " Advisory " & Advisory1(CurrentStormThisRecord).StormName & " # " _
-                            & Right("00" & LTrim(Str(Advisory1(CurrentStormThisRecord).AdvyNumber)), 2)
+                            & Strings.Right("00" & LTrim(Str(Advisory1(CurrentStormThisRecord).AdvyNumber)), 2)
             Else
                 MsgToDisplay = " OLD Advisory " & Advisory1(CurrentStormThisRecord).StormName & " # " _
-                            & Right("00" & LTrim(Str(Advisory1(CurrentStormThisRecord).AdvyNumber)), 2)
+                            & Strings.Right("00" & LTrim(Str(Advisory1(CurrentStormThisRecord).AdvyNumber)), 2)
             End If
             If DoSingleEvacLocation = True Then
                 Me.Text = "Choose A Location/Evac Type for- " & MsgToDisplay
@@ -686,7 +686,7 @@ Public Class EvacOptionsForm
             End If
         Next
 
-        StormMap.Refresh()
+        Ellaza.StormMap.Refresh()
         Me.Close()
     End Sub
 

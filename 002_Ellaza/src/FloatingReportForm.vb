@@ -444,7 +444,7 @@ Public Class FloatingReportForm
                 If ctl.Name = "typeofreportlabel" Then
                     ' The state is the last two characters of the report type label. The profile
                     ' is reloaded only when the state differs from RiskStateAbbrev.
-                    State1 = UCase(Trim(Right(ctl.Text, 2)))
+                    State1 = UCase(Trim(Strings.Right(ctl.Text, 2)))
                     If Trim(UCase(State1)) = Trim(UCase(RiskStateAbbrev)) Then
 
                     Else
@@ -459,7 +459,7 @@ Public Class FloatingReportForm
                     If InStr(localtemp, "State Profile") Then
                         RPLocalOrState = "State"
                         RPCounty = RiskStateFullName
-                        RPCountyStateAbbrev = UCase(Left(Trim(localtemp), 2))
+                        RPCountyStateAbbrev = UCase(Strings.Left(Trim(localtemp), 2))
                         ' With fewer than five groups, the one-way concerns button, which selects
                         ' RPGroup 5, is hidden by the loop below.
                         If NumberStateGroups < 5 Then SumResults = False Else SumResults = True
@@ -468,8 +468,8 @@ Public Class FloatingReportForm
                         ' This drops the first three characters, which are the two-letter state
                         ' and one separator, so "FL Sample" gives "Sample". Text shorter than
                         ' three characters makes the length negative, and Right throws.
-                        RPCounty = Right(localtemp, Len(localtemp) - 3)
-                        RPCountyStateAbbrev = UCase(Left(Trim(localtemp), 2))
+                        RPCounty = Strings.Right(localtemp, Len(localtemp) - 3)
+                        RPCountyStateAbbrev = UCase(Strings.Left(Trim(localtemp), 2))
                         If NumberLocalGroups < 5 Then SumResults = False Else SumResults = True
                     End If
                 End If

@@ -123,6 +123,51 @@ Partial Public Class Floods
 
     End Sub
     ''' <summary>
+    ''' Reads a flood outlook (.rfo) file into FloodShapes, in the layout GetFloodOutlook reads: a
+    ''' header line, the issue time, the polygon count and the total point count, then for each
+    ''' polygon its point count, type code (0 possible, 1 likely, 2 imminent), date text and
+    ''' lon/lat pairs. Longitudes are kept as west (negative), as the drawing code expects.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub GetFloodData(ByVal floodFile As String)
+        Dim fileNum As Integer
+        Dim issueTime As String = ""
+        Dim floodDates As String = ""
+        Dim numPolygons, totalPoints, numPoints, floodType As Short
+        Dim lat, lon As Single
+
+        _floodFile = floodFile
+        If Not File.Exists(floodFile) Then Exit Sub
+        Try
+            _floodShapes = New FloodShapeCollection
+            fileNum = FreeFile()
+            FileOpen(fileNum, floodFile, OpenMode.Input)
+            LineInput(fileNum)
+            Input(fileNum, issueTime)
+            Input(fileNum, numPolygons)
+            If numPolygons > 0 Then Input(fileNum, totalPoints)
+            For polygon As Short = 1 To numPolygons
+                Input(fileNum, numPoints)
+                Input(fileNum, floodType)
+                Input(fileNum, floodDates)
+                Dim shape As New FloodShape(floodType, floodDates)
+                For pointNum As Short = 1 To numPoints
+                    Input(fileNum, lon)
+                    Input(fileNum, lat)
+                    shape.Points.Add(New LatLonPoint(lat, -Math.Abs(lon)))
+                Next pointNum
+                _floodShapes.Add(shape)
+            Next polygon
+            ' The data counts as present when the issue time reads as a date.
+            _floodDataExists = IsDate(issueTime)
+            If _floodDataExists Then _floodDate = CDate(issueTime)
+        Catch ex As Exception
+            TimedAlert("There was an error generated in GetFloodData routine: " & ex.Message)
+        Finally
+            If fileNum > 0 Then FileClose(fileNum)
+        End Try
+    End Sub
+    ''' <summary>
     ''' Refreshes the flood data by redownloading the file, then processes the new data
     ''' </summary>
     ''' <remarks></remarks>

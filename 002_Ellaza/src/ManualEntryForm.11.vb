@@ -39,14 +39,14 @@ Partial Public Class ManualEntryForm
                     ' Str puts a leading space before a positive number, and Right keeps only the
                     ' last two characters. Advisory 7 gives " 7", 12 gives "12", and 123 gives
                     ' "23".
-                    Replace = Right(Str(.AdvyNumber), 2)
+                    Replace = Strings.Right(Str(.AdvyNumber), 2)
 
                     'Replace Advisory Time...
                 Case "[01]"
 
                     ' The hour is padded to four characters. 15 gives "0" & "15" & "00" = "01500",
                     ' which becomes "1500". 3 gives "0300", and 0 gives "0000".
-                    Replace = Right("0" & LTrim(Str(.AdvyTimeZ)) & "00", 4)
+                    Replace = Strings.Right("0" & LTrim(Str(.AdvyTimeZ)) & "00", 4)
 
                     'replace day of week
                 Case "[02]"
@@ -83,16 +83,16 @@ Partial Public Class ManualEntryForm
 
                 Case "[04]"
                     'Replace Advisory Day
-                    ae = Day(TempTime)
+                    ae = DateAndTime.Day(TempTime)
                     ' Str gives a one-digit day a leading space, so day 5 becomes " 5" and day 25
                     ' becomes "25".
-                    Replace = Right(Str(ae), 2)
+                    Replace = Strings.Right(Str(ae), 2)
 
                 Case "[05]"
                     'Replace Advisory Year
                     Dim intYear As Short = Year(TempTime)
                     ' Str(2010) is " 2010", and Right keeps the four digits.
-                    Replace = Right(Str(intYear), 4)
+                    Replace = Strings.Right(Str(intYear), 4)
 
                 Case "[06]"
                     'Replace Warning-Hurricane
@@ -188,13 +188,13 @@ Partial Public Class ManualEntryForm
                     af = .InitLat
                     ' The latitude is padded to four characters. 25.3 formats to "25.3", and 5
                     ' formats to "5.0", which is padded to " 5.0".
-                    Replace = Right("   " & Format(af, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(af, "##.0"), 4)
                 Case "[12]"
                     'Replace Initial Longitude
                     ah = .InitLon
                     ' The longitude is padded to five characters. 80.5 becomes " 80.5", and 105.2
                     ' stays "105.2".
-                    Replace = Right("    " & Format(ah, "###.0"), 5)
+                    Replace = Strings.Right("    " & Format(ah, "###.0"), 5)
 
                 Case "[13]"
                     'Replace storm direction
@@ -248,7 +248,7 @@ Partial Public Class ManualEntryForm
 
                 Case "[14]"
                     'Replace storm degrees
-                    Replace = Right("   " & Str(c), 3)
+                    Replace = Strings.Right("   " & Str(c), 3)
 
                 Case "[15]"
                     'Replace storm speed
@@ -300,15 +300,15 @@ Partial Public Class ManualEntryForm
                     ' The speed that goes into the text is the entered AdvySpeed. Right(Str(ae),
                     ' 2) fits speeds from 0 to 99, so 8 gives " 8".
                     ae = Advisory1(advis).AdvySpeed
-                    Replace = Right(Str(ae), 2)
+                    Replace = Strings.Right(Str(ae), 2)
 
 
                 Case "[16]"
                     'Replace pressure of storm
-                    Replace = Right("   " & Str(.AdvyPress), 4)
+                    Replace = Strings.Right("   " & Str(.AdvyPress), 4)
                 Case "[17]"
                     'Replace max winds of storm
-                    Replace = Right("   " & Str(.InitMaxWind), 3)
+                    Replace = Strings.Right("   " & Str(.InitMaxWind), 3)
                 Case "[18]"
                     'Replace Gusts
                     InitWind = .InitMaxWind
@@ -316,28 +316,28 @@ Partial Public Class ManualEntryForm
 
                 Case "[19]"
                     'Replace 64 knot
-                    NumNordir = Right("   " & Str(.Init64NE), 3)
-                    NumSoudir = Right("   " & Str(.Init64SE), 3)
-                    NumSouwir = Right("   " & Str(.Init64SW), 3)
-                    NumNorwir = Right("   " & Str(.Init64NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.Init64NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.Init64SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.Init64SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.Init64NW), 3)
                     Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[20]"
                     'Replace 50 knot
-                    NumNordir = Right("   " & Str(.Init50NE), 3)
-                    NumSoudir = Right("   " & Str(.Init50SE), 3)
-                    NumSouwir = Right("   " & Str(.Init50SW), 3)
-                    NumNorwir = Right("   " & Str(.Init50NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.Init50NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.Init50SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.Init50SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.Init50NW), 3)
                     Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[21]"
                     'Replace 34 knot
-                    NumNordir = Right("   " & Str(.Init34NE), 3)
-                    NumSoudir = Right("   " & Str(.Init34SE), 3)
-                    NumSouwir = Right("   " & Str(.Init34SW), 3)
-                    NumNorwir = Right("   " & Str(.Init34NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.Init34NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.Init34SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.Init34SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.Init34NW), 3)
                     Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
@@ -348,44 +348,44 @@ Partial Public Class ManualEntryForm
 
                 Case "[23]"
                     'Replace +36 HR Advisory Day
-                    ae = Day(ForecastDate)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(ForecastDate)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[24]"
                     'Replace +36 Hr Advisory Hour
                     ac = Hour(ForecastDate)
                     ' The forecast hour is padded to four digits. Hour 6 gives "00600", which
                     ' becomes "0600", and hour 18 gives "001800", which becomes "1800".
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[25]"
                     'Replace +36 HR Advisory Latitude
                     PosCoord = .InitLat + ((af1 - .InitLat) / 2)
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[26]"
                     'Replace +36 Hr Advisory Longitude
                     ag = .InitLon + ((af2 - .InitLon) / 2)
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
                 Case "[27]"
                     'Replace +24 HR Advisory Day
-                    ae = Day(F12HrTime)
+                    ae = DateAndTime.Day(F12HrTime)
                     ' A one-digit day keeps the leading space from Str, so the 3rd becomes " 3".
-                    Replace = Right("  " & Str(ae), 2)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[28]"
                     'Replace +24 Hr Advisory Hour
                     ac = Hour(F12HrTime)
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[29]"
                     'Replace +24 HR Advisory Latitude
                     PosCoord = .F12HrLat
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[30]"
                     'Replace +24 Hr Advisory Longitude
                     ag = .F12HrLon
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
                 Case "[31]"
                     'Replace +24 Hr Advisory WindSpeed
-                    Replace = Right("   " & Str(.F12HrMaxWind), 3)
+                    Replace = Strings.Right("   " & Str(.F12HrMaxWind), 3)
                 Case "[32]"
                     'Replace +24 Hr Advisory Gust
                     InitWind = .F12HrMaxWind
@@ -393,52 +393,52 @@ Partial Public Class ManualEntryForm
 
                 Case "[33]"
                     'Replace +24 Hr Advisory Radial 64 Knot
-                    NumNordir = Right("   " & Str(.F12Hr64NE), 3)
-                    NumSoudir = Right("   " & Str(.F12Hr64SE), 3)
-                    NumSouwir = Right("   " & Str(.F12Hr64SW), 3)
-                    NumNorwir = Right("   " & Str(.F12Hr64NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F12Hr64NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F12Hr64SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F12Hr64SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F12Hr64NW), 3)
                     Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[34]"
                     'Replace +24 Hr Advisory Radial 50 Knot
-                    NumNordir = Right("   " & Str(.F12Hr50NE), 3)
-                    NumSoudir = Right("   " & Str(.F12Hr50SE), 3)
-                    NumSouwir = Right("   " & Str(.F12Hr50SW), 3)
-                    NumNorwir = Right("   " & Str(.F12Hr50NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F12Hr50NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F12Hr50SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F12Hr50SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F12Hr50NW), 3)
                     Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[35]"
                     'Replace +24 Hr Advisory Radial 34 Knot
-                    NumNordir = Right("   " & Str(.F12Hr34NE), 3)
-                    NumSoudir = Right("   " & Str(.F12Hr34SE), 3)
-                    NumSouwir = Right("   " & Str(.F12Hr34SW), 3)
-                    NumNorwir = Right("   " & Str(.F12Hr34NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F12Hr34NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F12Hr34SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F12Hr34SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F12Hr34NW), 3)
                     Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[36]"
                     'Replace +36 Hr Advisory Day
-                    ae = Day(F24HrTime)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(F24HrTime)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[37]"
                     'Replace +36 Hr Advisory Hour
                     ac = Hour(F24HrTime)
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[38]"
                     'Replace +36 Hr Advisory Latitude
                     PosCoord = .F24HrLat
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[39]"
                     'Replace +36 Hr Advisory Longitude
                     ag = .F24HrLon
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
 
                 Case "[40]"
                     'Replace +36 Hr Advisory WindSpeed
-                    Replace = Right("   " & Str(.F24HrMaxWind), 3)
+                    Replace = Strings.Right("   " & Str(.F24HrMaxWind), 3)
                 Case "[41]"
                     'Replace +36 Hr Advisory Gust
                     InitWind = .F24HrMaxWind
@@ -446,52 +446,52 @@ Partial Public Class ManualEntryForm
 
                 Case "[42]"
                     'Replace +36 Hr Advisory Radial 64 Knot
-                    NumNordir = Right("   " & Str(.F24Hr64NE), 3)
-                    NumSoudir = Right("   " & Str(.F24Hr64SE), 3)
-                    NumSouwir = Right("   " & Str(.F24Hr64SW), 3)
-                    NumNorwir = Right("   " & Str(.F24Hr64NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F24Hr64NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F24Hr64SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F24Hr64SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F24Hr64NW), 3)
                     Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[43]"
                     'Replace +36 Hr Advisory Radial 50 Knot
-                    NumNordir = Right("   " & Str(.F24Hr50NE), 3)
-                    NumSoudir = Right("   " & Str(.F24Hr50SE), 3)
-                    NumSouwir = Right("   " & Str(.F24Hr50SW), 3)
-                    NumNorwir = Right("   " & Str(.F24Hr50NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F24Hr50NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F24Hr50SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F24Hr50SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F24Hr50NW), 3)
                     Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[44]"
                     'Replace +36 Hr Advisory Radial 34 Knot
-                    NumNordir = Right("   " & Str(.F24Hr34NE), 3)
-                    NumSoudir = Right("   " & Str(.F24Hr34SE), 3)
-                    NumSouwir = Right("   " & Str(.F24Hr34SW), 3)
-                    NumNorwir = Right("   " & Str(.F24Hr34NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F24Hr34NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F24Hr34SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F24Hr34SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F24Hr34NW), 3)
                     Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[45]"
                     'Replace +48 HR Advisory Day
-                    ae = Day(F36HrTime)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(F36HrTime)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[46]"
                     'Replace +48 Hr Advisory Hour
                     ac = Hour(F36HrTime)
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[47]"
                     'Replace +48 HR Advisory Latitude
                     PosCoord = .F36HrLat
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[48]"
                     'Replace +48 Hr Advisory Longitude
                     ag = .F36HrLon
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
 
                 Case "[49]"
                     'Replace +48 Hr Advisory WindSpeed
-                    Replace = Right("   " & Str(.F36HrMaxWind), 3)
+                    Replace = Strings.Right("   " & Str(.F36HrMaxWind), 3)
                 Case "[50]"
                     'Replace +48 Hr Advisory Gust
                     InitWind = .F36HrMaxWind
@@ -499,52 +499,52 @@ Partial Public Class ManualEntryForm
 
                 Case "[51]"
                     'Replace +48 Hr Advisory Radial 64 Knot
-                    NumNordir = Right("   " & Str(.F36Hr64NE), 3)
-                    NumSoudir = Right("   " & Str(.F36Hr64SE), 3)
-                    NumSouwir = Right("   " & Str(.F36Hr64SW), 3)
-                    NumNorwir = Right("   " & Str(.F36Hr64NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F36Hr64NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F36Hr64SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F36Hr64SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F36Hr64NW), 3)
                     Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[52]"
                     'Replace +48 Hr Advisory Radial 50 Knot
-                    NumNordir = Right("   " & Str(.F36Hr50NE), 3)
-                    NumSoudir = Right("   " & Str(.F36Hr50SE), 3)
-                    NumSouwir = Right("   " & Str(.F36Hr50SW), 3)
-                    NumNorwir = Right("   " & Str(.F36Hr50NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F36Hr50NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F36Hr50SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F36Hr50SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F36Hr50NW), 3)
                     Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[53]"
                     'Replace +48 Hr Advisory Radial 34 Knot
-                    NumNordir = Right("   " & Str(.F36Hr34NE), 3)
-                    NumSoudir = Right("   " & Str(.F36Hr34SE), 3)
-                    NumSouwir = Right("   " & Str(.F36Hr34SW), 3)
-                    NumNorwir = Right("   " & Str(.F36Hr34NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F36Hr34NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F36Hr34SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F36Hr34SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F36Hr34NW), 3)
                     Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[54]"
                     'Replace +60 HR Advisory Day
-                    ae = Day(F48HrTime)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(F48HrTime)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[55]"
                     'Replace +60 Hr Advisory Hour
                     ac = Hour(F48HrTime)
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[56]"
                     'Replace +60 HR Advisory Latitude
                     PosCoord = .F48HrLat
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[57]"
                     'Replace +60 Hr Advisory Longitude
                     ag = .F48HrLon
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
 
                 Case "[58]"
                     'Replace +60 Hr Advisory WindSpeed
-                    Replace = Right("   " & Str(.F48HrMaxWind), 3)
+                    Replace = Strings.Right("   " & Str(.F48HrMaxWind), 3)
                 Case "[59]"
                     'Replace +60 Hr Advisory Gust
                     InitWind = .F48HrMaxWind
@@ -552,52 +552,52 @@ Partial Public Class ManualEntryForm
 
                 Case "[60]"
                     'Replace +60 Hr Advisory Radial 64 Knot
-                    NumNordir = Right("   " & Str(.F48Hr64NE), 3)
-                    NumSoudir = Right("   " & Str(.F48Hr64SE), 3)
-                    NumSouwir = Right("   " & Str(.F48Hr64SW), 3)
-                    NumNorwir = Right("   " & Str(.F48Hr64NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F48Hr64NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F48Hr64SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F48Hr64SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F48Hr64NW), 3)
                     Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[61]"
                     'Replace +60 Hr Advisory Radial 50 Knot
-                    NumNordir = Right("   " & Str(.F48Hr50NE), 3)
-                    NumSoudir = Right("   " & Str(.F48Hr50SE), 3)
-                    NumSouwir = Right("   " & Str(.F48Hr50SW), 3)
-                    NumNorwir = Right("   " & Str(.F48Hr50NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F48Hr50NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F48Hr50SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F48Hr50SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F48Hr50NW), 3)
                     Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[62]"
                     'Replace +60 Hr Advisory Radial 34 Knot
-                    NumNordir = Right("   " & Str(.F48Hr34NE), 3)
-                    NumSoudir = Right("   " & Str(.F48Hr34SE), 3)
-                    NumSouwir = Right("   " & Str(.F48Hr34SW), 3)
-                    NumNorwir = Right("   " & Str(.F48Hr34NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F48Hr34NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F48Hr34SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F48Hr34SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F48Hr34NW), 3)
                     Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[63]"
                     'Replace +72 HR Advisory Day
-                    ae = Day(F72HrTime)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(F72HrTime)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[64]"
                     'Replace +72 Hr Advisory Hour
                     ac = Hour(F72HrTime)
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[65]"
                     'Replace +72 HR Advisory Latitude
                     PosCoord = .F72HrLat
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[66]"
                     'Replace +72 Hr Advisory Longitude
                     ag = .F72HrLon
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
 
                 Case "[67]"
                     'Replace +72 Hr Advisory WindSpeed
-                    Replace = Right("   " & Str(.F72HrMaxWind), 3)
+                    Replace = Strings.Right("   " & Str(.F72HrMaxWind), 3)
                 Case "[68]"
                     'Replace +72 Hr Advisory Gust
                     InitWind = .F72HrMaxWind
@@ -605,39 +605,39 @@ Partial Public Class ManualEntryForm
 
                 Case "[69]"
                     'Replace +72 Hr Advisory Radial 64 Knot
-                    NumNordir = Right("   " & Str(.F72Hr64NE), 3)
-                    NumSoudir = Right("   " & Str(.F72Hr64SE), 3)
-                    NumSouwir = Right("   " & Str(.F72Hr64SW), 3)
-                    NumNorwir = Right("   " & Str(.F72Hr64NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F72Hr64NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F72Hr64SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F72Hr64SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F72Hr64NW), 3)
                     Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[70]"
                     'Replace +72 Hr Advisory Radial 50 Knot
-                    NumNordir = Right("   " & Str(.F72Hr50NE), 3)
-                    NumSoudir = Right("   " & Str(.F72Hr50SE), 3)
-                    NumSouwir = Right("   " & Str(.F72Hr50SW), 3)
-                    NumNorwir = Right("   " & Str(.F72Hr50NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F72Hr50NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F72Hr50SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F72Hr50SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F72Hr50NW), 3)
                     Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[71]"
                     'Replace +72 Hr Advisory Radial 34 Knot
-                    NumNordir = Right("   " & Str(.F72Hr34NE), 3)
-                    NumSoudir = Right("   " & Str(.F72Hr34SE), 3)
-                    NumSouwir = Right("   " & Str(.F72Hr34SW), 3)
-                    NumNorwir = Right("   " & Str(.F72Hr34NW), 3)
+                    NumNordir = Strings.Right("   " & Str(.F72Hr34NE), 3)
+                    NumSoudir = Strings.Right("   " & Str(.F72Hr34SE), 3)
+                    NumSouwir = Strings.Right("   " & Str(.F72Hr34SW), 3)
+                    NumNorwir = Strings.Right("   " & Str(.F72Hr34NW), 3)
                     Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[72]"
                     'Replace +96 HR Advisory Day
-                    ae = Day(F96HrTime)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(F96HrTime)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[73]"
                     'Replace +96 Hr Advisory Hour
                     ac = Hour(F96HrTime)
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[74]"
                     'Replace +96 HR Advisory Latitude
                     PosCoord = .F96HrLat
@@ -646,7 +646,7 @@ Partial Public Class ManualEntryForm
                     If PosCoord = 0 Then
                         PosCoord = .F72HrLat
                     End If
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[75]"
                     'Replace +96 Hr Advisory Longitude
                     ag = .F96HrLon
@@ -655,7 +655,7 @@ Partial Public Class ManualEntryForm
                     If ag = 0 Then
                         ag = .F72HrLon
                     End If
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
                 Case "[76]"
                     'Replace +96 Hr Advisory WindSpeed
@@ -665,54 +665,54 @@ Partial Public Class ManualEntryForm
                     If InitWind = 0 Then
                         InitWind = .F72HrMaxWind
                     End If
-                    Replace = Right("   " & Str(InitWind), 3)
+                    Replace = Strings.Right("   " & Str(InitWind), 3)
                 Case "[77]"
                     'Replace +96 Hr Advisory Gust
                     GetGust(InitWind, Replace)
 
                 Case "[78]"
                     'Replace +96 Hr Advisory Day
-                    ae = Day(F00HrTime)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(F00HrTime)
+                    Replace = Strings.Right("  " & Str(ae), 2)
                 Case "[79]"
                     'Replace +96 Hr Advisory Hour
                     ac = Hour(F00HrTime)
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
                 Case "[80]"
                     'Replace +120 HR Advisory Latitude
                     PosCoord = .F120HrLat
                     ' A 120-hour latitude of 0 falls back to the 72-hour latitude, not the 96-hour
                     ' one.
                     If PosCoord = 0 Then PosCoord = .F72HrLat
-                    Replace = Right("   " & Format(PosCoord, "##.0"), 4)
+                    Replace = Strings.Right("   " & Format(PosCoord, "##.0"), 4)
                 Case "[81]"
                     'Replace +120 Hr Advisory Longitude
                     ag = .F120HrLon
                     ' A 120-hour longitude of 0 falls back to the 72-hour longitude.
                     If ag = 0 Then ag = .F72HrLon
-                    Replace = Right("   " & Format(ag, "###.0"), 5)
+                    Replace = Strings.Right("   " & Format(ag, "###.0"), 5)
 
                 Case "[82]"
                     'Replace +120 Hr Advisory WindSpeed
                     InitWind = .F120HrMaxWind
                     ' A 120-hour wind of 0 falls back to the 72-hour maximum wind.
                     If InitWind = 0 Then InitWind = .F72HrMaxWind
-                    Replace = Right("   " & Str(InitWind), 3)
+                    Replace = Strings.Right("   " & Str(InitWind), 3)
                 Case "[83]"
                     'Replace +120 Hr Advisory Gust
                     GetGust(InitWind, Replace)
 
                 Case "[84]"
                     'Replace +72 HR Advisory Day
-                    ae = Day(Advisory72Time)
-                    Replace = Right("  " & Str(ae), 2)
+                    ae = DateAndTime.Day(Advisory72Time)
+                    Replace = Strings.Right("  " & Str(ae), 2)
 
                 Case "[85]"
                     'Replace +72 Hr Advisory Hour
                     ac = Hour(Advisory72Time)
                     ' This uses the same four-digit hour padding as the other forecast hours, so 0
                     ' gives "0000".
-                    Replace = Right("00" & LTrim(Str(ac)) & "00", 4)
+                    Replace = Strings.Right("00" & LTrim(Str(ac)) & "00", 4)
 
                 Case "[86]"
                     'Replace +72 Hr Storm Status

@@ -6,7 +6,7 @@ Imports System.IO
 
 
 Partial Public Class ManualEntryForm
-	Inherits Ellaza.HurrevacBaseForm
+	Inherits HurrevacBaseForm
 
 	Private Sub DeleteAdvisoryFromFile()
 		Dim i As Short

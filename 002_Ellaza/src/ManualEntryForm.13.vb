@@ -1,5 +1,5 @@
 Partial Public Class ManualEntryForm
-    Inherits Ellaza.HurrevacBaseForm
+    Inherits HurrevacBaseForm
 
     ''' <summary>
     ''' Builds one public advisory block per advisory of the current storm by filling the tagged
@@ -205,7 +205,7 @@ Partial Public Class ManualEntryForm
                                     ' 2 = 22, giving "AUG".
                                     DispLine = Mid$(MonAbbrevList, (MonNum * 3) - 2, 3)
                                 Case "[08]"
-                                    DayNum = Day(AdvyLocalDtg)
+                                    DayNum = DateAndTime.Day(AdvyLocalDtg)
                                     ' Str puts a space before positive numbers, so day 5 shows as
                                     ' " 5" and day 15 as "15".
                                     DispLine = Strings.Right(Str(DayNum), 2)

@@ -164,14 +164,14 @@ Partial Public Class ManualEntryForm
                                     ' starts at position 25, giving "SEP".
                                     TCAField = Mid(MonthString, (((MonthNum * 3) - 2)), 3)
                                 Case "[08]"
-                                    MonthDay = Day(CurrentIntervalDate)
+                                    MonthDay = DateAndTime.Day(CurrentIntervalDate)
                                     ' Day 5 gives " 5" and day 15 gives "15".
                                     TCAField = Strings.Right(Str$(MonthDay), 2)
                                 Case "[09]"
                                     YearNum = Year(CurrentIntervalDate)
                                     TCAField = Strings.Right(Str$(YearNum), 4)
                                 Case "[10]"
-                                    MonthDay = Day(AdvyIntervalDate)
+                                    MonthDay = DateAndTime.Day(AdvyIntervalDate)
                                     CurrentHour = Hour(AdvyIntervalDate)
                                     ' Day 15 at hour 3 gives "15/0300". A single-digit day keeps
                                     ' Str$'s leading space, as in " 5/0300".
@@ -194,7 +194,7 @@ Partial Public Class ManualEntryForm
                                     ' Max wind should be in Knots
                                     TCAField = Strings.Right("   " & Str$(.InitMaxWind), 3)
                                 Case "[14]"
-                                    MonthDay = Day(T12HrAdvyDate)
+                                    MonthDay = DateAndTime.Day(T12HrAdvyDate)
                                     CurrentHour = Hour(T12HrAdvyDate)
                                     TCAField = Strings.Right(Str$(MonthDay), 2) & "/" & Strings.Right("0" & LTrim(Str$(CurrentHour)), 2) & "00"
                                 Case "[15]"
@@ -207,7 +207,7 @@ Partial Public Class ManualEntryForm
                                     ' Max wind should be in Knots
                                     TCAField = Strings.Right("   " & Str$(.F12HrMaxWind), 3)
                                 Case "[18]"
-                                    MonthDay = Day(T24HrAdvyDate)
+                                    MonthDay = DateAndTime.Day(T24HrAdvyDate)
                                     CurrentHour = Hour(T24HrAdvyDate)
                                     TCAField = Strings.Right(Str$(MonthDay), 2) & "/" & Strings.Right("0" & LTrim(Str$(CurrentHour)), 2) & "00"
                                 Case "[19]"
@@ -220,7 +220,7 @@ Partial Public Class ManualEntryForm
                                     ' Max wind should be in Knots
                                     TCAField = Strings.Right("   " & Str$(.F24HrMaxWind), 3)
                                 Case "[22]"
-                                    MonthDay = Day(T36HrAdvyDate)
+                                    MonthDay = DateAndTime.Day(T36HrAdvyDate)
                                     CurrentHour = Hour(T36HrAdvyDate)
                                     TCAField = Strings.Right(Str$(MonthDay), 2) & "/" & Strings.Right("0" & LTrim(Str$(CurrentHour)), 2) & "00"
                                 Case "[23]"
@@ -233,7 +233,7 @@ Partial Public Class ManualEntryForm
                                     ' Max wind should be in Knots
                                     TCAField = Strings.Right("   " & Str$(.F36HrMaxWind), 3)
                                 Case "[26]"
-                                    MonthDay = Day(T48HrAdvyDate)
+                                    MonthDay = DateAndTime.Day(T48HrAdvyDate)
                                     CurrentHour = Hour(T48HrAdvyDate)
                                     TCAField = Strings.Right(Str$(MonthDay), 2) & "/" & Strings.Right("0" & LTrim(Str$(CurrentHour)), 2) & "00"
                                 Case "[27]"
@@ -246,7 +246,7 @@ Partial Public Class ManualEntryForm
                                     ' Max wind should be in Knots
                                     TCAField = Strings.Right("   " & Str$(.F48HrMaxWind), 3)
                                 Case "[30]"
-                                    MonthDay = Day(T72HrAdvyDate)
+                                    MonthDay = DateAndTime.Day(T72HrAdvyDate)
                                     CurrentHour = Hour(T72HrAdvyDate)
                                     TCAField = Strings.Right(Str$(MonthDay), 2) & "/" & Strings.Right("0" & LTrim(Str$(CurrentHour)), 2) & "00"
                                 Case "[31]"
@@ -259,7 +259,7 @@ Partial Public Class ManualEntryForm
                                     ' Max wind should be in Knots
                                     TCAField = Strings.Right("   " & Str$(.F72HrMaxWind), 3)
                                 Case "[34]"
-                                    MonthDay = Day(T96HrAdvyDate)
+                                    MonthDay = DateAndTime.Day(T96HrAdvyDate)
                                     CurrentHour = Hour(T96HrAdvyDate)
                                     TCAField = Strings.Right(Str$(MonthDay), 2) & "/" & Strings.Right("0" & LTrim(Str$(CurrentHour)), 2) & "00"
                                 Case "[35]"
@@ -272,7 +272,7 @@ Partial Public Class ManualEntryForm
                                     ' Max wind should be in Knots
                                     TCAField = Strings.Right("   " & Str$(.F96HrMaxWind), 3)
                                 Case "[38]"
-                                    MonthDay = Day(T120HrAdvyDate)
+                                    MonthDay = DateAndTime.Day(T120HrAdvyDate)
                                     CurrentHour = Hour(T120HrAdvyDate)
                                     TCAField = Strings.Right(Str$(MonthDay), 2) & "/" & Strings.Right("0" & LTrim(Str$(CurrentHour)), 2) & "00"
                                 Case "[39]"

@@ -258,9 +258,9 @@ Partial Public Class ManualEntryForm
         CurrentIdx = 0
         For i = 23 To 0 Step -1
             ' Right("0" & ..., 2) pads the hour to two digits, so hour 6 gives "0600 Z  or.. (".
-            CurrentTimeStr = Right("0" & LTrim(Str(i)), 2) & "00 Z  or.. ("
+            CurrentTimeStr = Strings.Right("0" & LTrim(Str(i)), 2) & "00 Z  or.. ("
             CurrentTime = Hour(Next24HrsDateTime(i))
-            CurrentTimeHour = Right("0" & LTrim(Str(CurrentTime)), 2)
+            CurrentTimeHour = Strings.Right("0" & LTrim(Str(CurrentTime)), 2)
             CurrentTimeHour &= Next24HrsDateTimeSuffix(i) & ")"
             CurrentTimeStr &= CurrentTimeHour
             AdvyTimeCombo.Items.Add(CurrentTimeStr)

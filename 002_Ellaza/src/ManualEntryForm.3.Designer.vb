@@ -1,5 +1,5 @@
 Partial Class ManualEntryForm
-    Inherits Ellaza.HurrevacBaseForm
+    Inherits HurrevacBaseForm
 
     Friend WithEvents F36Hr34KtRangeSE As System.Windows.Forms.MaskedTextBox
     Friend WithEvents F36Hr34KtRangeNE As System.Windows.Forms.MaskedTextBox

@@ -1,5 +1,5 @@
 Partial Public Class ManualEntryForm
-    Inherits Ellaza.HurrevacBaseForm
+    Inherits HurrevacBaseForm
 
     Private Sub CheckInputData()
         Dim DidTimeChange As Boolean

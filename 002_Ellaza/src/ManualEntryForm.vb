@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class ManualEntryForm
-    Inherits Ellaza.HurrevacBaseForm
+    Inherits HurrevacBaseForm
 
     ''' <summary>
     ''' The WithEvents controls declared below stay Nothing until InitializeComponent runs, so any

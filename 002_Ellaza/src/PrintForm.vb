@@ -142,7 +142,7 @@ Public Class PrintForm
                 pd.Print()
                 FiletoPrint.Dispose()
                 Me.Close()
-            Case TypeOfPrint.PrintTropicalOutlook
+            Case TypeOfPrint.PrintTropOutlookText
                 Dim pd As New PrintDocument()
                 PrintFont = New Font("Arial", 10)
                 FiletoPrint = New StreamReader(TropOutlookFile)
@@ -212,7 +212,7 @@ Public Class PrintForm
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
                 Me.Close()
-            Case TypeOfPrint.PrintClearanceTimes
+            Case TypeOfPrint.PrintClrTimeText
                 Dim pd As New PrintDocument()
                 PrintFont = New Font("Courier New", 10)
                 FiletoPrint = New StreamReader(ClrTimeTextFile)
@@ -249,9 +249,9 @@ Public Class PrintForm
                             GraphFileName = "Advisory Text"
                         Case TypeOfPrint.PrintReport
                             GraphFileName = "Currently Displayed Report"
-                        Case TypeOfPrint.PrintTropicalOutlook
+                        Case TypeOfPrint.PrintTropOutlookText
                             GraphFileName = "Tropical Weather Outlook"
-                        Case TypeOfPrint.PrintClearanceTimes
+                        Case TypeOfPrint.PrintClrTimeText
                             GraphFileName = "Clearance Times"
                         Case Else
                             GraphFileName = ""
@@ -282,13 +282,13 @@ Public Class PrintForm
                                 ' The source file is copied unchanged, whether text or CSV output
                                 ' was chosen.
                                 FileCopy(AdvisoryTextFile, SaveFileDialog1.FileName)
-                            Case TypeOfPrint.PrintTropicalOutlook
+                            Case TypeOfPrint.PrintTropOutlookText
                                 If TropOutlookFile = "" Then
                                     MsgBox("Tropical Outlook File not found", MsgBoxStyle.OkOnly, "File Not Found")
                                     Exit Sub
                                 End If
                                 FileCopy(TropOutlookFile, SaveFileDialog1.FileName)
-                            Case TypeOfPrint.PrintClearanceTimes
+                            Case TypeOfPrint.PrintClrTimeText
                                 If ClrTimeTextFile = "" Then
                                     MsgBox("ClearanceTime File not found", MsgBoxStyle.OkOnly, "File Not Found")
                                     Exit Sub
@@ -1002,7 +1002,7 @@ Public Class PrintForm
                 optCSV.Visible = False
             ' Clearance times are always printed as entire text, so the extent choice is fixed and
             ' disabled.
-            Case TypeOfPrint.PrintClearanceTimes
+            Case TypeOfPrint.PrintClrTimeText
 
                 EntryPrintTextSelection = PrintSelection
                 PrintWhatOption1.Enabled = True
@@ -1029,7 +1029,7 @@ Public Class PrintForm
         ' Output defaults to the printer each time the form loads.
         PrintOutput1.Checked = True
         Select Case PrintSelection
-            Case TypeOfPrint.PrintAdvisoryText, TypeOfPrint.PrintTropicalOutlook, TypeOfPrint.PrintReport, _
+            Case TypeOfPrint.PrintAdvisoryText, TypeOfPrint.PrintTropOutlookText, TypeOfPrint.PrintReport, _
                 TypeOfPrint.PrintReportGraph, TypeOfPrint.PrintRiverGageGraph, _
                 TypeOfPrint.PrintRasterViewerMap, TypeOfPrint.PrintRiverGageMap, _
                 TypeOfPrint.PrintRiskProfile, TypeOfPrint.PrintDALMELIATideGageGraph
@@ -1112,7 +1112,7 @@ Public Class PrintForm
                     PrintPreviewDialog1.Document = pd
                     PrintPreviewDialog1.ShowDialog()
                     FiletoPrint.Dispose()
-                Case TypeOfPrint.PrintTropicalOutlook
+                Case TypeOfPrint.PrintTropOutlookText
                     If TropOutlookFile = "" Then
                         MsgBox("Tropical Outlook File not found", MsgBoxStyle.OkOnly, "File Not Found")
                         Exit Sub
@@ -1148,7 +1148,7 @@ Public Class PrintForm
                     FiletoPrint.Dispose()
                     pd.DefaultPageSettings.Margins.Left = pdLeftMargin
 
-                Case TypeOfPrint.PrintClearanceTimes
+                Case TypeOfPrint.PrintClrTimeText
                     If ClrTimeTextFile = "" Then
                         MsgBox(ClrTimeTextFile & " not found", MsgBoxStyle.OkOnly, "File Not Found")
                         Exit Sub

@@ -15,7 +15,7 @@ Public Class ReportsSelectionForm
         Dim n As Int16 = InStr(CurrentReportName, "(")
 
         If n > 0 Then
-            CurrentReportName = Trim(Left(CurrentReportName, n - 1))
+            CurrentReportName = Trim(Strings.Left(CurrentReportName, n - 1))
         End If
 
         'this is leftover from analysis sub excursion for now... but if error/maybe others need to return

@@ -190,7 +190,7 @@ NextArea:   If TempBoolean Then
 
                         THour = CurrentStormThisRecord
 
-                        If Advisory1(THour).Basin(f) = Basin.Atlantic Then
+                        If Advisory1(THour).Basin(f) = WatchWarning.WatchWarningBasinTypes.USA Then
 
                             FromLoc = Advisory1(THour).FromLoc(f)
                             ToLoc = Advisory1(THour).ToLoc(f)

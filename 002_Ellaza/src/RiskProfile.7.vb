@@ -18,7 +18,7 @@ Partial Module RiskProfile
             ' i holds the month and LDWeek the day of the forecast date. Only those two are
             ' used in the tests below.
             i = Month(FcstHourDateTime(0))
-            LDWeek = Day(FcstHourDateTime(0))
+            LDWeek = DateAndTime.Day(FcstHourDateTime(0))
             CountWWChoices = Year(FcstHourDateTime(0))
             CountDARWSW = Hour(FcstHourDateTime(0))
             SpecialEventCandidateDayOfWeek = Weekday(FcstHourDateTime(0), vbSunday)

@@ -33,6 +33,196 @@ Partial Module RiskProfile
         End Try
     End Sub
     ''' <summary>
+    ''' Loads the .rsk file found by CheckForRiskProfiles for the state (flrisk.rsk for "FL"). The
+    ''' file is read with Input, one keyword then its section: statename, onewayhours, meowarea,
+    ''' state and local (group count, each group's title and criteria count, then per criterion
+    ''' question, routine, allowed states, parameter count and per parameter answer, range,
+    ''' range2, color and critical level), regions (name, abbreviation, county count), counties,
+    ''' watchwarncounties (with begin and end warning locations), probcounties (with begin and end
+    ''' probability locations and the end's percent weight), othercounties, substitutions (state,
+    ''' county, target group and criterion, source group and criterion) and references (type,
+    ''' visible name, action). Counties are listed region by region.
+    ''' </summary>
+    Sub LoadRiskProfile(ByVal StateAbbrev As String)
+        Dim FileNumber As Integer
+        Dim RPFile As String = ""
+        Dim Keyword As String = ""
+        Dim i As Short
+        Try
+            StateAbbrev = UCase(Trim(StateAbbrev))
+            For i = 1 To NumberOfRiskProfiles
+                If Left(UCase(RiskProfileFileNames(i)), 2) = StateAbbrev Then RPFile = Folders.EvacDataDirectory & "\" & RiskProfileFileNames(i)
+            Next i
+            If RPFile = "" Then RPFile = Folders.EvacDataDirectory & "\" & LCase(StateAbbrev) & "risk.rsk"
+
+            FileNumber = FreeFile()
+            FileOpen(FileNumber, RPFile, OpenMode.Input)
+            RiskStateAbbrev = StateAbbrev
+            RiskStateFullName = StateAbbrev
+            NumberStateGroups = 0
+            NumberLocalGroups = 0
+            RPCRegions = 0
+            RPCCounties = 0
+            WatchWarnCounties = 0
+            ProbCounties = 0
+            NumRPOtherCounties = 0
+            NumRPSubstitutions = 0
+            NumberOfStateReferencesLoaded = 0
+            ReDim NumInRegion(0)
+            Do Until EOF(FileNumber)
+                Input(FileNumber, Keyword)
+                Select Case Trim(LCase(Keyword))
+                    Case "statename"
+                        Input(FileNumber, RiskStateFullName)
+                    Case "onewayhours"
+                        Input(FileNumber, OneWaySetupHrsNeeded)
+                    Case "meowarea"
+                        Input(FileNumber, RPMEOWArea)
+                    Case "state"
+                        ReadRiskProfileGroups(FileNumber, NumberStateGroups, StateGroupTitle, NumStateCriteria, StateCriteriaQuestion, StateCriteriaRoutine, StateCriteriaRoutineStates, StateCriteriaNumParams, StateCriteriaAnswer, StateCriteriaRange, StateCriteriaRange2, StateCriteriaColor, StateCriteriaCritical, StateResult, StateResultAmount, RPStateSummarySettings, RPStateSummaryAnswers)
+                    Case "local"
+                        ReadRiskProfileGroups(FileNumber, NumberLocalGroups, LocalGroupTitle, NumLocalCriteria, LocalCriteriaQuestion, LocalCriteriaRoutine, LocalCriteriaRoutineStates, LocalCriteriaNumParams, LocalCriteriaAnswer, LocalCriteriaRange, LocalCriteriaRange2, LocalCriteriaColor, LocalCriteriaCritical, LocalResult, LocalResultAmount, RPLocalSummarySettings, RPLocalSummaryAnswers)
+                    Case "regions"
+                        Input(FileNumber, RPCRegions)
+                        ReDim RPCRegionName(RPCRegions)
+                        ReDim RPCRegionAbbrev(RPCRegions)
+                        ' NumInRegion(0) stays 0 so that region 1 starts at county 1.
+                        ReDim NumInRegion(RPCRegions)
+                        For i = 1 To RPCRegions
+                            Input(FileNumber, RPCRegionName(i))
+                            Input(FileNumber, RPCRegionAbbrev(i))
+                            Input(FileNumber, NumInRegion(i))
+                        Next i
+                    Case "counties"
+                        Input(FileNumber, RPCCounties)
+                        MaxRPCounties = RPCCounties
+                        ReDim RPCCountyName(RPCCounties)
+                        ReDim RPCCountyStateAbbrev(RPCCounties)
+                        ReDim RPCCountyEdgeCoordsIndex(RPCCounties)
+                        ReDim RPCCountyInErrorCone(RPCCounties)
+                        ReDim RPCCountyInErrPlusWinds(RPCCounties)
+                        For i = 1 To RPCCounties
+                            Input(FileNumber, RPCCountyStateAbbrev(i))
+                            Input(FileNumber, RPCCountyName(i))
+                        Next i
+                    Case "watchwarncounties"
+                        Input(FileNumber, WatchWarnCounties)
+                        ReDim WatchWarnCountyStateAbbrev(WatchWarnCounties)
+                        ReDim WatchWarnCountyName(WatchWarnCounties)
+                        ReDim WatchWarnCountyBegin(WatchWarnCounties)
+                        ReDim WatchWarnCountyEnd(WatchWarnCounties)
+                        For i = 1 To WatchWarnCounties
+                            Input(FileNumber, WatchWarnCountyStateAbbrev(i))
+                            WatchWarnCountyStateAbbrev(i) = UCase(Trim(WatchWarnCountyStateAbbrev(i)))
+                            Input(FileNumber, WatchWarnCountyName(i))
+                            Input(FileNumber, WatchWarnCountyBegin(i))
+                            Input(FileNumber, WatchWarnCountyEnd(i))
+                        Next i
+                    Case "probcounties"
+                        Input(FileNumber, ProbCounties)
+                        ReDim ProbCountyStateAbbrev(ProbCounties)
+                        ReDim ProbCountyName(ProbCounties)
+                        ReDim ProbCountyBegin(ProbCounties)
+                        ReDim ProbCountyEnd(ProbCounties)
+                        ReDim ProbCountyPctWeight(ProbCounties)
+                        For i = 1 To ProbCounties
+                            Input(FileNumber, ProbCountyStateAbbrev(i))
+                            ProbCountyStateAbbrev(i) = UCase(Trim(ProbCountyStateAbbrev(i)))
+                            Input(FileNumber, ProbCountyName(i))
+                            Input(FileNumber, ProbCountyBegin(i))
+                            Input(FileNumber, ProbCountyEnd(i))
+                            Input(FileNumber, ProbCountyPctWeight(i))
+                        Next i
+                    Case "othercounties"
+                        Input(FileNumber, NumRPOtherCounties)
+                        ReDim RPCOtherCountyStateAbbrev(NumRPOtherCounties)
+                        ReDim RPCOtherCountyName(NumRPOtherCounties)
+                        For i = 1 To NumRPOtherCounties
+                            Input(FileNumber, RPCOtherCountyStateAbbrev(i))
+                            Input(FileNumber, RPCOtherCountyName(i))
+                        Next i
+                    Case "substitutions"
+                        Input(FileNumber, NumRPSubstitutions)
+                        ReDim RPCSubstitutions(NumRPSubstitutions)
+                        For i = 1 To NumRPSubstitutions
+                            Input(FileNumber, RPCSubstitutions(i).State)
+                            Input(FileNumber, RPCSubstitutions(i).County)
+                            Input(FileNumber, RPCSubstitutions(i).TargetGroup)
+                            Input(FileNumber, RPCSubstitutions(i).TargetCriteria)
+                            Input(FileNumber, RPCSubstitutions(i).SourceGroup)
+                            Input(FileNumber, RPCSubstitutions(i).SourceCriteria)
+                        Next i
+                    Case "references"
+                        Input(FileNumber, NumberOfStateReferencesLoaded)
+                        ReDim RiskProfileStateReferences(NumberOfStateReferencesLoaded)
+                        For i = 1 To NumberOfStateReferencesLoaded
+                            Input(FileNumber, RiskProfileStateReferences(i).TypeOfReference)
+                            Input(FileNumber, RiskProfileStateReferences(i).VisibleName)
+                            Input(FileNumber, RiskProfileStateReferences(i).ActionString)
+                        Next i
+                End Select
+            Loop
+            NumberOfLocalSubstituteCriteria = NumRPSubstitutions
+            ' Results and the summary cache belong to the profile just replaced.
+            ClearProceduresDoneSettings()
+            RPSummaryResultsDone = False
+        Catch ex As Exception
+            TimedAlert("There was an error generated in LoadRiskProfile routine" & vbCrLf & "File was " & RPFile & " : " & ex.Message)
+        Finally
+            If FileNumber > 0 Then FileClose(FileNumber)
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Reads one criteria section of a .rsk file (see LoadRiskProfile) into the group and
+    ''' criteria arrays of one level, and sizes its result arrays and its summary cache of up to
+    ''' twelve advisories. Criteria have up to four parameters.
+    ''' </summary>
+    Private Sub ReadRiskProfileGroups(ByVal FileNumber As Integer, ByRef NumberGroups As Integer, ByRef GroupTitle() As String, ByRef NumCriteria() As Integer,
+                                      ByRef Question(,) As String, ByRef Routine(,) As String, ByRef RoutineStates(,) As String, ByRef NumParams(,) As Integer,
+                                      ByRef Answer(,,) As String, ByRef Range(,,) As String, ByRef Range2(,,) As String, ByRef Color(,,) As String, ByRef Critical(,,) As Integer,
+                                      ByRef Result(,) As Integer, ByRef ResultAmount(,) As String, ByRef SummarySettings(,) As Integer, ByRef SummaryAnswers(,) As String)
+        Dim g, c, p As Integer
+        Dim MaxCriteria, TotalCriteria As Integer
+        Input(FileNumber, NumberGroups)
+        ReDim GroupTitle(NumberGroups)
+        ReDim NumCriteria(NumberGroups)
+        For g = 1 To NumberGroups
+            Input(FileNumber, GroupTitle(g))
+            Input(FileNumber, NumCriteria(g))
+            If NumCriteria(g) > MaxCriteria Then MaxCriteria = NumCriteria(g)
+            TotalCriteria = TotalCriteria + NumCriteria(g)
+        Next g
+        ReDim Question(NumberGroups, MaxCriteria)
+        ReDim Routine(NumberGroups, MaxCriteria)
+        ReDim RoutineStates(NumberGroups, MaxCriteria)
+        ReDim NumParams(NumberGroups, MaxCriteria)
+        ReDim Answer(NumberGroups, MaxCriteria, 4)
+        ReDim Range(NumberGroups, MaxCriteria, 4)
+        ReDim Range2(NumberGroups, MaxCriteria, 4)
+        ReDim Color(NumberGroups, MaxCriteria, 4)
+        ReDim Critical(NumberGroups, MaxCriteria, 4)
+        ReDim Result(NumberGroups, MaxCriteria)
+        ReDim ResultAmount(NumberGroups, MaxCriteria)
+        ReDim SummarySettings(12, TotalCriteria)
+        ReDim SummaryAnswers(12, TotalCriteria)
+        For g = 1 To NumberGroups
+            For c = 1 To NumCriteria(g)
+                Input(FileNumber, Question(g, c))
+                Input(FileNumber, Routine(g, c))
+                Input(FileNumber, RoutineStates(g, c))
+                RoutineStates(g, c) = UCase(RoutineStates(g, c))
+                Input(FileNumber, NumParams(g, c))
+                For p = 1 To NumParams(g, c)
+                    Input(FileNumber, Answer(g, c, p))
+                    Input(FileNumber, Range(g, c, p))
+                    Input(FileNumber, Range2(g, c, p))
+                    Input(FileNumber, Color(g, c, p))
+                    Input(FileNumber, Critical(g, c, p))
+                Next p
+            Next c
+        Next g
+    End Sub
+    ''' <summary>
     ''' Resets every done flag, plus DontWantResults, so the next profile run recalculates each
     ''' criterion instead of reusing earlier results.
     ''' </summary>

@@ -135,7 +135,7 @@ Partial Module RiskProfile2
             RPOtherConsiderations = Nothing
             RPOneWays = Nothing
 
-            If CurrentReportLocation = ReportLocation.FloatingReportForm Then
+            If CurrentReportLocation = ReportLocation.Floating Then
                 'floating form
                 For Each ctrl As System.Windows.Forms.Control In FloatingReportForm.Controls
                     If ctrl.Name = "riskprofileemlogobox" Then

@@ -21,7 +21,7 @@ Partial Module RiskProfile2
 
         ' draws the risk profile graph on screen, one location/speed sheet for each relevant information page
 
-        If CurrentReportLocation = ReportLocators.Flpt Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each ctl As Control In FloatingReportForm.Controls
                 If ctl.Name = "riskprofilegraph" Then
                     RiskGraphic = ctl
@@ -239,7 +239,7 @@ Partial Module RiskProfile2
 
 
             Mo = Month(FcstHourDateTime(0))
-            Da = Day(FcstHourDateTime(0))
+            Da = DateAndTime.Day(FcstHourDateTime(0))
             Yr = Year(FcstHourDateTime(0))
             Hr = Hour(FcstHourDateTime(0))
             ' With Sunday as the first day, Weekday returns 1 for Sunday through 7 for Saturday.

@@ -17,7 +17,7 @@ Public Class RiverGageForm
     Private Sub RiverGageForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         LoadingNow = True
-        If IsScreenFontMedium() Then
+        If mapDraw_ThinkGeoV6.IsScreenFontMedium() Then
             Me.Width = CInt(Me.Width * 1.25)
             Me.Height = CInt(Me.Height * 1.15)
         End If
@@ -347,7 +347,7 @@ Public Class RiverGageForm
                 objGraphics.DrawRectangle(blackPen, boxRect)
                 TimeString = "Observed                      NWS Forecast                          Flood                Moderate Flood                 Major Flood"
                 ' Wider spacing keeps the labels over their legend marks on the larger form.
-                If IsScreenFontMedium() Then TimeString = "Observed                                     NWS Forecast                                         Flood                               Moderate Flood                                Major Flood"
+                If mapDraw_ThinkGeoV6.IsScreenFontMedium() Then TimeString = "Observed                                     NWS Forecast                                         Flood                               Moderate Flood                                Major Flood"
                 objGraphics.DrawString(TimeString, arialFont, Brushes.Black, CSng((XPos * 2)), CSng(BoxLwrRightY + (YPos * 0.7) + offset))
 
                 Dim Count As Short
@@ -375,12 +375,12 @@ Public Class RiverGageForm
 
                 'Major flooding level first (Red)
                 bluePen.Width = 3
-                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(RIVER_GAGES_MAJOR_FLOODING_COLOR))
+                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(mapDraw_ThinkGeoV6.RIVER_GAGES_MAJOR_FLOODING_COLOR))
                 objGraphics.DrawLine(bluePen, XPos * 93, (BoxLwrRightY + (YPos * 4)) + offset, XPos * 97, (BoxLwrRightY + (YPos * 4)) + offset)
 
                 'moderate flooding (Brown)
                 bluePen.Color = A_PublicSubs.RiverGageColorMODERATEFLOOD
-                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(RIVER_GAGES_MODERATE_FLOODING_COLOR))
+                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(mapDraw_ThinkGeoV6.RIVER_GAGES_MODERATE_FLOODING_COLOR))
                 objGraphics.DrawLine(bluePen, XPos * 75, (BoxLwrRightY + (YPos * 4)) + offset, XPos * 79, (BoxLwrRightY + (YPos * 4)) + offset)
 
                 bluePen.Color = Color.Black
@@ -514,7 +514,7 @@ Public Class RiverGageForm
                 End If
 
                 'Moderate flooding  (Brown)
-                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(RIVER_GAGES_MODERATE_FLOODING_COLOR))
+                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(mapDraw_ThinkGeoV6.RIVER_GAGES_MODERATE_FLOODING_COLOR))
                 If RiverGage(thisGage).FloodCats(2) < ceiling And RiverGage(thisGage).FloodCats(2) > floor Then
                     Dim FloodYValue As Single
                     FloodYValue = (BoxUprLeftY) + ((ceiling - (RiverGage(thisGage).FloodCats(2))) * scaleFactU)
@@ -523,7 +523,7 @@ Public Class RiverGageForm
 
                 'heavy flooding (Red)
                 bluePen.Width += 1
-                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(RIVER_GAGES_MAJOR_FLOODING_COLOR))
+                bluePen.Color = ColorTranslator.FromHtml(ThinkGeo.MapSuite.Core.GeoColor.ToHtml(mapDraw_ThinkGeoV6.RIVER_GAGES_MAJOR_FLOODING_COLOR))
                 If RiverGage(thisGage).FloodCats(3) < ceiling And RiverGage(thisGage).FloodCats(3) > floor Then
                     Dim FloodYValue As Single
                     FloodYValue = (BoxUprLeftY) + ((ceiling - (RiverGage(thisGage).FloodCats(3))) * scaleFactU)

@@ -6,6 +6,7 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
 
 #Region "Class Level Variables"
 
+    Private LoadingForm As Boolean
     Private LoadingBoxes As Boolean
     Private TempSelectedThisState As Integer
     Private TempSelectedCounties As Integer
@@ -18,6 +19,7 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
     Dim _applyLocalMap As Boolean
     Dim _importFullMap As Boolean
     Dim _importLocalMap As Boolean
+    Dim _imported As Boolean
     Dim _changed As Boolean ' variable used to check if previous range mark settings has changed so that we know to send notification to perspective
 
     Dim _fullExtentHolder As RectangleShape

@@ -394,7 +394,7 @@ Partial Public Class SetupForm
                     ' The offset is right-aligned in three characters, then four spaces are added.
                     ' Str puts a leading space on positive numbers, and Trim removes it first, so
                     ' 6 shows as "  6    ".
-                    TimeLineGrid.Rows.Item(i).Cells(1).Value = Right("   " & Trim(Str(TimeLines(i + 1).Offset)), 3) & "    "
+                    TimeLineGrid.Rows.Item(i).Cells(1).Value = Strings.Right("   " & Trim(Str(TimeLines(i + 1).Offset)), 3) & "    "
                     TimeLineGrid.Rows.Item(i).Cells(2).Value = TimeLines(i + 1).Action
 
                     ' Each check can overwrite k, so the last label that contains the event

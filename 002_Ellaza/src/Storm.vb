@@ -2725,207 +2725,207 @@ Public Class Storm
     ''' <summary>
     ''' Not forwarded to the helper.
     ''' </summary>
-    Public Sub InitializeMap() Implements Ellaza.IStormRenderHelper.InitializeMap
+    Public Sub InitializeMap() Implements IStormRenderHelper.InitializeMap
         'Nothing to do because this was done already.
     End Sub
 
     ''' <summary>
     ''' From here on, every member passes its arguments straight to _renderHelper.
     ''' </summary>
-    Public Sub HideAllAnnotateText() Implements Ellaza.IStormRenderHelper.HideAllAnnotateText
+    Public Sub HideAllAnnotateText() Implements IStormRenderHelper.HideAllAnnotateText
         _renderHelper.HideAllAnnotateText()
     End Sub
 
-    Public Sub HideClosestAnnotation(ByVal theAnnos As Ellaza.AnnotationCollection) Implements Ellaza.IStormRenderHelper.HideClosestAnnotation
+    Public Sub HideClosestAnnotation(ByVal theAnnos As AnnotationCollection) Implements IStormRenderHelper.HideClosestAnnotation
         _renderHelper.HideClosestAnnotation(theAnnos)
     End Sub
 
-    Public Sub HideAllStormFeatures() Implements Ellaza.IStormRenderHelper.HideAllStormFeatures
+    Public Sub HideAllStormFeatures() Implements IStormRenderHelper.HideAllStormFeatures
         _renderHelper.HideAllStormFeatures()
     End Sub
 
-    Public Sub HideAllStormFeatures(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.HideAllStormFeatures
+    Public Sub HideAllStormFeatures(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.HideAllStormFeatures
         _renderHelper.HideAllStormFeatures(theAdvisory)
     End Sub
 
-    Public Sub HideLegends(ByVal theAdvosory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.HideLegends
+    Public Sub HideLegends(ByVal theAdvosory As Advisory) Implements IStormRenderHelper.HideLegends
         _renderHelper.HideLegends(theAdvosory)
     End Sub
 
-    Public Sub HideStatesBoarder() Implements Ellaza.IStormRenderHelper.HideStatesBoarder
+    Public Sub HideStatesBoarder() Implements IStormRenderHelper.HideStatesBoarder
         _renderHelper.HideStatesBoarder()
     End Sub
 
-    Public Sub HideStormInfoBox(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.HideStormInfoBox
+    Public Sub HideStormInfoBox(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.HideStormInfoBox
         _renderHelper.HideStormInfoBox(theAdvisory)
     End Sub
 
-    Public Sub ShowActualTrack(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowActualTrack
+    Public Sub ShowActualTrack(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowActualTrack
         _renderHelper.ShowActualTrack(theAdvisory)
     End Sub
 
-    Public Sub ShowAdvisoryOverlays(ByVal theAdvisory As Ellaza.Advisory, ByVal howMany As Integer) Implements Ellaza.IStormRenderHelper.ShowAdvisoryOverlays
+    Public Sub ShowAdvisoryOverlays(ByVal theAdvisory As Advisory, ByVal howMany As Integer) Implements IStormRenderHelper.ShowAdvisoryOverlays
         _renderHelper.ShowAdvisoryOverlays(theAdvisory, howMany)
     End Sub
 
-    Public Sub ShowAlternativeTrack(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowAlternativeTrack
+    Public Sub ShowAlternativeTrack(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowAlternativeTrack
         _renderHelper.ShowAlternativeTrack(theAdvisory)
     End Sub
 
-    Public Sub ShowAnnotateText(ByVal theAnnos As Ellaza.AnnotationCollection) Implements Ellaza.IStormRenderHelper.ShowAnnotateText
+    Public Sub ShowAnnotateText(ByVal theAnnos As AnnotationCollection) Implements IStormRenderHelper.ShowAnnotateText
         _renderHelper.ShowAnnotateText(theAnnos)
     End Sub
 
-    Public Sub ShowCityNames() Implements Ellaza.IStormRenderHelper.ShowCityNames
+    Public Sub ShowCityNames() Implements IStormRenderHelper.ShowCityNames
         _renderHelper.ShowCityNames()
     End Sub
 
-    Public Sub ShowCountryBoarders() Implements Ellaza.IStormRenderHelper.ShowCountryBoarders
+    Public Sub ShowCountryBoarders() Implements IStormRenderHelper.ShowCountryBoarders
         _renderHelper.ShowCountryBoarders()
     End Sub
 
-    Public Sub ShowCountyBoarders() Implements Ellaza.IStormRenderHelper.ShowCountyBoarders
+    Public Sub ShowCountyBoarders() Implements IStormRenderHelper.ShowCountyBoarders
         _renderHelper.ShowCountyBoarders()
     End Sub
 
-    Public Sub ShowDecisionArc(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowDecisionArc
+    Public Sub ShowDecisionArc(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowDecisionArc
         _renderHelper.ShowDecisionArc(theAdvisory)
     End Sub
 
-    Public Sub ShowPreviousTrackLabels(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowPreviousTrackLabels
+    Public Sub ShowPreviousTrackLabels(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowPreviousTrackLabels
         _renderHelper.ShowPreviousTrackLabels(theAdvisory)
     End Sub
 
-    Public Sub ShowErrorCone(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowErrorCone
+    Public Sub ShowErrorCone(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowErrorCone
         _renderHelper.ShowErrorCone(theAdvisory)
     End Sub
 
-    Public Sub ShowErrorCone34k(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowErrorCone34k
+    Public Sub ShowErrorCone34k(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowErrorCone34k
         _renderHelper.ShowErrorCone34k(theAdvisory)
     End Sub
 
-    Public Sub ShowFloods(ByVal theFloods As Ellaza.Floods, ByVal refresh As Boolean, ByVal archive As Boolean) Implements Ellaza.IStormRenderHelper.ShowFloods
+    Public Sub ShowFloods(ByVal theFloods As Floods, ByVal refresh As Boolean, ByVal archive As Boolean) Implements IStormRenderHelper.ShowFloods
         _renderHelper.ShowFloods(theFloods, refresh, archive)
     End Sub
 
-    Public Sub ShowForecastInfoLabels(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowForecastInfoLabels
+    Public Sub ShowForecastInfoLabels(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowForecastInfoLabels
         _renderHelper.ShowForecastInfoLabels(theAdvisory)
     End Sub
 
-    Public Sub ShowForecastTrack(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowForecastTrack
+    Public Sub ShowForecastTrack(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowForecastTrack
         _renderHelper.ShowForecastTrack(theAdvisory)
     End Sub
 
-    Public Sub ShowInactiveTrack(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowInactiveTrack
+    Public Sub ShowInactiveTrack(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowInactiveTrack
         _renderHelper.ShowInactiveTrack(theAdvisory)
     End Sub
 
-    Public Sub ShowLegends(ByVal theAdvisory As Ellaza.Advisory, ByVal activeStorm As Boolean) Implements Ellaza.IStormRenderHelper.ShowLegends
+    Public Sub ShowLegends(ByVal theAdvisory As Advisory, ByVal activeStorm As Boolean) Implements IStormRenderHelper.ShowLegends
         _renderHelper.ShowLegends(theAdvisory, activeStorm)
     End Sub
 
-    Public Sub ShowPreviousTrack(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowPreviousTrack
+    Public Sub ShowPreviousTrack(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowPreviousTrack
         _renderHelper.ShowPreviousTrack(theAdvisory)
     End Sub
 
-    Public Sub ShowRain(ByVal theRain As Ellaza.Rain, ByVal current As Boolean, ByVal refresh As Boolean) Implements Ellaza.IStormRenderHelper.ShowRain
+    Public Sub ShowRain(ByVal theRain As Rain, ByVal current As Boolean, ByVal refresh As Boolean) Implements IStormRenderHelper.ShowRain
         _renderHelper.ShowRain(theRain, current, refresh)
     End Sub
 
-    Public Sub ShowRangeMarks(ByVal rangeMarkCenter As Ellaza.RangeMark) Implements Ellaza.IStormRenderHelper.ShowRangeMarks
+    Public Sub ShowRangeMarks(ByVal rangeMarkCenter As RangeMark) Implements IStormRenderHelper.ShowRangeMarks
         _renderHelper.ShowRangeMarks(rangeMarkCenter)
     End Sub
 
-    Public Sub ShowRiverGages(ByVal theGages As Ellaza.RiverGageCollection, ByVal refresh As Boolean, ByVal archive As Boolean) Implements Ellaza.IStormRenderHelper.ShowRiverGages
+    Public Sub ShowRiverGages(ByVal theGages As RiverGageCollection, ByVal refresh As Boolean, ByVal archive As Boolean) Implements IStormRenderHelper.ShowRiverGages
         _renderHelper.ShowRiverGages(theGages, refresh, archive)
     End Sub
 
-    Public Sub ShowStatesBoarder() Implements Ellaza.IStormRenderHelper.ShowStatesBoarder
+    Public Sub ShowStatesBoarder() Implements IStormRenderHelper.ShowStatesBoarder
         _renderHelper.ShowStatesBoarder()
     End Sub
 
-    Public Sub ShowStormCenter(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowStormCenter
+    Public Sub ShowStormCenter(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowStormCenter
         _renderHelper.ShowStormCenter(theAdvisory)
     End Sub
 
-    Public Sub ShowStormInfoBox(ByVal theAdvisory As Ellaza.Advisory, ByVal mapSets As Ellaza.MapSettings) Implements Ellaza.IStormRenderHelper.ShowStormInfoBox
+    Public Sub ShowStormInfoBox(ByVal theAdvisory As Advisory, ByVal mapSets As MapSettings) Implements IStormRenderHelper.ShowStormInfoBox
         _renderHelper.ShowStormInfoBox(theAdvisory, mapSets)
     End Sub
 
-    Public Sub ShowStormLabel(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowStormLabel
+    Public Sub ShowStormLabel(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowStormLabel
         _renderHelper.ShowStormLabel(theAdvisory)
     End Sub
 
-    Public Sub ShowTides(ByVal archive As Boolean) Implements Ellaza.IStormRenderHelper.ShowTides
+    Public Sub ShowTides(ByVal archive As Boolean) Implements IStormRenderHelper.ShowTides
         _renderHelper.ShowTides(archive)
     End Sub
 
-    Public Sub ShowWarnings(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowWarnings
+    Public Sub ShowWarnings(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowWarnings
         _renderHelper.ShowWarnings(theAdvisory)
     End Sub
 
-    Public Sub ShowWarningsFlags(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowWarningsFlags
+    Public Sub ShowWarningsFlags(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowWarningsFlags
         _renderHelper.ShowWarningsFlags(theAdvisory)
     End Sub
 
-    Public Sub ShowWindProbabilityLocations(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowWindProbabilityLocations
+    Public Sub ShowWindProbabilityLocations(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowWindProbabilityLocations
         _renderHelper.ShowWindProbabilityLocations(theAdvisory)
     End Sub
 
-    Public Sub ShowWindProjections(ByVal speed As Ellaza.NHCProduct.WindStrenghKts) Implements Ellaza.IStormRenderHelper.ShowWindProjections
+    Public Sub ShowWindProjections(ByVal speed As NHCProduct.WindStrenghKts) Implements IStormRenderHelper.ShowWindProjections
         _renderHelper.ShowWindProjections(speed)
     End Sub
 
-    Public Sub ShowWindProjections(ByVal speed As Ellaza.NHCProduct.WindStrenghKts, ByVal probsFile As String) Implements Ellaza.IStormRenderHelper.ShowWindProjections
+    Public Sub ShowWindProjections(ByVal speed As NHCProduct.WindStrenghKts, ByVal probsFile As String) Implements IStormRenderHelper.ShowWindProjections
         _renderHelper.ShowWindProjections(speed, probsFile)
     End Sub
 
-    Public Sub ShowWindRings(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowWindRings
+    Public Sub ShowWindRings(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowWindRings
         _renderHelper.ShowWindRings(theAdvisory)
     End Sub
 
-    Public Sub ShowWindSwath(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ShowWindSwath
+    Public Sub ShowWindSwath(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowWindSwath
         _renderHelper.ShowWindSwath(theAdvisory)
     End Sub
 
-    Public Sub ShowWindTags(ByVal theAdvisory As Ellaza.Advisory, ByVal theTags As Ellaza.WindTagCollection) Implements Ellaza.IStormRenderHelper.ShowWindTags
+    Public Sub ShowWindTags(ByVal theAdvisory As Advisory, ByVal theTags As WindTagCollection) Implements IStormRenderHelper.ShowWindTags
         _renderHelper.ShowWindTags(theAdvisory, theTags)
     End Sub
 
-    Public Sub MoveClosestTextToHere(ByVal theAnnos As Ellaza.AnnotationCollection) Implements Ellaza.IStormRenderHelper.MoveClosestTextToHere
+    Public Sub MoveClosestTextToHere(ByVal theAnnos As AnnotationCollection) Implements IStormRenderHelper.MoveClosestTextToHere
         _renderHelper.MoveClosestTextToHere(theAnnos)
     End Sub
 
-    Public Sub MoveToNearestAdvisory(ByVal theStorm As Ellaza.Storm) Implements Ellaza.IStormRenderHelper.MoveToNearestAdvisory
+    Public Sub MoveToNearestAdvisory(ByVal theStorm As Storm) Implements IStormRenderHelper.MoveToNearestAdvisory
         _renderHelper.MoveToNearestAdvisory(theStorm)
 
     End Sub
 
-    Public Sub MoveToNearestHourlyForecast(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.MoveToNearestHourlyForecast
+    Public Sub MoveToNearestHourlyForecast(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.MoveToNearestHourlyForecast
         _renderHelper.MoveToNearestHourlyForecast(theAdvisory)
     End Sub
 
-    Public Sub MoveStormInfoBox(ByVal x As Integer, ByVal y As Integer) Implements Ellaza.IStormRenderHelper.MoveStormInfoBox
+    Public Sub MoveStormInfoBox(ByVal x As Integer, ByVal y As Integer) Implements IStormRenderHelper.MoveStormInfoBox
         _renderHelper.MoveStormInfoBox(x, y)
     End Sub
 
-    Public Sub ReDrawBoarders() Implements Ellaza.IStormRenderHelper.ReDrawBoarders
+    Public Sub ReDrawBoarders() Implements IStormRenderHelper.ReDrawBoarders
         _renderHelper.ReDrawBoarders()
     End Sub
 
-    Public Sub ReDrawGages(ByVal theFloods As Ellaza.Floods, ByVal refreshFloods As Boolean, ByVal theRain As Ellaza.Rain, ByVal currentRain As Boolean, ByVal refreshRain As Boolean, ByVal windSpeed As Ellaza.NHCProduct.WindStrenghKts, ByVal probsFile As String, ByVal activeMap As Boolean, ByVal theAdvisory As Ellaza.Advisory, ByVal windTags As Ellaza.WindTagCollection, ByVal _theRiverGages As Ellaza.RiverGageCollection, ByVal refreshRiverGages As Boolean) Implements Ellaza.IStormRenderHelper.ReDrawGages
+    Public Sub ReDrawGages(ByVal theFloods As Floods, ByVal refreshFloods As Boolean, ByVal theRain As Rain, ByVal currentRain As Boolean, ByVal refreshRain As Boolean, ByVal windSpeed As NHCProduct.WindStrenghKts, ByVal probsFile As String, ByVal activeMap As Boolean, ByVal theAdvisory As Advisory, ByVal windTags As WindTagCollection, ByVal _theRiverGages As RiverGageCollection, ByVal refreshRiverGages As Boolean) Implements IStormRenderHelper.ReDrawGages
         _renderHelper.ReDrawGages(theFloods, refreshFloods, theRain, currentRain, refreshRain, windSpeed, probsFile, activeMap, theAdvisory, windTags, _theRiverGages, refreshRiverGages)
     End Sub
 
-    Public Sub ReDrawStormPolygons(ByVal theAdvisory As Ellaza.Advisory, ByVal windTags As Ellaza.WindTagCollection, ByVal rangeMarkSpot As Ellaza.RangeMark, ByVal windSpeed As Ellaza.NHCProduct.WindStrenghKts, ByVal probsFile As String) Implements Ellaza.IStormRenderHelper.ReDrawStormPolygons
+    Public Sub ReDrawStormPolygons(ByVal theAdvisory As Advisory, ByVal windTags As WindTagCollection, ByVal rangeMarkSpot As RangeMark, ByVal windSpeed As NHCProduct.WindStrenghKts, ByVal probsFile As String) Implements IStormRenderHelper.ReDrawStormPolygons
         _renderHelper.ReDrawStormPolygons(theAdvisory, windTags, rangeMarkSpot, windSpeed, probsFile)
     End Sub
 
-    Public Sub ReDrawStormTracks(ByVal theAdvisory As Ellaza.Advisory) Implements Ellaza.IStormRenderHelper.ReDrawStormTracks
+    Public Sub ReDrawStormTracks(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ReDrawStormTracks
         _renderHelper.ReDrawStormTracks(theAdvisory)
     End Sub
 
-    Public Sub RemoveStormLayers(ByVal theStorm As Ellaza.Storm) Implements Ellaza.IStormRenderHelper.RemoveStormLayers
+    Public Sub RemoveStormLayers(ByVal theStorm As Storm) Implements IStormRenderHelper.RemoveStormLayers
         _renderHelper.RemoveStormLayers(theStorm)
     End Sub
 

@@ -1,5 +1,5 @@
 Public Class StormForecastCollection
-	Inherits ObjectModel.Collection(Of Ellaza.StormForecast)
+	Inherits ObjectModel.Collection(Of Global.Ellaza.StormForecast)
 	
 	Default Public Overloads Property Item(ByVal index As Integer) As StormForecast
 		Get

@@ -4,7 +4,7 @@ Imports System.IO
 
 #End Region
 
-Public Class StormSummaryCreatorForm : Inherits Ellaza.HurrevacBaseForm
+Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
 
 #Region "_______Private Variables________"
 
@@ -1170,14 +1170,14 @@ Public Class StormSummaryCreatorForm : Inherits Ellaza.HurrevacBaseForm
     End Sub
 
     ''' <summary>
-    ''' Resets the map to the standard summary look. A wind display style of None becomes
-    ''' TriangleBar, so wind rings are always drawn, and the menus are flagged for reset.
+    ''' Resets the map to the standard summary look. A wind display style of NoWindRings becomes
+    ''' WindDonutsOnly, the default, so wind rings are always drawn, and the menus are flagged for reset.
     ''' </summary>
     Private Sub SetMapToStandardPresentation()
 
         TurnOffAnalyzedStormPlots()
 
-        If LastWindDisplayType = WindDisplayStyle.None Then LastWindDisplayType = WindDisplayStyle.TriangleBar
+        If LastWindDisplayType = WindDisplay.NoWindRings Then LastWindDisplayType = WindDisplay.WindDonutsOnly
 
         WindDisplayType = LastWindDisplayType
 

@@ -8,8 +8,6 @@ Imports Ellaza.A_PublicSubs
 Partial Public Class mapDraw_ThinkGeoV6
     Implements IStormRenderHelper, IDisposable
 
-    Public Property Map As WinformsMap
-
     Protected Sub ShowRiverGages(ByVal theGages As RiverGageCollection, ByVal refresh As Boolean, archive As Boolean)
         Dim tthe_gage_size As Single
         Dim the_on_off_flag As Boolean
@@ -77,15 +75,15 @@ Partial Public Class mapDraw_ThinkGeoV6
                 Dim the_outline_width As Integer = 2
 
                 Select Case Gage.RiverState
-                    Case RiverGages.RiverCondition.MAJOR_FLOODING
+                    Case RiverGages.RiverCondition.MajorFlood
                         draw_background_color = RIVER_GAGES_MAJOR_FLOODING_COLOR
-                    Case RiverGages.RiverCondition.MODERATE_FLOODING
+                    Case RiverGages.RiverCondition.ModerateFlood
                         draw_background_color = RIVER_GAGES_MODERATE_FLOODING_COLOR
-                    Case RiverGages.RiverCondition.MINOR_FLOODING
+                    Case RiverGages.RiverCondition.MinorFlood
                         draw_background_color = RIVER_GAGES_MINOR_FLOODING_COLOR
-                    Case RiverGages.RiverCondition.NO_FLOODING
+                    Case RiverGages.RiverCondition.BelowFloodStage
                         draw_background_color = RIVER_GAGES_NO_FLOODING_COLOR
-                    Case RiverGages.RiverCondition.NO_DATA
+                    Case RiverGages.RiverCondition.None
                         draw_background_color = RIVER_GAGES_NO_FLOODING_COLOR
                     Case Else
                         draw_background_color = RIVER_GAGES_NO_FLOODING_COLOR

@@ -134,29 +134,29 @@ Partial Public Class mapDraw_ThinkGeoV6
 
             '  ScreenPinpointLocation
             Select Case mapSets.StormInfoBoxLocation
-                Case MapSettings.InfoBoxLocation.BottomLeft
+                Case MapSettings.InfoBoxLocation.LowerLeft
                     theLayer.Location = AdornmentLocation.LowerLeft
                     theLayer.XOffsetInPixel = 18
                     theLayer.YOffsetInPixel = -10
 
-                Case MapSettings.InfoBoxLocation.BottomRight
+                Case MapSettings.InfoBoxLocation.LowerRight
                     theLayer.Location = AdornmentLocation.LowerRight
                     theLayer.XOffsetInPixel = -10
                     theLayer.YOffsetInPixel = -10
 
-                Case MapSettings.InfoBoxLocation.TopLeft
+                Case MapSettings.InfoBoxLocation.UpperLeft
                     theLayer.Location = AdornmentLocation.UpperLeft
                     theLayer.XOffsetInPixel = 18
                     theLayer.YOffsetInPixel = 16
 
-                Case MapSettings.InfoBoxLocation.TopRight
+                Case MapSettings.InfoBoxLocation.UpperRight
                     theLayer.Location = AdornmentLocation.UpperRight
                     theLayer.XOffsetInPixel = -10
                     theLayer.YOffsetInPixel = 16
 
                 ' The table has no X offset and spans the full map width, so it sits along the top
                 ' edge.
-                Case MapSettings.InfoBoxLocation.BoxTopRight
+                Case MapSettings.InfoBoxLocation.BannerAtTop
                     theLayer.Location = AdornmentLocation.UpperRight
                     theLayer.YOffsetInPixel = 16
                     isTable = True

@@ -6,12 +6,6 @@ Partial Public Class mapDraw_ThinkGeoV6
 
 	Private k As Integer
 
-	''' <summary>
-	''' Holds the folder passed in, not the csv path derived from it.
-	''' </summary>
-	Public Property CurrentArchivedWindProbsFile As String
-	Public Property Map As WinformsMap
-
 	Protected Sub ShowWindProjections(ByVal speed As NHCProduct.WindStrenghKts) Implements IStormRenderHelper.ShowWindProjections
 		_currentWindProbs = True
 		' For an enum, GetHashCode gives its underlying value, so these names only line up with

@@ -191,14 +191,14 @@ Partial Public Class mapDraw_ThinkGeoV6
     ''' <summary>
     ''' This interface member only passes the call to ShowWindRings.
     ''' </summary>
-    Private Sub IStormRenderHelper_ShowWindRings(ByVal theAdvisory As Ellaza.Advisory) Implements IStormRenderHelper.ShowWindRings
+    Private Sub IStormRenderHelper_ShowWindRings(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowWindRings
         ShowWindRings(theAdvisory)
     End Sub
     ''' <summary>
     ''' There is one swath per storm and advisory. Its key has no hour or forecast type, so
     ''' changing these reuses the same swath.
     ''' </summary>
-    Protected Sub ShowWindSwath(ByVal theAdvisory As Ellaza.Advisory)
+    Protected Sub ShowWindSwath(ByVal theAdvisory As Advisory)
         Dim existingOverlayName As String = theAdvisory.StormName & "_" _
             & theAdvisory.AdvisoryNumber & "_WindSwath"
 
@@ -315,7 +315,7 @@ Partial Public Class mapDraw_ThinkGeoV6
     ''' <summary>
     ''' This interface member only passes the call to ShowWindSwath.
     ''' </summary>
-    Private Sub IStormRenderHelper_ShowWindSwath(ByVal theAdvisory As Ellaza.Advisory) Implements IStormRenderHelper.ShowWindSwath
+    Private Sub IStormRenderHelper_ShowWindSwath(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowWindSwath
         ShowWindSwath(theAdvisory)
     End Sub
 

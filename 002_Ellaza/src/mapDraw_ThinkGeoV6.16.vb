@@ -405,19 +405,14 @@ Partial Public Class mapDraw_ThinkGeoV6
 
 
 #Region " SCREEN RESOLUTION "
-    Private Const LOGPIXELSY As Int32 = 90 ' Logical pixels/inch in Y
 
     Public Shared Function IsScreenFontMedium() As Boolean
         ' This returns the DPI resolution for the system fonts.
-        Dim hWndScreen As Long
-        Dim hDCScreen As Long
         Dim lngCaps As Long
 
-        hWndScreen = GetDesktopWindow()
-        hDCScreen = GetDC(hWndScreen)
-        lngCaps = GetDeviceCaps(hDCScreen, 88)
-        ' The screen DC is released before the value is tested, so every path frees it.
-        Call ReleaseDC(hWndScreen, hDCScreen)
+        Using screenGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
+            lngCaps = CLng(screenGraphics.DpiX)
+        End Using
 
         ' 120 DPI is the medium system-font setting; every other value returns False.
         If lngCaps = 120 Then
@@ -502,6 +497,107 @@ Partial Public Class mapDraw_ThinkGeoV6
         If Map.Overlays.Contains(layerName) = True Then
             Map.Overlays.Remove(layerName)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Labels the forecast points every AdvisoryLabelsWanted.PlotInterval hours, under the name
+    ''' RemoveForecastLabels removes when the label setup changes.
+    ''' </summary>
+    Protected Sub ShowForecastInfoLabels(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowForecastInfoLabels
+        Dim layerName As String = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_ForecastLabels"
+        Dim labelInterval As Integer = Math.Max(CInt(AdvisoryLabelsWanted.PlotInterval), 1)
+        Dim lastPoint As LatLonPoint = Nothing
+        Dim labelLayer As InMemoryFeatureLayer
+        Dim labelOverlay As New LayerOverlay
+
+        If Map.Overlays.Contains(layerName) Then
+            Map.Overlays(layerName).IsVisible = MapDisplaySettings.DisplayForecastInfoLabels
+            Return
+        End If
+        If Not (MapDisplaySettings.DisplayForecastInfoLabels AndAlso AdvisoryLabelsWanted.LabelForecastPoints) Then Return
+
+        labelLayer = AdvisoryLabelLayer()
+        For Each theForecast As StormForecast In theAdvisory.Forecasts
+            ' A point at the same position as the last labelled one gets no second label.
+            If theForecast.Hour Mod labelInterval = 0 AndAlso Not (lastPoint IsNot Nothing AndAlso theForecast.LatLon.Lat = lastPoint.Lat AndAlso theForecast.LatLon.Lon = lastPoint.Lon) Then
+                AddAdvisoryLabel(labelLayer, theForecast, theAdvisory)
+                lastPoint = theForecast.LatLon
+            End If
+        Next
+
+        labelOverlay.Layers.Add(labelLayer)
+        labelOverlay.Name = layerName
+        Map.Overlays.Add(layerName, labelOverlay)
+    End Sub
+
+    ''' <summary>
+    ''' Labels every (PlotInterval / 6)th past advisory position that ShowPreviousTrack draws. The
+    ''' labels are built again on each call, so a change in the label setup shows at once.
+    ''' </summary>
+    Protected Sub ShowPreviousTrackLabels(ByVal theAdvisory As Advisory) Implements IStormRenderHelper.ShowPreviousTrackLabels
+        Dim layerName As String = theAdvisory.StormName & "_" & theAdvisory.AdvisoryNumber & "_PreviousTrackLabels"
+        Dim labelStep As Integer = Math.Max(AdvisoryLabelsWanted.PlotInterval \ 6, 1)
+        Dim pastCount As Integer = 0
+        Dim labelLayer As InMemoryFeatureLayer
+        Dim labelOverlay As New LayerOverlay
+
+        RemoveExistingMapLayer(layerName)
+        If Not (MapDisplaySettings.DisplayForecastInfoLabels AndAlso AdvisoryLabelsWanted.LabelPastAdvisories) Then Return
+
+        labelLayer = AdvisoryLabelLayer()
+        For Each adv As Advisory In theAdvisory.Storm.Advisories
+            If adv.AdvisoryNumber = theAdvisory.AdvisoryNumber OrElse theAdvisory.AdvisoryID.Contains("_" & adv.AdvisoryID & "_ALT") Then Exit For
+            If pastCount Mod labelStep = 0 Then AddAdvisoryLabel(labelLayer, adv.Forecasts(0), adv)
+            pastCount += 1
+        Next
+
+        labelOverlay.Layers.Add(labelLayer)
+        labelOverlay.Name = layerName
+        Map.Overlays.Add(layerName, labelOverlay)
+    End Sub
+
+    Private Function AdvisoryLabelLayer() As InMemoryFeatureLayer
+        Dim labelLayer As New InMemoryFeatureLayer
+        Dim labelStyle As TextStyle
+
+        labelLayer.Open()
+        labelLayer.Columns.Add(New FeatureSourceColumn("Label"))
+        labelLayer.Close()
+
+        labelStyle = New TextStyle("Label", New GeoFont("Arial", 8, If(AdvisoryLabelsWanted.FontBold, DrawingFontStyles.Bold, DrawingFontStyles.Regular)), New GeoSolidBrush(GeoColor.SimpleColors.Black))
+        If AdvisoryLabelsWanted.FcstLabelsMasked Then
+            labelStyle.Mask = New AreaStyle(New GeoPen(GeoColor.SimpleColors.Black, 0.5F), New GeoSolidBrush(GeoColor.StandardColors.White))
+            labelStyle.MaskMargin = 2
+        End If
+        labelStyle.YOffsetInPixel = 14
+        labelStyle.OverlappingRule = LabelOverlappingRule.NoOverlapping
+        labelLayer.ZoomLevelSet.ZoomLevel01.DefaultTextStyle = labelStyle
+        labelLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+        Return labelLayer
+    End Function
+
+    ''' <summary>
+    ''' The label parts are joined in the order of the label setup form.
+    ''' </summary>
+    Private Sub AddAdvisoryLabel(ByVal labelLayer As InMemoryFeatureLayer, ByVal theForecast As StormForecast, ByVal theAdvisory As Advisory)
+        Dim labelTime As DateTime = theForecast.ForecastTimeLocal
+        Dim labelText As String = ""
+        Dim labelPoint As New Feature(New PointShape(-theForecast.LatLon.Lon, theForecast.LatLon.Lat))
+
+        With AdvisoryLabelsWanted
+            If .TextAdvisoryNumber Then labelText &= "Advy# " & theAdvisory.AdvisoryNumber & " "
+            If .TextDayOfWeek Then labelText &= labelTime.ToString("ddd ")
+            If .TextDate Then labelText &= labelTime.ToString("MMM d ")
+            If .TextTime Then labelText &= labelTime.ToString("h tt ")
+            If .TextMaxWind Then labelText &= If(.SpeedsInMPH, theForecast.MaximumWindsMPH & "mph ", theForecast.MaximumWindsKts & "kt ")
+            If .TextSSCat Then labelText &= "SSCat " & theForecast.Category & " "
+            ' The pressure is known only at the advisory's own position.
+            If .TextPressure AndAlso theForecast.Hour = 0 Then labelText &= theAdvisory.Pressure & "mb "
+            If .TextFwdSpeed Then labelText &= "movg " & If(.SpeedsInMPH, theForecast.StormSpeedRounded & "mph ", theForecast.StormSpeedKTSRounded & "kt ")
+        End With
+
+        labelPoint.ColumnValues("Label") = labelText.Trim
+        labelLayer.InternalFeatures.Add(labelPoint)
     End Sub
 
 End Class

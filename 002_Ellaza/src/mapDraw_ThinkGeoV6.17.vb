@@ -10,26 +10,13 @@ Partial Public Class mapDraw_ThinkGeoV6
     Implements IDisposable
 
 
-    Public Enum LayerType
-        Rain90Probabilities
-        Rain90Observed
-        RiverTides
-        RiverTidesArchive
-        RiverFloods
-        PostStormHazards
-        Winds
-        WindsArchive
-        RiverGages
-        RiverGagesArchive
-    End Enum
-
     Public Sub RemoveLayer(ByVal layer As LayerType)
 
         Select Case layer
-            ' PostStormHazards removes archived "_Floods_" overlays, and RiverFloods removes the
+            ' ArchivedFloods removes archived "_Floods_" overlays, and Floods removes the
             ' ones without "_archive". Each current kind excludes "_archive" and each archive kind
             ' requires it, so the two never remove the same overlay.
-            Case LayerType.PostStormHazards
+            Case LayerType.ArchivedFloods
                 ' Walks the overlays from the end so RemoveAt only shifts entries already visited;
                 ' a forward loop would skip the overlay after each removal.
                 For i = Map.Overlays.Count - 1 To 0 Step -1
@@ -40,7 +27,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
                 Next
 
-            Case LayerType.Rain90Observed
+            Case LayerType.ArchivedRain
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     If Map.Overlays(i).Name.Contains("_Rain_Day_") AndAlso Map.Overlays(i).Name.Contains("_archive") Then
@@ -48,7 +35,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
                 Next
 
-            Case LayerType.RiverGagesArchive
+            Case LayerType.ArchivedRiverGages
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     If Map.Overlays(i).Name.Contains("_RiverGages") AndAlso Map.Overlays(i).Name.Contains("_archive") Then
@@ -56,7 +43,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
                 Next
 
-            Case LayerType.RiverTidesArchive
+            Case LayerType.ArchivedTides
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     If Map.Overlays(i).Name.Contains("_Tides") AndAlso Map.Overlays(i).Name.Contains("_archive") Then
@@ -64,7 +51,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
                 Next
 
-            Case LayerType.WindsArchive
+            Case LayerType.ArchivedWindProbs
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     If Map.Overlays(i).Name.Contains("_archive") Then
@@ -77,7 +64,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 Next
 
 
-            Case LayerType.RiverFloods
+            Case LayerType.Floods
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     If Map.Overlays(i).Name.Contains("_Floods_") AndAlso Not Map.Overlays(i).Name.Contains("_archive") Then
@@ -85,7 +72,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
                 Next
 
-            Case LayerType.Rain90Probabilities
+            Case LayerType.Rain
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     If Map.Overlays(i).Name.Contains("_Rain_Day_") AndAlso Not Map.Overlays(i).Name.Contains("_archive") Then
@@ -101,7 +88,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
                 Next
 
-            Case LayerType.RiverTides
+            Case LayerType.Tides
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     If Map.Overlays(i).Name.Contains("_Tides") AndAlso Not Map.Overlays(i).Name.Contains("_archive") Then
@@ -109,7 +96,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
                 Next
 
-            Case LayerType.Winds
+            Case LayerType.WindProbs
                 For i = Map.Overlays.Count - 1 To 0 Step -1
                     If Map.Overlays(i).Name Is Nothing Then Continue For
                     Select Case Map.Overlays(i).Name

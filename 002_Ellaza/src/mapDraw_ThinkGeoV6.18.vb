@@ -6,12 +6,6 @@ Partial Public Class mapDraw_ThinkGeoV6
 
 #Region " Public Properties "
 
-    Property Map() As WinformsMap
-    Property MapDisplaySettings As DisplaySettings
-    Property LegendItems As MapLegendItems
-
-    Property AlternateTrackSelection As AlternateTrack
-
 #End Region
 
 

@@ -1,5 +1,5 @@
 Imports ThinkGeo.MapSuite.Core
-Imports NHCProduct
+Imports Ellaza.NHCProduct
 
 Partial Public Class mapDraw_ThinkGeoV6
     Implements IStormRenderHelper

@@ -10,9 +10,6 @@ Partial Public Class mapDraw_ThinkGeoV6
 #End Region
 
 #Region "Properties"
-    Public Property LegendItems As MapLegendItems
-    Public Property MapDisplaySettings As DisplaySettings
-    Public Property Map As WinformsMap
 
 
 #End Region

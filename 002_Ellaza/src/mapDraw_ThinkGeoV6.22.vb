@@ -33,13 +33,13 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' Any other detail value leaves both values at zero, so every symbol size below comes out
         ' as zero.
         Select Case degree_Divides
-            Case Storm.WindProbabilityDetail.Quarter_Degree
+            Case Storm.WindProbabilityDetail.Maximum
                 sizeCalc = CType(1, Decimal)
                 size_Diff = 1
-            Case Storm.WindProbabilityDetail.Half_degree
+            Case Storm.WindProbabilityDetail.Medium
                 sizeCalc = New Decimal(CDbl(HURRICANE_LINE_WIDTH) / 10.0)
                 size_Diff = 0
-            Case Storm.WindProbabilityDetail.One_Degree
+            Case Storm.WindProbabilityDetail.Minimum
                 sizeCalc = New Decimal(CDbl(285) / 100.0)
                 size_Diff = 0
         End Select

@@ -131,6 +131,4 @@ Partial Public Class mapDraw_ThinkGeoV6
 
     End Sub
 
-    Public Property Map As WinformsMap
-
 End Class

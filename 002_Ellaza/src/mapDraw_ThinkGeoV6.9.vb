@@ -57,7 +57,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             Dim theFeatureLayer As New ThinkGeo.MapSuite.Core.InMemoryFeatureLayer
             Dim wkOneShape As String
 
-            For Each r As RainShape In theRain(theRain.CurrentDisplayDay)
+            For Each r As RainShape In theRain.RainShapes(theRain.CurrentDisplayDay)
                 wkOneShape = "POLYGON((" + LatLonPointsAsWellKnownData(r.Points, True) + "))"
 
                 ' Each rain shape gets its own layer because the fill color is set on the layer's
@@ -264,10 +264,10 @@ Partial Public Class mapDraw_ThinkGeoV6
                 RingPoint = New LatLonPoint
                 ' One degree of latitude is taken as 60 nautical miles. A 50 statute mile ring is
                 ' 50/1.1508, about 43.45 NM, which is about 0.724 degrees.
-                RingPoint.Lat = rangeMarkCenter.Center.Lat + (Math.Cos(pCntr * 10 * rad)) * (RngMaxNM / 60)
+                RingPoint.Lat = rangeMarkCenter.Center.Lat + (Math.Cos(pCntr * 10 * A_PublicSubs.RADIANFACTOR)) * (RngMaxNM / 60)
                 ' Longitude is scaled by plines so the ring is stretched east-west to make up for
                 ' shorter longitude degrees at higher latitude.
-                RingPoint.Lon = rangeMarkCenter.Center.Lon - (Math.Sin(pCntr * 10 * rad)) * (RngMaxNM / 60) * plines(pCntr)
+                RingPoint.Lon = rangeMarkCenter.Center.Lon - (Math.Sin(pCntr * 10 * A_PublicSubs.RADIANFACTOR)) * (RngMaxNM / 60) * plines(pCntr)
                 pts.Add(RingPoint)
             Next
             Dim wkRangeCircle As String = LatLonPointsAsWellKnownData(pts, False)

@@ -134,11 +134,6 @@ Partial Public Class mapDraw_ThinkGeoV6
     Private Const LOGPIXELSX As Integer = 88
     Private Const LOGPIXELSY As Integer = 90
 
-    Private Declare Function GetDesktopWindow Lib "user32" () As Long
-    Private Declare Function GetDC Lib "user32" (ByVal hwnd As Long) As Long
-    Private Declare Function GetDeviceCaps Lib "gdi32" (ByVal hdc As Long, ByVal nIndex As Long) As Long
-    Private Declare Function ReleaseDC Lib "user32" (ByVal hwnd As Long, ByVal hdc As Long) As Long
-
 #Region "Properties"
 
     Public Property AdvisoryOverlaysCount() As Integer
@@ -308,7 +303,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         _probsLabel = probsLabel
         _mapSettings = New MapSettings
 
-        _legendItems = New Ellaza.MapLegendItems
+        _legendItems = New MapLegendItems
 
         _locationLabelLat = locationLabelLat
         _locationLabelLon = locationLabelLon

@@ -142,9 +142,9 @@ Module mod_DefaultSettings
         Try
             ' UserSetupSetting may be Nothing on first start, which selects plain http.
             If UserSetupSetting IsNot Nothing AndAlso UserSetupSetting.SecureDownloads Then
-                PrimaryWebSiteURL = "https://data.stormdata.example"
+                PrimaryWebSiteURL = "https://" & My.Settings.DataHostAddress
             Else
-                PrimaryWebSiteURL = "http://data.stormdata.example"
+                PrimaryWebSiteURL = "http://" & My.Settings.DataHostAddress
             End If
 
             Folders.HurrevacProgramDirectory = My.Application.Info.DirectoryPath
@@ -415,6 +415,138 @@ Module mod_DefaultSettings
         If File.Exists(handMovePtr) Then
             HandMoveCursor = New Cursor(handMovePtr)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Loads every county clearance-time file (evacdata\*.ctt, in name order) into the 0-based
+    ''' EvacScenario and FacilityData arrays and sets TotalEvacScenarios and TotalFacilities. Each
+    ''' file holds the state abbreviation, county name, scenario count and facility count. A
+    ''' scenario is its name and abbreviation followed by 80 clearance hours: for each category 1
+    ''' to 5, for each response (Immediate, Rapid, Medium, Slow), the four occupancies (Low,
+    ''' Medium, High, Worst). A facility is its location name (a countyedges.cfg entry), full name,
+    ''' evacuation type, owner, owner usage name, type, hazard type and affected type; then for
+    ''' each category its mobilize, close and pre-landfall hazard hours; then for each category
+    ''' the flood hours for the six approach directions; then 80 evacuation hours laid out like a
+    ''' scenario's. Each facility is also listed as a scenario under its location name.
+    ''' </summary>
+    Private Sub DefaultSetup_EvacData()
+        Dim CTTFiles() As String
+        Dim StateAbbrev As String = ""
+        Dim CountyName As String = ""
+        Dim NumScenarios, NumFacilities As Short
+        Dim A, Cat, Resp, Occ, Direction As Short
+        Dim Edge As Integer
+        Dim ThisScenario As EvacRecord
+        Dim ThisFacility As FacilityRecord
+
+        OccupancyTitle(1) = "Low" : OccupancyTitle(2) = "Medium" : OccupancyTitle(3) = "High" : OccupancyTitle(4) = "Worst"
+        ResponseTitle(1) = "Immediate" : ResponseTitle(2) = "Rapid" : ResponseTitle(3) = "Medium" : ResponseTitle(4) = "Slow"
+        TotalEvacScenarios = 0
+        TotalFacilities = 0
+        ReDim EvacScenario(-1)
+        ReDim FacilityData(-1)
+        If Not Directory.Exists(Folders.EvacDataDirectory) Then Exit Sub
+        CTTFiles = Directory.GetFiles(Folders.EvacDataDirectory, "*.ctt")
+        Array.Sort(CTTFiles)
+        For Each CTTFile As String In CTTFiles
+            Try
+                FileOpen(1, CTTFile, OpenMode.Input)
+                Input(1, StateAbbrev)
+                Input(1, CountyName)
+                Input(1, NumScenarios)
+                Input(1, NumFacilities)
+                For A = 1 To NumScenarios + NumFacilities
+                    ThisScenario = New EvacRecord
+                    ThisScenario.StateAbbrev = StateAbbrev
+                    ThisScenario.CountyName = CountyName
+                    ' The evacuation options dialog opens on Medium occupancy and Medium response.
+                    ThisScenario.Occupancy = 2
+                    ThisScenario.Response = 3
+                    ReDim ThisScenario.ClrTime(3, 3, 4)
+                    If A > NumScenarios Then
+                        ThisFacility = New FacilityRecord
+                        ThisFacility.StateAbbrev = StateAbbrev
+                        ThisFacility.County = CountyName
+                        Input(1, ThisFacility.AbbrevFacilityName)
+                        Input(1, ThisFacility.FullFacilityName)
+                        Input(1, ThisFacility.ScenarioAbbrev)
+                        Input(1, ThisFacility.Owner)
+                        Input(1, ThisFacility.OwnerUsageName)
+                        Input(1, ThisFacility.TypeAbbrev)
+                        Input(1, ThisFacility.HazardType)
+                        Input(1, ThisFacility.AffectedType)
+                        ThisFacility.FacilityName = ThisFacility.AbbrevFacilityName
+                        ReDim ThisFacility.MobilizeTime(4)
+                        ReDim ThisFacility.CloseTime(4)
+                        ReDim ThisFacility.PreLandfallHazards(4)
+                        ReDim ThisFacility.FloodHrsBefore(5, 4)
+                        ReDim ThisFacility.EvacTime(3, 3, 4)
+                        For Cat = 0 To 4
+                            Input(1, ThisFacility.MobilizeTime(Cat))
+                            Input(1, ThisFacility.CloseTime(Cat))
+                            Input(1, ThisFacility.PreLandfallHazards(Cat))
+                        Next Cat
+                        For Cat = 0 To 4
+                            For Direction = 0 To 5
+                                Input(1, ThisFacility.FloodHrsBefore(Direction, Cat))
+                            Next Direction
+                        Next Cat
+                        For Cat = 0 To 4
+                            For Resp = 0 To 3
+                                For Occ = 0 To 3
+                                    Input(1, ThisFacility.EvacTime(Resp, Occ, Cat))
+                                    ThisScenario.ClrTime(Resp, Occ, Cat) = ThisFacility.EvacTime(Resp, Occ, Cat)
+                                Next Occ
+                            Next Resp
+                        Next Cat
+                        ' The original and previous times start as copies; the options form
+                        ' compares them with the edited ones. The evacuation copies keep the
+                        ' Immediate/Low column.
+                        ThisFacility.OriginalMobilizeTime = ThisFacility.MobilizeTime.Clone
+                        ThisFacility.PreviousMobilizeTime = ThisFacility.MobilizeTime.Clone
+                        ThisFacility.OriginalCloseTime = ThisFacility.CloseTime.Clone
+                        ThisFacility.PreviousCloseTime = ThisFacility.CloseTime.Clone
+                        ReDim ThisFacility.OriginalEvacTime(4)
+                        ReDim ThisFacility.PreviousEvacTime(4)
+                        For Cat = 0 To 4
+                            ThisFacility.OriginalEvacTime(Cat) = ThisFacility.EvacTime(0, 0, Cat)
+                            ThisFacility.PreviousEvacTime(Cat) = ThisFacility.EvacTime(0, 0, Cat)
+                        Next Cat
+                        ThisScenario.CountyName = ThisFacility.AbbrevFacilityName
+                        ThisScenario.ScenarioName = ThisFacility.FullFacilityName
+                        ThisScenario.ScenarioAbbrev = ThisFacility.ScenarioAbbrev
+                        ThisScenario.Facility = True
+                        ThisScenario.FacilityNumber = TotalFacilities
+                        ReDim Preserve FacilityData(TotalFacilities)
+                        FacilityData(TotalFacilities) = ThisFacility
+                        TotalFacilities = TotalFacilities + 1
+                    Else
+                        Input(1, ThisScenario.ScenarioName)
+                        Input(1, ThisScenario.ScenarioAbbrev)
+                        For Cat = 0 To 4
+                            For Resp = 0 To 3
+                                For Occ = 0 To 3
+                                    Input(1, ThisScenario.ClrTime(Resp, Occ, Cat))
+                                Next Occ
+                            Next Resp
+                        Next Cat
+                    End If
+                    ' The county (or facility location) is looked up as ComputeDirectHitTimes does.
+                    For Edge = 0 To NumCountiesWithWindsComputed - 1
+                        If State(EdgeCoordsArray(Edge).StateNumber).Abbrev = ThisScenario.StateAbbrev AndAlso UCase(RTrim(EdgeCoordsArray(Edge).CountyName)) = UCase(RTrim(ThisScenario.CountyName)) Then
+                            ThisScenario.EdgeCoordsNumber = Edge
+                            Exit For
+                        End If
+                    Next Edge
+                    ReDim Preserve EvacScenario(TotalEvacScenarios)
+                    EvacScenario(TotalEvacScenarios) = ThisScenario
+                    TotalEvacScenarios = TotalEvacScenarios + 1
+                Next A
+            Catch ex As Exception
+                TimedAlert("There was an error generated in DefaultSetup_EvacData routine" & vbCrLf & "File was " & CTTFile & " : " & ex.Message)
+            End Try
+            FileClose()
+        Next CTTFile
     End Sub
 
     Private Sub DefaultSetup_FcstError()
@@ -1141,7 +1273,7 @@ Module mod_DefaultSettings
                     GageConfigCount += 1
                     RiverGage(GageConfigCount).StateAbbrev = StateAbbrv
                     MonthText = Right("0" & LTrim(Str(Month(Now))), 2)
-                    DayText = Right("0" & LTrim(Str(Day(Now))), 2)
+                    DayText = Right("0" & LTrim(Str(DateAndTime.Day(Now))), 2)
                     RiverGage(GageConfigCount).ObsDataLatestDTG = MonthText & "/" & DayText & "/12"
                     ' Every impact, crest and low-water slot starts as this blank string, so slots
                     ' the file does not fill hold spaces, not Nothing.

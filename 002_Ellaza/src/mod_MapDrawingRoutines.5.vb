@@ -372,11 +372,11 @@ StormShapeDone:
         If AlternateTrackOn = True Then
             AlternateTrack_Str = ""
             Select Case AlternateTrack
-                Case AlternateTrackList.DirectHit
+                Case A_PublicSubs.AlternateTrackType.atDirectHit
                     AlternateTrack_Str = "DirectHit"
-                Case AlternateTrackList.ErrorLEFT
+                Case A_PublicSubs.AlternateTrackType.atErrorLeft
                     AlternateTrack_Str = "ErrorLEFT"
-                Case AlternateTrackList.ErrorRIGHT
+                Case A_PublicSubs.AlternateTrackType.atErrorRight
                     AlternateTrack_Str = "ErrorRIGHT"
             End Select
             ' For example, "Name" becomes "Name/DirectHit". An AlternateTrack outside the three

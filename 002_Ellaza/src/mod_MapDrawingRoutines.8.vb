@@ -11,6 +11,26 @@ Imports DesktopEdition
 
 Partial Module mod_MapDrawingRoutines
 
+    ''' <summary>
+    ''' GISExportFieldType codes that GISFileForm sets: 8 for the HPC rain days, 10 for the error ellipse.
+    ''' </summary>
+    Public Enum GISExportField
+        PopupWind = 8
+        ErrorCircle = 10
+    End Enum
+
+    ''' <summary>
+    ''' Wind probability points from 246 up are the forecast positions: PointIndex - 245 gives 1 for 12 hours to 7 for 120 hours.
+    ''' </summary>
+    Public Enum ProbArrayIndex
+        hr12 = 1
+        hr24 = 2
+        hr36 = 3
+        hr48 = 4
+        hr72 = 5
+        hr96 = 6
+        hr120 = 7
+    End Enum
 
     ''' <summary>
     ''' Plot the average error from the average error thru 72 hours.
@@ -30,17 +50,17 @@ Partial Module mod_MapDrawingRoutines
             ' Upper-casing makes the match case-insensitive. The first basin name found wins, and
             ' any other path falls back to Atlantic.
             If InStr(CurrentFilePath.ToUpper, "ATLANTIC") > 0 Then
-                SetBasinDataPath(BasinIndicator.Atlantic)
+                SetBasinDataPath(A_PublicSubs.StormBasin.Atlantic)
             ElseIf InStr(CurrentFilePath.ToUpper, "EASTPAC") > 0 Then
-                SetBasinDataPath(BasinIndicator.EastPac)
+                SetBasinDataPath(A_PublicSubs.StormBasin.EastPac)
             ElseIf InStr(CurrentFilePath.ToUpper, "CENTPAC") > 0 Then
-                SetBasinDataPath(BasinIndicator.CentPac)
+                SetBasinDataPath(A_PublicSubs.StormBasin.CentPac)
             ElseIf InStr(CurrentFilePath.ToUpper, "WESTPAC") > 0 Then
-                SetBasinDataPath(BasinIndicator.WestPac)
+                SetBasinDataPath(A_PublicSubs.StormBasin.WestPac)
             ElseIf InStr(CurrentFilePath.ToUpper, "SOUTHPAC") > 0 Then
-                SetBasinDataPath(BasinIndicator.SouthPac)
+                SetBasinDataPath(A_PublicSubs.StormBasin.SouthPac)
             Else
-                SetBasinDataPath(BasinIndicator.Atlantic)
+                SetBasinDataPath(A_PublicSubs.StormBasin.Atlantic)
             End If
 
 

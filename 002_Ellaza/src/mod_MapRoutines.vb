@@ -67,7 +67,7 @@ Module mod_MapRoutines
                 'get the date info
                 QPFDayChoice = QPFDayChosen
                 QPFMonthChoice = Month(QPFDTG(QPFDayChoice))
-                QPFDayOfMonthChoice = Day(QPFDTG(QPFDayChoice))
+                QPFDayOfMonthChoice = DateAndTime.Day(QPFDTG(QPFDayChoice))
                 QPFHourChoice = Hour(QPFDTG(QPFDayChoice))
                 QPFYearChoice = Year(QPFDTG(QPFDayChoice))
                 QPFYearString = Right(Str(QPFYearChoice), 2)
@@ -729,7 +729,7 @@ Module mod_MapRoutines
         Dim HourIndex As Short
 
         MonthLongDate = Month(FcstHourDateTime(FHr))
-        DayLongDate = Day(FcstHourDateTime(FHr))
+        DayLongDate = DateAndTime.Day(FcstHourDateTime(FHr))
         YearLongDate = Year(FcstHourDateTime(FHr))
         HourLongTime = Hour(FcstHourDateTime(FHr))
         ' With Sunday as the first day, 1 is Sunday and 7 is Saturday.

@@ -3050,15 +3050,15 @@ Module mod_Miscellaneous
                         ' The projection file is chosen by DefaultBasin and copied beside the
                         ' export after every shape.
                         Select Case DefaultBasin
-                            Case Basin.Atl, Basin.AtlGulf
+                            Case 0, StormBasin.Atlantic
                                 GISFile = Folders.HurrevacAppDataDirectory & "\NHC.prj"
-                            Case Basin.EastPac
+                            Case StormBasin.EastPac
                                 GISFile = Folders.HurrevacAppDataDirectory & "\NHC.prj"
-                            Case Basin.CenPac
+                            Case StormBasin.CentPac
                                 GISFile = Folders.HurrevacAppDataDirectory & "\CPHC.prj"
-                            Case Basin.IndOcean
+                            Case StormBasin.SouthPac
                                 GISFile = Folders.HurrevacAppDataDirectory & "\JTWC.prj"
-                            Case Basin.WestPac
+                            Case StormBasin.WestPac
                                 GISFile = Folders.HurrevacAppDataDirectory & "\JTWC.prj"
                         End Select
 

@@ -143,7 +143,7 @@ Partial Module mod_ReportsGraph
                         Case 0
                             FcstYear = Year(FcstHourDateTime(HourNum))
                             FcstMonth = Month(FcstHourDateTime(HourNum))
-                            FcstDay = Day(FcstHourDateTime(HourNum))
+                            FcstDay = DateAndTime.Day(FcstHourDateTime(HourNum))
                             FcstHour = Hour(FcstHourDateTime(HourNum))
                             ' Str puts a leading space before positive numbers, hence LTrim.
                             ' Right("00" & x, 2) gives two digits and keeps the last two of the

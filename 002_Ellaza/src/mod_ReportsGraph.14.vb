@@ -8,10 +8,10 @@ Partial Module mod_ReportsGraph
     ' Colours the whole row, not just this cell. The last Put call on a row decides its colour,
     ' and any category outside 1 to 3 shows as "possible".
     Select Case ThisCat
-      Case 1 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(FLOODS_POSSIBLE_COLOR)
-      Case 2 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(FLOODS_LIKELY_COLOR)
-      Case 3 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(FLOODS_IMMINENT_COLOR)
-      Case Else : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(FLOODS_POSSIBLE_COLOR)
+      Case 1 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.FLOODS_POSSIBLE_COLOR)
+      Case 2 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.FLOODS_LIKELY_COLOR)
+      Case 3 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.FLOODS_IMMINENT_COLOR)
+      Case Else : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.FLOODS_POSSIBLE_COLOR)
     End Select
   End Sub
 
@@ -44,20 +44,20 @@ Partial Module mod_ReportsGraph
       Select Case RainfallTotal
         ' Bands are upper-exclusive except the first. A total of 1 falls in the first band, 25 in
         ' the RAIN_25 band, and 900 or more in RAIN_900.
-        Case Is <= 1 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_01_COLOR)
-        Case Is < 25 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_10_COLOR)
-        Case Is < 50 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_25_COLOR)
-        Case Is < 100 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_50_COLOR)
-        Case Is < 150 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_100_COLOR)
-        Case Is < 200 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_150_COLOR)
-        Case Is < 300 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_200_COLOR)
-        Case Is < 400 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_300_COLOR)
-        Case Is < 500 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_400_COLOR)
-        Case Is < 600 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_500_COLOR)
-        Case Is < 700 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_600_COLOR)
-        Case Is < 800 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_700_COLOR)
-        Case Is < 900 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_800_COLOR)
-        Case Else : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = WindowsColorFromThinkGeoColor(RAIN_900_COLOR)
+        Case Is <= 1 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_01_COLOR)
+        Case Is < 25 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_10_COLOR)
+        Case Is < 50 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_25_COLOR)
+        Case Is < 100 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_50_COLOR)
+        Case Is < 150 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_100_COLOR)
+        Case Is < 200 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_150_COLOR)
+        Case Is < 300 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_200_COLOR)
+        Case Is < 400 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_300_COLOR)
+        Case Is < 500 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_400_COLOR)
+        Case Is < 600 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_500_COLOR)
+        Case Is < 700 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.White : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_600_COLOR)
+        Case Is < 800 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_700_COLOR)
+        Case Is < 900 : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_800_COLOR)
+        Case Else : ThisGrid.Rows(ThisRow).DefaultCellStyle.ForeColor = Color.Black : ThisGrid.Rows(ThisRow).DefaultCellStyle.BackColor = mapDraw_ThinkGeoV6.WindowsColorFromThinkGeoColor(mapDraw_ThinkGeoV6.RAIN_900_COLOR)
       End Select
     End If
     ThisGrid.Rows(ThisRow).Cells(ThisCol).Value = Text

@@ -58,7 +58,7 @@ Partial Module mod_ReportsGraph
             Select Case i
                 Case 1, 3, 5, 7, 11, 15, 19
                     Dim tempTS_WindProbsDictAt24_A As New Dictionary(Of String, Double)
-                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList34(i), e_Interp.Round_WindProbs_Points, 0.1D)
+                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList34(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
 
                     For Each aWindProbPoint In tempWindProbsData_02Rounded_B
                         ' Several points can give the same "Y X" text; the first value is kept and
@@ -82,7 +82,7 @@ Partial Module mod_ReportsGraph
             Select Case i
                 Case 1, 3, 5, 7, 11, 15, 19
                     Dim tempTS_WindProbsDictAt24_A As New Dictionary(Of String, Double)
-                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList50(i), e_Interp.Round_WindProbs_Points, 0.1D)
+                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList50(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
 
                     For Each aWindProbPoint In tempWindProbsData_02Rounded_B
                         If Not tempTS_WindProbsDictAt24_A.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
@@ -101,7 +101,7 @@ Partial Module mod_ReportsGraph
             Select Case i
                 Case 1, 3, 5, 7, 11, 15, 19
                     Dim tempTS_WindProbsDictAt24_A As New Dictionary(Of String, Double)
-                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList64(i), e_Interp.Round_WindProbs_Points, 0.1D)
+                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList64(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
 
                     For Each aWindProbPoint In tempWindProbsData_02Rounded_B
                         If Not tempTS_WindProbsDictAt24_A.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
@@ -155,7 +155,7 @@ Partial Module mod_ReportsGraph
         ' index.
         For i As Integer = 0 To wind34Data.Length - 1
             Dim temp34DataPt As New Dictionary(Of String, Double)
-            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind34Data(i), e_Interp.Round_WindProbs_Points, 0.1D, ccPoint)
+            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind34Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
             For Each aWindProbPoint In tempTS_WindProbsDictAt24
                 If Not temp34DataPt.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
                     temp34DataPt.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
@@ -167,7 +167,7 @@ Partial Module mod_ReportsGraph
 
         For i As Integer = 0 To wind50Data.Length - 1
             Dim temp50DataPt As New Dictionary(Of String, Double)
-            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind50Data(i), e_Interp.Round_WindProbs_Points, 0.1D, ccPoint)
+            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind50Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
             For Each aWindProbPoint In tempTS_WindProbsDictAt24
                 If Not temp50DataPt.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
                     temp50DataPt.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
@@ -179,7 +179,7 @@ Partial Module mod_ReportsGraph
 
         For i As Integer = 0 To wind64Data.Length - 1
             Dim temp64DataPt As New Dictionary(Of String, Double)
-            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind64Data(i), e_Interp.Round_WindProbs_Points, 0.1D, ccPoint)
+            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind64Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
             For Each aWindProbPoint In tempTS_WindProbsDictAt24
                 If Not temp64DataPt.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
                     temp64DataPt.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)

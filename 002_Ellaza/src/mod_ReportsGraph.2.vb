@@ -412,9 +412,9 @@ SkipMovementLine:
 
         Dim FloatingReportMode As Boolean
 
-        ' Both Top5SingleLocationFloating and Top5SingleLocationTab take their controls from
+        ' Both Floating and Summary take their controls from
         ' FloatingReportForm.
-        If Not (CurrentReportLocation = ReportLocationOptions.Top5SingleLocationFloating OrElse CurrentReportLocation = ReportLocationOptions.Top5SingleLocationTab) Then
+        If Not (CurrentReportLocation = ReportLocation.Floating OrElse CurrentReportLocation = ReportLocation.Summary) Then
             FloatingReportMode = False
         Else
             FloatingReportMode = True

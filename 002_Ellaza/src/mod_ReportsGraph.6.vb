@@ -25,8 +25,8 @@ Partial Module mod_ReportsGraph
             ' In the warning layouts the grid and labels live on the floating report form, not the
             ' tab page. If a named control is missing, the new unparented control from the
             ' declarations is filled instead, and nothing shows.
-            If (CurrentReportLocation = ReportLocation.FewWarning _
-              Or CurrentReportLocation = ReportLocation.ExtendedWarning) _
+            If (CurrentReportLocation = ReportLocation.Floating _
+              Or CurrentReportLocation = ReportLocation.Summary) _
             Then
                 If My.Forms.FloatingReportForm.Controls.ContainsKey("reportlist") Then
                     oDataGridView = CType(My.Forms.FloatingReportForm.Controls("reportlist"), DataGridView)
@@ -259,8 +259,8 @@ Partial Module mod_ReportsGraph
             tellEm.Cursor = Cursors.WaitCursor
             tellEm.Refresh()
 
-            If (CurrentReportLocation = ReportLocation.FewWarning _
-              Or CurrentReportLocation = ReportLocation.ExtendedWarning) _
+            If (CurrentReportLocation = ReportLocation.Floating _
+              Or CurrentReportLocation = ReportLocation.Summary) _
             Then
                 If My.Forms.FloatingReportForm.Controls.ContainsKey("reportlist") Then
                     oDataGridView = CType(My.Forms.FloatingReportForm.Controls("reportlist"), DataGridView)

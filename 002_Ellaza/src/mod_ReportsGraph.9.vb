@@ -116,7 +116,7 @@ Partial Module mod_ReportsGraph
                                     ' CurrHourSuffixDay receives the month and CurrHourDateSuffix
                                     ' the day, and they print in that order as month/day.
                                     CurrHourSuffixDay = Month(FcstHourDateTime(CurrHourSuffixHour))
-                                    CurrHourDateSuffix = Day(FcstHourDateTime(CurrHourSuffixHour))
+                                    CurrHourDateSuffix = DateAndTime.Day(FcstHourDateTime(CurrHourSuffixHour))
                                     CurrHourSuffixClock = Hour(FcstHourDateTime(CurrHourSuffixHour))
                                     ' Each part is zero-padded to two digits. Month 3, day 7, hour
                                     ' 5 gives " 03/07 05", then the first character of the hour
@@ -129,7 +129,7 @@ Partial Module mod_ReportsGraph
                                     ' Hour 0 also takes this branch and reads
                                     ' PrevHoursDateTime(0).
                                     CurrHourSuffixDay = Month(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
-                                    CurrHourDateSuffix = Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
+                                    CurrHourDateSuffix = DateAndTime.Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     CurrHourSuffixClock = Hour(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(PrevHoursSuffix(1), 1) & " (" & Str$(CloseDayHour) & ")"
@@ -146,7 +146,7 @@ Partial Module mod_ReportsGraph
                                 CurrHourSuffixHour = FacilityData(Facility).EvacuationHr
                                 If CurrHourSuffixHour > 0 And CurrHourSuffixHour < 73 Then
                                     CurrHourSuffixDay = Month(FcstHourDateTime(CurrHourSuffixHour))
-                                    CurrHourDateSuffix = Day(FcstHourDateTime(CurrHourSuffixHour))
+                                    CurrHourDateSuffix = DateAndTime.Day(FcstHourDateTime(CurrHourSuffixHour))
                                     CurrHourSuffixClock = Hour(FcstHourDateTime(CurrHourSuffixHour))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(FcstHourSuffix(1), 1) & " (" & Str$(FacilityData(Facility).EvacTime(ResponseType, OccupancyType, StormStageCategory)) & ")"
@@ -154,7 +154,7 @@ Partial Module mod_ReportsGraph
 
                                 ElseIf CurrHourSuffixHour < 1 And CurrHourSuffixHour > -72 Then
                                     CurrHourSuffixDay = Month(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
-                                    CurrHourDateSuffix = Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
+                                    CurrHourDateSuffix = DateAndTime.Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     CurrHourSuffixClock = Hour(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(PrevHoursSuffix(1), 1) & " (" & Str$(FacilityData(Facility).EvacTime(ResponseType, OccupancyType, StormStageCategory)) & ")"
@@ -176,7 +176,7 @@ Partial Module mod_ReportsGraph
                                 CurrHourSuffixHour = FacilityData(Facility).CloseHr
                                 If CurrHourSuffixHour > 0 And CurrHourSuffixHour < 73 Then
                                     CurrHourSuffixDay = Month(FcstHourDateTime(CurrHourSuffixHour))
-                                    CurrHourDateSuffix = Day(FcstHourDateTime(CurrHourSuffixHour))
+                                    CurrHourDateSuffix = DateAndTime.Day(FcstHourDateTime(CurrHourSuffixHour))
                                     CurrHourSuffixClock = Hour(FcstHourDateTime(CurrHourSuffixHour))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(FcstHourSuffix(1), 1) & " (" & Str$(FacilityData(Facility).CloseTime(StormStageCategory)) & ")"
@@ -184,7 +184,7 @@ Partial Module mod_ReportsGraph
 
                                 ElseIf CurrHourSuffixHour < 1 And CurrHourSuffixHour > -72 Then
                                     CurrHourSuffixDay = Month(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
-                                    CurrHourDateSuffix = Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
+                                    CurrHourDateSuffix = DateAndTime.Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     CurrHourSuffixClock = Hour(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(PrevHoursSuffix(1), 1) & " (" & Str$(FacilityData(Facility).CloseTime(StormStageCategory)) & ")"
@@ -212,7 +212,7 @@ Partial Module mod_ReportsGraph
 
                                 If CurrHourSuffixHour > 0 And CurrHourSuffixHour < 73 Then
                                     CurrHourSuffixDay = Month(FcstHourDateTime(CurrHourSuffixHour))
-                                    CurrHourDateSuffix = Day(FcstHourDateTime(CurrHourSuffixHour))
+                                    CurrHourDateSuffix = DateAndTime.Day(FcstHourDateTime(CurrHourSuffixHour))
                                     CurrHourSuffixClock = Hour(FcstHourDateTime(CurrHourSuffixHour))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(FcstHourSuffix(1), 1) & " (" & Str$(FacilityData(Facility).PreLandfallHazards(StormStageCategory)) & ")"
@@ -220,7 +220,7 @@ Partial Module mod_ReportsGraph
 
                                 ElseIf CurrHourSuffixHour < 1 And CurrHourSuffixHour > -72 Then
                                     CurrHourSuffixDay = Month(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
-                                    CurrHourDateSuffix = Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
+                                    CurrHourDateSuffix = DateAndTime.Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     CurrHourSuffixClock = Hour(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(PrevHoursSuffix(1), 1) & " (" & Str$(FacilityData(Facility).PreLandfallHazards(StormStageCategory)) & ")"
@@ -235,7 +235,7 @@ Partial Module mod_ReportsGraph
                                 CurrHourSuffixHour = FacilityData(Facility).ArriveHrEye
                                 If CurrHourSuffixHour > 0 And CurrHourSuffixHour < 73 Then
                                     CurrHourSuffixDay = Month(FcstHourDateTime(CurrHourSuffixHour))
-                                    CurrHourDateSuffix = Day(FcstHourDateTime(CurrHourSuffixHour))
+                                    CurrHourDateSuffix = DateAndTime.Day(FcstHourDateTime(CurrHourSuffixHour))
                                     CurrHourSuffixClock = Hour(FcstHourDateTime(CurrHourSuffixHour))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     ' Eye arrival has no bracketed duration.
@@ -244,7 +244,7 @@ Partial Module mod_ReportsGraph
 
                                 ElseIf CurrHourSuffixHour < 1 And CurrHourSuffixHour > -72 Then
                                     CurrHourSuffixDay = Month(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
-                                    CurrHourDateSuffix = Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
+                                    CurrHourDateSuffix = DateAndTime.Day(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     CurrHourSuffixClock = Hour(PrevHoursDateTime(Math.Abs(CurrHourSuffixHour)))
                                     LineText = " " & Right$("00" & LTrim$(Str$(CurrHourSuffixDay)), 2) & "/" & Right$("00" & LTrim$(Str$(CurrHourDateSuffix)), 2)
                                     LineText = RTrim$(LineText) & " " & Right$("00" & LTrim$(Str$(CurrHourSuffixClock)), 2) & Left$(PrevHoursSuffix(1), 1)
@@ -305,6 +305,55 @@ Partial Module mod_ReportsGraph
         Catch ex As Exception
             ' Errors are shown to the user instead of being raised to the caller.
             TimedAlert("There was an error generated in LoadFacEvacEffectsIntoGrid: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Saves a facility timing grid to a comma-delimited file that the user names: a line of
+    ''' column titles, then one line per grid row. Each row gets the full name, owner usage name
+    ''' and hazard type of its facility, found by the abbreviated name in the first column.
+    ''' </summary>
+    Public Sub WriteFacilitiesToFile(ByVal FacilityGrid As System.Windows.Forms.DataGridView, ByVal Facilities() As FacilityRecord)
+        Dim SFD As New System.Windows.Forms.SaveFileDialog
+        Dim LineItems As New List(Of Object)
+        Dim FileNumber As Integer
+        Dim FacilityName As String
+
+        SFD.Filter = "Comma delimited (*.csv)|*.csv|All Files (*.*)|*.*"
+        SFD.FileName = "Facility Timing Details.csv"
+        SFD.InitialDirectory = Folders.DocumentExportFolder
+        If SFD.ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+        Try
+            FileNumber = FreeFile()
+            FileOpen(FileNumber, SFD.FileName, OpenMode.Output)
+            For Each Column As System.Windows.Forms.DataGridViewColumn In FacilityGrid.Columns
+                LineItems.Add(Column.Name)
+            Next
+            LineItems.Add("Facility Name")
+            LineItems.Add("Owner Usage")
+            LineItems.Add("Hazard Type")
+            WriteLine(FileNumber, LineItems.ToArray)
+            For Each Row As System.Windows.Forms.DataGridViewRow In FacilityGrid.Rows
+                If Row.IsNewRow Then Continue For
+                LineItems.Clear()
+                For Each Cell As System.Windows.Forms.DataGridViewCell In Row.Cells
+                    LineItems.Add(Trim(CStr(Cell.Value & "")))
+                Next
+                FacilityName = Trim(CStr(Row.Cells(0).Value & ""))
+                For Each Facility As FacilityRecord In Facilities
+                    If Facility.AbbrevFacilityName = FacilityName Then
+                        LineItems.Add(Facility.FullFacilityName)
+                        LineItems.Add(Facility.OwnerUsageName)
+                        LineItems.Add(Facility.HazardType)
+                        Exit For
+                    End If
+                Next
+                WriteLine(FileNumber, LineItems.ToArray)
+            Next
+        Catch ex As Exception
+            TimedAlert("There was an error generated in WriteFacilitiesToFile routine: " & ex.Message)
+        Finally
+            If FileNumber > 0 Then FileClose(FileNumber)
         End Try
     End Sub
 

@@ -112,11 +112,11 @@ Partial Module mod_ReportsGraph
                 MsgBoxResponse = System.Windows.Forms.DialogResult.OK
 
                 Select Case CurrentReportLocation
-                    Case ReportLocationEnum.TabEvenNewOne
+                    Case ReportLocation.NewTab
                         LoadAnalysisTab()
-                    Case ReportLocationEnum.TabReplaceCurrent
+                    Case ReportLocation.ExistingTab
                         LoadAnalysisTab()
-                    Case ReportLocationEnum.FloatListReplaceCurrent
+                    Case ReportLocation.Floating
 
                         If Not FloatingReportForm.Visible Then
                             FloatingReportForm.Show()
@@ -124,7 +124,7 @@ Partial Module mod_ReportsGraph
                         End If
                         FloatingReportForm.LoadAnalysisForm()
 
-                    Case ReportLocationEnum.FloatListReplacePrevious
+                    Case ReportLocation.Summary
                         FloatingReportForm.Visible = False
                         reply = System.Windows.Forms.DialogResult.OK
                         FloatingReportForm.LoadAnalysisForm()
@@ -161,7 +161,7 @@ Partial Module mod_ReportsGraph
                                 ' On Cancel the new tab is removed, unless the report goes to the
                                 ' floating list replacing the current one; in that case the
                                 ' floating form is closed.
-                                If CurrentReportLocation <> ReportLocationEnum.FloatListReplaceCurrent Then
+                                If CurrentReportLocation <> ReportLocation.Floating Then
                                     Ellaza.RemoveAnalysisTab(rptTabPage)
                                 Else
                                     FloatingReportForm.Close()
@@ -188,7 +188,7 @@ Partial Module mod_ReportsGraph
                         If Not (JustRefreshTheAnalysis) Then
                             reply = SelectCountyForm.ShowDialog
                             If reply = System.Windows.Forms.DialogResult.Cancel Then
-                                If CurrentReportLocation <> ReportLocationEnum.FloatListReplaceCurrent Then
+                                If CurrentReportLocation <> ReportLocation.Floating Then
                                     Ellaza.RemoveAnalysisTab(rptTabPage)
                                 Else
                                     FloatingReportForm.Close()
@@ -209,7 +209,7 @@ Partial Module mod_ReportsGraph
                             If Not (JustRefreshTheAnalysis) Then
                                 reply = SelectCountyForm.ShowDialog
                                 If reply = System.Windows.Forms.DialogResult.Cancel Then
-                                    If CurrentReportLocation <> ReportLocationEnum.FloatListReplaceCurrent Then
+                                    If CurrentReportLocation <> ReportLocation.Floating Then
                                         Ellaza.RemoveAnalysisTab(rptTabPage)
                                     Else
                                         FloatingReportForm.Close()
@@ -250,7 +250,7 @@ Partial Module mod_ReportsGraph
                         If Not (JustRefreshTheAnalysis) Then
                             reply = SelectCountyForm.ShowDialog
                             If reply = System.Windows.Forms.DialogResult.Cancel Then
-                                If CurrentReportLocation <> ReportLocationEnum.FloatListReplaceCurrent Then
+                                If CurrentReportLocation <> ReportLocation.Floating Then
                                     Ellaza.RemoveAnalysisTab(rptTabPage)
                                 Else
                                     FloatingReportForm.Close()
@@ -266,7 +266,7 @@ Partial Module mod_ReportsGraph
                         If Not (JustRefreshTheAnalysis) Then
                             reply = SelectCountyForm.ShowDialog
                             If reply = System.Windows.Forms.DialogResult.Cancel Then
-                                If CurrentReportLocation <> ReportLocationEnum.FloatListReplaceCurrent Then
+                                If CurrentReportLocation <> ReportLocation.Floating Then
                                     Ellaza.RemoveAnalysisTab(rptTabPage)
                                 Else
                                     FloatingReportForm.Close()
@@ -281,7 +281,7 @@ Partial Module mod_ReportsGraph
                         If Not (JustRefreshTheAnalysis) Then
                             reply = EvacScenarioSelectForm.ShowDialog
                             If reply = System.Windows.Forms.DialogResult.Cancel Then
-                                If CurrentReportLocation <> ReportLocationEnum.FloatListReplaceCurrent Then
+                                If CurrentReportLocation <> ReportLocation.Floating Then
                                     Ellaza.RemoveAnalysisTab(rptTabPage)
                                 Else
                                     FloatingReportForm.Close()
@@ -304,7 +304,7 @@ Partial Module mod_ReportsGraph
                             If ChosenEvacLocation < 0 Then
                                 reply = EvacScenarioSelectForm.ShowDialog
                                 If reply = System.Windows.Forms.DialogResult.Cancel Then
-                                    If CurrentReportLocation <> ReportLocationEnum.FloatListReplaceCurrent Then
+                                    If CurrentReportLocation <> ReportLocation.Floating Then
                                         Ellaza.RemoveAnalysisTab(rptTabPage)
                                     Else
                                         FloatingReportForm.Close()
@@ -440,13 +440,13 @@ Partial Module mod_ReportsGraph
             Dim alt As String = ""
             If AlternateTrackOn Then
                 Select Case AlternateTrack
-                    Case Hurrevac.AlternateTrackTypeEnumType.DirectHit
+                    Case A_PublicSubs.AlternateTrackType.atDirectHit
                         ' DirectHit reads SelectedCounty, so a valid county must be selected while
                         ' that alternate track is on.
                         alt = String.Concat("DirectHit   ", State(EdgeCoordsArray(SelectedCounty).StateNumber).Abbrev, " ", RTrim(EdgeCoordsArray(SelectedCounty).CountyName))
-                    Case Hurrevac.AlternateTrackTypeEnumType.LeftError
+                    Case A_PublicSubs.AlternateTrackType.atErrorLeft
                         alt = "ErrorLEFT"
-                    Case Hurrevac.AlternateTrackTypeEnumType.RightError
+                    Case A_PublicSubs.AlternateTrackType.atErrorRight
                         alt = "ErrorRIGHT"
                 End Select
             End If

@@ -603,7 +603,7 @@ SkipRangeCompute:
                     ' Example: 18 hours later with CompareHour 1 gives 4.
                     Stats(AdvisoryItem).GraphPoint = CSng(Math.Abs(DateDiff("h", FcstTime, Last_ThisDate) / 6) + CompareHour)
                     ThisMonth = CShort(Month(FcstTime))
-                    ThisDate = CShort(Day(FcstTime))
+                    ThisDate = CShort(DateAndTime.Day(FcstTime))
                     ThisYear = CShort(Year(FcstTime))
                     ThisHour = CShort(Hour(FcstTime))
                     StartFcstDTG = Advisory1(AdvisoryItem).AdvyDTLocalSuffix
@@ -653,7 +653,7 @@ SkipRangeCompute:
 
                 Stats(FcstTemp_ListPosition).GraphPoint = CSng(Math.Abs(DateDiff("h", FcstHourDateTime(ListPosition), Last_ThisDate) / 6) + CompareHour)
                 ThisMonth = CShort(Month(FcstHourDateTime(ListPosition)))
-                ThisDate = CShort(Day(FcstHourDateTime(ListPosition)))
+                ThisDate = CShort(DateAndTime.Day(FcstHourDateTime(ListPosition)))
                 ThisYear = CShort(Year(FcstHourDateTime(ListPosition)))
                 ThisHour = CShort(Hour(FcstHourDateTime(ListPosition)))
                 Stats(FcstTemp_ListPosition).Year = Right("00" & LTrim(Str(ThisYear)), 2)
@@ -1661,7 +1661,7 @@ NextState:
             ForecastedHours(8) = CShort(117 - InitFcstOffset)
             For i = 1 To 8
                 FcstMonth = CShort(Month(FcstHourDateTime(ForecastedHours(i))))
-                FcstDate = CShort(Day(FcstHourDateTime(ForecastedHours(i))))
+                FcstDate = CShort(DateAndTime.Day(FcstHourDateTime(ForecastedHours(i))))
                 FcstYear = CShort(Year(FcstHourDateTime(ForecastedHours(i))))
                 FcstHour = CShort(Hour(FcstHourDateTime(ForecastedHours(i))))
                 ' Builds "MM/DD/YY HHx", where x is the first letter of the zone suffix.

@@ -824,7 +824,7 @@ Module mod_StormPlots
 
         ' Must run before the next line; reversing the two would save None.
         LastWindDisplayType = WindDisplayType
-        WindDisplayType = WindDisplayTypes.None
+        WindDisplayType = WindDisplay.NoWindRings
 
 
     End Sub

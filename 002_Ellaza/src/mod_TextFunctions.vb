@@ -118,7 +118,7 @@ Module mod_TextFunctions
 
 
     '*************** UnZip files if necessary ****************
-    Public Sub UnzipThisFile(ByVal FilePath As String, ByVal UnzipFolder As String, ByRef ZipErr As Boolean)
+    Public Sub UnzipThisFile(ByVal FilePath As String, ByVal UnzipFolder As String, Optional ByRef ZipErr As Boolean = False)
 
         Dim SaveMainTimerState As Boolean
         If InStr(LCase(Trim(UnzipFolder)), LCase(Trim(RootGISFilePath))) > 0 Then

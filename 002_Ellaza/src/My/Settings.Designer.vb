@@ -39,6 +39,18 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("data.stormdata.example")>  _
+        Public Property DataHostAddress() As String
+            Get
+                Return CType(Me("DataHostAddress"),String)
+            End Get
+            Set
+                Me("DataHostAddress") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

@@ -198,8 +198,8 @@ namespace Briderix.CalriTo.Zip
 					// The local header offset is the running count of bytes already handed to the
 					// caller, which is only correct because every byte read so far came out of
 					// this same sequence of buffers.
-					smallCentralFileRec.CurrCDEntry.LocalHeaderOffset = readPosition;
-					smallCentralFileRec.CurrCDEntry.DiskNumberStart = 0;
+					smallCentralFileRec.CurrCDEntry.HeaderOffset = readPosition;
+					smallCentralFileRec.CurrCDEntry.DiskNumber = 0;
 					smallCentralFileRec.Encryption = Encryption.None;
 					readBuffer = new MemoryStream();
 					this[readItemIndex++].WriteItem(readBuffer, smallCentralFileRec);
@@ -212,18 +212,18 @@ namespace Briderix.CalriTo.Zip
 					readBuffer = new MemoryStream();
 					ZipEntryHeader endCentralFileRec = new ZipEntryHeader();
 					endCentralFileRec.HeaderType = HeaderType.CentralDirEndRecord;
-					endCentralFileRec.CDEndRecord.CentralDirOffset = -1;
+					endCentralFileRec.CDEndRecord.ExtensibleDataSize = -1;
 					endCentralFileRec.ArchiveComment = comment;
 					foreach (ZipEntryHeader scfr in readCentralEntries)
 					{
 						// The central directory offset is captured at the first entry written,
 						// which equals readPosition at that moment; with no items the loop body
 						// never runs and the offset stays -1.
-						if (endCentralFileRec.CDEndRecord.CentralDirOffset == -1) endCentralFileRec.CDEndRecord.CentralDirOffset = readPosition;
+						if (endCentralFileRec.CDEndRecord.ExtensibleDataSize == -1) endCentralFileRec.CDEndRecord.ExtensibleDataSize = readPosition;
 						scfr.Build(readBuffer);
-						endCentralFileRec.CDEndRecord.CentralDirSize += scfr.HeaderSize;
-						endCentralFileRec.CDEndRecord.EntriesOnDisk += 1;
-						endCentralFileRec.CDEndRecord.TotalEntries += 1;
+						endCentralFileRec.CDEndRecord.CentralDirectoryOffset += scfr.HeaderSize;
+						endCentralFileRec.CDEndRecord.EntryCount += 1;
+						endCentralFileRec.CDEndRecord.CentralDirectorySize += 1;
 					}
 					endCentralFileRec.Build(readBuffer);
 					readBuffer.Position = 0;
@@ -1515,8 +1515,8 @@ namespace Briderix.CalriTo.Zip
 					entry.HeaderType = HeaderType.CentralDirEntry;
 					// The local header offset is taken from the output position, so the output
 					// stream must support Position.
-					entry.CurrCDEntry.LocalHeaderOffset = output.Position;
-					entry.CurrCDEntry.DiskNumberStart = 0;
+					entry.CurrCDEntry.HeaderOffset = output.Position;
+					entry.CurrCDEntry.DiskNumber = 0;
 					entry.Encryption = Encryption.None;
 					result = this[i].WriteItem(output, entry);
 					// An abort stops the whole zip. Any other error skips the item: the output is
@@ -1524,7 +1524,7 @@ namespace Briderix.CalriTo.Zip
 					// bytes.
 					if (result == ErrorCode.Abort) throw new ZipException(ErrorCode.Abort);
 					if (result == ErrorCode.OK) centralEntries.Add(entry);
-					else output.Position = entry.CurrCDEntry.LocalHeaderOffset;
+					else output.Position = entry.CurrCDEntry.HeaderOffset;
 				}
 
 				if (Count != 0) this[Count - 1].RaiseProgress(new ProgressEventArgs(Status.EndZip, this[Count - 1], this[Count - 1].Size));
@@ -1533,8 +1533,8 @@ namespace Briderix.CalriTo.Zip
 				endRecord.HeaderType = HeaderType.CentralDirEndRecord;
 				// An archive with no written entries gets a central directory offset of 0.
 				// Otherwise -1 marks the offset as not yet known until the first entry is written.
-				if (centralEntries.Count == 0) endRecord.CDEndRecord.CentralDirOffset = 0;
-				else endRecord.CDEndRecord.CentralDirOffset = -1;
+				if (centralEntries.Count == 0) endRecord.CDEndRecord.ExtensibleDataSize = 0;
+				else endRecord.CDEndRecord.ExtensibleDataSize = -1;
 				endRecord.ArchiveComment = comment;
 				foreach (ZipEntryHeader entry in centralEntries)
 				{
@@ -1546,16 +1546,16 @@ namespace Briderix.CalriTo.Zip
 						// count restarts.
 						if (entry.HeaderSize > volumeStream.BytesLeftOnCurrentVolume)
 						{
-							endRecord.CDEndRecord.EntriesOnDisk = 0;
+							endRecord.CDEndRecord.EntryCount = 0;
 							volumeStream.StartNextVolume();
 						}
-						if (endRecord.CDEndRecord.CentralDirOffset == -1) endRecord.CDEndRecord.CentralDirDisk = volumeStream.CurrentVolume;
+						if (endRecord.CDEndRecord.ExtensibleDataSize == -1) endRecord.CDEndRecord.VersionNeeded = volumeStream.CurrentVolume;
 					}
-					if (endRecord.CDEndRecord.CentralDirOffset == -1) endRecord.CDEndRecord.CentralDirOffset = output.Position;
+					if (endRecord.CDEndRecord.ExtensibleDataSize == -1) endRecord.CDEndRecord.ExtensibleDataSize = output.Position;
 					entry.Build(output);
-					endRecord.CDEndRecord.CentralDirSize += entry.HeaderSize;
-					endRecord.CDEndRecord.EntriesOnDisk++;
-					endRecord.CDEndRecord.TotalEntries++;
+					endRecord.CDEndRecord.CentralDirectoryOffset += entry.HeaderSize;
+					endRecord.CDEndRecord.EntryCount++;
+					endRecord.CDEndRecord.CentralDirectorySize++;
 				}
 
 				ArchiveVolumeStream lastVolume = output as ArchiveVolumeStream;

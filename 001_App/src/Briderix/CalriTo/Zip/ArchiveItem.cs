@@ -544,7 +544,7 @@ namespace Briderix.CalriTo.Zip
                     m_sourceCompressionMethod = CompressionMethod.Store;
                     break;
                 case 99:
-                    m_sourceCompressionMethod = (CompressionMethod)zh.AESInfo.ActualCompressionMethod;
+                    m_sourceCompressionMethod = (CompressionMethod)zh.AESInfo.KeyLength;
                     break;
                 default:
                     ReportException(ErrorCode.CompressionMethodNotSupported);
@@ -1115,7 +1115,7 @@ namespace Briderix.CalriTo.Zip
                 // The local header is never split across volumes. If it does not fit in the space
                 // left, writing switches to the next volume first.
                 if (zlh.HeaderSize > ts.BytesLeftOnCurrentVolume)
-                    ts.SwitchVolume();
+                    ts.StartNextVolume();
 
                 zh.CurrCDEntry.HeaderOffset = ((ArchiveVolumeStream)oStream).CurrentOffset;
                 zh.CurrCDEntry.DiskNumber = ((ArchiveVolumeStream)oStream).CurrentVolume;
@@ -1234,7 +1234,7 @@ namespace Briderix.CalriTo.Zip
                     bool test = false;
                     try{test = File.Exists(destPath);}
                     catch{ReportException(ErrorCode.InvalidFileName);}
-                    if (test && overwrite ==Overwrite.No) 
+                    if (test && overwrite ==Overwrite.Never) 
                         ReportException(ErrorCode.FileExists);
                     // An existing file is reset to Normal first so that a ReadOnly or Hidden flag,
                     // which a previous extraction may have restored, does not block recreating it.
