@@ -389,7 +389,7 @@ CheckLeafNodeClicked:
 
                                 _mapMaster.MapDisplaySettings.DisplayArchivedRain = True
                                 Call FinalizeMap(False)
-                                ArchiveTreeView.Cursor = Windows.Forms.Cursors.Default
+                                ArchiveTreeView.Cursor = System.Windows.Forms.Cursors.Default
                                 MainTimer.Enabled = OldMainTimerVal
                                 Call WaitCursorOff()
                                 Exit Sub
@@ -518,7 +518,7 @@ CheckLeafNodeClicked:
                 End If
 
                 Call FinalizeMap(False)
-                ArchiveTreeView.Cursor = Windows.Forms.Cursors.Default
+                ArchiveTreeView.Cursor = System.Windows.Forms.Cursors.Default
                 MainTimer.Enabled = OldMainTimerVal
                 Call WaitCursorOff()
                 Exit Sub
@@ -534,7 +534,7 @@ CheckLeafNodeClicked:
                     Dim dlg As New OpenFileDialog
                     dlg.InitialDirectory = CurrentUserFolders.WindProbabilitiesDirectory
 
-                    If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    If dlg.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                         ' Only names ending in .zip (any case) or .csv (lower case) go on. Any
                         ' other file leaves here without changing the map.

@@ -85,24 +85,24 @@ Partial Module mod_ReportsGraph
                             End If
 
                         Case 2
-                            a = Format$(Stats(i).Lat, "#0.0") & " N"
+                            a = Strings.Format(Stats(i).Lat, "#0.0") & " N"
                             If Stats(i).Lat < 0.0 Then   'Southern Humisphere
-                                a = Format$(Stats(i).Lat, "#0.0") & " S"
+                                a = Strings.Format(Stats(i).Lat, "#0.0") & " S"
                             End If
 
                         Case 3
-                            a = Format$(Stats(i).Lon, "##0.0") & " W"
+                            a = Strings.Format(Stats(i).Lon, "##0.0") & " W"
                             If Stats(i).Lon > 180.0 Then    'Eastern Humisphere
                                 ' Longitudes above 180 degrees west are shown as east, e.g. 200
                                 ' becomes 160.0 E.
-                                a = Format$(360.0 - Stats(i).Lon, "##0.0") & " E"
+                                a = Strings.Format(360.0 - Stats(i).Lon, "##0.0") & " E"
                             End If
 
                         Case 4
                             ' Movement is in knots and is converted to mph, e.g. 10 kt shows 11.5
                             ' mph.
-                            a = Format$(Stats(i).Movement, "00.0") & " kt  ("
-                            a = a & Format$(Stats(i).Movement * 1.1508, "00.0") & " mph)"
+                            a = Strings.Format(Stats(i).Movement, "00.0") & " kt  ("
+                            a = a & Strings.Format(Stats(i).Movement * 1.1508, "00.0") & " mph)"
 
                         Case 5
                             ' Divides mph by 1.1508 to get knots, e.g. 115 mph gives 100 kt. Str
@@ -283,18 +283,18 @@ Skip2End:
                             Case 150
                                 UpperRange = " to 2.00"
                             Case Else
-                                UpperRange = " to " & Format((Qpf2Use + 100) / 100, "##0.00")
+                                UpperRange = " to " & Strings.Format((Qpf2Use + 100) / 100, "##0.00")
                         End Select
                         ' Amounts are in hundredths of an inch, so 25 shows as 0.25. Above the
                         ' listed bins the range spans one inch, e.g. 200 gives "2.00 to 3.00".
-                        CountyState = Format(Qpf2Use / 100, "##0.00")
+                        CountyState = Strings.Format(Qpf2Use / 100, "##0.00")
                         CountyDesc = CountyState & UpperRange & " Inches "
                         ' The total is a running sum across days, so day 2's call gets days 1 and
                         ' 2 combined. The total and name columns get all three days.
                         TotalQpfthisCounty = TotalQpfthisCounty + EdgeCoordsArray(i).QPFAmountDay(Dayz)
                         PutRainfallOnGrid(ThisGrid, TotalQpfthisCounty, wantedRow, Dayz, CountyDesc)
                     Case 4
-                        CountyState = Format(TotalQpfthisCounty / 100, "##0.00")
+                        CountyState = Strings.Format(TotalQpfthisCounty / 100, "##0.00")
                         CountyDesc = CountyState & " Inches or more"
                         Qpf2Use = TotalQpfthisCounty
                         PutRainfallOnGrid(ThisGrid, TotalQpfthisCounty, wantedRow, Dayz, CountyDesc)

@@ -22,7 +22,7 @@ Partial Module mod_ReportsGraph
             tellEm.Cursor = Cursors.WaitCursor
             tellEm.Refresh()
 
-            ' In the warning layouts the grid and labels live on the floating report form, not the
+            ' In the floating and summary layouts the grid and labels live on the floating report form, not the
             ' tab page. If a named control is missing, the new unparented control from the
             ' declarations is filled instead, and nothing shows.
             If (CurrentReportLocation = ReportLocation.Floating _

@@ -154,10 +154,11 @@ namespace App.Zip.Headers
 			return EndsWithSeparator(path);
 		}
 
-		// Makes a path fit to store in an archive: '/' separators, no drive, no leading '/' or "./".
+		// Makes a path fit to store in an archive: single '/' separators, no drive, no leading '/' or "./".
 		internal static void ConfigurePath(ref string path)
 		{
 			path = path.Replace('\\', '/');
+			while (path.Contains("//")) path = path.Replace("//", "/");
 			if (path.Length >= 2 && path[1] == ':') path = path.Substring(2);
 			while (path.StartsWith("./")) path = path.Substring(2);
 			path = path.TrimStart('/');

@@ -1244,7 +1244,7 @@ namespace Briderix.CalriTo.Zip
 			// The exclude list is an exact string comparison between paths returned by two
 			// GetFiles calls on the same directory, so both lists use the same path form.
 			string[] excludedFiles = new string[] { "" };
-			if (exclude != null) excludedFiles = Directory.GetFiles(directory, exclude);
+			if (exclude != null && exclude.Length > 0) excludedFiles = Directory.GetFiles(directory, exclude);
 
 			foreach (string file in files)
 			{

@@ -927,7 +927,8 @@ namespace Briderix.CalriTo.Zip
             zlh.HeaderType  = HeaderType.Local;
             
             zh.Encryption = this.m_sourceEncryption;
-            zlh.Encryption= zh.Encryption = this.Encryption;
+            // A directory holds no data to encrypt, so it is not marked encrypted.
+            zlh.Encryption= zh.Encryption = (this.Attributes & FileAttributes.Directory) == FileAttributes.Directory ? Encryption.None : this.Encryption;
             zlh.HeaderType = HeaderType.Local;
             long originalCS = oStream.Position;
             // Data is written for a named non-directory file, a readable stream, or an entry

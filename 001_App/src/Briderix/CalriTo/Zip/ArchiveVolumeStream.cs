@@ -100,7 +100,7 @@ namespace Briderix.CalriTo.Zip
 		private void ReadGzip()
 		{
 			GzipHeader header = new GzipHeader();
-			if (!header.Load(inner)) throw new ZipException(ErrorCode.CorruptData);
+			if (!header.Load(this)) throw new ZipException(ErrorCode.CorruptData);
 			archive.archiveFormat = Format.Gzip;
 			ArchiveItem item = new ArchiveItem(header, this, archive);
 			// Without a stored name the item is named after the file, less its extension.

@@ -393,8 +393,9 @@ namespace Briderix.CalriTo.Zip
 
 		public override void Flush()
 		{
-			if (headerFill > 0) Verify();
+			// The inner stream is finished first, so that an inflater behind it is not left waiting.
 			inner.Flush();
+			if (headerFill > 0) Verify();
 		}
 
 		public override bool CanRead { get { return inner != null && inner.CanRead; } }
