@@ -58,7 +58,7 @@ Partial Class AlertForm
         Me.MinimizeBox = False
         Me.Name = "AlertForm"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "Hurrevac - Decision Time Alert"
+        Me.Text = "Decision Time Alert"
         Me.ResumeLayout(False)
 
     End Sub

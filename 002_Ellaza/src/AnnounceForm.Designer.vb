@@ -63,7 +63,7 @@ Partial Class AnnounceForm
         Me.Name = "AnnounceForm"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "Hurrevac"
+        Me.Text = "Message"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -379,8 +379,8 @@ Partial Public Class Ellaza
             Else
                 WindSwathButton.BorderStyleAdv = CType(10, ButtonAdvBorderStyle)
             End If
-            If activeStorms.Display Then SelectCheckBoxItem(ActiveSettingsTreeView, {"storm features"}, "72-hr error swath", .DisplayWindSwath, Nothing)
-            If archiveStorms.Display Then SelectCheckBoxItem(ArchiveSettingsTreeView, {"storm features"}, "72-hr error swath", .DisplayWindSwath, Nothing)
+            If activeStorms.Display Then SelectCheckBoxItem(ActiveSettingsTreeView, {"storm features"}, "72-hr wind swath", .DisplayWindSwath, Nothing)
+            If archiveStorms.Display Then SelectCheckBoxItem(ArchiveSettingsTreeView, {"storm features"}, "72-hr wind swath", .DisplayWindSwath, Nothing)
 
             If .DisplayWindProbabilities Then
                 ProbsButton.BorderStyleAdv = CType(4, ButtonAdvBorderStyle)

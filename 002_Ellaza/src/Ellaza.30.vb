@@ -80,8 +80,8 @@ Partial Public Class Ellaza
             FinalizeMap(False)
 
         Catch ex As Exception
-            MsgBox("An error has occured during Hurrevac's start up process." _
-                   & "  Please contact Hurrevac user support, and relay the contents of this message." _
+            MsgBox("An error has occurred during the program's start up process." _
+                   & "  Please relay the contents of this message to user support." _
                  & CRLF(2) _
                  & "Error: " & ex.Message _
                  & CRLF(2) _

@@ -81,7 +81,7 @@ Public Class GISFileForm
 
 
     Private Sub ContinueButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
+        Call ContinueGIS()
     End Sub
     Private Sub ContinueGIS()
         Dim TextPrefix As String = ""

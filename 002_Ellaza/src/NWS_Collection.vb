@@ -32,8 +32,16 @@ Public Class NWSProductCollection
     Public Function Contains(ByVal value As NHCProduct) As Boolean
         Return (List.Contains(value))
     End Function    'Contains
+    ''' <summary>
+    ''' A product belongs to a storm when its file name starts with the storm name's first five
+    ''' letters, as the advisory text files are named (e.g. "Alber" and the advisory number).
+    ''' </summary>
     Public Function Contains(ByVal stormName As String) As Boolean
-
+        For Each p As NHCProduct In List
+            If p.FileName.Trim.ToLower.StartsWith(Strings.Left(stormName.Trim.ToLower, 5)) Then
+                Return True
+            End If
+        Next
     End Function
 
 

@@ -31,7 +31,24 @@ Public Class RiverGages
         ModerateFlood
         MajorFlood
     End Enum
+    ''' <summary>
+    ''' Loads the gages and their readings. As in the module version, an empty or missing file name
+    ''' falls back to latest.riv, fetched when missing or old. The date is the latest reading's
+    ''' time (DTG "MM/DD HH", taken in the current year).
+    ''' </summary>
     Public Sub GetRiverGageData(ByVal fileName As String)
+        If fileName.Trim.Length = 0 OrElse Not System.IO.File.Exists(fileName) Then
+            _riverGageShapes = New RiverGageCollection
+            _riverGageShapes.GetLatestRiverGageData()
+        Else
+            _riverGageShapes = New RiverGageCollection(fileName)
+        End If
+        For Each gage As RiverGageData In _riverGageShapes
+            If gage.ValidData Then
+                Dim readingTime As Date = CDate(Strings.Left(gage.ObsDataLatestDTG, 5) & "/" & Now.Year).AddHours(Val(Strings.Right(gage.ObsDataLatestDTG, 2)))
+                If readingTime > _riverGageDate Then _riverGageDate = readingTime
+            End If
+        Next
     End Sub
 End Class
 

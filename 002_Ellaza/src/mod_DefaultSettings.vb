@@ -149,12 +149,12 @@ Module mod_DefaultSettings
 
             Folders.HurrevacProgramDirectory = My.Application.Info.DirectoryPath
             LongUserFolder = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData
-            ' InStr gives the 1-based position of the backslash, and the marker "\Ellaza" is
-            ' 13 characters long, so adding 12 points at its last character. For
-            ' "C:\Data\Ellaza\Roaming" the marker starts at 8, giving 20, and Left keeps
-            ' "C:\Data\Ellaza". If the marker is absent, InStr returns 0 and only the first
-            ' 12 characters are kept.
-            ColonLocation = InStr(LongUserFolder, "\Ellaza") + 12
+            ' InStr gives the 1-based position of the separator, and the marker "\Ellaza" is
+            ' 7 characters long, so adding 6 points at its last character. For
+            ' "C:\Data\Ellaza\Roaming" the marker starts at 8, giving 14, and Left keeps
+            ' "C:\Data\Ellaza". Forward slashes count as backslashes in the search. If the
+            ' marker is absent, InStr returns 0 and only the first 6 characters are kept.
+            ColonLocation = InStr(Replace(LongUserFolder, "/", "\"), "\Ellaza") + 6
 
             Folders.UserDocumentsFolder = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             Folders.HurrevacAppDataDirectory = Left(LongUserFolder, ColonLocation)

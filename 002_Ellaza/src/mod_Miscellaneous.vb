@@ -2656,8 +2656,25 @@ Module mod_Miscellaneous
 
     End Sub
 
+    ''' <summary>
+    ''' Brings the tree item and toolbar button that mirror module-level display settings back in
+    ''' step with them (the main form's StormOptionButtons does the same for the map's settings).
+    ''' The tree handlers ignore these changes while SettingMenuValues is set.
+    ''' </summary>
     Sub SetMenuValues()
-
+        Dim WasSettingMenuValues As Boolean = SettingMenuValues
+        Dim AltTrackSetting As String = "off"
+        If AlternateTrackOn Then AltTrackSetting = "on"
+        SettingMenuValues = True
+        If activeStorms.Display Then SetThisNode(My.Forms.Ellaza.ActiveSettingsTreeView, "alternate track", "checkbox", AltTrackSetting)
+        If archiveStorms.Display Then SetThisNode(My.Forms.Ellaza.ArchiveSettingsTreeView, "alternate track", "checkbox", AltTrackSetting)
+        ' Border style 4 marks a button as on and 10 as off.
+        If AnalyzedStorm_WantedItems.ErrorEllipse Then
+            My.Forms.Ellaza.ErrorEllipseButton.BorderStyleAdv = CType(4, Syncfusion.Windows.Forms.ButtonAdvBorderStyle)
+        Else
+            My.Forms.Ellaza.ErrorEllipseButton.BorderStyleAdv = CType(10, Syncfusion.Windows.Forms.ButtonAdvBorderStyle)
+        End If
+        SettingMenuValues = WasSettingMenuValues
     End Sub
 
     ''' <summary>

@@ -189,8 +189,8 @@ Module mod_WebAndFiles
     ''' Encrypts a password with the key DecodeText decrypts with and writes it as the whole file.
     ''' </summary>
     Private Sub EncodeText(ByVal Passwd As String, ByVal PasswordPath As String)
-        Dim HurrKey As String = "<ENCRYPTION_KEY>"
-        Dim simple3DES As Simple3Des = New Simple3Des(HurrKey)
+        Dim PasswordKey As String = "<ENCRYPTION_KEY>"
+        Dim simple3DES As Simple3Des = New Simple3Des(PasswordKey)
         File.WriteAllText(PasswordPath, simple3DES.EncryptData(If(Passwd, String.Empty).Trim))
     End Sub
 
