@@ -44,10 +44,10 @@ Partial Public Class Ellaza
 
             'Making sure we account for Hrrvac being compiled in 32 and 64 bit versions
             'Ensuring we have Hurrevac versions of the directory
-            ivar = InStr(sRoot, "\Ellaza") + 12
+            ivar = InStr(Replace(sRoot, "/", "\"), "\Ellaza") + 6
             CurrentUserFolders.HurrevacAppDataDirectory = Strings.Left(sRoot, ivar)
             'Now for all users directory, append Hurrevac
-            ivar = InStr(sRootAllUsers, "\Ellaza") + 12
+            ivar = InStr(Replace(sRootAllUsers, "/", "\"), "\Ellaza") + 6
             AllUserFolders.HurrevacAppDataDirectory = Strings.Left(sRootAllUsers, ivar)
 
             ' Same path as BackupDirectory below; both names refer to one folder, which is created

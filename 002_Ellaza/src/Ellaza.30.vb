@@ -7,7 +7,8 @@ Partial Public Class Ellaza
     ''' Runs the start-up routines in the order they need each other: the folders first, then the
     ''' settings and config files that live in them, then the map wrapper and the data it draws,
     ''' then the trees and the first map. Step_Renamed names the step under way for the message
-    ''' shown if one fails, as AfterLoadHandler does for the steps it runs once the form is idle.
+    ''' shown if one fails, as AfterLoadHandler does for the steps it runs once the form is idle;
+    ''' a failed settings step does not keep the map and the trees from being built.
     ''' </summary>
     Private Sub Ellaza_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Step_Renamed As String = String.Empty
@@ -34,10 +35,6 @@ Partial Public Class Ellaza
 
             Step_Renamed = "default setup"
             GetDefaultSetup(_mapSettings)
-            ' Without a settings file or timelines no settings object was made; the defaults are
-            ' used, as SetExistingTimelineItems does.
-            If CurrentSetupSettings Is Nothing Then CurrentSetupSettings = New settingsImportExport
-            If UserSetupSetting Is Nothing Then UserSetupSetting = CurrentSetupSettings.Clone
 
             ' Sets the download settings and BasinSTMFilePath, which CheckForInitialSetup checks.
             Step_Renamed = "load config file"
@@ -45,7 +42,16 @@ Partial Public Class Ellaza
 
             Step_Renamed = "check for initial setup"
             CheckForInitialSetup()
+        Catch ex As Exception
+            ShowStartUpError(ex, Step_Renamed)
+        End Try
+        ' Without a settings file or timelines no settings object was made; the defaults are
+        ' used, as SetExistingTimelineItems does.
+        If CurrentSetupSettings Is Nothing Then CurrentSetupSettings = New settingsImportExport
+        If UserSetupSetting Is Nothing Then UserSetupSetting = CurrentSetupSettings.Clone
 
+        ' The map and the trees are still built when a settings step above has failed.
+        Try
             Step_Renamed = "create map"
             MapHistory = New MapStack
             MapHistoryArchive = New MapStack
@@ -78,14 +84,8 @@ Partial Public Class Ellaza
             Step_Renamed = "default storm displays"
             DefaultStormDisplays()
             FinalizeMap(False)
-
         Catch ex As Exception
-            MsgBox("An error has occurred during the program's start up process." _
-                   & "  Please relay the contents of this message to user support." _
-                 & CRLF(2) _
-                 & "Error: " & ex.Message _
-                 & CRLF(2) _
-                 & "At: " & Step_Renamed)
+            ShowStartUpError(ex, Step_Renamed)
         End Try
 
         ' Initial loading is over: from now on new advisories raise alerts and the map history is
@@ -94,14 +94,21 @@ Partial Public Class Ellaza
         preLoad = False
 
         ' The polling counters start from the download schedule, in minutes, as after Setup.
-        If CurrentSetupSettings IsNot Nothing Then
-            PollTimerStats.ElapsedTimeInSeconds = 0
-            PollTimerStats.TimeLeftUntilPollSeconds = CurrentSetupSettings.DownLoadScheduleTime * 60
-            PollTimerStats.PollIntervalInSeconds = CurrentSetupSettings.DownLoadScheduleTime * 60
-            MainTimer.Enabled = CurrentSetupSettings.AutoStatusCheck
-        End If
+        PollTimerStats.ElapsedTimeInSeconds = 0
+        PollTimerStats.TimeLeftUntilPollSeconds = CurrentSetupSettings.DownLoadScheduleTime * 60
+        PollTimerStats.PollIntervalInSeconds = CurrentSetupSettings.DownLoadScheduleTime * 60
+        MainTimer.Enabled = CurrentSetupSettings.AutoStatusCheck
 
         AddHandler Application.Idle, AddressOf AfterLoadHandler
+    End Sub
+
+    Private Sub ShowStartUpError(ByVal ex As Exception, ByVal Step_Renamed As String)
+        MsgBox("An error has occurred during the program's start up process." _
+               & "  Please relay the contents of this message to user support." _
+             & CRLF(2) _
+             & "Error: " & ex.Message _
+             & CRLF(2) _
+             & "At: " & Step_Renamed)
     End Sub
 
     ''' <summary>
