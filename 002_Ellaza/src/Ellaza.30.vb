@@ -8,14 +8,24 @@ Partial Public Class Ellaza
     ''' settings and config files that live in them, then the map wrapper and the data it draws,
     ''' then the trees and the first map. Step_Renamed names the step under way for the message
     ''' shown if one fails, as AfterLoadHandler does for the steps it runs once the form is idle;
-    ''' a failed settings step does not keep the map and the trees from being built.
+    ''' a failed settings step does not keep the map and the trees from being built. On the first
+    ''' run (no config file yet) the config files, the plugins and the status come from the web site.
     ''' </summary>
     Private Sub Ellaza_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Step_Renamed As String = String.Empty
+        Dim FirstRun As Boolean = False
         Try
+            ' The year of the active storms, whose advisory text folders are named after it.
+            ThisYearString = LTrim(Str(Year(Now)))
+
             ' CurrentUserFolders, which the settings file routines read.
             Step_Renamed = "user folders"
             DoUserAppDataSetup()
+
+            ' On the first run no config file is there yet; they come from the web site.
+            Step_Renamed = "initial config files"
+            FirstRun = Not File.Exists(CurrentUserFolders.HurrevacAppDataDirectory & "\comms.cfg")
+            If FirstRun Then GetInitialConfigFiles()
 
             ' Folders, between which TransferPreviousConfig copies; GetDefaultSetup sets them again.
             Step_Renamed = "program paths"
@@ -42,6 +52,10 @@ Partial Public Class Ellaza
 
             Step_Renamed = "check for initial setup"
             CheckForInitialSetup()
+
+            ' A new plugins.cfg is followed by the plugin updates, as in GetStatusFilesIfNeeded.
+            Step_Renamed = "plugin updates"
+            If FirstRun Then CheckForPluginUpdates()
         Catch ex As Exception
             ShowStartUpError(ex, Step_Renamed)
         End Try
@@ -72,9 +86,10 @@ Partial Public Class Ellaza
             Step_Renamed = "set tool tips"
             SetToolTipTexts()
 
-            ' The storms listed in GISStatus.txt, which the active tree shows.
+            ' The storms listed in GISStatus.txt, which the active tree shows. On the first run the
+            ' status and its files are fetched from the web site, as Update Now does.
             Step_Renamed = "load status file"
-            LoadStatusFile()
+            If FirstRun Then GetStatusCheck() Else LoadStatusFile()
             LoadTropicalOutlookText()
 
             Step_Renamed = "initialize tree views"
@@ -100,6 +115,40 @@ Partial Public Class Ellaza
         MainTimer.Enabled = CurrentSetupSettings.AutoStatusCheck
 
         AddHandler Application.Idle, AddressOf AfterLoadHandler
+    End Sub
+
+    ''' <summary>
+    ''' Fetches the config files that the web site's filesizes.txt lists from its Configs folder, into
+    ''' the folders GetStatusFilesIfNeeded puts them in, so that they are there before anything reads
+    ''' them. The listing itself is not kept, so the first status check still finds every item new.
+    ''' </summary>
+    Private Sub GetInitialConfigFiles()
+        ' DefaultSetup_ProgramPaths has not set PrimaryWebSiteURL yet; on a first start it is plain http.
+        Dim WebSite As String = "http://" & My.Settings.DataHostAddress
+        Dim Listing As String = CurrentUserFolders.HurrevacAppDataDirectory & "\initialfilesizes.txt"
+        Dim EntryName As String = String.Empty
+        Dim ConfigFolder As String
+        Dim Received As Boolean
+
+        GetWebFile(WebSite & "/filesizes.txt", Listing, Received)
+        If Not Received Then Exit Sub
+        FileOpen(1, Listing, OpenMode.Input)
+        Do Until EOF(1)
+            ' Every field is read in turn; a "ConfigFile" tag is followed by the name and the date.
+            Input(1, EntryName)
+            If EntryName = "ConfigFile" Then
+                Input(1, EntryName)
+                ConfigFolder = CurrentUserFolders.HurrevacAppDataDirectory
+                If InStr(LCase(EntryName), ".rvr") > 0 Then ConfigFolder = CurrentUserFolders.RiversDirectory
+                If InStr(LCase(EntryName), ".hgt") > 0 Then ConfigFolder = CurrentUserFolders.TidesDirectory
+                If IsFileInsideFolder(ConfigFolder, EntryName) AndAlso Not File.Exists(ConfigFolder & "\" & EntryName) Then
+                    GetWebFile(WebSite & "/Configs/" & EntryName, ConfigFolder & "\" & EntryName)
+                End If
+                Input(1, EntryName)
+            End If
+        Loop
+        FileClose(1)
+        Kill(Listing)
     End Sub
 
     Private Sub ShowStartUpError(ByVal ex As Exception, ByVal Step_Renamed As String)

@@ -31,6 +31,8 @@ Public NotInheritable Class ProgramHost
         ' that path cut after "\Ellaza" (DefaultSetup_ProgramPaths).
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", AppData)
 
+        ' The host's zip files are built from their plain folders with the zip tool.
+        Process.Start("sh", Path.Combine(RepoRoot, "stubs", "datahost", "make-zips.sh")).WaitForExit()
         Dim l As New TcpListener(IPAddress.Loopback, 0)
         l.Start() : Port = CType(l.LocalEndpoint, IPEndPoint).Port : l.Stop()
         _server = Process.Start(New ProcessStartInfo("python3", "-m http.server " & Port & " --bind 127.0.0.1 --directory " &
