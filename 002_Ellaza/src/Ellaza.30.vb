@@ -6,10 +6,11 @@ Partial Public Class Ellaza
     ''' <summary>
     ''' Runs the start-up routines in the order they need each other: the folders first, then the
     ''' settings and config files that live in them, then the map wrapper and the data it draws,
-    ''' then the trees and the first map. Step_Renamed names the step under way for the message
-    ''' shown if one fails, as AfterLoadHandler does for the steps it runs once the form is idle;
-    ''' a failed settings step does not keep the map and the trees from being built. On the first
-    ''' run (no config file yet) the config files, the plugins and the status come from the web site.
+    ''' then the status, the trees and the first map. Step_Renamed names the step under way for the
+    ''' message shown if one fails, as AfterLoadHandler does for the steps it runs once the form is
+    ''' idle; a failed settings or status step does not keep the map and the trees from being built.
+    ''' On the first run (no config file yet) the config files, the plugins and the status come from
+    ''' the web site.
     ''' </summary>
     Private Sub Ellaza_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Step_Renamed As String = String.Empty
@@ -64,12 +65,13 @@ Partial Public Class Ellaza
         If CurrentSetupSettings Is Nothing Then CurrentSetupSettings = New settingsImportExport
         If UserSetupSetting Is Nothing Then UserSetupSetting = CurrentSetupSettings.Clone
 
-        ' The map and the trees are still built when a settings step above has failed.
         Try
             Step_Renamed = "create map"
             MapHistory = New MapStack
             MapHistoryArchive = New MapStack
             _mapMaster = New mapDraw_ThinkGeoV6(StormMap, lblWindProb, MapHistory, MapHistoryArchive, lblLocationLat, lblLocationLon)
+            ' The extent the map opens on, as DefaultSetup_MapDefaults set it.
+            _mapMaster.StandardExtent = MapStandardExtent
             _mapMaster.InitializeMap()
 
             ' The storm that draws the items not tied to a storm, and the current rain, flood and
@@ -85,13 +87,21 @@ Partial Public Class Ellaza
 
             Step_Renamed = "set tool tips"
             SetToolTipTexts()
+        Catch ex As Exception
+            ShowStartUpError(ex, Step_Renamed)
+        End Try
 
-            ' The storms listed in GISStatus.txt, which the active tree shows. On the first run the
-            ' status and its files are fetched from the web site, as Update Now does.
+        ' The storms listed in GISStatus.txt, which the active tree shows. On the first run the
+        ' status and its files are fetched from the web site, as Update Now does.
+        Try
             Step_Renamed = "load status file"
             If FirstRun Then GetStatusCheck() Else LoadStatusFile()
             LoadTropicalOutlookText()
+        Catch ex As Exception
+            ShowStartUpError(ex, Step_Renamed)
+        End Try
 
+        Try
             Step_Renamed = "initialize tree views"
             InitializeTreeViews(True)
             InitializeArchiveTreeView()

@@ -100,14 +100,12 @@ Partial Public Class Floods
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub GetFloodData()
-        ' The check uses "latest.rfo" but the download and parse use "LATEST.rfo". They refer to
-        ' one file only because Windows file names ignore case.
-        If Not File.Exists(Folders.FloodDirectory & "\latest.rfo") Then
+        If Not File.Exists(Folders.FloodDirectory & "\LATEST.rfo") Then
             GetLatestFileVersion(PrimaryWebSiteURL & "/Flood/LATEST.rfo", Folders.FloodDirectory & "\LATEST.rfo")
         End If
         ' Checks again after the download attempt. With no local file there is nothing to parse,
         ' so the current data is left as it was.
-        If Not File.Exists(Folders.FloodDirectory & "\latest.rfo") Then
+        If Not File.Exists(Folders.FloodDirectory & "\LATEST.rfo") Then
             Exit Sub
         Else
             Dim t As Date = File.GetLastWriteTime(Folders.FloodDirectory & "\LATEST.rfo")

@@ -5,7 +5,7 @@ Public Class Rain
     ''' Used when the constructor is given no usable archive file; GetQPFData reads this path unless
     ''' the user picks another file.
     ''' </summary>
-    Private _rainFile As String = DefaultQPFDir & "\latest.qpf"
+    Private _rainFile As String = DefaultQPFDir & "\LATEST.qpf"
     Private _archiveFound As Boolean = False
     Private _currentDay As NHCProduct.RainDay
     Private _rainDate As Date
@@ -193,15 +193,14 @@ Public Class Rain
     End Sub
     ''' <summary>
     ''' The file is downloaded when missing, or when its last write is over an hour ago. For
-    ''' example, a file written at 09:00 is fetched again at 10:01. Windows paths ignore case, so
-    ''' "latest" and "LATEST" name one file.
+    ''' example, a file written at 09:00 is fetched again at 10:01.
     ''' </summary>
     Public Sub GetLatestRainData()
         Dim fileCreatedDate As Date
-        If Not File.Exists(Folders.RainDirectory & "\latest.qpf") Then
+        If Not File.Exists(Folders.RainDirectory & "\LATEST.qpf") Then
             GetLatestFileVersion(PrimaryWebSiteURL & "/Rain/LATEST.qpf", Folders.RainDirectory & "\LATEST.qpf")
         End If
-        If Not File.Exists(Folders.RainDirectory & "\latest.qpf") Then
+        If Not File.Exists(Folders.RainDirectory & "\LATEST.qpf") Then
             Exit Sub
         End If
         fileCreatedDate = File.GetLastWriteTime(Folders.RainDirectory & "\LATEST.qpf")

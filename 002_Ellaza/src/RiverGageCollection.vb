@@ -88,7 +88,7 @@ Public Class RiverGageCollection
 
     ''' <summary>
     ''' Each .rvr file starts with a number line and a state code line, followed by keyword lines; a
-    ''' gage is added to the list only when the next nwsid line starts a new one.
+    ''' gage is added to the list when the next nwsid line starts a new one, the last one after all files.
     ''' </summary>
     Public Sub LoadRiverGages()
         Dim oneLine() As String
@@ -179,6 +179,7 @@ Public Class RiverGageCollection
                     End Using
                 End If
             Next
+            If river IsNot Nothing Then Me.List.Add(river)
 
         Catch ex As Exception
             ' Any parse error stops loading of all remaining files; the message shows the state,
@@ -193,12 +194,12 @@ Public Class RiverGageCollection
     ''' does nothing if it is still missing.
     ''' </summary>
     Public Sub GetLatestRiverGageData()
-        If Not System.IO.File.Exists(Folders.RiversDirectory & "\latest.riv") Then GetLatestFileVersion(PrimaryWebSiteURL & "/Rivers/LATEST.riv", Folders.RiversDirectory & "\LATEST.riv")
+        If Not System.IO.File.Exists(Folders.RiversDirectory & "\latest.riv") Then GetLatestFileVersion(PrimaryWebSiteURL & "/Rivers/LATEST.riv", Folders.RiversDirectory & "\latest.riv")
         If Not System.IO.File.Exists(Folders.RiversDirectory & "\latest.riv") Then Exit Sub
-        Dim workingDate As Date = System.IO.File.GetLastWriteTime(Folders.RiversDirectory & "\LATEST.riv")
-        If workingDate.AddHours(1) < Now Then GetLatestFileVersion(PrimaryWebSiteURL & "/Rivers/LATEST.riv", Folders.RiversDirectory & "\LATEST.riv")
+        Dim workingDate As Date = System.IO.File.GetLastWriteTime(Folders.RiversDirectory & "\latest.riv")
+        If workingDate.AddHours(1) < Now Then GetLatestFileVersion(PrimaryWebSiteURL & "/Rivers/LATEST.riv", Folders.RiversDirectory & "\latest.riv")
 
-        LoadRiverGageData(Folders.RiversDirectory & "\LATEST.riv")
+        LoadRiverGageData(Folders.RiversDirectory & "\latest.riv")
 
     End Sub
 

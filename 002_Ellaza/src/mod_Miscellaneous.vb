@@ -606,13 +606,13 @@ Module mod_Miscellaneous
     End Sub
 
     ''' <summary>
-    ''' Opens the default latest.qpf, or lets the user pick a file when ChooseQPFFile is set. An
+    ''' Opens the default LATEST.qpf, or lets the user pick a file when ChooseQPFFile is set. An
     ''' empty or missing path leaves the QPF data as they were, because the overload returns before
     ''' changing anything.
     ''' </summary>
     Public Sub GetQPFData()
 
-        Dim qpfFile As String = DefaultQPFDir & "\latest.qpf"
+        Dim qpfFile As String = DefaultQPFDir & "\LATEST.qpf"
 
         '--here, we first check to see if the program is to ask which file to open or if the default QPF file can be used
 

@@ -413,7 +413,7 @@ Module mod_RiversTidesFloods
     End Sub
 
     ''' <summary>
-    ''' A missing file leaves the current outlook untouched. Only a path containing latest.rfo,
+    ''' A missing file leaves the current outlook untouched. Only a path containing LATEST.rfo,
     ''' which is case-sensitive, is refreshed from the web.
     ''' </summary>
     Public Sub GetFloodOutlook(ByVal floodFile As String)
@@ -439,7 +439,7 @@ Module mod_RiversTidesFloods
         End If
         My.Forms.Ellaza.WaitCursorOn()
         FileNameAndPath = floodFile
-        If floodFile.Contains("latest.rfo") Then
+        If floodFile.Contains("LATEST.rfo") Then
             FileExist = FileSystem.Dir(FileNameAndPath, FileAttribute.Normal)
             If FileExist <> "" Then
                 FileTime = FileSystem.FileDateTime(FileNameAndPath)
@@ -452,14 +452,14 @@ Module mod_RiversTidesFloods
             If HourDiff > 60 Then
                 ' copy file to old
                 Dim oldFilePath As String
-                ' Dropping the 4-character extension turns latest.rfo into latest_OLD.rfo.
+                ' Dropping the 4-character extension turns LATEST.rfo into LATEST_OLD.rfo.
                 oldFilePath = FileNameAndPath.Substring(0, FileNameAndPath.Length - 4) & "_OLD.rfo"
                 If System.IO.File.Exists(oldFilePath) Then
                     System.IO.File.Delete(oldFilePath)
                 End If
                 System.IO.File.Copy(FileNameAndPath, oldFilePath)
 
-                FileNameAndPathWeb = PrimaryWebSiteURL & "/Flood/latest.rfo"
+                FileNameAndPathWeb = PrimaryWebSiteURL & "/Flood/LATEST.rfo"
                 DownloadPath = FileNameAndPath
                 GetWebFile(FileNameAndPathWeb, DownloadPath, ReadFile)
 
@@ -541,7 +541,7 @@ Module mod_RiversTidesFloods
 
 
     ''' <summary>
-    ''' Uses the default latest.rfo and applies the same 60-minute refresh rule, then hands the path
+    ''' Uses the default LATEST.rfo and applies the same 60-minute refresh rule, then hands the path
     ''' to the reader.
     ''' </summary>
     Public Sub GetFloodOutlook()
@@ -560,9 +560,9 @@ Module mod_RiversTidesFloods
 
         My.Forms.Ellaza.WaitCursorOn()
 
-        FileNameAndPath = Folders.FloodDirectory & "\latest.rfo"
+        FileNameAndPath = Folders.FloodDirectory & "\LATEST.rfo"
         FileExist = FileSystem.Dir(FileNameAndPath, FileAttribute.Normal)
-        ' latest.rfo must exist: when Dir finds nothing, the backup copy below raises outside any
+        ' LATEST.rfo must exist: when Dir finds nothing, the backup copy below raises outside any
         ' Try.
         If FileExist <> "" Then
             FileTime = FileSystem.FileDateTime(FileNameAndPath)
@@ -580,7 +580,7 @@ Module mod_RiversTidesFloods
             End If
             System.IO.File.Copy(FileNameAndPath, oldFilePath)
 
-            FileNameAndPathWeb = PrimaryWebSiteURL & "/Flood/latest.rfo"
+            FileNameAndPathWeb = PrimaryWebSiteURL & "/Flood/LATEST.rfo"
             DownloadPath = FileNameAndPath
             GetWebFile(FileNameAndPathWeb, DownloadPath, ReadFile)
 

@@ -399,7 +399,7 @@ Module mod_TextFunctions
         Try
             Dim strRoamProgDataPath As String = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData
             DataSubFolder = ""
-            AdvyTextFolderPosition = InStr(strRoamProgDataPath, "\Ellaza", CompareMethod.Binary) + 12
+            AdvyTextFolderPosition = InStr(Replace(strRoamProgDataPath, "/", "\"), "\Ellaza", CompareMethod.Binary) + 6
             DataSubFolder = Left(strRoamProgDataPath, AdvyTextFolderPosition) & "\" & "AdvyText"
             ErrorLogPath = DataSubFolder & "\" & "errlog.txt"
 

@@ -13,6 +13,24 @@ Friend Module MapTestTools
         Application.DoEvents()
     End Sub
 
+    ''' <summary>A click on the node's check box or option button (the tree's own handling of a user's click).</summary>
+    Sub Click(ByVal tree As TreeViewAdv, ByVal node As TreeNodeAdv)
+        GetType(TreeViewAdv).GetMethod("Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {node, TreeViewAdvAction.ByMouse})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Presses a mouse button on a control or tool strip item, raising its MouseDown.</summary>
+    Sub Press(ByVal target As Object, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        target.GetType().GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(target, {New MouseEventArgs(button, 1, 5, 5, 0)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Sets a check box node as wanted by clicking it when it differs.</summary>
+    Sub SetChecked(ByVal tree As TreeViewAdv, ByVal text As String, ByVal wanted As Boolean)
+        Dim n As TreeNodeAdv = FindNode(tree.Nodes, text)
+        If n.Checked <> wanted Then Click(tree, n)
+    End Sub
+
     Function FindNode(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
         For Each n As TreeNodeAdv In nodes
             If n.Text.StartsWith(text, StringComparison.OrdinalIgnoreCase) Then Return n
@@ -78,19 +96,57 @@ Public Class MapStormTests
         _host = host
     End Sub
 
-    <Fact>
-    Public Sub Probe()
+    Private Function ShowTalon() As Global.Ellaza.Ellaza
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim sb As New Text.StringBuilder
-        sb.AppendLine("MSG: " & String.Join(" | ", _host.Messages))
-        sb.AppendLine(Dump(f.StormMap))
-        Dim n As TreeNodeAdv = FindNode(f.ActiveTreeView.Nodes, "TALON")
-        Tick(f.ActiveTreeView, n)
-        sb.AppendLine("after untick " & n.Checked & " MSG: " & String.Join(" | ", _host.Messages))
-        sb.AppendLine(Dump(f.StormMap))
-        Tick(f.ActiveTreeView, n)
-        sb.AppendLine("after tick " & n.Checked & " MSG: " & String.Join(" | ", _host.Messages))
-        sb.AppendLine(Dump(f.StormMap))
-        File.WriteAllText("/tmp/testsB/probe.txt", sb.ToString())
+        SetChecked(f.ActiveTreeView, "TALON", True)
+        Return f
+    End Function
+
+    ' Job 8: ticking the current storm draws its track, forecast points, wind radii and warnings at
+    ' the positions of its .stm file (advisory 3: 27.1N 86.5W, 12 h 28.2N 86.3W, 36 h 30.4N 85.5W).
+    <Fact>
+    Public Sub CurrentStormIsDrawnAtItsPositions()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        SetChecked(f.ActiveTreeView, "TALON", False)
+        Assert.False(HasVertexNear(Features(f.StormMap, "TALON_3"), 27.1, -86.5, 0.06), Dump(f.StormMap))
+        SetChecked(f.ActiveTreeView, "TALON", True)
+        Dim track As List(Of Feature) = Features(f.StormMap, "TALON_3_ForecastTrack")
+        Assert.True(HasVertexNear(track, 27.1, -86.5, 0.06) AndAlso HasVertexNear(track, 28.2, -86.3, 0.06) AndAlso
+                    HasVertexNear(track, 30.4, -85.5, 0.06), Dump(f.StormMap))
+        Dim rings As List(Of Feature) = Features(f.StormMap, "TALON_3_0_WindElipse")
+        Assert.Contains(rings, Function(r) TypeOf r.GetShape() Is PolygonShape)
+        ' Advisory 3's 34-kt radius to the north-east is 100 nm: the outer ring reaches about 1.2 degrees from the centre.
+        Dim reach As Double = rings.SelectMany(Function(r) Vertices(r.GetShape())).Max(Function(p) Math.Sqrt((p.Y - 27.1) ^ 2 + ((p.X + 86.45) * Math.Cos(27.1 * Math.PI / 180)) ^ 2))
+        Assert.InRange(reach, 1.4, 1.8)
+        Assert.NotEmpty(Features(f.StormMap, "TALON_3_Warnings"))
+    End Sub
+
+    ' Job 10: the previous advisory, the next forecast hours and the animation redraw the storm.
+    <Fact>
+    Public Sub StepsAdvisoriesHoursAndAnimates()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Press(f.PreviousAdvisoryButton)
+        Assert.True(HasVertexNear(Features(f.StormMap, "TALON_2_"), 26.2, -86.6, 0.06), Dump(f.StormMap))
+        Assert.Empty(Features(f.StormMap, "TALON_3_"))
+        Press(f.NextAdvisoryButton)
+        Press(f.TimeForwardButton, MouseButtons.Right)
+        Assert.NotEmpty(Features(f.StormMap, "TALON_3_6_WindElipse"))
+        Press(f.TimeBackButton, MouseButtons.Right)
+        Press(f.AnimateButton)
+        Assert.True(f.AnimateTimer.Enabled)
+        _host.Pump(1600)
+        Press(f.AnimateButton)
+        Assert.False(f.AnimateTimer.Enabled)
+    End Sub
+
+    ' Job 11: "120-hr Error Swath" shows the forecast-error cone around the forecast track, and hides it again.
+    <Fact>
+    Public Sub ErrorConeTogglesAroundTheTrack()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", True)
+        Dim cone As List(Of Feature) = Features(f.StormMap, "TALON_3_ErrorCone")
+        Assert.NotEmpty(cone)
+        SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", False)
+        Assert.Empty(Features(f.StormMap, "TALON_3_ErrorCone"))
     End Sub
 End Class
