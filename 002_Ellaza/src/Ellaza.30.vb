@@ -36,16 +36,17 @@ Partial Public Class Ellaza
             Step_Renamed = "transfer previous config"
             TransferPreviousConfig()
 
-            ' The converter merges an existing UserSettings.xml into the current layout. Its
-            ' snapshot lets DefaultSetup_ProgramPaths choose https when secure downloads are set.
+            Step_Renamed = "default setup"
+            GetDefaultSetup(_mapSettings)
+
+            ' The converter merges an existing UserSettings.xml into the current layout and reads it
+            ' again. It writes a default settings object first, whose extents are those
+            ' DefaultSetup_MapDefaults has just set.
             Step_Renamed = "convert settings file"
             If File.Exists(CurrentUserFolders.HurrevacAppDataDirectory & settingsImportExport.UserSettingsFileName) Then
                 SettingsFileConverter.ConvertSettingsFile()
                 If CurrentSetupSettings IsNot Nothing Then UserSetupSetting = CurrentSetupSettings.Clone
             End If
-
-            Step_Renamed = "default setup"
-            GetDefaultSetup(_mapSettings)
 
             ' Sets the download settings and BasinSTMFilePath, which CheckForInitialSetup checks.
             Step_Renamed = "load config file"
@@ -60,6 +61,7 @@ Partial Public Class Ellaza
         Catch ex As Exception
             ShowStartUpError(ex, Step_Renamed)
         End Try
+
         ' Without a settings file or timelines no settings object was made; the defaults are
         ' used, as SetExistingTimelineItems does.
         If CurrentSetupSettings Is Nothing Then CurrentSetupSettings = New settingsImportExport

@@ -42,6 +42,7 @@ Public Class NWSProductCollection
                 Return True
             End If
         Next
+        Return False
     End Function
 
 

@@ -1,4 +1,74 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
 Imports System.Windows.Forms
+Imports Syncfusion.Windows.Forms.Tools
+Imports Ellaza.A_PublicSubs
+
+''' <summary>What the update, text, storm-file and settings tests share: pressing a tool button, answering the
+''' program's own dialogs as they open, and reading the session log and the timed announcements.</summary>
+Friend Module UpdateTestTools
+    ''' <summary>Presses a tool button with the given mouse button, as the user does.</summary>
+    Sub ClickTool(ByVal item As ToolStripItem, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, {New MouseEventArgs(button, 1, 0, 0, 0)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Calls handle once each time a form of type T is shown (modal dialogs too), until disposed.</summary>
+    Function WhenShown(Of T As Form)(ByVal handle As Action(Of T)) As IDisposable
+        Return New Watcher(Function(f) TypeOf f Is T, Sub(f) handle(CType(f, T)))
+    End Function
+
+    Private NotInheritable Class Watcher
+        Implements IDisposable
+        Private ReadOnly _timer As New Timer With {.Interval = 60}
+        Private _shown As New HashSet(Of Form)
+
+        Sub New(ByVal wanted As Func(Of Form, Boolean), ByVal handle As Action(Of Form))
+            AddHandler _timer.Tick,
+                Sub()
+                    Dim now As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso wanted(f)))
+                    Dim fresh = now.Where(Function(f) Not _shown.Contains(f)).ToList()
+                    _shown = now
+                    For Each f As Form In fresh : handle(f) : Next
+                End Sub
+            _timer.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _timer.Stop()
+            _timer.Dispose()
+        End Sub
+    End Class
+
+    Function LogLines() As List(Of String)
+        Return Global.Ellaza.My.MyProject.Forms.LogForm.LogListBox.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
+    End Function
+
+    ''' <summary>The text of the program's timed announcement (TimedAlert).</summary>
+    Function Announcement() As String
+        Return Global.Ellaza.My.MyProject.Forms.AnnounceForm.TextBox1.Text
+    End Function
+
+    Function NodeWith(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
+        For Each n As TreeNodeAdv In nodes
+            If n.Text.IndexOf(text, StringComparison.OrdinalIgnoreCase) >= 0 Then Return n
+            Dim c As TreeNodeAdv = NodeWith(n.Nodes, text)
+            If c IsNot Nothing Then Return c
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Lets the message loop run until the condition holds or the time is up.</summary>
+    Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until condition() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return condition()
+    End Function
+End Module
 
 <Collection("Program")>
 Public Class UpdateTests
@@ -8,18 +78,210 @@ Public Class UpdateTests
         _host = host
     End Sub
 
+    Private Function AppFile(ByVal name As String) As String
+        Return Path.Combine(_host.AppData, name.Replace("\", "/"))
+    End Function
+
     <Fact>
-    Public Sub Probe()
+    Public Sub StartUpFetchesConfigsAndShowsTheActiveStorm()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim sb As New System.Text.StringBuilder
-        sb.AppendLine("MSG: " & String.Join(" | ", _host.Messages))
-        sb.AppendLine("APPDATA: " & Global.Ellaza.A_PublicSubs.Folders.HurrevacAppDataDirectory)
-        For Each p In Directory.GetFileSystemEntries(_host.DataRoot, "*", SearchOption.AllDirectories)
-            sb.AppendLine(p)
+        Assert.True(File.Exists(AppFile("countyedges.cfg")), String.Join(" | ", _host.Messages))
+        Assert.True(Directory.Exists(AppFile("ExerciseSTMFiles/Atlantic")))
+        Assert.Equal(Path.Combine(_host.AppData, "STMFiles\Atlantic").Replace("/", "\"), Folders.STMFileDirectoryATL.Replace("/", "\"))
+        Assert.NotNull(NodeWith(NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
+        Assert.Empty(_host.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateNowRightClickFetchesEveryListedFile()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "rain/LATEST.qpf", "tides/latest.tid"}
+            File.Delete(AppFile(name))
         Next
-        For Each n In f.ActiveTreeView.Nodes : sb.AppendLine("ACT: " & n.Text) : Next
-        For Each n In Global.Ellaza.My.MyProject.Forms.LogForm.LogListBox.Items : sb.AppendLine("LOG: " & n.ToString) : Next
-        sb.AppendLine("STATUS: " & f.lblStatusBar.Text)
-        File.WriteAllText("/tmp/testsA/probe.txt", sb.ToString)
+        ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "rain/LATEST.qpf", "tides/latest.tid", "AdvyText/Atlantic/2026/TALON03.pub"}
+            Assert.True(File.Exists(AppFile(name)), name & ": " & String.Join(" | ", LogLines()))
+        Next
+        Assert.NotNull(NodeWith(NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
+        Assert.Contains("Downloaded", f.lblStatusBar.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ListedDateDecidesWhetherAStormFileIsFetchedAgain()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
+        Dim listing As String = AppFile("filesizes.txt")
+        ' Same dates as the host's listing: the local (marked) copy stays.
+        File.AppendAllText(stm, "MARK")
+        ClickTool(f.btnUpdateNow)
+        Assert.EndsWith("MARK", File.ReadAllText(stm))
+        ' An older date in the last listing: the file is fetched again.
+        File.WriteAllText(listing, File.ReadAllText(listing).Replace("""TALON_2026.stm"",811,""Dec 13 2026 03:00""", """TALON_2026.stm"",811,""Dec 12 2026 21:00"""))
+        ClickTool(f.btnUpdateNow)
+        Assert.DoesNotContain("MARK", File.ReadAllText(stm))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalLinksAreFetchedOnlyWhenTheHostCopyIsNewer()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim links As String = AppFile("ExternalLinks.xml")
+        File.WriteAllText(links, "<Links />")
+        ClickTool(f.btnUpdateNow)
+        Assert.Equal("<Links />", File.ReadAllText(links))
+        File.SetLastWriteTime(links, New Date(2001, 1, 1))
+        ClickTool(f.btnUpdateNow)
+        Assert.NotEqual("<Links />", File.ReadAllText(links))
+    End Sub
+
+    <Fact>
+    Public Sub PollingTimerChecksForUpdatesWhenTheIntervalRunsOut()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim checks As Func(Of Integer) = Function() LogLines().Where(Function(l) l.Contains("Downloaded filesizes.txt")).Count()
+        Dim before As Integer = checks()
+        CurrentSetupSettings.AutoStatusCheck = True
+        PollTimerStats.PollIntervalInSeconds = 2
+        PollTimerStats.ElapsedTimeInSeconds = 0
+        f.MainTimer.Enabled = True
+        Try
+            Assert.True(WaitFor(Function() checks() > before, 8), f.lblStatusBar.Text)
+        Finally
+            f.MainTimer.Enabled = False
+            CurrentSetupSettings.AutoStatusCheck = False
+        End Try
+        Assert.Equal(CurrentSetupSettings.DownLoadScheduleTime * 60, PollTimerStats.TimeLeftUntilPollSeconds)
+    End Sub
+
+    <Fact>
+    Public Sub NewAdvisoryIsMailedToTheAlertRecipient()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim received As New List(Of String)
+        Dim sink As New TcpListener(IPAddress.Loopback, 25)
+        sink.Start()
+        Dim reader As New Threading.Thread(Sub() ReadMail(sink, received)) With {.IsBackground = True}
+        reader.Start()
+        Try
+            Assert.Equal("127.0.0.1", AlertMessage.EmailHost)
+            ' No storm known yet: the listed storm's advisory counts as new.
+            NumberActiveStorms = 0
+            ClickTool(f.btnUpdateNow, MouseButtons.Right)
+            Assert.True(WaitFor(Function() received.ToArray().Any(Function(l) l.Contains("TALON"))), String.Join(" | ", LogLines()))
+        Finally
+            sink.Stop()
+        End Try
+        Dim mail As String = String.Join(vbLf, received.ToArray())
+        Assert.Contains("RCPT TO:<duty@example.invalid>", mail)
+        Assert.Contains("Subject: New Data", mail)
+        Assert.Contains("Atlantic Storm TALON Advisory 3 available", mail)
+        Assert.Contains(LogLines(), Function(l) l.Contains("New Data Alert sent"))
+    End Sub
+
+    ''' <summary>A minimal SMTP server: answers every command and keeps what it receives.</summary>
+    Private Shared Sub ReadMail(ByVal sink As TcpListener, ByVal received As List(Of String))
+        Try
+            Do
+                Using c As TcpClient = sink.AcceptTcpClient(), s As NetworkStream = c.GetStream(), r As New StreamReader(s), w As New StreamWriter(s)
+                    w.NewLine = vbCrLf : w.AutoFlush = True
+                    w.WriteLine("220 sink")
+                    Dim inData As Boolean = False
+                    Do
+                        Dim line As String = r.ReadLine()
+                        If line Is Nothing Then Exit Do
+                        SyncLock received : received.Add(line) : End SyncLock
+                        If inData Then
+                            If line = "." Then inData = False : w.WriteLine("250 ok")
+                        ElseIf line.StartsWith("DATA") Then
+                            inData = True : w.WriteLine("354 go on")
+                        ElseIf line.StartsWith("QUIT") Then
+                            w.WriteLine("221 bye") : Exit Do
+                        Else
+                            w.WriteLine("250 ok")
+                        End If
+                    Loop
+                End Using
+            Loop
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChangedPluginListFetchesTheStateEvacuationData()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        Dim ctt As String = AppFile("evacdata/FL901.ctt")
+        File.Delete(ctt)
+        Dim listing As String = AppFile("filesizes.txt")
+        File.WriteAllText(listing, File.ReadAllText(listing).Replace("""plugins.cfg"",""Dec 01 2026""", """plugins.cfg"",""Nov 01 2026"""))
+        ClickTool(f.btnUpdateNow)
+        Assert.True(File.Exists(ctt), String.Join(" | ", LogLines()))
+        Assert.Contains(LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
+    End Sub
+
+    <Fact>
+    Public Sub VersionButtonShowsTheListedVersion()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        ClickTool(f.btnUpdateNow)
+        Dim latest As String = Nothing, running As String = Nothing
+        Using WhenShown(Of Global.Ellaza.InfoForm2)(Sub(d)
+                                                        latest = d.LatestVersionLabel.Text
+                                                        running = d.ThisVersionLabel.Text
+                                                        d.Button1.PerformClick()
+                                                    End Sub)
+            If f.VersionToolStripButton.Visible Then f.VersionToolStripButton.PerformClick() Else f.VersionOKToolStripButton.PerformClick()
+        End Using
+        Assert.Equal("1.0.0", latest)
+        ' Only a later listed version shows the "new version" button.
+        Assert.Equal(New Version(running) < New Version(1, 0, 0), f.VersionToolStripButton.Visible)
+        Assert.NotEqual(f.VersionToolStripButton.Visible, f.VersionOKToolStripButton.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub LogLinkShowsTheSessionLog()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        ClickTool(f.btnUpdateNow)
+        Dim shown As List(Of String) = Nothing
+        Using WhenShown(Of Global.Ellaza.LogForm)(Sub(d)
+                                                      shown = d.LogListBox.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
+                                                      d.CloseButton.PerformClick()
+                                                  End Sub)
+            f.toolStripLink1.PerformClick()
+        End Using
+        Assert.Contains(shown, Function(l) l.Contains("Downloaded filesizes.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub HostThatDoesNotAnswerIsReportedAndRetriedInAMinute()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim site As String = PrimaryWebSiteURL
+        PrimaryWebSiteURL = "http://127.0.0.1:1"
+        Try
+            ClickTool(f.btnUpdateNow)
+        Finally
+            PrimaryWebSiteURL = site
+        End Try
+        Assert.Contains("There was an error connecting to the website", Announcement())
+        Assert.Contains("Will recheck in 1 minute", Announcement())
+        Assert.Equal(PollTimerStats.PollIntervalInSeconds - 60, PollTimerStats.ElapsedTimeInSeconds)
+        Assert.Contains("Error connecting", f.lblStatusBar.Text)
+    End Sub
+
+    <Fact>
+    Public Sub MissingListingOnTheHostIsShownAsADownloadError()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim site As String = PrimaryWebSiteURL
+        Dim shown As String = Nothing
+        PrimaryWebSiteURL = site & "/nothing-here"
+        Try
+            Using WhenShown(Of Global.Ellaza.DownloadErrorForm)(Sub(d)
+                                                                    shown = d.Label2.Text
+                                                                    d.Close()
+                                                                End Sub)
+                ClickTool(f.btnUpdateNow)
+            End Using
+        Finally
+            PrimaryWebSiteURL = site
+        End Try
+        Assert.NotNull(shown)
+        Assert.EndsWith("filesizes.txt", shown)
     End Sub
 End Class
