@@ -93,6 +93,11 @@ Partial Public Class Ellaza
             ShowStartUpError(ex, Step_Renamed)
         End Try
 
+        ' The status checks fetch the active storms' status file and the listed archive years when
+        ' the listing shows them changed; nothing else sets these two flags (only a forced update).
+        ActiveStatusFileNeeded = True
+        PastYearsArchiveFileNeeded = True
+
         ' The storms listed in GISStatus.txt, which the active tree shows. On the first run the
         ' status and its files are fetched from the web site, as Update Now does.
         Try

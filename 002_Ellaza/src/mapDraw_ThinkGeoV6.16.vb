@@ -242,6 +242,20 @@ Partial Public Class mapDraw_ThinkGeoV6
 
 
     Protected Sub MoveStormInfoBox(ByVal x As Integer, ByVal y As Integer)
+        ' The screen point is kept as a UserSelected location, so boxes built later sit there too,
+        ' and the box on the map moves to it as ShowStormInfoBox places a UserSelected box.
+        _mapSettings.StormInfoBox_X = x
+        _mapSettings.StormInfoBox_Y = y
+        _mapSettings.StormInfoBoxLocation = MapSettings.InfoBoxLocation.UserSelected
+        If _currentAdv Is Nothing Then Return
+
+        Dim InfoBoxLayerName As String = _currentAdv.StormName & "_" & _currentAdv.AdvisoryNumber & "_" & _currentAdv.CurrentHour & "_StormInfoBox"
+        If Map.AdornmentOverlay.Layers.Contains(InfoBoxLayerName) Then
+            Map.AdornmentOverlay.Layers(InfoBoxLayerName).Location = AdornmentLocation.UpperLeft
+            Map.AdornmentOverlay.Layers(InfoBoxLayerName).XOffsetInPixel = x
+            Map.AdornmentOverlay.Layers(InfoBoxLayerName).YOffsetInPixel = y
+            Map.Refresh()
+        End If
     End Sub
 
     Private Sub IStormRenderHelper_MoveStormInfoBox(ByVal x As Integer, ByVal y As Integer) Implements IStormRenderHelper.MoveStormInfoBox
@@ -470,10 +484,10 @@ Partial Public Class mapDraw_ThinkGeoV6
 #Region " Wizard "
 
     Public Sub DrawWizardStorm(ByVal wizardStep As Integer)
-        ' The step is stored before RefreshMap is raised so handlers of that event see the new
-        ' step.
+        ' The step is stored before the wizard storm is drawn, since the drawing reads it; the
+        ' drawing raises RefreshMap when done.
         _wizardStep = wizardStep
-        RaiseEvent RefreshMap()
+        ShowExerciseWizardStorm()
     End Sub
 
 

@@ -341,7 +341,51 @@ Partial Public Class mapDraw_ThinkGeoV6
     End Sub
 
     Private Sub LegendItem_WindDecay()
+        Dim layerName As String = "_WindDecayLegend"
 
+        ' The panel belongs to the decay graphic, so it is built only while DoWindDecayGraphic has
+        ' shapes on the map.
+        If Not OtherDisplayedItems.MEOWs Then Return
+
+        ' Create a new legend adornment layer
+        Dim legendAdornmentLayer As New ThinkGeo.MapSuite.Core.LegendAdornmentLayer()
+        legendAdornmentLayer.Name = layerName
+        legendAdornmentLayer.BackgroundMask = AreaStyles.CreateSimpleAreaStyle(GeoColor.SimpleColors.White, GeoColor.SimpleColors.White)
+        legendAdornmentLayer.Location = AdornmentLocation.UpperCenter
+        legendAdornmentLayer.YOffsetInPixel = LegendOffset(layerName)
+        ' Two line heights, as LegendOffset counts this panel: the heading and the key image.
+        legendAdornmentLayer.Height = _lineHeight * 2
+
+        ' The heading names the approach and the MEOW chosen in MEOWChooseForm, in knots and mph.
+        Dim itemText As String = "Decay Model Maximum Envelope Of Wind- " & CurrentMEOWAreaText & "    Max Wind " & CurrentMEOWWindSpeed & "kt (" & CInt(CurrentMEOWWindSpeed * 1.1508) & "mph)  Forward Speed " & CurrentMEOWFwdSpeed & "kt (" & CInt(CurrentMEOWFwdSpeed * 1.1508) & "mph)"
+
+        Dim legendItemHeadline = New LegendItem()
+        legendItemHeadline.TextStyle = New TextStyle(itemText, New GeoFont("Arial", 9, DrawingFontStyles.Bold), New GeoSolidBrush(GeoColor.SimpleColors.Black))
+        legendItemHeadline.ImageJustificationMode = LegendImageJustificationMode.ImageRightOfText
+        legendItemHeadline.Height = 14
+        legendItemHeadline.TextLeftPadding = 0
+        legendItemHeadline.TextTopPadding = 4
+        legendItemHeadline.TextBottomPadding = 1
+        legendItemHeadline.TopPadding = 0
+        legendItemHeadline.BottomPadding = 0
+        legendItemHeadline.LeftPadding = 7
+        legendAdornmentLayer.LegendItems.Add(legendItemHeadline)
+
+        ' The key image shows the six decay categories (>34 kt to >110 kt) in the graphic's colours.
+        Dim legendItem = New LegendItem()
+        legendItem.ImageStyle = New PointStyle(New GeoImage(Folders.HurrevacAppDataDirectory & "\LegendImages\Legend-WindDecay.png"))
+        legendItem.ImageJustificationMode = LegendImageJustificationMode.ImageLeftOfText
+        legendItem.ImageLeftPadding = 350
+        legendItem.ImageTopPadding = 8
+        legendAdornmentLayer.LegendItems.Add(legendItem)
+
+        ' Add the legend adornment layer to the map
+        legendAdornmentLayer.Width = Map.Width
+        legendAdornmentLayer.IsVisible = True
+        If Map.AdornmentOverlay.Layers.Contains(legendAdornmentLayer.Name) Then
+            Map.AdornmentOverlay.Layers.Remove(legendAdornmentLayer.Name)
+        End If
+        Map.AdornmentOverlay.Layers.Add(legendAdornmentLayer.Name, legendAdornmentLayer)
     End Sub
 #End Region
 

@@ -80,6 +80,9 @@ Partial Public Class mapDraw_ThinkGeoV6
                     curOverlay.IsVisible = MapDisplaySettings.DisplayWindProbabilities
                 Case curOverlay.Name = "_WindProbabilities64" 'New way
                     curOverlay.IsVisible = MapDisplaySettings.DisplayWindProbabilities
+                ' The wind decay shapes stay while DoWindDecayGraphic has them on, as their legend does.
+                Case curOverlay.Name = "_MEOW"
+                    curOverlay.IsVisible = OtherDisplayedItems.MEOWs
                 ' Any other named overlay is hidden unless its name contains "DEFAULT_".
                 Case Else
                     If Not curOverlay.Name?.Contains("DEFAULT_") Then

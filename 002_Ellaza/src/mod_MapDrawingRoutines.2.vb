@@ -3,6 +3,8 @@ Option Explicit On
 
 Imports System.Drawing.Drawing2D
 Imports Ellaza.A_PublicSubs
+Imports ThinkGeo.MapSuite.Core
+Imports ThinkGeo.MapSuite.DesktopEdition
 
 Partial Module mod_MapDrawingRoutines
 
@@ -33,12 +35,14 @@ Partial Module mod_MapDrawingRoutines
         Dim MEOWBrush2 As SolidBrush
         Dim MEOWPts As Integer
         Dim row As Short
+        Dim MEOWText As String
         ' Scale from degrees to path units, e.g. latitude 29.75 becomes Y 297.5 and longitude
         ' -85.55 becomes X 855.5 after the sign flip.
         MEOWSize = 10
         Try
             'MEOW
             For row = 1 To A_PublicSubs.TotalMEOWShapes
+                MEOWOverlay().Layers.Remove("MEOW" & row)
             Next row
             ' The count is reset before the wanted check, so turning the layer off also leaves the
             ' count at zero.
@@ -174,7 +178,9 @@ Partial Module mod_MapDrawingRoutines
                             End If
 
                             'draw color part
+                            MEOWText = ""
                             For row = 0 To MEOWPts - 1
+                                MEOWText &= BoundaryArray(row).Lon & " " & BoundaryArray(row).Lat & ","
 
 
                             Next row
@@ -185,6 +191,7 @@ Partial Module mod_MapDrawingRoutines
 
 
                             A_PublicSubs.TotalMEOWShapes = A_PublicSubs.TotalMEOWShapes + 1
+                            DrawMEOWShape(MEOWText, MEOWBrush2.Color)
 
                         End If
 
@@ -237,7 +244,9 @@ Partial Module mod_MapDrawingRoutines
 
                             End If
 
+                            MEOWText = ""
                             For row = 0 To MEOWPts - 1
+                                MEOWText &= BoundaryArray(row).Lon & " " & BoundaryArray(row).Lat & ","
 
                             Next row
 
@@ -245,6 +254,7 @@ Partial Module mod_MapDrawingRoutines
 
 
                             A_PublicSubs.TotalMEOWShapes = A_PublicSubs.TotalMEOWShapes + 1
+                            DrawMEOWShape(MEOWText, MEOWBrush2.Color)
                         End If
 
                     Next MEOWCode
@@ -296,7 +306,9 @@ Partial Module mod_MapDrawingRoutines
 
                             End If
 
+                            MEOWText = ""
                             For row = 0 To MEOWPts - 1
+                                MEOWText &= BoundaryArray(row).Lon & " " & BoundaryArray(row).Lat & ","
 
 
                             Next row
@@ -305,6 +317,7 @@ Partial Module mod_MapDrawingRoutines
 
 
                             A_PublicSubs.TotalMEOWShapes = A_PublicSubs.TotalMEOWShapes + 1
+                            DrawMEOWShape(MEOWText, MEOWBrush2.Color)
                         End If
 
                     Next MEOWCode
@@ -331,5 +344,23 @@ Partial Module mod_MapDrawingRoutines
 
     End Sub
 
+    ''' <summary>
+    ''' Puts decay shape number TotalMEOWShapes on the map, filled with its category colour, under
+    ''' the name that the erase loop of DoWindDecayGraphic removes. MEOWText holds the outline as
+    ''' "lon lat," pairs.
+    ''' </summary>
+    Private Sub DrawMEOWShape(ByVal MEOWText As String, ByVal FillColor As Color)
+        Dim MEOWLayer As New InMemoryFeatureLayer
+        MEOWLayer.InternalFeatures.Add(New Feature(BaseShape.CreateShapeFromWellKnownData("POLYGON((" & MEOWText.TrimEnd(","c) & "))")))
+        MEOWLayer.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle = AreaStyles.CreateSimpleAreaStyle(GeoColor.FromArgb(FillColor.A, FillColor.R, FillColor.G, FillColor.B))
+        MEOWLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+        MEOWOverlay().Layers.Add("MEOW" & TotalMEOWShapes, MEOWLayer)
+        MEOWOverlay().IsVisible = True
+    End Sub
+
+    Private Function MEOWOverlay() As LayerOverlay
+        If Not Ellaza.StormMap.Overlays.Contains("_MEOW") Then Ellaza.StormMap.Overlays.Add("_MEOW", New LayerOverlay With {.Name = "_MEOW"})
+        Return Ellaza.StormMap.Overlays("_MEOW")
+    End Function
 
 End Module

@@ -2,6 +2,8 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Math
+Imports ThinkGeo.MapSuite.Core
+Imports ThinkGeo.MapSuite.DesktopEdition
 
 
 Partial Module mod_MapDrawingRoutines
@@ -552,12 +554,34 @@ jjj:
 
         'DESCRIPTION:
         'This is here so that an exercise can show covering the observed "Best Track"
+        ' The forecast point carries its advisory number as a label, as the advisory overlays do.
+        ' West longitudes are negated for the map, as in the wizard's own drawing.
+        Dim fcstKey As String = Advy & " " & Lat & " " & -Abs(Lon)
+        Dim linesOverlay As LayerOverlay = MapLinesOverlay()
+        If Not linesOverlay.Layers.Contains("ExerFcst") Then
+            Dim fcstLayer As New InMemoryFeatureLayer
+            fcstLayer.Name = "ExerFcst"
+            fcstLayer.Open()
+            fcstLayer.Columns.Add(New FeatureSourceColumn("advisoryNumber"))
+            fcstLayer.Close()
+            fcstLayer.ZoomLevelSet.ZoomLevel01.DefaultTextStyle = New TextStyle("advisoryNumber", New GeoFont("Arial", 7, DrawingFontStyles.Bold), New GeoSolidBrush(GeoColor.StandardColors.Black))
+            fcstLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+            linesOverlay.Layers.Add("ExerFcst", fcstLayer)
+        End If
+        With CType(linesOverlay.Layers("ExerFcst"), InMemoryFeatureLayer).InternalFeatures
+            If Not .Contains(fcstKey) Then
+                .Add(fcstKey, New Feature(New PointShape(-Abs(Lon), Lat)))
+                .Item(fcstKey).ColumnValues("advisoryNumber") = Advy
+            End If
+        End With
     End Sub
 
     Public Sub DoExerPlotLine(ByVal Lon1 As Single, ByVal Lat1 As Single, ByVal Lon2 As Single, ByVal Lat2 As Single, ByVal ThisColor As Color)
 
         'DESCRIPTION:
         'This is here so that an exercise can show covering the observed "Best Track"
+        ' West longitudes are negated for the map, as in the wizard's own drawing.
+        DrawLine(-Abs(Lon1), Lat1, -Abs(Lon2), Lat2, 1, ThisColor)
     End Sub
 
 #End Region

@@ -1,3 +1,4 @@
+Imports ThinkGeo.MapSuite.Core
 Imports ThinkGeo.MapSuite.DesktopEdition
 
 
@@ -708,8 +709,36 @@ Module mod_MapLinesBoxes
         'current arguments
         'ULX   or either Lon1, UpperLeftPoint.X 
 
-
+        ' A layer draws all its lines with one pen, so each colour and width gets its own layer. A
+        ' line drawn again is kept once.
+        Dim penName As String = "Pen" & LineColor.ToArgb() & "_" & LineWidth
+        Dim lineText As String = "LINESTRING (" & Lon1.ToString & " " & Lat1.ToString & ", " & Lon2.ToString & " " & Lat2.ToString & ")"
+        Dim linesOverlay As LayerOverlay = MapLinesOverlay()
+        If Not linesOverlay.Layers.Contains(penName) Then
+            Dim lineLayer As New InMemoryFeatureLayer
+            lineLayer.Name = penName
+            lineLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+            lineLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen = New GeoPen(GeoColor.FromArgb(LineColor.A, LineColor.R, LineColor.G, LineColor.B), LineWidth)
+            linesOverlay.Layers.Add(penName, lineLayer)
+        End If
+        With CType(linesOverlay.Layers(penName), InMemoryFeatureLayer).InternalFeatures
+            If Not .Contains(lineText) Then .Add(lineText, New Feature(New LineShape(lineText)))
+        End With
     End Sub
+
+    ''' <summary>
+    ''' The map overlay these routines draw on. The map hides it with the other storm features on
+    ''' each redraw, so the next drawing starts it empty, as on a cleared canvas.
+    ''' </summary>
+    Function MapLinesOverlay() As LayerOverlay
+        If Not Ellaza.StormMap.Overlays.Contains("_MapLines") Then
+            Ellaza.StormMap.Overlays.Add("_MapLines", New LayerOverlay With {.Name = "_MapLines"})
+        End If
+        Dim linesOverlay As LayerOverlay = Ellaza.StormMap.Overlays("_MapLines")
+        If Not linesOverlay.IsVisible Then linesOverlay.Layers.Clear()
+        linesOverlay.IsVisible = True
+        Return linesOverlay
+    End Function
 
     Sub DrawFilledTextBox(ByVal ThisMap As WinformsMap, ByVal LLX As Single, ByVal LLY As Single, ByVal BorderWidth As Short, ByVal BorderColor As Color, ByVal FillColor As Color, ByVal ThisText As String)
         Dim ToDegreeHeight As Single

@@ -19,16 +19,67 @@ Friend Module MapTestTools
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Raises a mouse event (OnMouseDown, OnMouseMove, ...) on a control or tool strip item at a point of it.</summary>
+    Sub Mouse(ByVal target As Object, ByVal handler As String, Optional ByVal button As MouseButtons = MouseButtons.Left, Optional ByVal x As Integer = 5, Optional ByVal y As Integer = 5)
+        target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(target, {New MouseEventArgs(button, 1, x, y, 0)})
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>Presses a mouse button on a control or tool strip item, raising its MouseDown.</summary>
     Sub Press(ByVal target As Object, Optional ByVal button As MouseButtons = MouseButtons.Left)
-        target.GetType().GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(target, {New MouseEventArgs(button, 1, 5, 5, 0)})
-        Application.DoEvents()
+        Mouse(target, "OnMouseDown", button)
+    End Sub
+
+    ''' <summary>Where a map position is on the map control.</summary>
+    Function ScreenOf(ByVal map As WinformsMap, ByVal lat As Double, ByVal lon As Double) As Drawing.Point
+        Dim p As ScreenPointF = ExtentHelper.ToScreenCoordinate(map.CurrentExtent, lon, lat, map.Width, map.Height)
+        Return New Drawing.Point(CInt(p.X), CInt(p.Y))
+    End Function
+
+    ''' <summary>Clicks the map at a position, as a user does (down, up, click).</summary>
+    Sub ClickMap(ByVal map As WinformsMap, ByVal lat As Double, ByVal lon As Double, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        Dim p As Drawing.Point = ScreenOf(map, lat, lon)
+        For Each h As String In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            Mouse(map, h, button, p.X, p.Y)
+        Next
     End Sub
 
     ''' <summary>Sets a check box node as wanted by clicking it when it differs.</summary>
     Sub SetChecked(ByVal tree As TreeViewAdv, ByVal text As String, ByVal wanted As Boolean)
         Dim n As TreeNodeAdv = FindNode(tree.Nodes, text)
         If n.Checked <> wanted Then Click(tree, n)
+    End Sub
+
+    Sub DevUnstick(ByVal f As Global.Ellaza.Ellaza)
+        Global.Ellaza.A_PublicSubs.AdvisoryLabelsWanted.LabelForecastPoints = False
+        GetType(Global.Ellaza.Ellaza).GetField("_inFinalize", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, False)
+    End Sub
+
+    ''' <summary>Runs the action on the first shown form of type T (e.g. a modal dialog the program opens), once.</summary>
+    Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                action(f)
+                            End Sub
+        tm.Start()
+    End Sub
+
+    ''' <summary>Answers the next file dialog the program shows with the given path, as a user types it and presses Open or Save.</summary>
+    Sub AnswerFileDialog(ByVal fileName As String)
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                Dim dlg As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                Dim field = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
+                                CType(field("fileNameComboBox"), ComboBox).Text = fileName
+                                CType(field("openSaveButton"), Button).PerformClick()
+                            End Sub
+        tm.Start()
     End Sub
 
     Function FindNode(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
@@ -64,6 +115,10 @@ Friend Module MapTestTools
         If TypeOf s Is RingShape Then v.AddRange(CType(s, RingShape).Vertices)
         If TypeOf s Is PolygonShape Then v.AddRange(CType(s, PolygonShape).OuterRing.Vertices)
         If TypeOf s Is EllipseShape Then v.Add(CType(s, EllipseShape).Center)
+        If TypeOf s Is RectangleShape Then
+            Dim r As RectangleShape = CType(s, RectangleShape)
+            v.Add(New PointShape((r.UpperLeftPoint.X + r.LowerRightPoint.X) / 2, (r.UpperLeftPoint.Y + r.LowerRightPoint.Y) / 2))
+        End If
         Return v
     End Function
 
@@ -98,6 +153,7 @@ Public Class MapStormTests
 
     Private Function ShowTalon() As Global.Ellaza.Ellaza
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f)
         SetChecked(f.ActiveTreeView, "TALON", True)
         Return f
     End Function
@@ -107,6 +163,7 @@ Public Class MapStormTests
     <Fact>
     Public Sub CurrentStormIsDrawnAtItsPositions()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f)
         SetChecked(f.ActiveTreeView, "TALON", False)
         Assert.False(HasVertexNear(Features(f.StormMap, "TALON_3"), 27.1, -86.5, 0.06), Dump(f.StormMap))
         SetChecked(f.ActiveTreeView, "TALON", True)

@@ -1,4 +1,6 @@
 Imports System.Reflection
+Imports System.Windows.Forms
+Imports Syncfusion.Windows.Forms.Tools
 <Collection("Program")>
 Public Class ProbeTests
     Private ReadOnly _host As ProgramHost
@@ -8,14 +10,26 @@ Public Class ProbeTests
     <Fact>
     Public Sub Probe()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim s As String = ""
-        s = "N=" & Global.Ellaza.A_PublicSubs.NumberActiveStorms & " disp=" & Global.Ellaza.A_PublicSubs.activeStorms.Display & " smv=" & Global.Ellaza.A_PublicSubs.SettingMenuValues & " inF=" & GetType(Global.Ellaza.Ellaza).GetField("_inFinalize", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f).ToString() & " sel=" & (Global.Ellaza.A_PublicSubs.activeStorms.SelectedStorm IsNot Nothing) & vbLf
+        DevUnstick(f)
+        Dim sb As New Text.StringBuilder
         Try
-            GetType(Global.Ellaza.Ellaza).GetField("_inFinalize", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, False)
-            GetType(Global.Ellaza.Ellaza).GetMethod("FinalizeMap", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, {False})
+        Dim t = f.ActiveSettingsTreeView
+        Click(t, FindNode(t.Nodes, "Avg Error Left"))
+        SetChecked(t, "Alternate Track", True)
+        sb.AppendLine("LEFT " & Dump(f.StormMap))
+        Click(t, FindNode(t.Nodes, "Avg Error Right"))
+        sb.AppendLine("RIGHT " & Dump(f.StormMap))
+        WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(sc)
+                                                          sc.CountyList.SelectedIndex = 0
+                                                          sc.OKButton.PerformClick()
+                                                      End Sub)
+        Click(t, FindNode(t.Nodes, "Direct Hit"))
+        sb.AppendLine("DIRECT " & Global.Ellaza.A_PublicSubs.SelectedCounty & " " & Dump(f.StormMap))
+        SetChecked(t, "Alternate Track", False)
         Catch ex As Exception
-            s = ex.ToString()
+            sb.AppendLine(ex.ToString())
         End Try
-        File.WriteAllText("/tmp/testsB/probe.txt", s & vbLf & String.Join(vbLf, _host.Messages))
+        sb.AppendLine(String.Join(vbLf, _host.Messages))
+        File.WriteAllText("/tmp/testsB/probe.txt", sb.ToString())
     End Sub
 End Class

@@ -17,6 +17,8 @@ Public NotInheritable Class ProgramHost
     Public ReadOnly DataRoot As String
     Public ReadOnly Port As Integer
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The button (its text) that the next message boxes are answered with; Nothing closes them.</summary>
+    Public Answer As String
     Private ReadOnly _server As Process
     Private ReadOnly _closer As New Timer With {.Interval = 150}
 
@@ -81,7 +83,9 @@ Public NotInheritable Class ProgramHost
             If f.GetType().Name = "MessageBoxForm" Then
                 Dim t As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Messages.Add(If(t Is Nothing, f.Text, CStr(t.GetValue(f))))
-                f.Close()
+                Dim b As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(c) c.Text.Replace("&", "") = Answer)
+                If b IsNot Nothing Then b.PerformClick()
+                If Not f.IsDisposed Then f.Close()
             End If
         Next
     End Sub
