@@ -541,6 +541,10 @@ RestoreState:
         If Not SettingMenuValues Then
             GetActiveSettings(sender, e)
         End If
+
+        ' As in the active settings tree, children of "web resources" open the site in their Tag.
+        Dim treeNode As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = ArchiveSettingsTreeView.SelectedNode
+        If (treeNode.Parent IsNot Nothing) AndAlso treeNode.Parent.Text.Trim.ToLower = "web resources" Then NavigateWebSite(treeNode.Tag.ToString(), treeNode.Text.Trim)
     End Sub
 #End Region
 #Region "ArchiveSettingsTreeView.AfterCollapse"

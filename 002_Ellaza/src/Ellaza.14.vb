@@ -517,6 +517,18 @@ Partial Public Class Ellaza
                 ImportSTMFile()
             Case "export to gis..."
                 GISFileForm.ShowDialog()
+            ' These four open as their default instances, which the map code (and PrintForm) reads
+            ' and writes, and stay open beside the map so that map clicks reach it.
+            Case "historical scan..."
+                HistoricalScanForm.Show()
+            Case "graphics viewer..."
+                RasterMapViewerForm.Show()
+            Case "measurement..."
+                MeasurementForm.Show()
+            Case "set default maps..."
+                SetDefaultMapsForm.Show()
+            Case "pdf reports..."
+                PDFReportSelectionForm.ShowDialog()
             Case "set evac options..."
                 EvacOptionsForm.ShowDialog()
             Case "arc setup..."

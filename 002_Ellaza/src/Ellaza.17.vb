@@ -149,7 +149,7 @@ Partial Public Class Ellaza
             ' nineteen years earlier. Str puts a leading space before a positive number, and LTrim
             ' removes it so the year can be compared with text taken from the file.
             ArchivesYears(i) = LTrim(Str(Year(Now) - i + 1))
-            ArchivesFiles(i) = Folders.HurrevacAppDataDirectory & "\Archive" & ArchivesYears(i) & ".txt"
+            ArchivesFiles(i) = Folders.HurrevacAppDataDirectory & "\archive" & ArchivesYears(i) & ".txt"
             ArchivesZips(i) = Folders.HurrevacAppDataDirectory & "\Archive" & ArchivesYears(i) & ".zip"
             i = i + 1
         Loop Until i > 20

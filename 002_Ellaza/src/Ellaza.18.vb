@@ -467,7 +467,7 @@ Partial Public Class Ellaza
         StormBasinFolder = Folders.HurrevacAppDataDirectory + "\rain\"
 
         Try
-            OutlookFile = TextPath + "Outlook.txt"
+            OutlookFile = TextPath + "OUTLOOK.txt"
             QPFDiscussionFile = StormBasinFolder + "qpfdisc.txt"
             OutlookDisc = TextPath + "OutlookDisc.txt"
 

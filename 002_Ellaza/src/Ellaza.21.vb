@@ -79,7 +79,7 @@ Partial Public Class Ellaza
                     Exit Sub
                 End If
 
-                FileSave = Folders.HurrevacAppDataDirectory & "\Archive9999.txt"
+                FileSave = Folders.HurrevacAppDataDirectory & "\archive9999.txt"
                 SourceFileName = Folders.HurrevacAppDataDirectory & "\Archive9999.bak"
                 '
                 FileOpen(1, FileSave, OpenMode.Input)

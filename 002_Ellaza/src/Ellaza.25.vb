@@ -281,6 +281,18 @@ Partial Public Class Ellaza
         ' trees.
         ActiveSettingsTreeView.Nodes.Remove(templateNode)
         ArchiveSettingsTreeView.Nodes.Remove(ArchivetemplateNode)
+        ' Each template gets one child per link (its name, with the address in Tag) and goes back
+        ' at the end of its tree.
+        For Each webNode As TreeNodeAdv In New TreeNodeAdv() {templateNode, ArchivetemplateNode}
+            webNode.Nodes.Clear()
+            For Each link As XmlElement In linkList
+                Dim linkNode As New TreeNodeAdv(link.GetAttribute("Name"))
+                linkNode.Tag = link.GetAttribute("Url")
+                webNode.Nodes.Add(linkNode)
+            Next
+        Next
+        ActiveSettingsTreeView.Nodes.Add(templateNode)
+        ArchiveSettingsTreeView.Nodes.Add(ArchivetemplateNode)
     End Sub
 
 End Class

@@ -73,6 +73,22 @@ Partial Public Class Ellaza
         If timerWasOn Then MainTimer.Enabled = True Else MainTimer.Enabled = False
     End Sub
 
+    Private Sub AddTab_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AddTab.Click
+        ' As selecting the "(+)" tab: a new analysis report.
+        mod_ReportsGraph.DoAnalysisReport(False)
+        WaitCursorOff()
+    End Sub
+
+    Private Sub CopyArchiveToAssortedFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CopyArchiveToAssortedFolder.Click
+        ' ArchiveTreeView_AfterSelect names this item "Remove From Favorites" for a Favorites storm.
+        If CopyArchiveToAssortedFolder.Text = "Remove From Favorites" Then RemoveArchiveFromAssortedFolder() Else CopyArchvToAssortedFolder()
+    End Sub
+
+    Private Sub CopyToClipboardToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CopyToClipboardToolStripMenuItem.Click
+        ' The menu serves the advisory and the outlook text boxes.
+        CType(If(TextBoxPopUpMenu.SourceControl, AdvisoryTextBox), TextBoxBase).Copy()
+    End Sub
+
     Private Sub RemoveTab_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RemoveTab.Click
         RemoveAnalysisTab(TextAndMapTab.SelectedTab)
     End Sub

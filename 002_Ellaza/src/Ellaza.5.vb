@@ -452,7 +452,7 @@ Partial Public Class Ellaza
     ''' only the Plus34 part.
     ''' </summary>
     Private Sub ErrorEllipseButton_MouseDown1(ByVal sender As System.Object, _
-                                              ByVal e As System.Windows.Forms.MouseEventArgs)
+                                              ByVal e As System.Windows.Forms.MouseEventArgs) Handles ErrorEllipseButton.MouseDown
 
         If e.Button = MouseButtons.Left Then
             If Not A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse Then
@@ -524,7 +524,7 @@ Partial Public Class Ellaza
         FinalizeMap(False)
     End Sub
 
-    Private Sub FcstAdvyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FcstAdvyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoForecast.Click
         LoadArchiveAdvisoryText("mar")
     End Sub
 

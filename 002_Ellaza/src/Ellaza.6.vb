@@ -99,11 +99,11 @@ Partial Public Class Ellaza
 #End Region
 
     ''' <summary>
-    '''     Handles the Click event of the PublicAdvyButton control.
+    '''     Handles the Click event of the rdoPubAdv radio button (the public advisory text).
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="EventArgs" /> instance containing the event data.</param>
-    Private Sub PublicAdvyButton_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub PublicAdvyButton_Click(sender As System.Object, e As System.EventArgs) Handles rdoPubAdv.Click
 
         LoadArchiveAdvisoryText("pub")
 

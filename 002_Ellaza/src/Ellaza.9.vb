@@ -282,7 +282,7 @@ Partial Public Class Ellaza
         Select Case testbase
             'not an activestorm 
             Case InStr(stmname.ToLower, "save rain") > 0
-                SourceFile = Folders.RainDirectory & "\latest.qpf"
+                SourceFile = Folders.RainDirectory & "\LATEST.qpf"
                 DestinationFile = Folders.RainDirectory & "\" & Cmonth & Cdays & Chour & "z_" & Yr & ".qpf"
                 DatedName = Cmonth & Cdays & Chour & "z_" & Yr & ".qpf"
                 StatusMessage = "Current Rain File will saved in \rain folder" & vbCrLf & "in a dated file named " & DatedName & vbCrLf & "Continue ??"
@@ -317,7 +317,7 @@ Partial Public Class Ellaza
                         MsgBox(StatusMessage)
                     End Try
                 End If
-                SourceFile = Folders.FloodDirectory & "\latest.rfo"
+                SourceFile = Folders.FloodDirectory & "\LATEST.rfo"
                 DestinationFile = Folders.FloodDirectory & "\" & Cmonth & Cdays & Chour & "z_" & Yr & ".rfo"
                 DatedName = Cmonth & Cdays & Chour & "z_" & Yr & ".rfo"
                 StatusMessage = "Current FloodOutlook File will saved in \flood folder" & vbCrLf & "in a dated file named " & DatedName & vbCrLf & "Continue ??"

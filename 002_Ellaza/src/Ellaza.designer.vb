@@ -116,6 +116,16 @@ Partial Public Class Ellaza
         Dim TreeNodeAdv104 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv
         Dim TreeNodeAdv105 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv
         Dim TreeNodeAdv106 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv
+        Dim TreeNodeAdv107 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Historical Scan...")
+        Dim TreeNodeAdv108 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Graphics Viewer...")
+        Dim TreeNodeAdv109 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Measurement...")
+        Dim TreeNodeAdv110 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Set Default Maps...")
+        Dim TreeNodeAdv111 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("PDF Reports...")
+        Dim TreeNodeAdv112 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Historical Scan...")
+        Dim TreeNodeAdv113 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Graphics Viewer...")
+        Dim TreeNodeAdv114 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Measurement...")
+        Dim TreeNodeAdv115 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("Set Default Maps...")
+        Dim TreeNodeAdv116 As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = New Syncfusion.Windows.Forms.Tools.TreeNodeAdv("PDF Reports...")
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip
         Me.SetupButton = New System.Windows.Forms.ToolStripButton
         Me.toolStripSeparator = New System.Windows.Forms.ToolStripSeparator
@@ -779,7 +789,7 @@ Partial Public Class Ellaza
         TreeNodeAdv53.Text = "Export to GIS..."
         TreeNodeAdv50.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv51, TreeNodeAdv52, TreeNodeAdv53})
         TreeNodeAdv50.Text = "Export/Import"
-        TreeNodeAdv40.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv41, TreeNodeAdv44, TreeNodeAdv45, TreeNodeAdv49, TreeNodeAdv50})
+        TreeNodeAdv40.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv41, TreeNodeAdv44, TreeNodeAdv45, TreeNodeAdv49, TreeNodeAdv50, TreeNodeAdv107, TreeNodeAdv108, TreeNodeAdv109, TreeNodeAdv110, TreeNodeAdv111})
         TreeNodeAdv40.Text = "UTILITIES"
         Me.ActiveSettingsTreeView.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv1, TreeNodeAdv19, TreeNodeAdv36, TreeNodeAdv39, TreeNodeAdv40})
         Me.ActiveSettingsTreeView.SelectedNodeBackground = New Syncfusion.Drawing.BrushInfo(System.Drawing.Color.White)
@@ -1299,6 +1309,7 @@ Partial Public Class Ellaza
         Me.StormMap.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.StormMap.CausesValidation = False
         Me.StormMap.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
+        Me.StormMap.ContextMenuStrip = Me.StormMapPopUp
         Me.StormMap.CurrentScale = 1153499.58984375
         Me.StormMap.Cursor = System.Windows.Forms.Cursors.Arrow
         Me.StormMap.DrawingQuality = CType(2, ThinkGeo.MapSuite.Core.DrawingQuality)
@@ -1769,7 +1780,7 @@ Partial Public Class Ellaza
         TreeNodeAdv106.Text = "Export to GIS..."
         TreeNodeAdv103.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv104, TreeNodeAdv105, TreeNodeAdv106})
         TreeNodeAdv103.Text = "Export/Import"
-        TreeNodeAdv93.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv94, TreeNodeAdv97, TreeNodeAdv98, TreeNodeAdv102, TreeNodeAdv103})
+        TreeNodeAdv93.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv94, TreeNodeAdv97, TreeNodeAdv98, TreeNodeAdv102, TreeNodeAdv103, TreeNodeAdv112, TreeNodeAdv113, TreeNodeAdv114, TreeNodeAdv115, TreeNodeAdv116})
         TreeNodeAdv93.Text = "UTILITIES"
         Me.ArchiveSettingsTreeView.Nodes.AddRange(New Syncfusion.Windows.Forms.Tools.TreeNodeAdv() {TreeNodeAdv54, TreeNodeAdv72, TreeNodeAdv89, TreeNodeAdv90, TreeNodeAdv93})
         Me.ArchiveSettingsTreeView.SelectedNodeBackground = New Syncfusion.Drawing.BrushInfo(System.Drawing.Color.White)

@@ -7,15 +7,15 @@ Imports Ellaza.A_PublicSubs
 
 ''' <summary>What the update, text, storm-file and settings tests share: pressing a tool button, answering the
 ''' program's own dialogs as they open, and reading the session log and the timed announcements.</summary>
-Friend Module UpdateTestTools
+Friend NotInheritable Class TestsA
     ''' <summary>Presses a tool button with the given mouse button, as the user does.</summary>
-    Sub ClickTool(ByVal item As ToolStripItem, Optional ByVal button As MouseButtons = MouseButtons.Left)
+    Shared Sub ClickTool(ByVal item As ToolStripItem, Optional ByVal button As MouseButtons = MouseButtons.Left)
         GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, {New MouseEventArgs(button, 1, 0, 0, 0)})
         Application.DoEvents()
     End Sub
 
     ''' <summary>Calls handle once each time a form of type T is shown (modal dialogs too), until disposed.</summary>
-    Function WhenShown(Of T As Form)(ByVal handle As Action(Of T)) As IDisposable
+    Shared Function WhenShown(Of T As Form)(ByVal handle As Action(Of T)) As IDisposable
         Return New Watcher(Function(f) TypeOf f Is T, Sub(f) handle(CType(f, T)))
     End Function
 
@@ -41,16 +41,16 @@ Friend Module UpdateTestTools
         End Sub
     End Class
 
-    Function LogLines() As List(Of String)
+    Shared Function LogLines() As List(Of String)
         Return Global.Ellaza.My.MyProject.Forms.LogForm.LogListBox.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
     End Function
 
     ''' <summary>The text of the program's timed announcement (TimedAlert).</summary>
-    Function Announcement() As String
+    Shared Function Announcement() As String
         Return Global.Ellaza.My.MyProject.Forms.AnnounceForm.TextBox1.Text
     End Function
 
-    Function NodeWith(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
+    Shared Function NodeWith(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
         For Each n As TreeNodeAdv In nodes
             If n.Text.IndexOf(text, StringComparison.OrdinalIgnoreCase) >= 0 Then Return n
             Dim c As TreeNodeAdv = NodeWith(n.Nodes, text)
@@ -60,7 +60,7 @@ Friend Module UpdateTestTools
     End Function
 
     ''' <summary>Lets the message loop run until the condition holds or the time is up.</summary>
-    Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
+    Shared Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
         Dim until As Date = Now.AddSeconds(seconds)
         Do Until condition() OrElse Now > until
             Application.DoEvents()
@@ -68,7 +68,7 @@ Friend Module UpdateTestTools
         Loop
         Return condition()
     End Function
-End Module
+End Class
 
 <Collection("Program")>
 Public Class UpdateTests
@@ -88,7 +88,7 @@ Public Class UpdateTests
         Assert.True(File.Exists(AppFile("countyedges.cfg")), String.Join(" | ", _host.Messages))
         Assert.True(Directory.Exists(AppFile("ExerciseSTMFiles/Atlantic")))
         Assert.Equal(Path.Combine(_host.AppData, "STMFiles\Atlantic").Replace("/", "\"), Folders.STMFileDirectoryATL.Replace("/", "\"))
-        Assert.NotNull(NodeWith(NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
+        Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
         Assert.Empty(_host.Messages)
     End Sub
 
@@ -98,27 +98,27 @@ Public Class UpdateTests
         For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "rain/LATEST.qpf", "tides/latest.tid"}
             File.Delete(AppFile(name))
         Next
-        ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
         For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "rain/LATEST.qpf", "tides/latest.tid", "AdvyText/Atlantic/2026/TALON03.pub"}
-            Assert.True(File.Exists(AppFile(name)), name & ": " & String.Join(" | ", LogLines()))
+            Assert.True(File.Exists(AppFile(name)), name & ": " & String.Join(" | ", TestsA.LogLines()))
         Next
-        Assert.NotNull(NodeWith(NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
+        Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
         Assert.Contains("Downloaded", f.lblStatusBar.Text)
     End Sub
 
     <Fact>
     Public Sub ListedDateDecidesWhetherAStormFileIsFetchedAgain()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
         Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
         Dim listing As String = AppFile("filesizes.txt")
         ' Same dates as the host's listing: the local (marked) copy stays.
         File.AppendAllText(stm, "MARK")
-        ClickTool(f.btnUpdateNow)
+        TestsA.ClickTool(f.btnUpdateNow)
         Assert.EndsWith("MARK", File.ReadAllText(stm))
         ' An older date in the last listing: the file is fetched again.
         File.WriteAllText(listing, File.ReadAllText(listing).Replace("""TALON_2026.stm"",811,""Dec 13 2026 03:00""", """TALON_2026.stm"",811,""Dec 12 2026 21:00"""))
-        ClickTool(f.btnUpdateNow)
+        TestsA.ClickTool(f.btnUpdateNow)
         Assert.DoesNotContain("MARK", File.ReadAllText(stm))
     End Sub
 
@@ -127,24 +127,24 @@ Public Class UpdateTests
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim links As String = AppFile("ExternalLinks.xml")
         File.WriteAllText(links, "<Links />")
-        ClickTool(f.btnUpdateNow)
+        TestsA.ClickTool(f.btnUpdateNow)
         Assert.Equal("<Links />", File.ReadAllText(links))
         File.SetLastWriteTime(links, New Date(2001, 1, 1))
-        ClickTool(f.btnUpdateNow)
+        TestsA.ClickTool(f.btnUpdateNow)
         Assert.NotEqual("<Links />", File.ReadAllText(links))
     End Sub
 
     <Fact>
     Public Sub PollingTimerChecksForUpdatesWhenTheIntervalRunsOut()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim checks As Func(Of Integer) = Function() LogLines().Where(Function(l) l.Contains("Downloaded filesizes.txt")).Count()
+        Dim checks As Func(Of Integer) = Function() TestsA.LogLines().Where(Function(l) l.Contains("Downloaded filesizes.txt")).Count()
         Dim before As Integer = checks()
         CurrentSetupSettings.AutoStatusCheck = True
         PollTimerStats.PollIntervalInSeconds = 2
         PollTimerStats.ElapsedTimeInSeconds = 0
         f.MainTimer.Enabled = True
         Try
-            Assert.True(WaitFor(Function() checks() > before, 8), f.lblStatusBar.Text)
+            Assert.True(TestsA.WaitFor(Function() checks() > before, 8), f.lblStatusBar.Text)
         Finally
             f.MainTimer.Enabled = False
             CurrentSetupSettings.AutoStatusCheck = False
@@ -164,8 +164,8 @@ Public Class UpdateTests
             Assert.Equal("127.0.0.1", AlertMessage.EmailHost)
             ' No storm known yet: the listed storm's advisory counts as new.
             NumberActiveStorms = 0
-            ClickTool(f.btnUpdateNow, MouseButtons.Right)
-            Assert.True(WaitFor(Function() received.ToArray().Any(Function(l) l.Contains("TALON"))), String.Join(" | ", LogLines()))
+            TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
+            Assert.True(TestsA.WaitFor(Function() received.ToArray().Any(Function(l) l.Contains("TALON"))), String.Join(" | ", TestsA.LogLines()))
         Finally
             sink.Stop()
         End Try
@@ -173,7 +173,7 @@ Public Class UpdateTests
         Assert.Contains("RCPT TO:<duty@example.invalid>", mail)
         Assert.Contains("Subject: New Data", mail)
         Assert.Contains("Atlantic Storm TALON Advisory 3 available", mail)
-        Assert.Contains(LogLines(), Function(l) l.Contains("New Data Alert sent"))
+        Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("New Data Alert sent"))
     End Sub
 
     ''' <summary>A minimal SMTP server: answers every command and keeps what it receives.</summary>
@@ -207,22 +207,22 @@ Public Class UpdateTests
     <Fact>
     Public Sub ChangedPluginListFetchesTheStateEvacuationData()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
         Dim ctt As String = AppFile("evacdata/FL901.ctt")
         File.Delete(ctt)
         Dim listing As String = AppFile("filesizes.txt")
         File.WriteAllText(listing, File.ReadAllText(listing).Replace("""plugins.cfg"",""Dec 01 2026""", """plugins.cfg"",""Nov 01 2026"""))
-        ClickTool(f.btnUpdateNow)
-        Assert.True(File.Exists(ctt), String.Join(" | ", LogLines()))
-        Assert.Contains(LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
+        TestsA.ClickTool(f.btnUpdateNow)
+        Assert.True(File.Exists(ctt), String.Join(" | ", TestsA.LogLines()))
+        Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
     End Sub
 
     <Fact>
     Public Sub VersionButtonShowsTheListedVersion()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        ClickTool(f.btnUpdateNow)
+        TestsA.ClickTool(f.btnUpdateNow)
         Dim latest As String = Nothing, running As String = Nothing
-        Using WhenShown(Of Global.Ellaza.InfoForm2)(Sub(d)
+        Using TestsA.WhenShown(Of Global.Ellaza.InfoForm2)(Sub(d)
                                                         latest = d.LatestVersionLabel.Text
                                                         running = d.ThisVersionLabel.Text
                                                         d.Button1.PerformClick()
@@ -238,9 +238,9 @@ Public Class UpdateTests
     <Fact>
     Public Sub LogLinkShowsTheSessionLog()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        ClickTool(f.btnUpdateNow)
+        TestsA.ClickTool(f.btnUpdateNow)
         Dim shown As List(Of String) = Nothing
-        Using WhenShown(Of Global.Ellaza.LogForm)(Sub(d)
+        Using TestsA.WhenShown(Of Global.Ellaza.LogForm)(Sub(d)
                                                       shown = d.LogListBox.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
                                                       d.CloseButton.PerformClick()
                                                   End Sub)
@@ -255,12 +255,12 @@ Public Class UpdateTests
         Dim site As String = PrimaryWebSiteURL
         PrimaryWebSiteURL = "http://127.0.0.1:1"
         Try
-            ClickTool(f.btnUpdateNow)
+            TestsA.ClickTool(f.btnUpdateNow)
         Finally
             PrimaryWebSiteURL = site
         End Try
-        Assert.Contains("There was an error connecting to the website", Announcement())
-        Assert.Contains("Will recheck in 1 minute", Announcement())
+        Assert.Contains("There was an error connecting to the website", TestsA.Announcement())
+        Assert.Contains("Will recheck in 1 minute", TestsA.Announcement())
         Assert.Equal(PollTimerStats.PollIntervalInSeconds - 60, PollTimerStats.ElapsedTimeInSeconds)
         Assert.Contains("Error connecting", f.lblStatusBar.Text)
     End Sub
@@ -272,11 +272,11 @@ Public Class UpdateTests
         Dim shown As String = Nothing
         PrimaryWebSiteURL = site & "/nothing-here"
         Try
-            Using WhenShown(Of Global.Ellaza.DownloadErrorForm)(Sub(d)
+            Using TestsA.WhenShown(Of Global.Ellaza.DownloadErrorForm)(Sub(d)
                                                                     shown = d.Label2.Text
                                                                     d.Close()
                                                                 End Sub)
-                ClickTool(f.btnUpdateNow)
+                TestsA.ClickTool(f.btnUpdateNow)
             End Using
         Finally
             PrimaryWebSiteURL = site
