@@ -184,7 +184,7 @@ Partial Module RiskProfile
         Dim g, c, p As Integer
         Dim MaxCriteria, TotalCriteria As Integer
         Input(FileNumber, NumberGroups)
-        ReDim GroupTitle(NumberGroups)
+        ReDim GroupTitle(Math.Max(NumberGroups, 5))
         ReDim NumCriteria(NumberGroups)
         For g = 1 To NumberGroups
             Input(FileNumber, GroupTitle(g))

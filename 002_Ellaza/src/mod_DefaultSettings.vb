@@ -427,7 +427,8 @@ Module mod_DefaultSettings
     ''' evacuation type, owner, owner usage name, type, hazard type and affected type; then for
     ''' each category its mobilize, close and pre-landfall hazard hours; then for each category
     ''' the flood hours for the six approach directions; then 80 evacuation hours laid out like a
-    ''' scenario's. Each facility is also listed as a scenario under its location name.
+    ''' scenario's. Each facility is also listed as a scenario under its location name, after
+    ''' all files' ordinary scenarios (the evacuation options grid takes the index as its row).
     ''' </summary>
     Private Sub DefaultSetup_EvacData()
         Dim CTTFiles() As String
@@ -438,6 +439,7 @@ Module mod_DefaultSettings
         Dim Edge As Integer
         Dim ThisScenario As EvacRecord
         Dim ThisFacility As FacilityRecord
+        Dim FacilityScenarios As New List(Of EvacRecord)
 
         OccupancyTitle(1) = "Low" : OccupancyTitle(2) = "Medium" : OccupancyTitle(3) = "High" : OccupancyTitle(4) = "Worst"
         ResponseTitle(1) = "Immediate" : ResponseTitle(2) = "Rapid" : ResponseTitle(3) = "Medium" : ResponseTitle(4) = "Slow"
@@ -538,6 +540,7 @@ Module mod_DefaultSettings
                             Exit For
                         End If
                     Next Edge
+                    If ThisScenario.Facility Then FacilityScenarios.Add(ThisScenario) : Continue For
                     ReDim Preserve EvacScenario(TotalEvacScenarios)
                     EvacScenario(TotalEvacScenarios) = ThisScenario
                     TotalEvacScenarios = TotalEvacScenarios + 1
@@ -547,6 +550,11 @@ Module mod_DefaultSettings
             End Try
             FileClose()
         Next CTTFile
+        For Each ThisScenario In FacilityScenarios
+            ReDim Preserve EvacScenario(TotalEvacScenarios)
+            EvacScenario(TotalEvacScenarios) = ThisScenario
+            TotalEvacScenarios = TotalEvacScenarios + 1
+        Next ThisScenario
     End Sub
 
     Private Sub DefaultSetup_FcstError()

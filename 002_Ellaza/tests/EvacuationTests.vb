@@ -1,8 +1,9 @@
-Imports System.Reflection
+Imports System.Drawing
 Imports System.Windows.Forms
-Imports Syncfusion.Windows.Forms.Tools
+Imports Ellaza
 Imports P = Ellaza.A_PublicSubs
 
+''' <summary>Evacuation data, options, scenario choice, clearance times, facilities and the risk profile (jobs 26-30).</summary>
 <Collection("Program")>
 Public Class EvacuationTests
     Private ReadOnly _host As ProgramHost
@@ -11,42 +12,188 @@ Public Class EvacuationTests
         _host = host
     End Sub
 
+    Private Shared Function Scenario(ByVal abbrev As String) As Integer
+        Return Array.FindIndex(P.EvacScenario, Function(s) s.ScenarioAbbrev = abbrev AndAlso Not s.Facility)
+    End Function
+
+    Private Shared Function Log() As String
+        Return String.Join(vbLf, Global.Ellaza.My.MyProject.Forms.LogForm.LogListBox.Items.Cast(Of Object))
+    End Function
+
     <Fact>
-    Public Sub Probe()
-        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim s As String = String.Join(" | ", _host.Messages) & vbLf
-        _host.Messages.Clear()
-        Dim n As TreeNodeAdv = f.ActiveTreeView.Nodes.Cast(Of TreeNodeAdv).SelectMany(Function(b) b.Nodes.Cast(Of TreeNodeAdv)).FirstOrDefault(Function(x) x.Text.StartsWith("TALON", StringComparison.OrdinalIgnoreCase))
-        s &= "node=" & (n IsNot Nothing) & vbLf
-        If n IsNot Nothing AndAlso Not n.Checked Then GetType(TreeViewAdv).GetMethod("Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ActiveTreeView, {n, TreeViewAdvAction.ByMouse})
-        _host.Pump()
-        s &= "name=" & P.Advisory1(1).StormName & " rec=" & P.CurrentStormThisRecord & "/" & P.CurrentStormTotalRecords & vbLf
-        Global.Ellaza.mod_DefaultSettings.GetDefaultSetup(New Global.Ellaza.MapSettings)
-        s &= "evac=" & P.TotalEvacScenarios & " fac=" & P.TotalFacilities & vbLf
-        P.CurrentReportName = "Closest Approach Of Storm Center"
-        P.CurrentReportLocation = 0
-        Global.Ellaza.mod_ReportsGraph.DoAnalysisReport(True)
-        _host.Pump()
-        Dim t As TabPageAdv = f.TextAndMapTab.SelectedTab
-        s &= "tab=" & t.Text & " tag=" & CStr(t.Tag) & vbLf
+    Public Sub EvacDataIsReadFromEveryCttFile()
+        Talon(_host)
+        ReadSetup()
+        ' FL901: 1 scenario + 1 facility, FL902: 2 scenarios, AL901: 2 scenarios; a facility is also a scenario.
+        Assert.Equal(6S, P.TotalEvacScenarios)
+        Assert.Equal(1S, P.TotalFacilities)
+        ' 80 hours per scenario: per category, per response (Immediate..Slow), the occupancies Low..Worst.
+        Dim a As P.EvacRecord = P.EvacScenario(Scenario("ALPA"))
+        Assert.Equal({6.0F, 7.0F, 7.5F, 8.5F, 23.5F}, {a.ClrTime(0, 0, 0), a.ClrTime(0, 1, 0), a.ClrTime(1, 0, 0), a.ClrTime(0, 0, 1), a.ClrTime(3, 3, 4)})
+        Dim fac As P.FacilityRecord = P.FacilityData(0)
+        Assert.Equal({20S, 10S, 13S}, {CShort(fac.MobilizeTime(2)), CShort(fac.CloseTime(2)), CShort(fac.FloodHrsBefore(5, 0))})
+        Assert.Equal(27.5F, CSng(fac.EvacTime(3, 3, 4)))
+        Dim fs As P.EvacRecord = P.EvacScenario.First(Function(s) s.Facility)
+        Assert.Equal("Alpha Shores Care Home (made up)", fs.ScenarioName)
+        Assert.Equal(CSng(fac.EvacTime(2, 1, 0)), fs.ClrTime(2, 1, 0))
+        ' Each scenario is tied to its county of countyedges.cfg (Charlie is the third).
+        Assert.Equal(2S, CShort(P.EvacScenario(Scenario("CHRB")).EdgeCoordsNumber))
+    End Sub
+
+    <Fact>
+    Public Sub UnreadableCttFileIsReportedAndTheOthersStillLoad()
+        Talon(_host)
+        Dim bad As String = Path.Combine(_host.AppData, "evacdata", "ZZ999.ctt")
+        File.WriteAllText(bad, """ZZ"",""Zulu"",1,0" & vbCrLf & """Zulu A"",""ZULA""" & vbCrLf & "six,seven" & vbCrLf)
         Try
-            GetType(Global.Ellaza.Ellaza).Assembly.GetType("Ellaza.mod_ReportsGraph").GetMethod("ReportClosestApproachAllAreasList", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {t})
-        Catch ex As Exception
-            s &= ex.InnerException.ToString() & vbLf
+            ReadSetup()
+            Assert.Contains("DefaultSetup_EvacData", Log())
+            Assert.Contains("ZZ999.ctt", Log())
+            Assert.Equal(6S, P.TotalEvacScenarios)
+        Finally
+            File.Delete(bad)
+            ReadSetup()
         End Try
-        For Each c As Control In t.Controls
-            s &= c.Name & ":" & c.GetType().Name & ":" & CStr(c.Tag) & ";"
-            Dim g As DataGridView = TryCast(c, DataGridView)
-            If g IsNot Nothing Then s &= " w=" & g.Width & " cols=" & g.ColumnCount & " rows=" & g.RowCount & " vis=" & g.Visible
-            If g IsNot Nothing Then
-                For Each r As DataGridViewRow In g.Rows
-                    s &= vbLf & String.Join(" | ", r.Cells.Cast(Of DataGridViewCell).Select(Function(x) CStr(x.Value)))
-                Next
-            End If
-        Next
-        s &= vbLf & String.Join(" | ", _host.Messages)
-        s &= vbLf & "n=" & P.NumCountiesWithWindsComputed & " lat0=" & P.FcstLat(0) & "," & P.FcstLon(0) & " lat24=" & P.FcstLat(24) & "," & P.FcstLon(24)
-        For Each it In Global.Ellaza.My.MyProject.Forms.LogForm.LogListBox.Items : s &= vbLf & CStr(it) : Next
-        Assert.True(False, s)
+    End Sub
+
+    <Fact>
+    Public Sub NoEvacuationDataGivesThePluginMessage()
+        Talon(_host)
+        Dim dir As String = Path.Combine(_host.AppData, "evacdata")
+        Directory.Move(dir, dir & "-away")
+        Try
+            ReadSetup()
+            Assert.Equal(0S, P.TotalEvacScenarios)
+            _host.Messages.Clear()
+            Using d As New EvacScenarioSelectForm
+                d.Show()
+                _host.Pump()
+            End Using
+            Assert.Contains(_host.Messages, Function(m) m.StartsWith("There are no EvacData plugins on your PC."))
+        Finally
+            Directory.Move(dir & "-away", dir)
+            ReadSetup()
+        End Try
+    End Sub
+
+    <Fact(Skip:="waiting: Apply to All misses grid rows when a facility scenario sits among the scenarios (DefaultSetup_EvacData order)")>
+    Public Sub EvacOptionsApplyToAllScenariosAndCancelRestores()
+        Talon(_host)
+        Using d As New EvacOptionsForm
+            d.Show()
+            _host.Pump()
+            Try
+            Assert.Equal(5, d.EvacOptionsGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(1).Value & "") <> ""))
+            d.SSCat3Option.Checked = True
+            d.TouristOption3.Checked = True
+            d.ResponseOption3.Checked = True
+            d.BufferYesOption.Checked = True
+            d.BufferCombo.SelectedIndex = 2
+            d.ApplyToAllBtn.PerformClick()
+            For Each ab As String In {"ALPA", "BRVA", "BRVB", "CHRA", "CHRB"}
+                Dim s As P.EvacRecord = P.EvacScenario(Scenario(ab))
+                Assert.Equal({3S, 4S, 4S, 2S}, {CShort(s.SSCat), CShort(s.Occupancy), CShort(s.Response), CShort(s.BufferHrs)})
+                Dim row As DataGridViewRow = d.EvacOptionsGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = ab)
+                Assert.Equal(s.ClrTime(3, 3, 2) + 2, CSng(row.Cells(6).Value))
+            Next
+            Finally
+                d.EvacOptionsCancelBtn.PerformClick()
+            End Try
+        End Using
+        Assert.Equal({2S, 3S}, {CShort(P.EvacScenario(Scenario("CHRA")).Occupancy), CShort(P.EvacScenario(Scenario("CHRA")).Response)})
+    End Sub
+
+    <Fact>
+    Public Sub ScenarioChosenInTheSelectDialogBecomesTheEvacLocation()
+        Talon(_host)
+        Using d As New EvacScenarioSelectForm
+            d.Show()
+            _host.Pump()
+            d.StateList.SelectedItem = "Alabama"
+            Dim shown As List(Of DataGridViewRow) = d.EvacSelectGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
+            Assert.Equal({"AL Charlie", "AL Charlie"}, shown.Select(Function(r) CStr(r.Cells(0).Value)))
+            d.EvacSelectGrid.ClearSelection()
+            shown.First(Function(r) CStr(r.Cells(1).Value) = "CHRB").Selected = True
+            d.ContinueButton.PerformClick()
+            Assert.Equal(DialogResult.OK, d.DialogResult)
+        End Using
+        Assert.Equal(Scenario("CHRB"), CInt(P.ChosenEvacLocation))
+    End Sub
+
+    <Fact>
+    Public Sub RiskProfileResourceOpensTheClearanceTimeBrowser()
+        Talon(_host)
+        RiskProfile.LoadRiskProfile("FL")
+        P.RPLocalOrState = "Local" : P.RPCounty = "Alpha" : P.RPCountyStateAbbrev = "FL"
+        mod_Miscellaneous.GetRPResourcesAction(CShort(Array.FindIndex(P.RiskProfileStateReferences, Function(r) r.ActionString = "clrtimebrowser")))
+        Dim b As ClearanceTimeBrowserForm = Global.Ellaza.My.MyProject.Forms.ClearanceTimeBrowserForm
+        Try
+            Assert.True(b.Visible)
+            Assert.Equal("Clearance Times (hours) for FL Alpha", b.Text)
+            Assert.Contains("Alpha Zone A", b.ClrTimeTextBox.Text)
+            Assert.DoesNotContain("Bravo", b.ClrTimeTextBox.Text)
+        Finally
+            b.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FacilityTimingIsFilteredAndExported()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim tab As Control = RunReport(f, "Facility Timing Details")
+        Dim row As String() = Cells(Grid(tab)).Single()
+        Assert.Equal({"Alpha", "ALPA", "FL Alpha", "Made-up Health Inc", "NH"}, {row(0), row(1), row(7), row(8), row(9)})
+        ' Mobilize and closure show the facility's hours for the category of its scenario.
+        Dim cat As Integer = P.EvacScenario.First(Function(s) s.Facility).SSCat - 1
+        Assert.EndsWith("(" & Str(P.FacilityData(0).MobilizeTime(cat)) & ")", row(2))
+        Assert.EndsWith("(" & Str(P.FacilityData(0).CloseTime(cat)) & ")", row(4))
+        Dim csv As String = Path.Combine(_host.DataRoot, "facilities.csv")
+        SaveAs(csv)
+        CType(f.TextAndMapTab.SelectedTab.Controls("bottombuttonfacilityexport1"), Button).PerformClick()
+        Dim lines As String() = File.ReadAllLines(csv)
+        Assert.StartsWith("""Facility Location"",""EvacType""", lines(0))
+        Assert.EndsWith("""Facility Name"",""Owner Usage"",""Hazard Type""", lines(0))
+        Assert.EndsWith("""Alpha Shores Care Home (made up)"",""Nursing home"",""Surge""", lines(1))
+    End Sub
+
+    <Fact(Skip:="waiting: datahost facility hazard type 'Surge' is none of the filter's FLOOD/WIND, so List SELECTED drops it")>
+    Public Sub FacilityFilterListsOnlyTheTickedJurisdictions()
+        Dim tab As Control = RunReport(Talon(_host), "Facility Timing Details")
+        Try
+            For Each keep As Boolean In {True, False}
+                WhenOpen("FacilityFilterForm", Sub(d)
+                                                    Dim ff As FacilityFilterForm = CType(d, FacilityFilterForm)
+                                                    ff.UseSelectedButton.Checked = True
+                                                    ff.JurisdictionListBox.SetItemChecked(0, keep)
+                                                    ff.ApplyButton.PerformClick()
+                                                End Sub)
+                CType(tab.Controls("bottombuttonfacilityfilter"), Button).PerformClick()
+                Assert.Equal(If(keep, 1, 0), Cells(Grid(tab)).Where(Function(r) r(0) = "Alpha").Count())
+            Next
+        Finally
+            P.FacilityFilter.ListSelectedOnly = False : P.FacilityFilter.SelectedJurisdiction = ""
+        End Try
+    End Sub
+
+    <Fact(Skip:="waiting: LoadRPStateSpecificItems reads StateGroupTitle(1..5) but LoadRiskProfile sizes it to the file's 1 group; the county list stays empty")>
+    Public Sub RiskProfileReportDrawsTheStateProfile()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim tab As Control = RunReport(f, "Risk Profile for FL")
+        Assert.Equal("risk profile", CStr(tab.Tag))
+        Assert.Equal({"Florida", "1", "2", "2"}, {P.RiskStateFullName, CStr(P.NumberStateGroups), CStr(P.RPCCounties), CStr(P.NumberOfStateReferencesLoaded)})
+        Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
+        list.SelectedIndex = list.FindString("FL Alpha")
+        _host.Pump()
+        Dim pic As PictureBox = CType(tab.Controls("riskprofilegraph"), PictureBox)
+        Dim bmp As Bitmap = CType(pic.Image, Bitmap)
+        Assert.True(Enumerable.Range(0, bmp.Width \ 4).Any(Function(x) Enumerable.Range(0, bmp.Height \ 4).Any(Function(y) bmp.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb())))
+    End Sub
+
+    <Fact>
+    Public Sub MissingRiskProfileFileIsReported()
+        Talon(_host)
+        RiskProfile.LoadRiskProfile("GA")
+        Assert.Contains("There was an error generated in LoadRiskProfile routine", Log())
+        Assert.Contains("garisk.rsk", Log())
     End Sub
 End Class

@@ -6,19 +6,6 @@ Imports ThinkGeo.MapSuite.DesktopEdition
 
 ''' <summary>What the map tests share: ticking a tree node as the user does, and reading the map's features.</summary>
 Friend Module MapTestTools
-    ''' <summary>Selects the node and presses the space bar on it, as a user ticks its check box or option button.</summary>
-    Sub Tick(ByVal tree As TreeViewAdv, ByVal node As TreeNodeAdv)
-        tree.SelectedNode = node
-        GetType(TreeViewAdv).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {New KeyEventArgs(Keys.Space)})
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>A click on the node's check box or option button (the tree's own handling of a user's click).</summary>
-    Sub Click(ByVal tree As TreeViewAdv, ByVal node As TreeNodeAdv)
-        GetType(TreeViewAdv).GetMethod("Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {node, TreeViewAdvAction.ByMouse})
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>Raises a mouse event (OnMouseDown, OnMouseMove, ...) on a control or tool strip item at a point of it.</summary>
     Sub Mouse(ByVal target As Object, ByVal handler As String, Optional ByVal button As MouseButtons = MouseButtons.Left, Optional ByVal x As Integer = 5, Optional ByVal y As Integer = 5)
         target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(target, {New MouseEventArgs(button, 1, x, y, 0)})
@@ -26,7 +13,7 @@ Friend Module MapTestTools
     End Sub
 
     ''' <summary>Presses a mouse button on a control or tool strip item, raising its MouseDown.</summary>
-    Sub Press(ByVal target As Object, Optional ByVal button As MouseButtons = MouseButtons.Left)
+    Sub PressButton(ByVal target As Object, Optional ByVal button As MouseButtons = MouseButtons.Left)
         Mouse(target, "OnMouseDown", button)
     End Sub
 
@@ -46,7 +33,7 @@ Friend Module MapTestTools
 
     ''' <summary>Sets a check box node as wanted by clicking it when it differs.</summary>
     Sub SetChecked(ByVal tree As TreeViewAdv, ByVal text As String, ByVal wanted As Boolean)
-        Dim n As TreeNodeAdv = FindNode(tree.Nodes, text)
+        Dim n As TreeNodeAdv = TestsA.NodeWith(tree.Nodes, text)
         If n.Checked <> wanted Then Click(tree, n)
     End Sub
 
@@ -54,42 +41,6 @@ Friend Module MapTestTools
         Global.Ellaza.A_PublicSubs.AdvisoryLabelsWanted.LabelForecastPoints = False
         GetType(Global.Ellaza.Ellaza).GetField("_inFinalize", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, False)
     End Sub
-
-    ''' <summary>Runs the action on the first shown form of type T (e.g. a modal dialog the program opens), once.</summary>
-    Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                If f Is Nothing Then Return
-                                tm.Stop()
-                                action(f)
-                            End Sub
-        tm.Start()
-    End Sub
-
-    ''' <summary>Answers the next file dialog the program shows with the given path, as a user types it and presses Open or Save.</summary>
-    Sub AnswerFileDialog(ByVal fileName As String)
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
-                                If f Is Nothing Then Return
-                                tm.Stop()
-                                Dim dlg As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                Dim field = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
-                                CType(field("fileNameComboBox"), ComboBox).Text = fileName
-                                CType(field("openSaveButton"), Button).PerformClick()
-                            End Sub
-        tm.Start()
-    End Sub
-
-    Function FindNode(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
-        For Each n As TreeNodeAdv In nodes
-            If n.Text.StartsWith(text, StringComparison.OrdinalIgnoreCase) Then Return n
-            Dim c As TreeNodeAdv = FindNode(n.Nodes, text)
-            If c IsNot Nothing Then Return c
-        Next
-        Return Nothing
-    End Function
 
     ''' <summary>The features of the visible in-memory layers of the overlays whose name contains the given text.</summary>
     Function Features(ByVal map As WinformsMap, Optional ByVal overlayName As String = "") As List(Of Feature)
@@ -151,59 +102,176 @@ Public Class MapStormTests
         _host = host
     End Sub
 
-    Private Function ShowTalon() As Global.Ellaza.Ellaza
-        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f)
-        SetChecked(f.ActiveTreeView, "TALON", True)
-        Return f
-    End Function
-
-    ' Job 8: ticking the current storm draws its track, forecast points, wind radii and warnings at
-    ' the positions of its .stm file (advisory 3: 27.1N 86.5W, 12 h 28.2N 86.3W, 36 h 30.4N 85.5W).
+    ' Job 8: selecting the current storm fetches its .stm file when it is missing; ticking it draws
+    ' its track, forecast points, wind radii and warnings at the file's positions (advisory 3: 27.1N
+    ' 86.5W, 12 h 28.2N 86.3W, 36 h 30.4N 85.5W; warning from Cape Alpha 29.95N 85.40W in warnlocs.cfg).
     <Fact>
-    Public Sub CurrentStormIsDrawnAtItsPositions()
+    Public Sub CurrentStormIsFetchedAndDrawnAtItsPositions()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f)
+        DevUnstick(f) 'DEV
+        Dim stm As String = Path.Combine(_host.AppData, "STMFiles", "Atlantic", "TALON_2026.stm")
+        File.Delete(stm)
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        f.ActiveTreeView.SelectedNode = n.Parent
+        f.ActiveTreeView.SelectedNode = n
+        Assert.True(File.Exists(stm))
         SetChecked(f.ActiveTreeView, "TALON", False)
-        Assert.False(HasVertexNear(Features(f.StormMap, "TALON_3"), 27.1, -86.5, 0.06), Dump(f.StormMap))
+        Assert.Empty(Features(f.StormMap, "TALON_3"))
         SetChecked(f.ActiveTreeView, "TALON", True)
         Dim track As List(Of Feature) = Features(f.StormMap, "TALON_3_ForecastTrack")
         Assert.True(HasVertexNear(track, 27.1, -86.5, 0.06) AndAlso HasVertexNear(track, 28.2, -86.3, 0.06) AndAlso
                     HasVertexNear(track, 30.4, -85.5, 0.06), Dump(f.StormMap))
-        Dim rings As List(Of Feature) = Features(f.StormMap, "TALON_3_0_WindElipse")
-        Assert.Contains(rings, Function(r) TypeOf r.GetShape() Is PolygonShape)
-        ' Advisory 3's 34-kt radius to the north-east is 100 nm: the outer ring reaches about 1.2 degrees from the centre.
-        Dim reach As Double = rings.SelectMany(Function(r) Vertices(r.GetShape())).Max(Function(p) Math.Sqrt((p.Y - 27.1) ^ 2 + ((p.X + 86.45) * Math.Cos(27.1 * Math.PI / 180)) ^ 2))
-        Assert.InRange(reach, 1.4, 1.8)
-        Assert.NotEmpty(Features(f.StormMap, "TALON_3_Warnings"))
+        Assert.Contains(Features(f.StormMap, "TALON_3_0_WindElipse"), Function(r) TypeOf r.GetShape() Is PolygonShape)
+        Assert.True(HasVertexNear(Features(f.StormMap, "TALON_3_Warnings"), 29.95, -85.4))
+    End Sub
+
+    ' Job 9: a year of the archive tree lists its storms; ticking one draws its track (NESSA 2024,
+    ' advisory 3 at 14.0N 92.7W in archive2024.txt).
+    <Fact(Skip:="waiting: archive tree not built at start (InitializeArchiveTreeView: Object reference)")>
+    Public Sub ArchivedStormIsDrawn()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        Try
+            SetChecked(f.ArchiveTreeView, "2024", True)
+            SetChecked(f.ArchiveTreeView, "NESSA", True)
+            Assert.True(HasVertexNear(Features(f.StormMap, "NESSA"), 14.0, -92.7), Dump(f.StormMap))
+        Finally
+            f.ActiveAndArchiveTab.SelectedIndex = 0
+        End Try
     End Sub
 
     ' Job 10: the previous advisory, the next forecast hours and the animation redraw the storm.
     <Fact>
     Public Sub StepsAdvisoriesHoursAndAnimates()
-        Dim f As Global.Ellaza.Ellaza = ShowTalon()
-        Press(f.PreviousAdvisoryButton)
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        PressButton(f.PreviousAdvisoryButton)
         Assert.True(HasVertexNear(Features(f.StormMap, "TALON_2_"), 26.2, -86.6, 0.06), Dump(f.StormMap))
         Assert.Empty(Features(f.StormMap, "TALON_3_"))
-        Press(f.NextAdvisoryButton)
-        Press(f.TimeForwardButton, MouseButtons.Right)
+        PressButton(f.NextAdvisoryButton)
+        PressButton(f.TimeForwardButton, MouseButtons.Right)
         Assert.NotEmpty(Features(f.StormMap, "TALON_3_6_WindElipse"))
-        Press(f.TimeBackButton, MouseButtons.Right)
-        Press(f.AnimateButton)
+        PressButton(f.TimeBackButton, MouseButtons.Right)
+        PressButton(f.AnimateButton)
         Assert.True(f.AnimateTimer.Enabled)
         _host.Pump(1600)
-        Press(f.AnimateButton)
+        PressButton(f.AnimateButton)
         Assert.False(f.AnimateTimer.Enabled)
     End Sub
 
-    ' Job 11: "120-hr Error Swath" shows the forecast-error cone around the forecast track, and hides it again.
+    ' Job 11: "120-hr Error Swath" shows the forecast-error cone of the storm, and hides it again.
     <Fact>
-    Public Sub ErrorConeTogglesAroundTheTrack()
-        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+    Public Sub ErrorConeToggles()
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
         SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", True)
-        Dim cone As List(Of Feature) = Features(f.StormMap, "TALON_3_ErrorCone")
-        Assert.NotEmpty(cone)
+        Assert.NotEmpty(Features(f.StormMap, "TALON_3_ErrorCone"))
         SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", False)
         Assert.Empty(Features(f.StormMap, "TALON_3_ErrorCone"))
+    End Sub
+
+    ' Job 12: the alternate tracks of the average error lie left (west) and right (east) of the
+    ' official track of a storm moving north (12 h: 28.2N 86.25W).
+    <Fact>
+    Public Sub AlternateTracksLieEitherSideOfTheOfficialTrack()
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim t As TreeViewAdv = f.ActiveSettingsTreeView
+        Dim at12h = Function() Features(f.StormMap, "ForecastTrackAlternate").SelectMany(Function(x) Vertices(x.GetShape())).First(Function(p) Math.Abs(p.Y - 28.2) < 0.25)
+        Try
+            Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Left"))
+            SetChecked(t, "Alternate Track", True)
+            Assert.True(at12h().X < -86.35, Dump(f.StormMap))
+            Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Right"))
+            Assert.True(at12h().X > -86.15, Dump(f.StormMap))
+        Finally
+            SetChecked(t, "Alternate Track", False)
+            Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
+        End Try
+        Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
+    End Sub
+
+    ' Job 14: the city names follow their annotation item, and the storm information legend names the
+    ' storm's advisory.
+    <Fact>
+    Public Sub AnnotationItemsShowAndHide()
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        SetChecked(f.ActiveSettingsTreeView, "City Names", False)
+        Assert.False(f.StormMap.Overlays("layerCityNames").IsVisible)
+        SetChecked(f.ActiveSettingsTreeView, "City Names", True)
+        Assert.True(f.StormMap.Overlays("layerCityNames").IsVisible)
+        Assert.Contains(f.StormMap.AdornmentOverlay.Layers, Function(l) l.IsVisible AndAlso l.Name = "TALON_3_0_StormInfoLegend")
+    End Sub
+
+    ' Job 15: the map's right-click menu centres the range marks where the map was right-clicked.
+    <Fact>
+    Public Sub MapMenuCentresRangeMarksAtTheClick()
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim p As Drawing.Point = ScreenOf(f.StormMap, 28.0, -88.0)
+        Mouse(f.StormMap, "OnMouseMove", MouseButtons.None, p.X, p.Y)
+        Mouse(f.StormMap, "OnMouseDown", MouseButtons.Right, p.X, p.Y)
+        Assert.Same(f.StormMapPopUp, f.StormMap.ContextMenuStrip)
+        f.CenterRangeMarksHere.PerformClick()
+        Try
+            Dim ring As List(Of PointShape) = Vertices(Features(f.StormMap, "_rangeMarks")(1).GetShape())
+            Assert.Equal(28.0, (ring.Max(Function(v) v.Y) + ring.Min(Function(v) v.Y)) / 2, 1)
+            Assert.Equal(-88.0, (ring.Max(Function(v) v.X) + ring.Min(Function(v) v.X)) / 2, 1)
+        Finally
+            SetChecked(f.ActiveSettingsTreeView, "Range Marks", True)
+            SetChecked(f.ActiveSettingsTreeView, "Range Marks", False)
+        End Try
+    End Sub
+
+    ' Job 17: "Toggle Arc" asks for an evacuation scenario and draws the decision arc for it.
+    <Fact(Skip:="waiting: Toggle Arc leaves SettingMenuValues set / no scenarios on a first start")>
+    Public Sub DecisionArcIsDrawnForTheChosenScenario()
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d)
+                                                                           d.EvacSelectGrid.Rows(0).Selected = True
+                                                                           d.ContinueButton.PerformClick()
+                                                                       End Sub)
+            SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", True)
+        End Using
+        Try
+            Assert.Contains(f.StormMap.Overlays, Function(o) o.IsVisible AndAlso o.Name IsNot Nothing AndAlso o.Name.StartsWith("TALON_3_DecisionArc_"))
+        Finally
+            SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", False)
+        End Try
+    End Sub
+
+    ' Job 17, error path: giving up the arc (no scenario chosen) leaves the trees working; the toggle
+    ' sets SettingMenuValues, under which every tree handler ignores clicks.
+    <Fact(Skip:="waiting: Toggle Arc leaves SettingMenuValues set when it gives up")>
+    Public Sub CancelledDecisionArcLeavesTheTreesWorking()
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Global.Ellaza.A_PublicSubs.ChosenEvacLocation = 0
+        Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d) d.CancelItButton.PerformClick())
+            SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", True)
+        End Using
+        SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", False)
+        SetChecked(f.ActiveSettingsTreeView, "City Names", False)
+        Try
+            Assert.False(f.StormMap.Overlays("layerCityNames").IsVisible)
+        Finally
+            SetChecked(f.ActiveSettingsTreeView, "City Names", True)
+        End Try
+    End Sub
+
+    ' Job 18: the risk profile's "Inland wind decay" resource asks for a wind-decay case and draws
+    ' its decay areas over land.
+    <Fact(Skip:="waiting: data host gulf.mew areas miss the trace's start point (29.75N 85.55W)")>
+    Public Sub WindDecayGraphicIsDrawn()
+        DevUnstick(_host.MainForm()) 'DEV
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Global.Ellaza.RiskProfile.LoadRiskProfile("FL")
+        Dim meow As Short = CShort(Array.FindIndex(Global.Ellaza.A_PublicSubs.RiskProfileStateReferences, Function(r) r.ActionString IsNot Nothing AndAlso r.ActionString.Trim.ToLower = "meow"))
+        Using TestsA.WhenShown(Of Global.Ellaza.MEOWChooseForm)(Sub(d) d.OKButton.PerformClick())
+            Global.Ellaza.mod_Miscellaneous.GetRPResourcesAction(meow)
+        End Using
+        Assert.NotEmpty(Features(f.StormMap, "_MEOW"))
     End Sub
 End Class

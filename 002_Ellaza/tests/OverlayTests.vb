@@ -1,6 +1,7 @@
 Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Tools
 Imports ThinkGeo.MapSuite.Core
+Imports ThinkGeo.MapSuite.DesktopEdition
 
 <Collection("Program")>
 Public Class OverlayTests
@@ -15,6 +16,121 @@ Public Class OverlayTests
         File.WriteAllText(p, text)
         Return p
     End Function
+
+    ' Job 37: the Rain item draws the day-1 QPF areas of rain\LATEST.qpf; day 2 shows the next day's areas.
+    <Fact>
+    Public Sub RainOverlayShowsTheForecastDays()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        SetChecked(f.ActiveTreeView, "Rain", True)
+        Try
+            Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_1"), 29.3, -87.0), Dump(f.StormMap))
+            Click(f.ActiveTreeView, TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes, "Day 2"))
+            Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_2"), 30.0, -88.0))
+            Assert.Empty(Features(f.StormMap, "_Rain_Day_Day_1"))
+        Finally
+            Click(f.ActiveTreeView, TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes, "Day 1"))
+            SetChecked(f.ActiveTreeView, "Rain", False)
+        End Try
+    End Sub
+
+    ' Job 38: River Gages draws the gages of FL.rvr; a click on one opens its gage window.
+    <Fact>
+    Public Sub RiverGagesShowAndOpenTheGageWindow()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        SetChecked(f.ActiveTreeView, "River Gages", True)
+        Try
+            Dim gages As List(Of Feature) = Features(f.StormMap, "_RiverGages")
+            Assert.True(HasVertexNear(gages, 30.4, -85.5) AndAlso HasVertexNear(gages, 30.55, -86.1), Dump(f.StormMap))
+            ClickMap(f.StormMap, 30.4, -85.5)
+            Dim w As Global.Ellaza.RiverGageForm = Application.OpenForms.OfType(Of Global.Ellaza.RiverGageForm)().FirstOrDefault()
+            Assert.NotNull(w)
+            w.Close()
+        Finally
+            SetChecked(f.ActiveTreeView, "River Gages", False)
+        End Try
+    End Sub
+
+    ' Job 39: Flood Outlook draws the outlook areas of flood\LATEST.rfo.
+    <Fact>
+    Public Sub FloodOutlookShowsTheOutlookAreas()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        SetChecked(f.ActiveTreeView, "Flood Outlook", True)
+        Try
+            Dim areas As List(Of Feature) = Features(f.StormMap, "_Floods_")
+            Assert.True(HasVertexNear(areas, 30.6, -85.9) AndAlso HasVertexNear(areas, 31.2, -87.3), Dump(f.StormMap))
+        Finally
+            SetChecked(f.ActiveTreeView, "Flood Outlook", False)
+        End Try
+        Assert.Empty(Features(f.StormMap, "_Floods_"))
+    End Sub
+
+    ' Job 40: Tide Gages draws the gages of noaatide.cfg; a click on Alpha Pier opens its tide window.
+    <Fact>
+    Public Sub TideGagesShowAndOpenTheTideWindow()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        SetChecked(f.ActiveTreeView, "Tide Gages", True)
+        Try
+            Assert.True(HasVertexNear(Features(f.StormMap, "_Tides"), 30.05, -85.45), Dump(f.StormMap))
+            ClickMap(f.StormMap, 30.05, -85.45)
+            Dim w As Global.Ellaza.TideGageForm = Application.OpenForms.OfType(Of Global.Ellaza.TideGageForm)().FirstOrDefault()
+            Assert.NotNull(w)
+            w.Close()
+        Finally
+            SetChecked(f.ActiveTreeView, "Tide Gages", False)
+        End Try
+    End Sub
+
+    ' Jobs 41 and 16: Wind Probabilities draws the 34-kt probabilities of the downloaded zip, and a click
+    ' at a grid point shows its probability in the status bar (Latest_34k.csv: 29.5N 86.0W, 35.5 %).
+    <Fact>
+    Public Sub WindProbabilitiesShowAndReadAtTheClickedPoint()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        SetChecked(f.ActiveTreeView, "Wind Probabilities", True)
+        Try
+            Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01), Dump(f.StormMap))
+            ClickMap(f.StormMap, 29.5, -86.0)
+            Assert.Equal("35.5", f.lblWindProb.Text)
+        Finally
+            SetChecked(f.ActiveTreeView, "Wind Probabilities", False)
+        End Try
+    End Sub
+
+    ' Job 42: "Save Rain" keeps the current QPF file under a dated name (MMDDHHz_YYYY.qpf) once confirmed.
+    <Fact>
+    Public Sub SaveRainKeepsADatedCopy()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim rain As String = Path.Combine(_host.AppData, "rain")
+        Dim dated As String = Path.Combine(rain, Now.ToString("MMddHH") & "z_" & Now.Year & ".qpf")
+        _host.Answer = "Yes"
+        Try
+            f.ActiveTreeView.SelectedNode = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Save Rain")
+        Finally
+            _host.Answer = Nothing
+        End Try
+        Assert.True(File.Exists(dated), String.Join(" | ", Directory.GetFiles(rain)))
+        Assert.Equal(File.ReadAllText(Path.Combine(rain, "LATEST.qpf")), File.ReadAllText(dated))
+    End Sub
+
+    ' Job 43: an archived rain file picked under "Other Archived Data" is drawn as the archived rain overlay.
+    <Fact>
+    Public Sub ArchivedRainFileIsDrawn()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        Dim saved As String = TempFile("121312z_2026.qpf", File.ReadAllText(Path.Combine(_host.AppData, "rain", "LATEST.qpf")))
+        Dim node As TreeNodeAdv = TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
+        SaveAs(saved)
+        Click(f.ArchiveTreeView, node)
+        Try
+            Assert.True(HasVertexNear(Features(f.StormMap, "_archive_Rain_Day_"), 29.3, -87.0), Dump(f.StormMap))
+        Finally
+            If node.Checked Then Click(f.ArchiveTreeView, node)
+        End Try
+    End Sub
 
     ' River gage rules (RiverGageCollection.LoadRiverGageData, as the overlay and an archived .riv
     ' load it): the state comes from the highest of the latest reading and the forecasts against

@@ -1,18 +1,16 @@
 Imports System.Windows.Forms
-Imports Ellaza.A_PublicSubs
 <Collection("Program")>
 Public Class ProbeA
-    Private ReadOnly _host As ProgramHost
-    Public Sub New(ByVal host As ProgramHost)
-        _host = host
-    End Sub
     <Fact>
     Public Sub Probe()
-        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim n0 = TestsA.LogLines().Count
-        Dim fired As Boolean
-        AddHandler f.btnUpdateNow.MouseDown, Sub(s, e) fired = (e.Button = MouseButtons.Right)
-        TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
-        File.WriteAllText("/tmp/testsA/probe.txt", "en=" & f.Enabled & f.ToolStrip1.Enabled & f.btnUpdateNow.Enabled & " forms=" & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType().Name & x.Visible & x.Enabled)) & " fired=" & fired & " url=" & PrimaryWebSiteURL & vbLf & String.Join(vbLf, TestsA.LogLines().Skip(n0)) & vbLf & String.Join(vbLf, _host.Messages) & vbLf & f.lblStatusBar.Text & vbLf & String.Join(vbLf, Directory.GetFiles(_host.AppData)))
+        Dim p = "/tmp/testsA/err404.html"
+        File.WriteAllText(p, "<!DOCTYPE HTML>" & vbLf & "<html lang=""en"">" & vbLf & "    <head>" & vbLf & "        <meta charset=""utf-8"">" & vbLf & "        <title>Error response</title>" & vbLf & "    </head>" & vbLf & "    <body>" & vbLf & "        <p>Error code: 404</p>" & vbLf & "        <p>Message: File not found.</p>" & vbLf & "    </body>" & vbLf & "</html>" & vbLf)
+        FileOpen(1, p, OpenMode.Input)
+        Dim s As String = "", n = 0
+        Do Until EOF(1) OrElse n > 100
+            Input(1, s) : n += 1
+            File.AppendAllText("/tmp/testsA/probe.txt", n & ":" & s & vbLf)
+        Loop
+        FileClose(1)
     End Sub
 End Class

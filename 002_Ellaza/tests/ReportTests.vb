@@ -1,1 +1,210 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Syncfusion.Windows.Forms.Tools
+Imports P = Ellaza.A_PublicSubs
 
+''' <summary>What the report, evacuation, export and print tests share.</summary>
+Friend Module ReportTestTools
+    ''' <summary>Runs the action once on the program's form of that type when it shows (a modal dialog waits for it).</summary>
+    Sub WhenOpen(ByVal typeName As String, ByVal action As Action(Of Form))
+        WhenOpen(Function(x) x.GetType().Name = typeName, action)
+    End Sub
+
+    Sub WhenOpen(ByVal which As Func(Of Form, Boolean), ByVal action As Action(Of Form))
+        Dim t As New Timer With {.Interval = 60}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso which(x))
+                               If f Is Nothing Then Return
+                               t.Stop()
+                               action(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Answers the next file dialog with the path, as the user types it and presses Save.</summary>
+    Sub SaveAs(ByVal path As String)
+        WhenOpen("DialogForm", Sub(f)
+                                   Dim d As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                   Dim field As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
+                                   CType(field("fileNameComboBox"), ComboBox).Text = path
+                                   CType(field("openSaveButton"), Button).PerformClick()
+                               End Sub)
+    End Sub
+
+    ''' <summary>Clicks the named button of a form.</summary>
+    Sub Press(ByVal f As Form, ByVal buttonName As String)
+        CType(f.Controls.Find(buttonName, True)(0), Button).PerformClick()
+    End Sub
+
+    ''' <summary>The main form with the current storm TALON ticked in the Current tree, and the evacuation data of the
+    ''' data host read as at a start after the plug-ins were unzipped.</summary>
+    Function Talon(ByVal host As ProgramHost) As Global.Ellaza.Ellaza
+        Dim f As Global.Ellaza.Ellaza = host.MainForm()
+        If P.TotalEvacScenarios = 0 Then ReadSetup()
+        Dim n As TreeNodeAdv = f.ActiveTreeView.Nodes.Cast(Of TreeNodeAdv).SelectMany(Function(b) b.Nodes.Cast(Of TreeNodeAdv)).First(Function(x) x.Text.StartsWith("TALON", StringComparison.OrdinalIgnoreCase))
+        If Not n.Checked OrElse Trim(P.Advisory1(1).StormName) <> "TALON" OrElse P.CurrentStormThisRecord <> P.CurrentStormTotalRecords Then
+            If n.Checked Then Click(f.ActiveTreeView, n)
+            Click(f.ActiveTreeView, n)
+            host.Pump()
+        End If
+        Return f
+    End Function
+
+    ''' <summary>Reads all settings and data files as the start does (GetDefaultSetup), keeping the storms already loaded.</summary>
+    Sub ReadSetup()
+        Dim a As Global.Ellaza.StormCollection = P.activeStorms, b As Global.Ellaza.StormCollection = P.archiveStorms
+        Dim s As Global.Ellaza.settingsImportExport = P.CurrentSetupSettings
+        Global.Ellaza.mod_DefaultSettings.GetDefaultSetup(New Global.Ellaza.MapSettings)
+        P.activeStorms = a : P.archiveStorms = b
+        If s IsNot Nothing Then P.CurrentSetupSettings = s
+    End Sub
+
+    ''' <summary>Runs a report as the toolbar's report button does, choosing it in the selection dialog; returns its tab.</summary>
+    Function RunReport(ByVal f As Global.Ellaza.Ellaza, ByVal name As String) As TabPageAdv
+        WhenOpen("ReportsSelectionForm", Sub(d)
+                                              Dim l As ListBox = CType(d.Controls.Find("ReportsList", True)(0), ListBox)
+                                              l.SelectedItem = l.Items.Cast(Of Object).First(Function(i) CStr(i).StartsWith(name))
+                                              CType(d.Controls.Find("ReportLocation1", True)(0), RadioButton).Checked = True
+                                              Press(d, "OKButton")
+                                          End Sub)
+        f.AnalysisButton.PerformClick()
+        Application.DoEvents()
+        Return f.TextAndMapTab.SelectedTab
+    End Function
+
+    ''' <summary>The first node of the tree, at any depth, whose text is the given one.</summary>
+    Function Node(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
+        For Each n As TreeNodeAdv In nodes
+            If n.Text = text Then Return n
+            Dim c As TreeNodeAdv = Node(n.Nodes, text)
+            If c IsNot Nothing Then Return c
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Ticks or unticks a node's check box as a mouse click does.</summary>
+    Sub Click(ByVal tree As TreeViewAdv, ByVal n As TreeNodeAdv)
+        GetType(TreeViewAdv).GetMethod("Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {n, TreeViewAdvAction.ByMouse})
+        Application.DoEvents()
+    End Sub
+
+    Function Grid(ByVal tab As Control) As DataGridView
+        Return tab.Controls.OfType(Of DataGridView)().First(Function(g) g.Name = "reportlist")
+    End Function
+
+    ''' <summary>The rows of the grid as trimmed cell texts.</summary>
+    Function Cells(ByVal g As DataGridView) As List(Of String())
+        Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) Trim(CStr(c.Value & ""))).ToArray()).ToList()
+    End Function
+End Module
+
+
+''' <summary>The analysis reports (job 31) and their tabs (job 32).</summary>
+<Collection("Program")>
+Public Class ReportTests
+    Private ReadOnly _host As ProgramHost
+
+    Public Sub New(ByVal host As ProgramHost)
+        _host = host
+    End Sub
+
+    Private Shared Function Row(ByVal tab As Control, ByVal first As String) As String()
+        Return Cells(Grid(tab)).First(Function(r) r(0) = first)
+    End Function
+
+    <Fact>
+    Public Sub ReportChosenInTheSelectionDialogOpensInANewTab()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim before As Integer = f.TextAndMapTab.TabCount
+        Dim tab As TabPageAdv = RunReport(f, "Storm Statistics")
+        Assert.Equal(before + 1, f.TextAndMapTab.TabCount)
+        Assert.Equal({"Storm Stats", "report"}, {tab.Text, CStr(tab.Tag)})
+        Assert.Contains("Advisory 3", tab.Controls("headlinelabel").Text)
+        Dim rows As List(Of String()) = Cells(Grid(tab))
+        Assert.Equal({"Advisory # 1", "25.4 N", "86.6 W"}, rows(0).Skip(1).Take(3))
+        Assert.Equal({"27.1 N", "86.5 W"}, rows.First(Function(r) r(1) = "0 hr fcst").Skip(2).Take(2))
+    End Sub
+
+    <Fact>
+    Public Sub EvacuationDecisionIsWindArrivalLessRoundedClearance()
+        Dim tab As TabPageAdv = RunReport(Talon(_host), "Evacuation Timing All Affected Areas")
+        Dim listed As List(Of String()) = Cells(Grid(tab))
+        Assert.Equal(5, listed.Count)
+        For Each r As String() In listed
+            Dim s As P.EvacRecord = P.EvacScenario.First(Function(x) x.ScenarioAbbrev = r(1) AndAlso Not x.Facility)
+            Dim clear As Integer = CInt(s.ClrTime(s.Response - 1, s.Occupancy - 1, s.SSCat - 1) + 0.01)
+            Assert.True(s.ArriveHr34Kt < 73, r(1))
+            Assert.Equal(s.ArriveHr34Kt - clear, CInt(s.DecisionHr))
+            Assert.Equal(CStr(clear), r(3))
+            Assert.Equal(s.DecisionHr <= 0, r(2).EndsWith("[Past]"))
+        Next
+        ' A clearance of 12.5 h (Alpha Zone A, category 2, medium response and occupancy) counts as 13, not 12.
+        Assert.Equal("13", Row(tab, "FL Alpha")(3))
+    End Sub
+
+    <Fact(Skip:="waiting: the data host's county FIPS codes end in 500 or more, which the wind-timing report drops")>
+    Public Sub WindTimingListsTheArrivalOfEachStrength()
+        Dim tab As TabPageAdv = RunReport(Talon(_host), "Wind Timing All Affected Areas")
+        Dim alpha As String() = Row(tab, "FL Alpha")
+        Assert.NotEqual("", alpha(1))
+        Assert.NotEqual("", alpha(3))
+    End Sub
+
+    <Fact(Skip:="waiting: the data host's county FIPS codes end in 500 or more, which the closest-approach report drops")>
+    Public Sub ClosestApproachGivesNauticalAndStatuteMiles()
+        Dim tab As TabPageAdv = RunReport(Talon(_host), "Closest Approach Of Storm Center")
+        ' The track crosses Alpha; Charlie lies some way west of it.
+        Assert.Equal({"10 or less", "10 or less", "In County"}, {Row(tab, "FL Alpha")(1), Row(tab, "FL Alpha")(2), Row(tab, "FL Alpha")(4)})
+        Dim charlie As String() = Row(tab, "AL Charlie")
+        Assert.Equal(CInt(Math.Round(CInt(charlie(1)) * 1.1508F)), CInt(charlie(2)))
+    End Sub
+
+    <Fact(Skip:="waiting: under Mono windProbsDir reads '...\WindProbs\latest/tpcprblty...' and fails the '\latest\' test (mod_ReportsGraph.15.vb:367), so the report reads a folder that does not exist")>
+    Public Sub WindProbabilitiesAddUpOverThePeriods()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim n As TreeNodeAdv = Node(f.ActiveTreeView.Nodes, "Wind Probabilities")
+        If Not n.Checked Then Click(f.ActiveTreeView, n)
+        Dim tab As TabPageAdv = RunReport(f, "Wind Probabilities All Affected Areas")
+        Dim rows As List(Of String()) = Cells(Grid(tab))
+        Assert.Equal("16 (16)|16 (32)|16 (48)|17 (65)", String.Join("|", Row(tab, "FL Alpha - 34kt").Skip(1).Take(4)).Replace("  ", " ").Replace("  ", " "))
+        ' Each period gives its own chance and, in brackets, the chance so far.
+        For Each r As String() In rows
+            Dim total As Integer = 0
+            For Each c As String In r.Skip(1).Where(Function(x) Not x.StartsWith("X"))
+                total += CInt(c.Split("("c)(0))
+                Assert.Equal(total, CInt(c.Split("("c)(1).TrimEnd(")"c)))
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub RainfallReportGivesTheDailyRainOfEachCounty()
+        Dim tab As TabPageAdv = RunReport(Talon(_host), "Rainfall For All Affected Areas")
+        Assert.Equal({"FL Bravo", "AL Charlie"}, Cells(Grid(tab)).Select(Function(r) r(0)))
+        Assert.Equal({"0.00 Inches", "0.50 to 1.00 Inches", "0.00 Inches", "0.50 Inches or more"}, Row(tab, "AL Charlie").Skip(1))
+    End Sub
+
+    <Fact>
+    Public Sub ReportTabsAreRenamedAndRemoved()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        RunReport(f, "Storm Statistics")
+        Dim tab As TabPageAdv = RunReport(f, "Storm Statistics")
+        WhenOpen(Function(d) d.Text = "Rename Report Tab", Sub(d)
+                                                             d.Controls.OfType(Of TextBox)().First().Text = "My report"
+                                                             d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                                         End Sub)
+        f.popRenameTab.PerformClick()
+        Assert.Equal("My report", tab.Text)
+        ' Both removals ask first.
+        _host.Answer = "OK"
+        Try
+            f.RemoveTab.PerformClick()
+            Assert.DoesNotContain(tab, f.TextAndMapTab.TabPages.Cast(Of TabPageAdv))
+            f.RemoveAllAnalysisTabs.PerformClick()
+        Finally
+            _host.Answer = Nothing
+        End Try
+        Assert.Empty(f.TextAndMapTab.TabPages.Cast(Of TabPageAdv).Where(Function(t) CStr(t.Tag) = "report"))
+        Assert.Equal({0, 0}, {CInt(P.AnalysisTabCount), f.TextAndMapTab.SelectedIndex})
+    End Sub
+End Class

@@ -14,6 +14,14 @@ Friend NotInheritable Class TestsA
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Presses Update Now (right button: force every item), closing the program's download-error dialog if
+    ''' one opens (a forced update asks for this year's archive, which the data host does not hold).</summary>
+    Shared Sub UpdateNow(ByVal f As Global.Ellaza.Ellaza, Optional ByVal force As Boolean = False)
+        Using WhenShown(Of Global.Ellaza.DownloadErrorForm)(Sub(d) d.Close())
+            ClickTool(f.btnUpdateNow, If(force, MouseButtons.Right, MouseButtons.Left))
+        End Using
+    End Sub
+
     ''' <summary>Calls handle once each time a form of type T is shown (modal dialogs too), until disposed.</summary>
     Shared Function WhenShown(Of T As Form)(ByVal handle As Action(Of T)) As IDisposable
         Return New Watcher(Function(f) TypeOf f Is T, Sub(f) handle(CType(f, T)))
@@ -98,7 +106,7 @@ Public Class UpdateTests
         For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "rain/LATEST.qpf", "tides/latest.tid"}
             File.Delete(AppFile(name))
         Next
-        TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        TestsA.UpdateNow(f, True)
         For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "rain/LATEST.qpf", "tides/latest.tid", "AdvyText/Atlantic/2026/TALON03.pub"}
             Assert.True(File.Exists(AppFile(name)), name & ": " & String.Join(" | ", TestsA.LogLines()))
         Next
@@ -109,16 +117,16 @@ Public Class UpdateTests
     <Fact>
     Public Sub ListedDateDecidesWhetherAStormFileIsFetchedAgain()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        TestsA.UpdateNow(f, True)
         Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
         Dim listing As String = AppFile("filesizes.txt")
         ' Same dates as the host's listing: the local (marked) copy stays.
         File.AppendAllText(stm, "MARK")
-        TestsA.ClickTool(f.btnUpdateNow)
+        TestsA.UpdateNow(f)
         Assert.EndsWith("MARK", File.ReadAllText(stm))
         ' An older date in the last listing: the file is fetched again.
         File.WriteAllText(listing, File.ReadAllText(listing).Replace("""TALON_2026.stm"",811,""Dec 13 2026 03:00""", """TALON_2026.stm"",811,""Dec 12 2026 21:00"""))
-        TestsA.ClickTool(f.btnUpdateNow)
+        TestsA.UpdateNow(f)
         Assert.DoesNotContain("MARK", File.ReadAllText(stm))
     End Sub
 
@@ -127,10 +135,10 @@ Public Class UpdateTests
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim links As String = AppFile("ExternalLinks.xml")
         File.WriteAllText(links, "<Links />")
-        TestsA.ClickTool(f.btnUpdateNow)
+        TestsA.UpdateNow(f)
         Assert.Equal("<Links />", File.ReadAllText(links))
         File.SetLastWriteTime(links, New Date(2001, 1, 1))
-        TestsA.ClickTool(f.btnUpdateNow)
+        TestsA.UpdateNow(f)
         Assert.NotEqual("<Links />", File.ReadAllText(links))
     End Sub
 
@@ -164,7 +172,7 @@ Public Class UpdateTests
             Assert.Equal("127.0.0.1", AlertMessage.EmailHost)
             ' No storm known yet: the listed storm's advisory counts as new.
             NumberActiveStorms = 0
-            TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
+            TestsA.UpdateNow(f, True)
             Assert.True(TestsA.WaitFor(Function() received.ToArray().Any(Function(l) l.Contains("TALON"))), String.Join(" | ", TestsA.LogLines()))
         Finally
             sink.Stop()
@@ -207,12 +215,12 @@ Public Class UpdateTests
     <Fact>
     Public Sub ChangedPluginListFetchesTheStateEvacuationData()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.ClickTool(f.btnUpdateNow, MouseButtons.Right)
+        TestsA.UpdateNow(f, True)
         Dim ctt As String = AppFile("evacdata/FL901.ctt")
         File.Delete(ctt)
         Dim listing As String = AppFile("filesizes.txt")
         File.WriteAllText(listing, File.ReadAllText(listing).Replace("""plugins.cfg"",""Dec 01 2026""", """plugins.cfg"",""Nov 01 2026"""))
-        TestsA.ClickTool(f.btnUpdateNow)
+        TestsA.UpdateNow(f)
         Assert.True(File.Exists(ctt), String.Join(" | ", TestsA.LogLines()))
         Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
     End Sub
@@ -220,7 +228,7 @@ Public Class UpdateTests
     <Fact>
     Public Sub VersionButtonShowsTheListedVersion()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.ClickTool(f.btnUpdateNow)
+        TestsA.UpdateNow(f)
         Dim latest As String = Nothing, running As String = Nothing
         Using TestsA.WhenShown(Of Global.Ellaza.InfoForm2)(Sub(d)
                                                         latest = d.LatestVersionLabel.Text
@@ -238,7 +246,7 @@ Public Class UpdateTests
     <Fact>
     Public Sub LogLinkShowsTheSessionLog()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.ClickTool(f.btnUpdateNow)
+        TestsA.UpdateNow(f)
         Dim shown As List(Of String) = Nothing
         Using TestsA.WhenShown(Of Global.Ellaza.LogForm)(Sub(d)
                                                       shown = d.LogListBox.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
@@ -255,7 +263,7 @@ Public Class UpdateTests
         Dim site As String = PrimaryWebSiteURL
         PrimaryWebSiteURL = "http://127.0.0.1:1"
         Try
-            TestsA.ClickTool(f.btnUpdateNow)
+            TestsA.UpdateNow(f)
         Finally
             PrimaryWebSiteURL = site
         End Try

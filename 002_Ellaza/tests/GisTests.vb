@@ -1,0 +1,156 @@
+Imports System.Drawing
+Imports System.Globalization
+Imports System.Windows.Forms
+Imports Syncfusion.Windows.Forms.Tools
+Imports ThinkGeo.MapSuite.Core
+Imports ThinkGeo.MapSuite.DesktopEdition
+
+<Collection("Program")>
+Public Class GisTests
+    Private ReadOnly _host As ProgramHost
+
+    Public Sub New(ByVal host As ProgramHost)
+        _host = host
+    End Sub
+
+    ' Job 44: the base map holds the land, county, state and lake shapefiles of the data folder, the
+    ' second countries layer shifted by 360 degrees for the date line.
+    <Fact>
+    Public Sub BaseMapLoadsTheShapefiles()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim shapes As List(Of ShapeFileFeatureLayer) = CType(f.StormMap.Overlays("DEFAULT_MapBase"), LayerOverlay).Layers.OfType(Of ShapeFileFeatureLayer)().ToList()
+        Assert.Equal({"countrieswoUS.shp", "countrieswoUS2.shp", "counties.shp", "states.shp", "states.shp", "lakes.shp"},
+                     shapes.Select(Function(l) Path.GetFileName(l.ShapePathFilename.Replace("\", "/"))).ToArray())
+        Assert.All(shapes, Sub(l) Assert.StartsWith(_host.AppData, l.ShapePathFilename.Replace("\", "/")))
+        Assert.Equal(360, CType(shapes(1).FeatureSource.Projection, Global.Ellaza.OffsetProjection).offset)
+    End Sub
+
+    Private Function ExportItem(ByVal f As Global.Ellaza.Ellaza, ByVal startsWith As String, ByVal target As String) As String
+        Dim g As New Global.Ellaza.GISFileForm
+        g.Show()
+        Try
+            Dim i As Integer = g.GISFieldList.Items.Cast(Of Object).ToList().FindIndex(Function(x) x.ToString().Contains(startsWith))
+            Assert.True(i >= 0, String.Join(" | ", g.GISFieldList.Items.Cast(Of Object)))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            SaveAs(target)
+            g.GISFieldList.SelectedIndex = i
+            _host.Pump(100)
+        Finally
+            g.Close()
+        End Try
+        Return target
+    End Function
+
+    ' Job 45: the wind ranges of the shown hour export as polygons in the three GIS formats: the
+    ' 34-kt area of TALON advisory 3 lies around its centre (27.1N 86.45W), out to about 100 nm.
+    <Theory>
+    <InlineData(".shp")>
+    <InlineData(".mif")>
+    <InlineData(".gen")>
+    Public Sub WindRangesExportToGisFormats(ByVal ext As String)
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        SetChecked(f.ActiveTreeView, "TALON", True)
+        PressButton(f.NextAdvisoryButton, MouseButtons.Right)
+        Dim target As String = ExportItem(f, "Wind ranges from hr 0", Path.Combine(_host.DataRoot, "gis" & ext.Substring(1), "winds" & ext))
+        Dim pts As New List(Of PointF)
+        If ext = ".shp" Then
+            Dim b() As Byte = File.ReadAllBytes(target)
+            Assert.Equal(b.Length, 2 * BigEndian(b, 24))
+            Assert.Equal(5, BitConverter.ToInt32(b, 32))
+            pts.Add(New PointF(CSng(BitConverter.ToDouble(b, 36)), CSng(BitConverter.ToDouble(b, 44))))
+            pts.Add(New PointF(CSng(BitConverter.ToDouble(b, 52)), CSng(BitConverter.ToDouble(b, 60))))
+            Assert.Equal(100 + 8 * 3, New FileInfo(Path.ChangeExtension(target, ".shx")).Length)
+            Assert.Equal(3, BitConverter.ToInt32(File.ReadAllBytes(Path.ChangeExtension(target, ".dbf")), 4))
+            Assert.StartsWith("GEOGCS", File.ReadAllText(Path.ChangeExtension(target, ".prj")))
+        Else
+            For Each line As String In File.ReadAllLines(target)
+                Dim parts() As String = line.Split({" "c, ","c}, StringSplitOptions.RemoveEmptyEntries)
+                Dim x, y As Single
+                If parts.Length = 2 AndAlso Single.TryParse(parts(0), NumberStyles.Float, CultureInfo.InvariantCulture, x) AndAlso
+                   Single.TryParse(parts(1), NumberStyles.Float, CultureInfo.InvariantCulture, y) Then pts.Add(New PointF(x, y))
+            Next
+            If ext = ".mif" Then Assert.Equal({"39", "58", "74"}, File.ReadAllLines(Path.ChangeExtension(target, ".mid")).Where(Function(l) l <> "").ToArray())
+        End If
+        Assert.InRange(pts.Max(Function(p) p.Y), 28.4, 28.9)
+        Assert.InRange(pts.Min(Function(p) p.Y), 25.6, 26.2)
+        Assert.InRange(pts.Max(Function(p) p.X), -85.1, -84.6)
+    End Sub
+
+    Private Shared Function BigEndian(ByVal b() As Byte, ByVal at As Integer) As Integer
+        Return (CInt(b(at)) << 24) Or (CInt(b(at + 1)) << 16) Or (CInt(b(at + 2)) << 8) Or b(at + 3)
+    End Function
+
+    ' GIS rule: the forecast track exports its forecast points and line (.gen: one "id, lon,lat" line
+    ' per point) at the forecast positions, also when a forecast time falls at midnight.
+    <Fact(Skip:="waiting: forecast track export fails on a midnight forecast time")>
+    Public Sub ForecastTrackExportsTheForecastPositions()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        SetChecked(f.ActiveTreeView, "TALON", True)
+        PressButton(f.NextAdvisoryButton, MouseButtons.Right)
+        Dim target As String = ExportItem(f, "Forecasted storm track", Path.Combine(_host.DataRoot, "gistrack", "track.gen"))
+        Dim pts As String = File.ReadAllText(Path.Combine(_host.DataRoot, "gistrack", "track_p.gen"))
+        Assert.Contains("-86.45,27.10", pts)
+        Assert.Contains("-86.25,28.20", pts)
+        Assert.Contains("-85.90,29.30", pts)
+    End Sub
+
+    ' Job 46: a scan by name finds a storm of a season's .stm files and draws its track (OSWIN 2024:
+    ' 18.9N 62.0W at its second advisory).
+    <Fact(Skip:="waiting: the scan joins the STMFiles folder and the .stm pattern without a separator")>
+    Public Sub HistoricalScanFindsAndDrawsAStorm()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        DevUnstick(f) 'DEV
+        File.Copy(Path.Combine(_host.RepoRoot, "stubs", "datahost", "site", "STMFiles", "Atlantic", "OSWIN_2024.stm"),
+                  Path.Combine(_host.AppData, "STMFiles", "Atlantic", "OSWIN_2024.stm"), True)
+        Dim h As Global.Ellaza.HistoricalScanForm = Global.Ellaza.My.MyProject.Forms.HistoricalScanForm
+        h.Show()
+        Try
+            h.ScanYearFromList.SelectedItem = h.ScanYearFromList.Items.Cast(Of Object).First(Function(x) x.ToString().Trim = "2024")
+            h.ScanYearToList.SelectedItem = h.ScanYearFromList.SelectedItem
+            h.StormNameText.Text = "Oswin"
+            h.ScanExecuteBtn.PerformClick()
+            Assert.Contains(h.ResultsList.Items.Cast(Of Object), Function(x) x.ToString().Contains("OSWIN"))
+            h.DisplayTrackBtn.PerformClick()
+            Assert.True(f.StormMap.Overlays.OfType(Of LayerOverlay).Any(Function(o) o.IsVisible AndAlso HasVertexNear(o.Layers.OfType(Of InMemoryFeatureLayer).SelectMany(Function(l) l.InternalFeatures), 18.9, -62.0)), Dump(f.StormMap))
+        Finally
+            h.Close()
+        End Try
+    End Sub
+
+    ' Job 47: the graphics viewer lists a county's surge map of the maps folder and shows it.
+    <Fact>
+    Public Sub RasterViewerShowsACountyMap()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim maps As String = Path.Combine(_host.AppData, "maps")
+        Directory.CreateDirectory(maps)
+        Using b As New Bitmap(6, 4)
+            b.Save(Path.Combine(maps, "FL901S01.png"), Imaging.ImageFormat.Png)
+        End Using
+        Dim v As Global.Ellaza.RasterMapViewerForm = Global.Ellaza.My.MyProject.Forms.RasterMapViewerForm
+        v.Show()
+        Try
+            Assert.Equal("FL901S01.PNG - FL Alpha Surge Map", v.MapsCombo.Items(0).ToString().Trim)
+            Assert.Equal(New Size(6, 4), v.MapsPictureBox.Image.Size)
+        Finally
+            v.Close()
+        End Try
+    End Sub
+
+    ' Job 49: a BROWSERS link opens its web page in a new tab beside the map.
+    <Fact>
+    Public Sub BrowserLinkOpensAWebTab()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveSettingsTreeView.Nodes, "Historical Hurricane Tracks")
+        f.ActiveSettingsTreeView.SelectedNode = n
+        Dim tab As TabPageAdv = f.TextAndMapTab.SelectedTab
+        Try
+            Assert.Equal("Historical Hurricane Tracks", tab.Text)
+            Assert.Equal(New Uri(n.Tag.ToString()), tab.Controls.OfType(Of WebBrowser)().Single().Url)
+        Finally
+            f.TextAndMapTab.Controls.Remove(tab)
+            f.ActiveSettingsTreeView.SelectedNode = n.Parent
+        End Try
+    End Sub
+End Class
