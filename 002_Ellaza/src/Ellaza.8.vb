@@ -551,7 +551,7 @@ Partial Public Class Ellaza
                         ' its last four characters removed (for example "a.zip" gives "a"). With
                         ' zero files or several, the previous value stays.
                         If files.Length = 1 Then
-                            windProbsDir = files(0).Substring(0, files(0).Length - 4)
+                            windProbsDir = files(0).Replace("/", "\").Substring(0, files(0).Length - 4)
                         End If
                         ' Clearing the archived location points the drawing at the latest files.
                         _basicItemsStorm.ArchivedWindProbsLocation = String.Empty

@@ -68,7 +68,7 @@ Partial Module mod_ReportsGraph
             ' that file's name minus its last four characters. With zero or several files,
             ' windProbsDir stays empty.
             Dim windProbsFiles() As String = System.IO.Directory.GetFiles(Folders.WindProbabilitiesDirectory + "\latest")
-            If windProbsFiles.Length = 1 Then windProbsDir = windProbsFiles(0).Substring(0, windProbsFiles(0).Length - 4)
+            If windProbsFiles.Length = 1 Then windProbsDir = windProbsFiles(0).Replace("/", "\").Substring(0, windProbsFiles(0).Length - 4)
         End If
 
         myGraph = New Chart

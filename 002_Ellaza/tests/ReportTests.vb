@@ -16,9 +16,24 @@ Friend Module ReportTestTools
                                Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso which(x))
                                If f Is Nothing Then Return
                                t.Stop()
-                               action(f)
+                               Try
+                                   action(f)
+                               Catch ex As Exception
+                                   ' Kept for Rethrow; the dialog is closed so that the program's modal call returns.
+                                   DialogError = ex
+                                   If Not f.IsDisposed Then f.Close()
+                               End Try
                            End Sub
         t.Start()
+    End Sub
+
+    Private DialogError As Exception
+
+    ''' <summary>Throws what failed in an action on a dialog, once the program's modal call has returned.</summary>
+    Sub Rethrow()
+        Dim ex As Exception = DialogError
+        DialogError = Nothing
+        If ex IsNot Nothing Then Throw New Exception("In a dialog: " & ex.Message, ex)
     End Sub
 
     ''' <summary>Answers the next file dialog with the path, as the user types it and presses Save.</summary>
@@ -69,6 +84,7 @@ Friend Module ReportTestTools
                                           End Sub)
         f.AnalysisButton.PerformClick()
         Application.DoEvents()
+        Rethrow()
         Return f.TextAndMapTab.SelectedTab
     End Function
 

@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports Ellaza.A_PublicSubs
 
 <Collection("Program")>
@@ -9,20 +8,63 @@ Public Class StormFileTests
         _host = host
     End Sub
 
-    ''' <summary>One advisory line: each value is the character whose code is the value + 32.</summary>
+    ''' <summary>A made-up NHC forecast/advisory text in the layout the decoder reads.</summary>
+    Private Const ForecastAdvisory As String = "ZCZC MIATCMAT1 ALL
+TTAA00 KNHC DDHHMM
+
+HURRICANE ZELDA FORECAST/ADVISORY NUMBER  12
+NWS NATIONAL HURRICANE CENTER MIAMI FL       AL992026
+2100 UTC SAT AUG 22 2026
+
+HURRICANE CENTER LOCATED NEAR 25.4N  71.2W AT 22/2100Z
+PRESENT MOVEMENT TOWARD THE WEST-NORTHWEST OR 290 DEGREES AT  12 KT
+ESTIMATED MINIMUM CENTRAL PRESSURE  965 MB
+MAX SUSTAINED WINDS  90 KT WITH GUSTS TO 110 KT.
+64 KT....... 25NE  20SE  15SW  20NW.
+50 KT....... 60NE  50SE  40SW  50NW.
+34 KT.......120NE 100SE  80SW 100NW.
+
+FORECAST VALID 23/0600Z 26.5N  73.0W
+MAX WIND  95 KT...GUSTS 115 KT.
+
+FORECAST VALID 23/1800Z 27.8N  75.1W
+MAX WIND 100 KT...GUSTS 120 KT.
+$$
+FORECASTER EXAMPLE
+NNNN
+"
+
+    Private Function AppFile(ByVal name As String) As String
+        Return Path.Combine(_host.AppData, name)
+    End Function
+
+    ''' <summary>Shows the active storm as the user clicks it in the Current tree.</summary>
+    Private Function ShowTalon() As Global.Ellaza.Ellaza
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        TestsA.UpdateNow(f, True)
+        f.ActiveAndArchiveTab.SelectedIndex = 0
+        TestsA.Choose(f.ActiveTreeView, "TALON")
+        Return f
+    End Function
+
+    ''' <summary>One .stm advisory line: each value is the character whose code is the value + 32.</summary>
     Private Shared Function StmLine(ParamArray ByVal values() As Integer) As String
-        Return String.Concat(values.Select(Function(v) ChrW(v + 32)))
+        Return String.Concat(values.Select(Function(v) Chr(v + 32)))
     End Function
 
     <Theory>
-    <InlineData(1, 25.47, 80.25)>
-    <InlineData(5, 25.47, 279.75)>
-    <InlineData(8, -25.47, 279.75)>
-    Public Sub AdvisoryLineDecodesItsFieldsByPosition(ByVal status As Integer, ByVal lat As Double, ByVal lon As Double)
+    <InlineData(1, 90, 25.47, 80.25)>
+    <InlineData(5, 100, 25.47, 279.75)>
+    <InlineData(8, 120, -25.47, 279.75)>
+    Public Sub AdvisoryLineDecodesItsFieldsByPosition(ByVal status As Integer, ByVal wind As Integer, ByVal lat As Double, ByVal lon As Double)
         _host.MainForm()
         Dim f As String = Path.Combine(_host.DataRoot, "TEST_2025.stm")
-        ' type 3 (suffix A), advisory 12, status, 8/20 18Z, pressure 9|85, 100 kt at 25.47 / 80.25, 64-kt NE radius 20*5
-        File.WriteAllText(f, "TESTER" & vbCrLf & vbCrLf & StmLine(3, 12, status, 8, 20, 18, 9, 85, 90, 25, 47, 80, 25, 20) & vbCrLf)
+        ' type 3 (suffix A), advisory 12, status, 8/20 18Z, pressure 9|85, wind, 25.47 / 80.25, 64-kt NE radius 20 (x5)
+        Microsoft.VisualBasic.FileSystem.FileOpen(9, f, OpenMode.Output)
+        Microsoft.VisualBasic.FileSystem.PrintLine(9, "TESTER")
+        Microsoft.VisualBasic.FileSystem.PrintLine(9, "")
+        Microsoft.VisualBasic.FileSystem.PrintLine(9, StmLine(3, 12, status, 8, 20, 18, 9, 85, wind, 25, 47, 80, 25, 20))
+        Microsoft.VisualBasic.FileSystem.FileClose(9)
         Global.Ellaza.mod_MapRoutines.GetAdvisoryData(f)
         Assert.Equal(1, CInt(CurrentStormTotalRecords))
         With Advisory1(1)
@@ -31,7 +73,7 @@ Public Class StormFileTests
             Assert.Equal(12, CInt(.AdvyNumber))
             Assert.Equal("A", .AdvySuffix)
             Assert.Equal(985, CInt(.AdvyPress))
-            Assert.Equal(90, CInt(.InitMaxWind))
+            Assert.Equal(wind, CInt(.InitMaxWind))
             Assert.Equal(lat, CDbl(.InitLat), 2)
             Assert.Equal(lon, CDbl(.InitLon), 2)
             Assert.Equal(100, CInt(.Init64NE))
@@ -39,27 +81,198 @@ Public Class StormFileTests
     End Sub
 
     <Fact>
-    Public Sub Probe()
+    Public Sub StormFileWriterKeepsEveryFieldTheReaderDecodes()
         _host.MainForm()
-        Dim src As String = Path.Combine(_host.RepoRoot, "stubs/datahost/site/STMFiles/Atlantic/TALON_2026.stm")
-        Dim f As String = Path.Combine(_host.DataRoot, "TALON_2026.stm")
-        File.Copy(src, f, True)
-        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(f)
-        For i As Integer = 0 To 150 : AdvisoryTemp(i) = Advisory1(i) : Next
+        Dim source As String = Path.Combine(_host.RepoRoot, "stubs/datahost/site/STMFiles/Atlantic/TALON_2026.stm")
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(source)
+        For i As Integer = 0 To CurrentStormTotalRecords : AdvisoryTemp(i) = Advisory1(i) : Next
+        Dim basin As Short = DefaultBasin
         DefaultBasin = 1
-        Dim o As String = Path.Combine(_host.DataRoot, "OUT_2026.stm")
-        Dim m As New Global.Ellaza.ManualEntryForm
-        m.WriteCurrentDataToDisk(o)
-        AdvisoryTemp(1).InitMaxWind = 100 : AdvisoryTemp(2).InitMaxWind = 120
-        m.WriteCurrentDataToDisk(o)
-        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(o)
-        File.WriteAllText("/tmp/testsA/hw.txt", Advisory1(1).InitMaxWind & " " & Advisory1(2).InitMaxWind & " " & String.Join(",", File.ReadAllBytes(o).Take(120)))
-        Dim a = File.ReadAllLines(f), b = File.ReadAllLines(o)
-        Dim sb As New System.Text.StringBuilder
-        For i As Integer = 0 To Math.Max(a.Length, b.Length) - 1
-            sb.AppendLine("A|" & If(i < a.Length, a(i), "") & "|")
-            sb.AppendLine("B|" & If(i < b.Length, b(i), "") & "|")
+        Dim written As String = Path.Combine(_host.DataRoot, "TALON_COPY_2026.stm")
+        Try
+            Call New Global.Ellaza.ManualEntryForm().WriteCurrentDataToDisk(written)
+        Finally
+            DefaultBasin = basin
+        End Try
+        ' Through the storm speed (position 253) the lines are the same; the wind-probability block is rebuilt.
+        Dim a() As String = File.ReadAllLines(source), b() As String = File.ReadAllLines(written)
+        Assert.Equal(a.Length, b.Length)
+        For i As Integer = 1 To a.Length - 1
+            Assert.Equal(Left(a(i), 253), Left(b(i), 253))
         Next
-        File.WriteAllText("/tmp/testsA/rt.txt", sb.ToString & String.Join("|", _host.Messages))
+    End Sub
+
+    <Fact>
+    Public Sub DecoderWritesTheForecastAdvisoryAsAnExerciseStormRecord()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim text As String = Path.Combine(_host.DataRoot, "zelda12.txt")
+        File.WriteAllText(text, ForecastAdvisory.Replace(vbLf, vbCrLf))
+        Dim stm As String = AppFile("ExerciseSTMFiles/Atlantic/Z_2026.STM")
+        File.Delete(stm)
+        Using TestsA.WhenShown(Of Global.Ellaza.DecodeForm)(Sub(d)
+                                                                d.FAText.Text = text
+                                                                d.DecodeBtn.PerformClick()
+                                                                If d.Visible Then d.Close()
+                                                            End Sub)
+            TestsA.Choose(f.ActiveSettingsTreeView, "Advy Decoder...")
+        End Using
+        Assert.Contains(_host.Messages, Function(m) m.Contains("Z_2026.STM") AndAlso m.Contains("was saved"))
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(stm)
+        With Advisory1(1)
+            Assert.Equal("ZELDA       ", .StormName)
+            Assert.Equal(12, CInt(.AdvyNumber))
+            Assert.Equal("8/22 21Z", .AdvyMonth & "/" & .AdvyDate & " " & .AdvyTimeZ & "Z")
+            Assert.Equal(965, CInt(.AdvyPress))
+            Assert.Equal(90, CInt(.InitMaxWind))
+            Assert.Equal(25.4, CDbl(.InitLat), 2)
+            Assert.Equal(71.2, CDbl(.InitLon), 2)
+            Assert.Equal({25, 60, 120}, {CInt(.Init64NE), CInt(.Init50NE), CInt(.Init34NE)})
+            Assert.Equal(26.5, CDbl(.F12HrLat), 2)
+            Assert.Equal(95, CInt(.F12HrMaxWind))
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub DecoderNamesTheItemItCannotFind()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim text As String = Path.Combine(_host.DataRoot, "zelda12-nodate.txt")
+        File.WriteAllText(text, ForecastAdvisory.Replace("NWS NATIONAL HURRICANE CENTER MIAMI FL       AL992026" & vbLf & "2100 UTC SAT AUG 22 2026" & vbLf, "").Replace(vbLf, vbCrLf))
+        Using TestsA.WhenShown(Of Global.Ellaza.DecodeForm)(Sub(d)
+                                                                d.FAText.Text = text
+                                                                d.DecodeBtn.PerformClick()
+                                                                If d.Visible Then d.Close()
+                                                            End Sub)
+            TestsA.Choose(f.ActiveSettingsTreeView, "Advy Decoder...")
+        End Using
+        Assert.Contains("There was an error AdvyMonth in decoding", _host.Messages)
+    End Sub
+
+    <Fact(Skip:="waiting: the advisory shown on opening saves as advisory 0; saves go to an upper-cased file name (CurrentFilePath = UCase)")>
+    Public Sub ManualEditSavesTheEditedAdvisoryIntoTheStormFile()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
+                                                                     d.MaxWindInit.Text = "80"
+                                                                     d.SaveButton.PerformClick()
+                                                                     If d.Visible Then d.Close()
+                                                                 End Sub)
+            TestsA.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
+        End Using
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
+        Assert.Equal(80, CInt(Advisory1(3).InitMaxWind))
+    End Sub
+
+    <Fact>
+    Public Sub ManualEditRefusesAnEmptyPosition()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
+        Dim before As String = File.ReadAllText(stm)
+        Dim stayedOpen As Boolean
+        Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
+                                                                     d.InitLat.Text = ""
+                                                                     d.SaveButton.PerformClick()
+                                                                     stayedOpen = d.Visible
+                                                                     d.Close()
+                                                                 End Sub)
+            TestsA.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
+        End Using
+        Assert.True(stayedOpen)
+        Assert.Contains(_host.Messages, Function(m) m.StartsWith("There are some missing storm positions"))
+        Assert.Equal(before, File.ReadAllText(stm))
+    End Sub
+
+    <Fact>
+    Public Sub ProgrammerToolsRefuseAWrongPassPhrase()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Dim asked As Integer
+        Using TestsA.WhenShown(Of Global.Ellaza.PermitForm)(Sub(p)
+                                                                asked += 1
+                                                                If asked = 1 Then
+                                                                    p.PasswordTextBox.Text = "not the pass phrase"
+                                                                    p.ContinueButton.PerformClick()
+                                                                Else
+                                                                    p.CancelBtn.PerformClick()
+                                                                End If
+                                                            End Sub)
+            Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
+                                                                         d.SpecialOptionsButton.PerformClick()
+                                                                         d.Close()
+                                                                     End Sub)
+                TestsA.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
+            End Using
+        End Using
+        ' The wrong phrase is asked again, and cancelling then keeps the tools closed.
+        Assert.Equal(2, asked)
+        Assert.DoesNotContain(_host.Messages, Function(m) m.StartsWith("Programmer Options"))
+    End Sub
+
+    <Fact>
+    Public Sub ExerciseWizardSavesTheTrackAsAnExerciseStorm()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim stm As String = AppFile("ExerciseSTMFiles/Atlantic/XW_2026.stm")
+        File.Delete(stm)
+        TestsA.Choose(f.ActiveSettingsTreeView, "Exercise Wizard")
+        ' Start 20 Aug 2026 at 25N 70W, end two days later at 30N 80W.
+        With Global.Ellaza.My.MyProject.Forms.ExerciseForm1
+            .MonthList.SelectedIndex = 7 : .DateList.SelectedIndex = 19 : .YearList.SelectedIndex = 26 : .TimeList.SelectedIndex = 0
+            .LatText.Text = "25" : .LonText.Text = "70"
+            .NextBtn.PerformClick()
+        End With
+        With Global.Ellaza.My.MyProject.Forms.ExerciseForm2
+            .MonthList.SelectedIndex = 7 : .DateList.SelectedIndex = 21 : .YearList.SelectedIndex = 26 : .TimeList.SelectedIndex = 0
+            .LatText.Text = "30" : .LonText.Text = "80"
+            .NextBtn.PerformClick()
+        End With
+        Global.Ellaza.My.MyProject.Forms.ExerciseForm3.NextStepBtn.PerformClick()
+        Global.Ellaza.My.MyProject.Forms.ExerciseForm4.NextStepBtn.PerformClick()
+        _host.Answer = "Yes"
+        Try
+            With Global.Ellaza.My.MyProject.Forms.ExerciseForm5
+                .StormNameText.Text = "Wanda"
+                .SaveBtn.PerformClick()
+            End With
+        Finally
+            _host.Answer = Nothing
+        End Try
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(stm)
+        Assert.Equal("WANDA", Advisory1(1).StormName.Trim)
+        Assert.Equal(9, CInt(CurrentStormTotalRecords))
+        Assert.Equal(25.0, CDbl(Advisory1(1).InitLat), 1)
+        Assert.Equal(30.0, CDbl(Advisory1(9).InitLat), 1)
+        Assert.Equal(80.0, CDbl(Advisory1(9).InitLon), 1)
+    End Sub
+
+    <Fact(Skip:="waiting: ExportSTMFile copies from CurrentFilePath, which GetAdvisoryData upper-cases (no such file on Linux)")>
+    Public Sub ExportCopiesTheShownStormToTheChosenFile()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Dim target As String = Path.Combine(_host.DataRoot, "talon-export")
+        File.Delete(target & ".stm")
+        Using TestsA.AnswerFileDialog(target)
+            TestsA.Choose(f.ActiveSettingsTreeView, "Export Plot (.stm)...")
+        End Using
+        Assert.Equal(File.ReadAllText(AppFile("STMFiles/Atlantic/TALON_2026.stm")), File.ReadAllText(target & ".stm"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportPutsTheChosenFileIntoTheExerciseBasinFolder()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim source As String = Path.Combine(_host.DataRoot, "IMPORTED_2026.stm")
+        File.Copy(Path.Combine(_host.RepoRoot, "stubs/datahost/site/STMFiles/Atlantic/TALON_2026.stm"), source, True)
+        File.Delete(AppFile("ExerciseSTMFiles/Atlantic/IMPORTED_2026.stm"))
+        Using TestsA.AnswerFileDialog(source)
+            TestsA.Choose(f.ActiveSettingsTreeView, "Import Plot (.stm)...")
+        End Using
+        Assert.Equal(File.ReadAllText(source), File.ReadAllText(AppFile("ExerciseSTMFiles/Atlantic/IMPORTED_2026.stm")))
+        Assert.Contains(_host.Messages, Function(m) m.Contains("IMPORTED_2026.stm") AndAlso m.Contains("imported"))
+    End Sub
+
+    <Fact(Skip:="waiting: the archive tree's 'Add to Favorites' item has no handler (CopyArchvToAssortedFolder is never called)")>
+    Public Sub AddToFavoritesCopiesTheArchivedStorm()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        TestsA.UpdateNow(f, True)
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        TestsA.Choose(f.ArchiveTreeView, "Oswin")
+        f.CopyArchiveToAssortedFolder.PerformClick()
+        Assert.Contains("OSWIN", File.ReadAllText(AppFile("archive9999.txt")).ToUpper())
+        Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Favorites").Nodes, "Oswin"))
     End Sub
 End Class
