@@ -557,7 +557,8 @@ Partial Public Class Ellaza
         End If
         Call mod_WebAndFiles.GetWebFile(RemoteFilSpec, LocalFil, GetWebFileResult)
         AllLocalFilContents = ""
-        If GetWebFileResult Then
+        ' With no answer from the server GetWebFile leaves no file, which gives the not-downloaded message.
+        If GetWebFileResult OrElse Dir(LocalFil) = "" Then
             ' look for the output file, and read its contents
             CheckLocalForMarFil = Dir(LocalFil)
             If CheckLocalForMarFil = "" Then
@@ -575,8 +576,7 @@ Partial Public Class Ellaza
                     FileNotFound = True
                 End If
             End If
-            ' The retrieve button is re-enabled only when the server returned its error page. When
-            ' GetWebFile reports failure, the text box is left unchanged.
+            ' The retrieve button is re-enabled only when the server returned its error page.
             If FileNotFound Then
                 AdvisoryTextBox.Text = CRLF(1) + "The Advisory Text for " + SelectedStorm.StormName + " Advisory " + SelectedStorm.AdvisoryNumber + " was not found on the Hurrevac Server." + CRLF(1) + "If this is a current storm you can try again later with Update Now button."
                 RetrieveTextButton.Enabled = True

@@ -10,6 +10,6 @@ Public Class LogForm
   End Sub
 
   Private Sub CloseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseButton.Click
-    Me.Hide()
+    Me.Close()
   End Sub
 End Class

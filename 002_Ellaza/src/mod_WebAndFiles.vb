@@ -11,17 +11,14 @@ Module mod_WebAndFiles
     '*************** Web downloads ****************
 
     ''' <summary>
-    ''' Fetches url into localFile. ok is True when the file was received; any failure (no
-    ''' connection, an HTTP error such as 401 or 404) leaves ok False and raises nothing, so the
-    ''' callers test ok or the file itself. No partial file is left behind.
+    ''' Fetches url into localFile as DownloadFile does. ok is True once the server answered, with
+    ''' the file or with its error page (which the callers find by its DOCTYPE line); when no answer
+    ''' comes (no connection), ok is False, nothing is raised and no file is left behind.
     ''' </summary>
     Public Sub GetWebFile(ByVal url As String, ByVal localFile As String, Optional ByRef ok As Boolean = False)
         ok = False
         Try
-            MakeFolderFor(localFile)
-            Using client As WebClient = NewWebClient()
-                client.DownloadFile(WebAddress(url), localFile)
-            End Using
+            DownloadFile(url, localFile)
             ok = True
         Catch ex As Exception
         End Try

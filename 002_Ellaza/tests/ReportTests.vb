@@ -200,6 +200,12 @@ Public Class ReportTests
         Assert.Equal({"0.00 Inches", "0.50 to 1.00 Inches", "0.00 Inches", "0.50 Inches or more"}, Row(tab, "AL Charlie").Skip(1))
     End Sub
 
+    <Fact(Skip:="waiting: the rainfall title counts RowCount - 1, one short, as if the grid had a new-row (mod_ReportsGraph.4.vb:301)")>
+    Public Sub RainfallTitleCountsTheListedCounties()
+        Dim tab As TabPageAdv = RunReport(Talon(_host), "Rainfall For All Affected Areas")
+        Assert.Equal("Rainfall Report (2 Items)", tab.Controls("typeofreportlabel").Text)
+    End Sub
+
     <Fact>
     Public Sub ReportTabsAreRenamedAndRemoved()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
