@@ -274,6 +274,7 @@ Partial Public Class ManualEntryForm
         ' True. That flag is cleared only after all five combos have their selection.
         AdvyTimeCombo.SelectedIndex = prevTime
         AdvisoryNumberCombo.SelectedIndex = LastIdx
+        previousAdvNumber = AdvisoryTemp(CurrentStormThisRecord).AdvyNumber
         AdvyYearCombo.SelectedIndex = NextIdx
         AdvyMonthCombo.SelectedIndex = MonthIdx
         AdvyDateCombo.SelectedIndex = DateIdx

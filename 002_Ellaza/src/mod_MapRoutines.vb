@@ -2005,26 +2005,26 @@ Module mod_MapRoutines
             If YearlyPlotRequested = True Then
                 Exit Sub
             End If
-            'convert it to uppercase to avoid later retrieval problems
-            CurrentFilePath = UCase(AdvyFil)
+            ' The path keeps its case, since the file system may tell case apart.
+            CurrentFilePath = AdvyFil
 
             'First, set the variables
             TempIndex = 1
             ' The basin comes from the upper-cased path. A later match overrides an earlier one,
             ' and a path with none of these names is treated as basin 1.
-            If InStr(CurrentFilePath, "ATLANTIC") > 0 Then
+            If InStr(UCase(CurrentFilePath), "ATLANTIC") > 0 Then
                 TempIndex = 1
             End If
-            If InStr(CurrentFilePath, "EASTPAC") > 0 Then
+            If InStr(UCase(CurrentFilePath), "EASTPAC") > 0 Then
                 TempIndex = 2
             End If
-            If InStr(CurrentFilePath, "CENTPAC") > 0 Then
+            If InStr(UCase(CurrentFilePath), "CENTPAC") > 0 Then
                 TempIndex = 3
             End If
-            If InStr(CurrentFilePath, "WESTPAC") > 0 Then
+            If InStr(UCase(CurrentFilePath), "WESTPAC") > 0 Then
                 TempIndex = 4
             End If
-            If InStr(CurrentFilePath, "SOUTHPAC") > 0 Then
+            If InStr(UCase(CurrentFilePath), "SOUTHPAC") > 0 Then
                 TempIndex = 5
             End If
             SetBasinDataPath(TempIndex)

@@ -24,7 +24,7 @@ Public Class EvacuationTests
     Public Sub EvacDataIsReadFromEveryCttFile()
         Talon(_host)
         ReadSetup()
-        ' FL901: 1 scenario + 1 facility, FL902: 2 scenarios, AL901: 2 scenarios; a facility is also a scenario.
+        ' FL001: 1 scenario + 1 facility, FL003: 2 scenarios, AL001: 2 scenarios; a facility is also a scenario.
         Assert.Equal(6S, P.TotalEvacScenarios)
         Assert.Equal(1S, P.TotalFacilities)
         ' 80 hours per scenario: per category, per response (Immediate..Slow), the occupancies Low..Worst.
@@ -76,7 +76,7 @@ Public Class EvacuationTests
         End Try
     End Sub
 
-    <Fact(Skip:="waiting: Apply to All misses grid rows when a facility scenario sits among the scenarios (DefaultSetup_EvacData order)")>
+    <Fact>
     Public Sub EvacOptionsApplyToAllScenariosAndCancelRestores()
         Talon(_host)
         Using d As New EvacOptionsForm
@@ -142,7 +142,7 @@ Public Class EvacuationTests
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim tab As Control = RunReport(f, "Facility Timing Details")
         Dim row As String() = Cells(Grid(tab)).Single()
-        Assert.Equal({"Alpha", "ALPA", "FL Alpha", "Made-up Health Inc", "NH"}, {row(0), row(1), row(7), row(8), row(9)})
+        Assert.Equal({"Alpha", "Surge", "FL Alpha", "Made-up Health Inc", "NH"}, {row(0), row(1), row(7), row(8), row(9)})
         ' Mobilize and closure show the facility's hours for the category of its scenario.
         Dim cat As Integer = P.EvacScenario.First(Function(s) s.Facility).SSCat - 1
         Assert.EndsWith("(" & Str(P.FacilityData(0).MobilizeTime(cat)) & ")", row(2))
@@ -153,10 +153,10 @@ Public Class EvacuationTests
         Dim lines As String() = File.ReadAllLines(csv)
         Assert.StartsWith("""Facility Location"",""EvacType""", lines(0))
         Assert.EndsWith("""Facility Name"",""Owner Usage"",""Hazard Type""", lines(0))
-        Assert.EndsWith("""Alpha Shores Care Home (made up)"",""Nursing home"",""Surge""", lines(1))
+        Assert.EndsWith("""Alpha Shores Care Home (made up)"",""Nursing home"",""FLOOD""", lines(1))
     End Sub
 
-    <Fact(Skip:="waiting: datahost facility hazard type 'Surge' is none of the filter's FLOOD/WIND, so List SELECTED drops it")>
+    <Fact>
     Public Sub FacilityFilterListsOnlyTheTickedJurisdictions()
         Dim tab As Control = RunReport(Talon(_host), "Facility Timing Details")
         Try
@@ -175,7 +175,7 @@ Public Class EvacuationTests
         End Try
     End Sub
 
-    <Fact(Skip:="waiting: LoadRPStateSpecificItems reads StateGroupTitle(1..5) but LoadRiskProfile sizes it to the file's 1 group; the county list stays empty")>
+    <Fact>
     Public Sub RiskProfileReportDrawsTheStateProfile()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim tab As Control = RunReport(f, "Risk Profile for FL")
@@ -185,8 +185,24 @@ Public Class EvacuationTests
         list.SelectedIndex = list.FindString("FL Alpha")
         _host.Pump()
         Dim pic As PictureBox = CType(tab.Controls("riskprofilegraph"), PictureBox)
-        Dim bmp As Bitmap = CType(pic.Image, Bitmap)
-        Assert.True(Enumerable.Range(0, bmp.Width \ 4).Any(Function(x) Enumerable.Range(0, bmp.Height \ 4).Any(Function(y) bmp.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb())))
+        Dim drawn As Func(Of Boolean) = Function()
+                                            Dim bmp As Bitmap = CType(pic.Image, Bitmap)
+                                            Return Enumerable.Range(0, bmp.Width \ 4).Any(Function(x) Enumerable.Range(0, bmp.Height \ 4).Any(Function(y) bmp.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb()))
+                                        End Function
+        Assert.Equal("Alpha", P.RPCounty)
+        Assert.True(drawn())
+        ' The summary, then a step back one advisory, redraw the profile.
+        Dim first As Image = pic.Image
+        Dim summary As Button = CType(tab.Controls("riskprofilebottombuttonsummary"), Button)
+        summary.PerformClick()
+        Assert.Equal("Summary (All Advy)", summary.Text)
+        Assert.NotSame(first, pic.Image)
+        Assert.True(drawn())
+        CType(tab.Controls("riskprofilebottombuttonadvyminus"), Button).PerformClick()
+        Assert.Equal(P.CurrentStormTotalRecords - 1, CInt(P.CurrentStormThisRecord))
+        Assert.True(drawn())
+        CType(tab.Controls("riskprofilebottombuttonadvyplus"), Button).PerformClick()
+        Assert.Equal(P.CurrentStormTotalRecords, P.CurrentStormThisRecord)
     End Sub
 
     <Fact>

@@ -126,12 +126,12 @@ Public Class GisTests
         Dim maps As String = Path.Combine(_host.AppData, "maps")
         Directory.CreateDirectory(maps)
         Using b As New Bitmap(6, 4)
-            b.Save(Path.Combine(maps, "FL901S01.png"), Imaging.ImageFormat.Png)
+            b.Save(Path.Combine(maps, "FL001S01.png"), Imaging.ImageFormat.Png)
         End Using
         Dim v As Global.Ellaza.RasterMapViewerForm = Global.Ellaza.My.MyProject.Forms.RasterMapViewerForm
         v.Show()
         Try
-            Assert.Equal("FL901S01.PNG - FL Alpha Surge Map", v.MapsCombo.Items(0).ToString().Trim)
+            Assert.Equal("FL001S01.PNG - FL Alpha Surge Map", v.MapsCombo.Items(0).ToString().Trim)
             Assert.Equal(New Size(6, 4), v.MapsPictureBox.Image.Size)
         Finally
             v.Close()

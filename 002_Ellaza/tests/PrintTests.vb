@@ -106,8 +106,8 @@ Public Class PrintTests
         Try
             WhenOpen("StormSummaryCreatorForm", Sub(d)
                                                      SaveAs(pdf)
-                                                     Press(d, "btnCreatePDF")
-                                                     Press(d, "btnCancel")
+                                                     PressNamed(d, "btnCreatePDF")
+                                                     PressNamed(d, "btnCancel")
                                                  End Sub)
             f.btnSummaryPDF.PerformClick()
             Rethrow()
@@ -128,8 +128,8 @@ Public Class PrintTests
         Try
             WhenOpen("StormSummaryCreatorForm", Sub(d)
                                                      SaveAs(pdf)
-                                                     Press(d, "btnCreatePDF")
-                                                     Press(d, "btnCancel")
+                                                     PressNamed(d, "btnCreatePDF")
+                                                     PressNamed(d, "btnCancel")
                                                  End Sub)
             f.btnSummaryPDF.PerformClick()
             Rethrow()

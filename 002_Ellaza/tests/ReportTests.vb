@@ -47,7 +47,7 @@ Friend Module ReportTestTools
     End Sub
 
     ''' <summary>Clicks the named button of a form.</summary>
-    Sub Press(ByVal f As Form, ByVal buttonName As String)
+    Sub PressNamed(ByVal f As Form, ByVal buttonName As String)
         CType(f.Controls.Find(buttonName, True)(0), Button).PerformClick()
     End Sub
 
@@ -80,7 +80,7 @@ Friend Module ReportTestTools
                                               Dim l As ListBox = CType(d.Controls.Find("ReportsList", True)(0), ListBox)
                                               l.SelectedItem = l.Items.Cast(Of Object).First(Function(i) CStr(i).StartsWith(name))
                                               CType(d.Controls.Find("ReportLocation1", True)(0), RadioButton).Checked = True
-                                              Press(d, "OKButton")
+                                              PressNamed(d, "OKButton")
                                           End Sub)
         f.AnalysisButton.PerformClick()
         Application.DoEvents()
@@ -158,7 +158,7 @@ Public Class ReportTests
         Assert.Equal("13", Row(tab, "FL Alpha")(3))
     End Sub
 
-    <Fact(Skip:="waiting: the data host's county FIPS codes end in 500 or more, which the wind-timing report drops")>
+    <Fact>
     Public Sub WindTimingListsTheArrivalOfEachStrength()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Wind Timing All Affected Areas")
         Dim alpha As String() = Row(tab, "FL Alpha")
@@ -166,7 +166,7 @@ Public Class ReportTests
         Assert.NotEqual("", alpha(3))
     End Sub
 
-    <Fact(Skip:="waiting: the data host's county FIPS codes end in 500 or more, which the closest-approach report drops")>
+    <Fact>
     Public Sub ClosestApproachGivesNauticalAndStatuteMiles()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Closest Approach Of Storm Center")
         ' The track crosses Alpha; Charlie lies some way west of it.
@@ -175,7 +175,7 @@ Public Class ReportTests
         Assert.Equal(CInt(Math.Round(CInt(charlie(1)) * 1.1508F)), CInt(charlie(2)))
     End Sub
 
-    <Fact(Skip:="waiting: under Mono windProbsDir reads '...\WindProbs\latest/tpcprblty...' and fails the '\latest\' test (mod_ReportsGraph.15.vb:367), so the report reads a folder that does not exist")>
+    <Fact>
     Public Sub WindProbabilitiesAddUpOverThePeriods()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim n As TreeNodeAdv = Node(f.ActiveTreeView.Nodes, "Wind Probabilities")
