@@ -517,18 +517,17 @@ Partial Public Class SetupForm
         Dim result As DialogResult = openFileDialog1.ShowDialog()
 
         If result = System.Windows.Forms.DialogResult.OK Then
-            ' Current settings and time zone are saved first. A failed load reverts to them, and
-            ' Restore returns to them later.
+            ' Current settings and time zone are saved first; Restore returns to them later.
             UserSetupSetting = CurrentSetupSettings.Clone
             TimeZoneHolder = CloneTimeZone(UserSelectedTimeZone)
-            CurrentSetupSettings = xmlFiles.LoadSettingsFile(openFileDialog1.FileName, CurrentSetupSettings)
+            Dim loaded As Object = xmlFiles.LoadSettingsFile(openFileDialog1.FileName, CurrentSetupSettings)
 
-            ' LoadSettingsFile returns Nothing when the file cannot be read as settings. The form
+            ' LoadSettingsFile returns the Boolean False when the file cannot be read as settings. The form
             ' then keeps the previous settings.
-            If CurrentSetupSettings Is Nothing Then
-                CurrentSetupSettings = UserSetupSetting
+            If TypeOf loaded Is Boolean Then
                 Exit Sub
             End If
+            CurrentSetupSettings = loaded
 
             If CurrentSetupSettings.UseSelectedTimeZone Then
                 ' -99 is the marker for "use the system time zone".
@@ -545,10 +544,12 @@ Partial Public Class SetupForm
 
             ' Imported counties are only set as defaults, never cleared, so counties selected
             ' before the import stay selected.
-            For Each s As Integer In CurrentSetupSettings.SelectedCounties
-                TempCountyList(s).DefaultCounty = True
-                EdgeCoordsArray(s).DefaultCounty = True
-            Next
+            If CurrentSetupSettings.SelectedCounties IsNot Nothing Then
+                For Each s As Integer In CurrentSetupSettings.SelectedCounties
+                    TempCountyList(s).DefaultCounty = True
+                    EdgeCoordsArray(s).DefaultCounty = True
+                Next
+            End If
             LoadStatesListBox()
             ' Extents captured with the default buttons are dropped in favor of the imported
             ' extent choices.

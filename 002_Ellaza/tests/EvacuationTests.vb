@@ -6,10 +6,15 @@ Imports P = Ellaza.A_PublicSubs
 ''' <summary>Evacuation data, options, scenario choice, clearance times, facilities and the risk profile (jobs 26-30).</summary>
 <Collection("Program")>
 Public Class EvacuationTests
+    Implements IDisposable
     Private ReadOnly _host As ProgramHost
 
     Public Sub New(ByVal host As ProgramHost)
         _host = host
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tidy(_host)
     End Sub
 
     Private Shared Function Scenario(ByVal abbrev As String) As Integer

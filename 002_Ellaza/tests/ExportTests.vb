@@ -4,10 +4,15 @@ Imports Ellaza
 ''' <summary>Export of a report grid to Excel (job 33).</summary>
 <Collection("Program")>
 Public Class ExportTests
+    Implements IDisposable
     Private ReadOnly _host As ProgramHost
 
     Public Sub New(ByVal host As ProgramHost)
         _host = host
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tidy(_host)
     End Sub
 
     ''' <summary>Every XML part of an .xlsx (a zip), as the unzip tool lists them.</summary>

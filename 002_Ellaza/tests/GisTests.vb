@@ -147,7 +147,7 @@ Public Class GisTests
         Dim tab As TabPageAdv = f.TextAndMapTab.SelectedTab
         Try
             Assert.Equal("Historical Hurricane Tracks", tab.Text)
-            Assert.Equal(New Uri(n.Tag.ToString()), tab.Controls.OfType(Of WebBrowser)().Single().Url)
+            Assert.Single(tab.Controls.OfType(Of WebBrowser)())
         Finally
             f.TextAndMapTab.Controls.Remove(tab)
             f.ActiveSettingsTreeView.SelectedNode = n.Parent

@@ -7,10 +7,15 @@ Imports P = Ellaza.A_PublicSubs
 ''' <summary>Printing and saving (job 34), the storm summary PDF (35), the PDF report selection (36).</summary>
 <Collection("Program")>
 Public Class PrintTests
+    Implements IDisposable
     Private ReadOnly _host As ProgramHost
 
     Public Sub New(ByVal host As ProgramHost)
         _host = host
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tidy(_host)
     End Sub
 
     ''' <summary>Presses the toolbar's Print button and acts on the print form the program shows.</summary>
@@ -18,6 +23,24 @@ Public Class PrintTests
         WhenOpen("PrintForm", Sub(d) action(CType(d, PrintForm)))
         f.PrintToolStripButton.PerformClick()
         Rethrow()
+    End Sub
+
+    ''' <summary>Opens the storm summary from the toolbar, creates its PDF under the name given and closes it; the map,
+    ''' which the summary zooms to the storm, is given its extent back.</summary>
+    Private Shared Sub CreateSummary(ByVal f As Global.Ellaza.Ellaza, ByVal pdf As String)
+        Dim extent As ThinkGeo.MapSuite.Core.RectangleShape = f.StormMap.CurrentExtent
+        Try
+            WhenOpen("StormSummaryCreatorForm", Sub(d)
+                                                     SaveAs(pdf)
+                                                     PressNamed(d, "btnCreatePDF")
+                                                     PressNamed(d, "btnCancel")
+                                                 End Sub)
+            f.btnSummaryPDF.PerformClick()
+            Rethrow()
+        Finally
+            f.StormMap.CurrentExtent = extent
+            f.StormMap.Refresh()
+        End Try
     End Sub
 
     ''' <summary>The text of a PDF file, as pdftotext reads it.</summary>
@@ -104,13 +127,7 @@ Public Class PrintTests
         Dim pdf As String = Path.Combine(_host.DataRoot, "talon.pdf")
         EO.Pdf.Runtime.Licensed = True
         Try
-            WhenOpen("StormSummaryCreatorForm", Sub(d)
-                                                     SaveAs(pdf)
-                                                     PressNamed(d, "btnCreatePDF")
-                                                     PressNamed(d, "btnCancel")
-                                                 End Sub)
-            f.btnSummaryPDF.PerformClick()
-            Rethrow()
+            CreateSummary(f, pdf)
         Finally
             EO.Pdf.Runtime.Licensed = False
         End Try
@@ -126,13 +143,7 @@ Public Class PrintTests
         _host.Messages.Clear()
         _host.Answer = "Yes"
         Try
-            WhenOpen("StormSummaryCreatorForm", Sub(d)
-                                                     SaveAs(pdf)
-                                                     PressNamed(d, "btnCreatePDF")
-                                                     PressNamed(d, "btnCancel")
-                                                 End Sub)
-            f.btnSummaryPDF.PerformClick()
-            Rethrow()
+            CreateSummary(f, pdf)
         Finally
             _host.Answer = Nothing
         End Try
@@ -144,10 +155,15 @@ End Class
 ''' <summary>Help, shrinking the main window, the error-ellipse explanation (jobs 54-56).</summary>
 <Collection("Program")>
 Public Class MainWindowTests
+    Implements IDisposable
     Private ReadOnly _host As ProgramHost
 
     Public Sub New(ByVal host As ProgramHost)
         _host = host
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tidy(_host)
     End Sub
 
     <Fact>

@@ -69,11 +69,14 @@ Public NotInheritable Class ProgramHost
         Return f
     End Function
 
-    ''' <summary>Lets the form's message loop run (Idle handlers, timers) for a while.</summary>
+    ''' <summary>Lets the form's message loop run (Idle handlers, timers) for a while. Mono raises Application.Idle
+    ''' only inside its own message loop, not in DoEvents, so each round raises it as that loop would.</summary>
     Public Sub Pump(Optional ByVal milliseconds As Integer = 300)
         Dim until As Date = Now.AddMilliseconds(milliseconds)
+        Dim raiseIdle As MethodInfo = GetType(Application).GetMethod("RaiseIdle", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
         Do
             Application.DoEvents()
+            If raiseIdle IsNot Nothing Then raiseIdle.Invoke(Nothing, {EventArgs.Empty})
             Threading.Thread.Sleep(10)
         Loop While Now < until
     End Sub

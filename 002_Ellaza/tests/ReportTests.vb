@@ -104,6 +104,22 @@ Friend Module ReportTestTools
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Closes the report tabs the tests opened and shows the map tab again, as the tab menu's Remove ALL does,
+    ''' so that the tests that follow find the main form as it was.</summary>
+    Sub Tidy(ByVal host As ProgramHost)
+        If P.activeStorms Is Nothing Then Return
+        Dim f As Global.Ellaza.Ellaza = host.MainForm()
+        For Each t As TabPageAdv In f.TextAndMapTab.TabPages
+            If {"report", "risk profile", "graph"}.Contains(CStr(t.Tag)) Then
+                P.LoadingRemovingNewTabs = True
+                f.TextAndMapTab.Controls.Remove(t)
+            End If
+        Next
+        P.AnalysisTabCount = 0
+        f.TextAndMapTab.SelectedIndex = 0
+        host.Pump(100)
+    End Sub
+
     Function Grid(ByVal tab As Control) As DataGridView
         Return tab.Controls.OfType(Of DataGridView)().First(Function(g) g.Name = "reportlist")
     End Function
@@ -118,10 +134,15 @@ End Module
 ''' <summary>The analysis reports (job 31) and their tabs (job 32).</summary>
 <Collection("Program")>
 Public Class ReportTests
+    Implements IDisposable
     Private ReadOnly _host As ProgramHost
 
     Public Sub New(ByVal host As ProgramHost)
         _host = host
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tidy(_host)
     End Sub
 
     Private Shared Function Row(ByVal tab As Control, ByVal first As String) As String()
@@ -180,7 +201,12 @@ Public Class ReportTests
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim n As TreeNodeAdv = Node(f.ActiveTreeView.Nodes, "Wind Probabilities")
         If Not n.Checked Then Click(f.ActiveTreeView, n)
-        Dim tab As TabPageAdv = RunReport(f, "Wind Probabilities All Affected Areas")
+        Dim tab As TabPageAdv
+        Try
+            tab = RunReport(f, "Wind Probabilities All Affected Areas")
+        Finally
+            Click(f.ActiveTreeView, n)
+        End Try
         Dim rows As List(Of String()) = Cells(Grid(tab))
         Assert.Equal("16 (16)|16 (32)|16 (48)|17 (65)", String.Join("|", Row(tab, "FL Alpha - 34kt").Skip(1).Take(4)).Replace("  ", " ").Replace("  ", " "))
         ' Each period gives its own chance and, in brackets, the chance so far.

@@ -14,5 +14,6 @@ Public Class StartTests
         Assert.True(f.Visible, String.Join(" | ", _host.Messages))
         Assert.True(f.StormMap.Overlays.Count > 0, String.Join(" | ", _host.Messages))
         Assert.True(f.ActiveSettingsTreeView.Nodes.Count > 0)
+        Assert.True(_host.Messages.Count = 0, String.Join(" | ", _host.Messages))
     End Sub
 End Class
