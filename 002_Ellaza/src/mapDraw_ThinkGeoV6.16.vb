@@ -532,8 +532,10 @@ Partial Public Class mapDraw_ThinkGeoV6
 
         labelLayer = AdvisoryLabelLayer()
         For Each theForecast As StormForecast In theAdvisory.Forecasts
+            ' Hours count from the forecast cycle (Hour + IssuanceOffset), as the official points
+            ' do; the IssuanceOffset slots ComputeHourlyPosits appends past hour 120 have no time.
             ' A point at the same position as the last labelled one gets no second label.
-            If theForecast.Hour Mod labelInterval = 0 AndAlso Not (lastPoint IsNot Nothing AndAlso theForecast.LatLon.Lat = lastPoint.Lat AndAlso theForecast.LatLon.Lon = lastPoint.Lon) Then
+            If (theForecast.Hour = 0 OrElse (theForecast.Hour + theForecast.IssuanceOffset) Mod labelInterval = 0) AndAlso theForecast.Hour + theForecast.IssuanceOffset <= 120 AndAlso Not (lastPoint IsNot Nothing AndAlso theForecast.LatLon.Lat = lastPoint.Lat AndAlso theForecast.LatLon.Lon = lastPoint.Lon) Then
                 AddAdvisoryLabel(labelLayer, theForecast, theAdvisory)
                 lastPoint = theForecast.LatLon
             End If

@@ -1,6 +1,4 @@
 Imports System.Reflection
-Imports System.Windows.Forms
-Imports Ellaza.A_PublicSubs
 
 <Collection("Program")>
 Public Class Scratch_fix6
@@ -10,52 +8,34 @@ Public Class Scratch_fix6
         _host = host
     End Sub
 
-    ''' <summary>Opens Setup from the toolbar and, once the form has finished loading (its Idle step fills the
-    ''' range-mark box), does what the test asks and closes it.</summary>
-    Private Sub InSetup(ByVal f As Global.Ellaza.Ellaza, ByVal work As Action(Of Global.Ellaza.SetupForm))
-        Using TestsA.WhenShown(Of Global.Ellaza.SetupForm)(Sub(d)
-                                                               If d.txtInterval.Text = "" Then Return
-                                                               work(d)
-                                                               If d.Visible Then d.Close()
-                                                           End Sub)
-            f.SetupButton.PerformClick()
-        End Using
-    End Sub
-
-    ''' <summary>Exports the settings from Setup's Export form to the file, with every group ticked or none.</summary>
-    Private Sub ExportSettings(ByVal f As Global.Ellaza.Ellaza, ByVal file As String, ByVal tickAll As Boolean)
-        Using TestsA.WhenShown(Of Global.Ellaza.frmExport)(Sub(d)
-                                                               If tickAll Then d.btnSelectAll.PerformClick()
-                                                               d.btnExport.PerformClick()
-                                                           End Sub)
-            Using TestsA.AnswerFileDialog(file)
-                InSetup(f, Sub(d) d.btnExport.PerformClick())
-            End Using
-        End Using
-    End Sub
     <Fact>
-    Public Sub ExportLeavesOutUntickedGroupsAndStillImports()
+    Public Sub MeowAreasDraw()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim xml As String = Path.Combine(_host.DataRoot, "no-groups.xml")
-        ExportSettings(f, xml, False)
-        Assert.DoesNotContain("<TimeLines>", File.ReadAllText(xml))
-        Assert.Contains("<UseAutoStatusCheck>false</UseAutoStatusCheck>", File.ReadAllText(xml))
-        Using TestsA.AnswerFileDialog(xml)
-            InSetup(f, Sub(d) d.btnImport.PerformClick())
-        End Using
-        Assert.Contains(_host.Messages, Function(m) m.StartsWith("Settings have been successfully imported"))
+        Dim pubs As Type = GetType(Global.Ellaza.Ellaza).Assembly.GetType("Ellaza.A_PublicSubs")
+        Dim fo As Object = pubs.GetField("Folders").GetValue(Nothing)
+        Dim mi As MemberInfo = fo.GetType().GetMember("HurrevacAppDataDirectory")(0)
+        Dim appDir As String = CStr(If(TypeOf mi Is PropertyInfo, CType(mi, PropertyInfo).GetValue(fo), CType(mi, FieldInfo).GetValue(fo)))
+        For Each n As String In {"gulf.mew", "se.mew", "ne.mew", "meowland.cfg"}
+            File.Copy(Path.Combine(_host.RepoRoot, "stubs", "datahost", "site", "Configs", n), appDir & "\" & n, True)
+        Next
+        GetType(Global.Ellaza.Ellaza).Assembly.GetType("Ellaza.mod_DefaultSettings").GetMethod("DefaultSetup_MEOWData", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        Dim wanted As Object = pubs.GetField("OtherWantedItems").GetValue(Nothing)
+        wanted.GetType().GetField("MEOWs").SetValue(wanted, True)
+        pubs.GetField("OtherWantedItems").SetValue(Nothing, wanted)
+        Dim res As New List(Of String)
+        For Each area As Short In {3S, 2S, 1S}
+            pubs.GetField("CurrentMEOWArea").SetValue(Nothing, area)
+            pubs.GetField("CurrentMEOWWindSpeed").SetValue(Nothing, 85S)
+            pubs.GetField("CurrentMEOWFwdSpeed").SetValue(Nothing, If(area = 1S, 20S, 10S))
+            GetType(Global.Ellaza.Ellaza).Assembly.GetType("Ellaza.mod_MapDrawingRoutines").GetMethod("DoWindDecayGraphic").Invoke(Nothing, Nothing)
+            Dim ba As Array = CType(pubs.GetField("BoundaryArray").GetValue(Nothing), Array)
+            Dim first As Object = ba.GetValue(0), pts As New List(Of String)
+            For i As Integer = 0 To 250 Step 10
+                Dim p As Object = ba.GetValue(i)
+                pts.Add(p.GetType().GetField("Lat").GetValue(p) & "/" & p.GetType().GetField("Lon").GetValue(p))
+            Next
+            res.Add(area & ":" & pubs.GetField("TotalMEOWShapes").GetValue(Nothing).ToString() & " " & String.Join(" ", pts))
+        Next
+        Assert.True(False, String.Join(Environment.NewLine, res) & Environment.NewLine & String.Join(" | ", _host.Messages))
     End Sub
-
-    <Fact>
-    Public Sub ImportOfAFileThatIsNotSettingsKeepsTheSettings()
-        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim xml As String = Path.Combine(_host.DataRoot, "not-settings.xml")
-        File.WriteAllText(xml, "<Links />")
-        Dim before As Global.Ellaza.settingsImportExport = CurrentSetupSettings
-        Using TestsA.AnswerFileDialog(xml)
-            InSetup(f, Sub(d) d.btnImport.PerformClick())
-        End Using
-        Assert.Same(before, CurrentSetupSettings)
-    End Sub
-
 End Class
