@@ -27,6 +27,16 @@ Partial Public Class Ellaza
 
   End Sub
 
+  ''' <summary>
+  ''' The map wrapper asks for a display refresh after it rebuilds an overlay by itself (the
+  ''' exercise wizard's storm); FinalizeMap here would run that rebuild again.
+  ''' </summary>
+  Private Sub _mapMaster_RefreshMap() Handles _mapMaster.RefreshMap
+
+    StormMap.Refresh()
+
+  End Sub
+
 
 #End Region
 
@@ -74,6 +84,18 @@ Partial Public Class Ellaza
       ZoomMapToStorm(archiveStorms.SelectedStorm)
     End If
 
+
+  End Sub
+
+  ''' <summary>
+  ''' Runs when the map raises DisplayForecastHour (the map menu's nearest forecast hour); as for
+  ''' DisplayAdvisory, each displayed list's selected storm moves to that hour.
+  ''' </summary>
+  Private Sub MoveToNearestForecastHour(ByVal theHour As Integer) Handles _mapMaster.DisplayForecastHour
+
+    If activeStorms.Display AndAlso activeStorms.HasSelectedStorm Then activeStorms.SelectedStorm.SelectedAdvisory.SelectHour(theHour)
+    If archiveStorms.Display AndAlso archiveStorms.HasSelectedStorm Then archiveStorms.SelectedStorm.SelectedAdvisory.SelectHour(theHour)
+    FinalizeMap(True)
 
   End Sub
 

@@ -517,7 +517,8 @@ Partial Public Class SetupForm
         Dim result As DialogResult = openFileDialog1.ShowDialog()
 
         If result = System.Windows.Forms.DialogResult.OK Then
-            ' Current settings and time zone are saved first; Restore returns to them later.
+            ' Current settings and time zone are saved first. A failed load reverts to them, and
+            ' Restore returns to them later.
             UserSetupSetting = CurrentSetupSettings.Clone
             TimeZoneHolder = CloneTimeZone(UserSelectedTimeZone)
             Dim loaded As Object = xmlFiles.LoadSettingsFile(openFileDialog1.FileName, CurrentSetupSettings)
@@ -525,6 +526,7 @@ Partial Public Class SetupForm
             ' LoadSettingsFile returns the Boolean False when the file cannot be read as settings. The form
             ' then keeps the previous settings.
             If TypeOf loaded Is Boolean Then
+                CurrentSetupSettings = UserSetupSetting
                 Exit Sub
             End If
             CurrentSetupSettings = loaded

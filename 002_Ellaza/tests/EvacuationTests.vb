@@ -88,19 +88,19 @@ Public Class EvacuationTests
             d.Show()
             _host.Pump()
             Try
-            Assert.Equal(5, d.EvacOptionsGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(1).Value & "") <> ""))
-            d.SSCat3Option.Checked = True
-            d.TouristOption3.Checked = True
-            d.ResponseOption3.Checked = True
-            d.BufferYesOption.Checked = True
-            d.BufferCombo.SelectedIndex = 2
-            d.ApplyToAllBtn.PerformClick()
-            For Each ab As String In {"ALPA", "BRVA", "BRVB", "CHRA", "CHRB"}
-                Dim s As P.EvacRecord = P.EvacScenario(Scenario(ab))
-                Assert.Equal({3S, 4S, 4S, 2S}, {CShort(s.SSCat), CShort(s.Occupancy), CShort(s.Response), CShort(s.BufferHrs)})
-                Dim row As DataGridViewRow = d.EvacOptionsGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = ab)
-                Assert.Equal(s.ClrTime(3, 3, 2) + 2, CSng(row.Cells(6).Value))
-            Next
+                Assert.Equal(5, d.EvacOptionsGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(1).Value & "") <> ""))
+                d.SSCat3Option.Checked = True
+                d.TouristOption3.Checked = True
+                d.ResponseOption3.Checked = True
+                d.BufferYesOption.Checked = True
+                d.BufferCombo.SelectedIndex = 2
+                d.ApplyToAllBtn.PerformClick()
+                For Each ab As String In {"ALPA", "BRVA", "BRVB", "CHRA", "CHRB"}
+                    Dim s As P.EvacRecord = P.EvacScenario(Scenario(ab))
+                    Assert.Equal({3S, 4S, 4S, 2S}, {CShort(s.SSCat), CShort(s.Occupancy), CShort(s.Response), CShort(s.BufferHrs)})
+                    Dim row As DataGridViewRow = d.EvacOptionsGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = ab)
+                    Assert.Equal(s.ClrTime(3, 3, 2) + 2, CSng(row.Cells(6).Value))
+                Next
             Finally
                 d.EvacOptionsCancelBtn.PerformClick()
             End Try
@@ -143,7 +143,7 @@ Public Class EvacuationTests
     End Sub
 
     <Fact>
-    Public Sub FacilityTimingIsFilteredAndExported()
+    Public Sub FacilityTimingIsListedAndExported()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim tab As Control = RunReport(f, "Facility Timing Details")
         Dim row As String() = Cells(Grid(tab)).Single()
@@ -167,11 +167,11 @@ Public Class EvacuationTests
         Try
             For Each keep As Boolean In {True, False}
                 WhenOpen("FacilityFilterForm", Sub(d)
-                                                    Dim ff As FacilityFilterForm = CType(d, FacilityFilterForm)
-                                                    ff.UseSelectedButton.Checked = True
-                                                    ff.JurisdictionListBox.SetItemChecked(0, keep)
-                                                    ff.ApplyButton.PerformClick()
-                                                End Sub)
+                    Dim ff As FacilityFilterForm = CType(d, FacilityFilterForm)
+                    ff.UseSelectedButton.Checked = True
+                    ff.JurisdictionListBox.SetItemChecked(0, keep)
+                    ff.ApplyButton.PerformClick()
+                End Sub)
                 CType(tab.Controls("bottombuttonfacilityfilter"), Button).PerformClick()
                 Assert.Equal(If(keep, 1, 0), Cells(Grid(tab)).Where(Function(r) r(0) = "Alpha").Count())
             Next
@@ -191,9 +191,9 @@ Public Class EvacuationTests
         _host.Pump()
         Dim pic As PictureBox = CType(tab.Controls("riskprofilegraph"), PictureBox)
         Dim drawn As Func(Of Boolean) = Function()
-                                            Dim bmp As Bitmap = CType(pic.Image, Bitmap)
-                                            Return Enumerable.Range(0, bmp.Width \ 4).Any(Function(x) Enumerable.Range(0, bmp.Height \ 4).Any(Function(y) bmp.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb()))
-                                        End Function
+                Dim bmp As Bitmap = CType(pic.Image, Bitmap)
+                Return Enumerable.Range(0, bmp.Width \ 4).Any(Function(x) Enumerable.Range(0, bmp.Height \ 4).Any(Function(y) bmp.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb()))
+            End Function
         Assert.Equal("Alpha", P.RPCounty)
         Assert.True(drawn())
         ' The summary, then a step back one advisory, redraw the profile.

@@ -13,7 +13,6 @@ Public Class MapNavigationTests
     <Fact>
     Public Sub ZoomsAndStepsBackAndForward()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         PressButton(f.FullExtentButton)
         Dim full As Double = f.StormMap.CurrentExtent.Width
         PressButton(f.ZoomInButton)
@@ -28,7 +27,6 @@ Public Class MapNavigationTests
     <Fact(Skip:="waiting: the clicked start point is converted with a stale LatitudeHeight/LongitudeWidth")>
     Public Sub MeasuresDistanceAndBearingOfAMapSegment()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         PressButton(f.FullExtentButton)
         Dim m As Global.Ellaza.MeasurementForm = Global.Ellaza.My.MyProject.Forms.MeasurementForm
         m.Show()

@@ -37,9 +37,18 @@ Friend Module MapTestTools
         If n.Checked <> wanted Then Click(tree, n)
     End Sub
 
-    Sub DevUnstick(ByVal f As Global.Ellaza.Ellaza)
-        Global.Ellaza.A_PublicSubs.AdvisoryLabelsWanted.LabelForecastPoints = False
-        GetType(Global.Ellaza.Ellaza).GetField("_inFinalize", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, False)
+    ''' <summary>Leaves the archived storms and shows the current storm again, as the user unticks the archive items and clicks TALON.</summary>
+    Sub BackToCurrentStorm(ByVal f As Global.Ellaza.Ellaza)
+        SetChecked(f.ArchiveTreeView, "NESSA", False)
+        SetChecked(f.ArchiveTreeView, "OSWIN", False)
+        SetChecked(f.ArchiveTreeView, "2024", False)
+        f.ArchiveTreeView.SelectedNode = Nothing
+        f.ActiveAndArchiveTab.SelectedIndex = 0
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        f.ActiveTreeView.SelectedNode = n.Parent
+        f.ActiveTreeView.SelectedNode = n
+        ' The archive tree opens a ticked storm only a second after the last one it opened.
+        Threading.Thread.Sleep(1100)
     End Sub
 
     ''' <summary>The features of the visible in-memory layers of the overlays whose name contains the given text.</summary>
@@ -108,7 +117,6 @@ Public Class MapStormTests
     <Fact>
     Public Sub CurrentStormIsFetchedAndDrawnAtItsPositions()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         Dim stm As String = Path.Combine(_host.AppData, "STMFiles", "Atlantic", "TALON_2026.stm")
         File.Delete(stm)
         Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
@@ -117,6 +125,8 @@ Public Class MapStormTests
         Assert.True(File.Exists(stm))
         SetChecked(f.ActiveTreeView, "TALON", False)
         Assert.Empty(Features(f.StormMap, "TALON_3"))
+        SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", True)
+        SetChecked(f.ActiveSettingsTreeView, "Watches/Warnings", True)
         SetChecked(f.ActiveTreeView, "TALON", True)
         Dim track As List(Of Feature) = Features(f.StormMap, "TALON_3_ForecastTrack")
         Assert.True(HasVertexNear(track, 27.1, -86.5, 0.06) AndAlso HasVertexNear(track, 28.2, -86.3, 0.06) AndAlso
@@ -127,7 +137,7 @@ Public Class MapStormTests
 
     ' Job 9: a year of the archive tree lists its storms; ticking one draws its track (NESSA 2024,
     ' advisory 3 at 14.0N 92.7W in archive2024.txt).
-    <Fact(Skip:="waiting: archive tree not built at start (InitializeArchiveTreeView: Object reference)")>
+    <Fact>
     Public Sub ArchivedStormIsDrawn()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         f.ActiveAndArchiveTab.SelectedIndex = 1
@@ -136,15 +146,15 @@ Public Class MapStormTests
             SetChecked(f.ArchiveTreeView, "NESSA", True)
             Assert.True(HasVertexNear(Features(f.StormMap, "NESSA"), 14.0, -92.7), Dump(f.StormMap))
         Finally
-            f.ActiveAndArchiveTab.SelectedIndex = 0
+            BackToCurrentStorm(f)
         End Try
     End Sub
 
     ' Job 10: the previous advisory, the next forecast hours and the animation redraw the storm.
     <Fact>
     Public Sub StepsAdvisoriesHoursAndAnimates()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", True)
         PressButton(f.PreviousAdvisoryButton)
         Assert.True(HasVertexNear(Features(f.StormMap, "TALON_2_"), 26.2, -86.6, 0.06), Dump(f.StormMap))
         Assert.Empty(Features(f.StormMap, "TALON_3_"))
@@ -162,7 +172,6 @@ Public Class MapStormTests
     ' Job 11: "120-hr Error Swath" shows the forecast-error cone of the storm, and hides it again.
     <Fact>
     Public Sub ErrorConeToggles()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", True)
         Assert.NotEmpty(Features(f.StormMap, "TALON_3_ErrorCone"))
@@ -174,7 +183,6 @@ Public Class MapStormTests
     ' official track of a storm moving north (12 h: 28.2N 86.25W).
     <Fact>
     Public Sub AlternateTracksLieEitherSideOfTheOfficialTrack()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim t As TreeViewAdv = f.ActiveSettingsTreeView
         Dim at12h = Function() Features(f.StormMap, "ForecastTrackAlternate").SelectMany(Function(x) Vertices(x.GetShape())).First(Function(p) Math.Abs(p.Y - 28.2) < 0.25)
@@ -195,7 +203,6 @@ Public Class MapStormTests
     ' storm's advisory.
     <Fact>
     Public Sub AnnotationItemsShowAndHide()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         SetChecked(f.ActiveSettingsTreeView, "City Names", False)
         Assert.False(f.StormMap.Overlays("layerCityNames").IsVisible)
@@ -207,7 +214,6 @@ Public Class MapStormTests
     ' Job 15: the map's right-click menu centres the range marks where the map was right-clicked.
     <Fact>
     Public Sub MapMenuCentresRangeMarksAtTheClick()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim p As Drawing.Point = ScreenOf(f.StormMap, 28.0, -88.0)
         Mouse(f.StormMap, "OnMouseMove", MouseButtons.None, p.X, p.Y)
@@ -225,9 +231,8 @@ Public Class MapStormTests
     End Sub
 
     ' Job 17: "Toggle Arc" asks for an evacuation scenario and draws the decision arc for it.
-    <Fact(Skip:="waiting: Toggle Arc leaves SettingMenuValues set / no scenarios on a first start")>
+    <Fact>
     Public Sub DecisionArcIsDrawnForTheChosenScenario()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d)
                                                                            d.EvacSelectGrid.Rows(0).Selected = True
@@ -246,17 +251,20 @@ Public Class MapStormTests
     ' sets SettingMenuValues, under which every tree handler ignores clicks.
     <Fact(Skip:="waiting: Toggle Arc leaves SettingMenuValues set when it gives up")>
     Public Sub CancelledDecisionArcLeavesTheTreesWorking()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim chosen As Short = Global.Ellaza.A_PublicSubs.ChosenEvacLocation
         Global.Ellaza.A_PublicSubs.ChosenEvacLocation = 0
-        Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d) d.CancelItButton.PerformClick())
-            SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", True)
-        End Using
-        SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", False)
-        SetChecked(f.ActiveSettingsTreeView, "City Names", False)
         Try
+            Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d) d.CancelItButton.PerformClick())
+                SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", True)
+            End Using
+            SetChecked(f.ActiveSettingsTreeView, "City Names", False)
             Assert.False(f.StormMap.Overlays("layerCityNames").IsVisible)
         Finally
+            ' Put back what a failing run leaves behind, so that the other tests still work.
+            Global.Ellaza.A_PublicSubs.SettingMenuValues = False
+            Global.Ellaza.A_PublicSubs.ChosenEvacLocation = chosen
+            SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", False)
             SetChecked(f.ActiveSettingsTreeView, "City Names", True)
         End Try
     End Sub
@@ -265,7 +273,6 @@ Public Class MapStormTests
     ' its decay areas over land.
     <Fact(Skip:="waiting: data host gulf.mew areas miss the trace's start point (29.75N 85.55W)")>
     Public Sub WindDecayGraphicIsDrawn()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Global.Ellaza.RiskProfile.LoadRiskProfile("FL")
         Dim meow As Short = CShort(Array.FindIndex(Global.Ellaza.A_PublicSubs.RiskProfileStateReferences, Function(r) r.ActionString IsNot Nothing AndAlso r.ActionString.Trim.ToLower = "meow"))

@@ -21,7 +21,6 @@ Public Class OverlayTests
     <Fact>
     Public Sub RainOverlayShowsTheForecastDays()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         SetChecked(f.ActiveTreeView, "Rain", True)
         Try
             Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_1"), 29.3, -87.0), Dump(f.StormMap))
@@ -38,7 +37,6 @@ Public Class OverlayTests
     <Fact>
     Public Sub RiverGagesShowAndOpenTheGageWindow()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         SetChecked(f.ActiveTreeView, "River Gages", True)
         Try
             Dim gages As List(Of Feature) = Features(f.StormMap, "_RiverGages")
@@ -56,7 +54,6 @@ Public Class OverlayTests
     <Fact>
     Public Sub FloodOutlookShowsTheOutlookAreas()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         SetChecked(f.ActiveTreeView, "Flood Outlook", True)
         Try
             Dim areas As List(Of Feature) = Features(f.StormMap, "_Floods_")
@@ -67,11 +64,12 @@ Public Class OverlayTests
         Assert.Empty(Features(f.StormMap, "_Floods_"))
     End Sub
 
-    ' Job 40: Tide Gages draws the gages of noaatide.cfg; a click on Alpha Pier opens its tide window.
+    ' Job 40: after a forced update (which alone fetches tides\latest.tid), Tide Gages draws the gages of
+    ' noaatide.cfg; a click on Alpha Pier opens its tide window.
     <Fact>
     Public Sub TideGagesShowAndOpenTheTideWindow()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
+        If Not File.Exists(Path.Combine(_host.AppData, "tides", "latest.tid")) Then TestsA.UpdateNow(f, True)
         SetChecked(f.ActiveTreeView, "Tide Gages", True)
         Try
             Assert.True(HasVertexNear(Features(f.StormMap, "_Tides"), 30.05, -85.45), Dump(f.StormMap))
@@ -89,7 +87,6 @@ Public Class OverlayTests
     <Fact>
     Public Sub WindProbabilitiesShowAndReadAtTheClickedPoint()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         SetChecked(f.ActiveTreeView, "Wind Probabilities", True)
         Try
             Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01), Dump(f.StormMap))
@@ -116,19 +113,23 @@ Public Class OverlayTests
         Assert.Equal(File.ReadAllText(Path.Combine(rain, "LATEST.qpf")), File.ReadAllText(dated))
     End Sub
 
-    ' Job 43: an archived rain file picked under "Other Archived Data" is drawn as the archived rain overlay.
+    ' Job 43: with an archived storm shown, a saved rain file picked under "Other Archived Data" is drawn
+    ' as the archived rain overlay.
     <Fact>
     Public Sub ArchivedRainFileIsDrawn()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        DevUnstick(f) 'DEV
         Dim saved As String = TempFile("121312z_2026.qpf", File.ReadAllText(Path.Combine(_host.AppData, "rain", "LATEST.qpf")))
         Dim node As TreeNodeAdv = TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        SetChecked(f.ArchiveTreeView, "2024", True)
+        SetChecked(f.ArchiveTreeView, "OSWIN", True)
         SaveAs(saved)
         Click(f.ArchiveTreeView, node)
         Try
             Assert.True(HasVertexNear(Features(f.StormMap, "_archive_Rain_Day_"), 29.3, -87.0), Dump(f.StormMap))
         Finally
             If node.Checked Then Click(f.ArchiveTreeView, node)
+            BackToCurrentStorm(f)
         End Try
     End Sub
 

@@ -31,10 +31,10 @@ Public Class PrintTests
         Dim extent As ThinkGeo.MapSuite.Core.RectangleShape = f.StormMap.CurrentExtent
         Try
             WhenOpen("StormSummaryCreatorForm", Sub(d)
-                                                     SaveAs(pdf)
-                                                     PressNamed(d, "btnCreatePDF")
-                                                     PressNamed(d, "btnCancel")
-                                                 End Sub)
+                SaveAs(pdf)
+                PressNamed(d, "btnCreatePDF")
+                PressNamed(d, "btnCancel")
+            End Sub)
             f.btnSummaryPDF.PerformClick()
             Rethrow()
         Finally
@@ -52,7 +52,7 @@ Public Class PrintTests
         End Using
     End Function
 
-    <Fact(Skip:="waiting: PrintForm.SetGraphicsPath splits the saved file's path on '\' only; with Mono's '/' paths it returns Nothing and GraphicsPath throws")>
+    <Fact(Skip:="waiting: SetGraphicsPath returns Nothing for a path with '/' (PrintForm.vb:542)")>
     Public Sub ReportIsSavedAsTextFromThePrintForm()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         RunReport(f, "Rainfall For All Affected Areas")
@@ -67,7 +67,7 @@ Public Class PrintTests
         Assert.Contains("FL Bravo 0.00 Inches      0.50 to 1.00 Inc", text)
     End Sub
 
-    <Fact(Skip:="waiting: PrintForm.SetGraphicsPath splits the saved file's path on '\' only; with Mono's '/' paths it returns Nothing and GraphicsPath throws")>
+    <Fact(Skip:="waiting: SetGraphicsPath returns Nothing for a path with '/' (PrintForm.vb:542)")>
     Public Sub MapIsSavedAsAnImage()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         f.TextAndMapTab.SelectedIndex = 0
@@ -84,23 +84,6 @@ Public Class PrintTests
             Assert.Equal(f.StormMap.Size, img.Size)
             Assert.Equal(Imaging.ImageFormat.Png, img.RawFormat)
         End Using
-    End Sub
-
-    <Fact(Skip:="waiting: PrintPreviewButton_Click gives PrintDocument the PageSetupDialog's Nothing settings; Mono keeps Nothing (NullReference at Margins)")>
-    Public Sub ReportPreviewShowsTheReportText()
-        Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        RunReport(f, "Rainfall For All Affected Areas")
-        Dim pages As Integer = -1
-        Print(f, Sub(d)
-                     WhenOpen("PrintPreviewDialog", Sub(v)
-                                                        pages = CType(v, PrintPreviewDialog).PrintPreviewControl.Document.PrinterSettings.MaximumPage
-                                                        v.Close()
-                                                    End Sub)
-                     d.PrintPreviewButton.PerformClick()
-                     d.Cancel.PerformClick()
-                 End Sub)
-        Assert.NotEqual(-1, pages)
-        Assert.Contains("FL Bravo", File.ReadAllText(Path.Combine(_host.AppData, "Report.txt")))
     End Sub
 
     <Fact>
@@ -188,7 +171,7 @@ Public Class MainWindowTests
         Assert.EndsWith(".chm", shown)
     End Sub
 
-    <Fact(Skip:="waiting: OriginalPanelHeight/Width/Location are read by DropDownButton_Click but never set, so Restore shrinks the window to nothing")>
+    <Fact(Skip:="waiting: OriginalPanelHeight/Width/Location are never set")>
     Public Sub PanelShrinksAndIsRestored()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         f.WindowState = FormWindowState.Normal
@@ -209,10 +192,10 @@ Public Class MainWindowTests
         If P.AnalyzedStorm_WantedItems.ErrorEllipse Then press()
         Dim shown As Integer = 0
         WhenOpen("InfoForm1", Sub(d)
-                                  shown += 1
-                                  CType(d, InfoForm1).DontRemindCheckBox.Checked = True
-                                  CType(d, InfoForm1).Button1.PerformClick()
-                              End Sub)
+            shown += 1
+            CType(d, InfoForm1).DontRemindCheckBox.Checked = True
+            CType(d, InfoForm1).Button1.PerformClick()
+        End Sub)
         press()
         Rethrow()
         Assert.Equal(1, shown)

@@ -13,17 +13,17 @@ Friend Module ReportTestTools
     Sub WhenOpen(ByVal which As Func(Of Form, Boolean), ByVal action As Action(Of Form))
         Dim t As New Timer With {.Interval = 60}
         AddHandler t.Tick, Sub()
-                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso which(x))
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               Try
-                                   action(f)
-                               Catch ex As Exception
-                                   ' Kept for Rethrow; the dialog is closed so that the program's modal call returns.
-                                   DialogError = ex
-                                   If Not f.IsDisposed Then f.Close()
-                               End Try
-                           End Sub
+                Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso which(x))
+                If f Is Nothing Then Return
+                t.Stop()
+                Try
+                    action(f)
+                Catch ex As Exception
+                    ' Kept for Rethrow; the dialog is closed so that the program's modal call returns.
+                    DialogError = ex
+                    If Not f.IsDisposed Then f.Close()
+                End Try
+            End Sub
         t.Start()
     End Sub
 
@@ -39,11 +39,11 @@ Friend Module ReportTestTools
     ''' <summary>Answers the next file dialog with the path, as the user types it and presses Save.</summary>
     Sub SaveAs(ByVal path As String)
         WhenOpen("DialogForm", Sub(f)
-                                   Dim d As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                   Dim field As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
-                                   CType(field("fileNameComboBox"), ComboBox).Text = path
-                                   CType(field("openSaveButton"), Button).PerformClick()
-                               End Sub)
+            Dim d As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+            Dim field As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
+            CType(field("fileNameComboBox"), ComboBox).Text = path
+            CType(field("openSaveButton"), Button).PerformClick()
+        End Sub)
     End Sub
 
     ''' <summary>Clicks the named button of a form.</summary>
@@ -56,7 +56,7 @@ Friend Module ReportTestTools
     Function Talon(ByVal host As ProgramHost) As Global.Ellaza.Ellaza
         Dim f As Global.Ellaza.Ellaza = host.MainForm()
         If P.TotalEvacScenarios = 0 Then ReadSetup()
-        Dim n As TreeNodeAdv = f.ActiveTreeView.Nodes.Cast(Of TreeNodeAdv).SelectMany(Function(b) b.Nodes.Cast(Of TreeNodeAdv)).First(Function(x) x.Text.StartsWith("TALON", StringComparison.OrdinalIgnoreCase))
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
         If Not n.Checked OrElse Trim(P.Advisory1(1).StormName) <> "TALON" OrElse P.CurrentStormThisRecord <> P.CurrentStormTotalRecords Then
             If n.Checked Then Click(f.ActiveTreeView, n)
             Click(f.ActiveTreeView, n)
@@ -77,25 +77,15 @@ Friend Module ReportTestTools
     ''' <summary>Runs a report as the toolbar's report button does, choosing it in the selection dialog; returns its tab.</summary>
     Function RunReport(ByVal f As Global.Ellaza.Ellaza, ByVal name As String) As TabPageAdv
         WhenOpen("ReportsSelectionForm", Sub(d)
-                                              Dim l As ListBox = CType(d.Controls.Find("ReportsList", True)(0), ListBox)
-                                              l.SelectedItem = l.Items.Cast(Of Object).First(Function(i) CStr(i).StartsWith(name))
-                                              CType(d.Controls.Find("ReportLocation1", True)(0), RadioButton).Checked = True
-                                              PressNamed(d, "OKButton")
-                                          End Sub)
+            Dim l As ListBox = CType(d.Controls.Find("ReportsList", True)(0), ListBox)
+            l.SelectedItem = l.Items.Cast(Of Object).First(Function(i) CStr(i).StartsWith(name))
+            CType(d.Controls.Find("ReportLocation1", True)(0), RadioButton).Checked = True
+            PressNamed(d, "OKButton")
+        End Sub)
         f.AnalysisButton.PerformClick()
         Application.DoEvents()
         Rethrow()
         Return f.TextAndMapTab.SelectedTab
-    End Function
-
-    ''' <summary>The first node of the tree, at any depth, whose text is the given one.</summary>
-    Function Node(ByVal nodes As TreeNodeAdvCollection, ByVal text As String) As TreeNodeAdv
-        For Each n As TreeNodeAdv In nodes
-            If n.Text = text Then Return n
-            Dim c As TreeNodeAdv = Node(n.Nodes, text)
-            If c IsNot Nothing Then Return c
-        Next
-        Return Nothing
     End Function
 
     ''' <summary>Ticks or unticks a node's check box as a mouse click does.</summary>
@@ -182,24 +172,32 @@ Public Class ReportTests
     <Fact>
     Public Sub WindTimingListsTheArrivalOfEachStrength()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Wind Timing All Affected Areas")
-        Dim alpha As String() = Row(tab, "FL Alpha")
-        Assert.NotEqual("", alpha(1))
-        Assert.NotEqual("", alpha(3))
+        Dim rows As List(Of String()) = Cells(Grid(tab))
+        Assert.Equal({"FL Alpha", "FL Bravo"}, rows.Select(Function(r) r(0)))
+        Dim at As Func(Of String, Date) = Function(c) Date.ParseExact(c.Substring(0, 8), "MM/dd HH", Globalization.CultureInfo.InvariantCulture)
+        For Each r As String() In rows
+            ' 34, 50 and 64 kt arrive in that order; each END column gives in brackets the hours since that strength came.
+            Assert.True(at(r(1)) <= at(r(2)) AndAlso at(r(2)) <= at(r(3)), String.Join(" | ", r))
+            For Each pair As Integer() In {New Integer() {1, 6}, New Integer() {2, 5}, New Integer() {3, 4}}
+                Assert.Equal((at(r(pair(1))) - at(r(pair(0)))).TotalHours, CDbl(r(pair(1)).Split("["c)(1).TrimEnd("]"c)))
+            Next
+        Next
+        Assert.StartsWith("77kt", Row(tab, "FL Alpha")(7))
     End Sub
 
     <Fact>
     Public Sub ClosestApproachGivesNauticalAndStatuteMiles()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Closest Approach Of Storm Center")
-        ' The track crosses Alpha; Charlie lies some way west of it.
+        ' The track crosses Alpha; Bravo and Charlie lie west of it.
         Assert.Equal({"10 or less", "10 or less", "In County"}, {Row(tab, "FL Alpha")(1), Row(tab, "FL Alpha")(2), Row(tab, "FL Alpha")(4)})
-        Dim charlie As String() = Row(tab, "AL Charlie")
-        Assert.Equal(CInt(Math.Round(CInt(charlie(1)) * 1.1508F)), CInt(charlie(2)))
+        Assert.Equal({"13", "15", "ESE"}, {Row(tab, "FL Bravo")(1), Row(tab, "FL Bravo")(2), Row(tab, "FL Bravo")(5)})
+        Assert.Equal({"104", "120", "E"}, {Row(tab, "AL Charlie")(1), Row(tab, "AL Charlie")(2), Row(tab, "AL Charlie")(5)})
     End Sub
 
     <Fact>
     Public Sub WindProbabilitiesAddUpOverThePeriods()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim n As TreeNodeAdv = Node(f.ActiveTreeView.Nodes, "Wind Probabilities")
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
         If Not n.Checked Then Click(f.ActiveTreeView, n)
         Dim tab As TabPageAdv
         Try
@@ -226,7 +224,7 @@ Public Class ReportTests
         Assert.Equal({"0.00 Inches", "0.50 to 1.00 Inches", "0.00 Inches", "0.50 Inches or more"}, Row(tab, "AL Charlie").Skip(1))
     End Sub
 
-    <Fact(Skip:="waiting: the rainfall title counts RowCount - 1, one short, as if the grid had a new-row (mod_ReportsGraph.4.vb:301)")>
+    <Fact(Skip:="waiting: the rainfall title counts one county short (mod_ReportsGraph.4.vb:301)")>
     Public Sub RainfallTitleCountsTheListedCounties()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Rainfall For All Affected Areas")
         Assert.Equal("Rainfall Report (2 Items)", tab.Controls("typeofreportlabel").Text)
@@ -238,9 +236,9 @@ Public Class ReportTests
         RunReport(f, "Storm Statistics")
         Dim tab As TabPageAdv = RunReport(f, "Storm Statistics")
         WhenOpen(Function(d) d.Text = "Rename Report Tab", Sub(d)
-                                                             d.Controls.OfType(Of TextBox)().First().Text = "My report"
-                                                             d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
-                                                         End Sub)
+            d.Controls.OfType(Of TextBox)().First().Text = "My report"
+            d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+        End Sub)
         f.popRenameTab.PerformClick()
         Assert.Equal("My report", tab.Text)
         ' Both removals ask first.

@@ -18,7 +18,6 @@ Public Class StormComputationTests
     ' average error of fcsterr.cfg for that hour (Atlantic: 33, 52, 72, 92 nm at 12 to 48 h).
     <Fact>
     Public Sub ConeWidthFollowsTheForecastErrorTable()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", True)
         Dim cone As BaseShape = CType(f.StormMap.Overlays("TALON_3_ErrorCone"), ThinkGeo.MapSuite.DesktopEdition.LayerOverlay).Layers.OfType(Of InMemoryFeatureLayer).Last().InternalFeatures(0).GetShape()
@@ -32,8 +31,8 @@ Public Class StormComputationTests
     ' 80 SE, 60 SW, 80 NW nm).
     <Fact>
     Public Sub WindRadiiFollowTheAdvisoryQuadrants()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", True)
         Dim k As Double = Math.Cos(27.1 * Math.PI / 180)
         Dim outer As List(Of PointShape) = Features(f.StormMap, "TALON_3_0_WindElipse").Select(Function(x) x.GetShape()).OfType(Of PolygonShape).
             Select(Function(r) Vertices(r)).OrderBy(Function(r) -r.Max(Function(p) p.Y)).ThenBy(Function(r) r.Count).First()
@@ -49,7 +48,6 @@ Public Class StormComputationTests
     ' county (Charlie, AL: 30.36N 87.78W in countyedges.cfg).
     <Fact>
     Public Sub DirectHitTrackHeadsForTheCounty()
-        DevUnstick(_host.MainForm()) 'DEV
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim t = f.ActiveSettingsTreeView
         Dim answer As IDisposable = TestsA.WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(d)

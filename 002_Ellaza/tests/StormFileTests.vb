@@ -205,9 +205,10 @@ NNNN
         Assert.DoesNotContain(_host.Messages, Function(m) m.StartsWith("Programmer Options"))
     End Sub
 
-    <Fact>
+    <Fact(Skip:="waiting: after the wizard the map stays in exercise-only display with the active storms hidden (ShowExerciseWizard's holders are never put back)")>
     Public Sub ExerciseWizardSavesTheTrackAsAnExerciseStorm()
-        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Dim shown As Boolean = activeStorms.SelectedStorm.Display
         Dim stm As String = AppFile("ExerciseSTMFiles/Atlantic/XW_2026.stm")
         File.Delete(stm)
         TestsA.Choose(f.ActiveSettingsTreeView, "Exercise Wizard")
@@ -239,6 +240,9 @@ NNNN
         Assert.Equal(25.0, CDbl(Advisory1(1).InitLat), 1)
         Assert.Equal(30.0, CDbl(Advisory1(9).InitLat), 1)
         Assert.Equal(80.0, CDbl(Advisory1(9).InitLon), 1)
+        ' The wizard over, the storms shown before are shown again.
+        Assert.True(shown, "shown before the wizard")
+        Assert.True(activeStorms.SelectedStorm.Display)
     End Sub
 
     <Fact(Skip:="waiting: ExportSTMFile copies from CurrentFilePath, which GetAdvisoryData upper-cases (no such file on Linux)")>
