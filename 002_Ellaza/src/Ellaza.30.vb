@@ -55,9 +55,13 @@ Partial Public Class Ellaza
             Step_Renamed = "check for initial setup"
             CheckForInitialSetup()
 
-            ' A new plugins.cfg is followed by the plugin updates, as in GetStatusFilesIfNeeded.
+            ' A new plugins.cfg is followed by the plugin updates, as in GetStatusFilesIfNeeded; the
+            ' evacuation data they unzip is then read as at the next start.
             Step_Renamed = "plugin updates"
-            If FirstRun Then CheckForPluginUpdates()
+            If FirstRun Then
+                CheckForPluginUpdates()
+                GetDefaultSetup(_mapSettings)
+            End If
         Catch ex As Exception
             ShowStartUpError(ex, Step_Renamed)
         End Try

@@ -141,6 +141,8 @@ Partial Public Class mapDraw_ThinkGeoV6
         If MapBoundaryLimitReached Then
             _theMap.CurrentExtent = New RectangleShape(lowerleft.X, lowerleft.Y, upperright.X, upperright.Y)
         End If
+        LatitudeHeight = CSng(_theMap.CurrentExtent.Height)
+        LongitudeWidth = CSng(_theMap.CurrentExtent.Width)
 
         If Not MapCurrentExtent Is Nothing Then
             If MapCurrentExtent.Equals(_theMap.CurrentExtent) Then
