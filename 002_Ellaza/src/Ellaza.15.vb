@@ -176,6 +176,9 @@ Partial Public Class Ellaza
         r = Screen.GetBounds(p)
         p.X = r.Right - 905 - 5
 
+        OriginalPanelHeight = Me.Height
+        OriginalPanelWidth = Me.Width
+        OriginalPanelLocation = Me.Location
         Me.Location = p
         ' Removing the tab control's height leaves only the strip above the tabs visible.
         Me.Height = Me.Height - Me.TextAndMapTab.Height

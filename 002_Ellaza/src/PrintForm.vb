@@ -535,16 +535,16 @@ Public Class PrintForm
     End Sub
 
     ''' <summary>
-    ''' This returns the folder of filePath with a trailing backslash, but only when the file
+    ''' This returns the folder of filePath (split at '\' or '/') with a trailing separator, but only when the file
     ''' exists. For "C:\Docs\map.png" it returns "C:\Docs\". The result is built up in the function
     ''' name, which starts as Nothing and concatenates as an empty string.
     ''' </summary>
     Private Function SetGraphicsPath(ByVal filePath As String) As String
         If File.Exists(filePath) Then
-            Dim fileArray() As String = filePath.Split("\"c)
+            Dim fileArray() As String = filePath.Split("\"c, "/"c)
             For i As Integer = 0 To fileArray.Length - 2
                 SetGraphicsPath &= fileArray(i)
-                SetGraphicsPath &= "\"
+                SetGraphicsPath &= Path.DirectorySeparatorChar
             Next
         Else
             ' A missing file sends the next save to the user's Documents folder.

@@ -296,9 +296,9 @@ Partial Module mod_ReportsGraph
             ActiveReportTitle = ReportCaption
 
             HeadlineLabel.Text = ReportCaption
-            ' The format adds thousands separators, for example 1234 items shows "1,234". One row
-            ' is subtracted for the new-row entry.
-            TypeLabel.Text = "Rainfall Report (" & (.RowCount - 1).ToString("###,##0") & " Items)"
+            ' The format adds thousands separators, for example 1234 items shows "1,234". The grid
+            ' has no new-row entry (AllowUserToAddRows is off), so every row is a county.
+            TypeLabel.Text = "Rainfall Report (" & .RowCount.ToString("###,##0") & " Items)"
 
             thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
         End With

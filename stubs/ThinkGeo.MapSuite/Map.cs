@@ -92,7 +92,7 @@ namespace ThinkGeo.MapSuite.DesktopEdition
         protected override InteractiveResult MouseMoveCore(InteractionArguments interactionArguments)
         {
             var result = new InteractiveResult();
-            if (_gesture == Gesture.Pan)
+            if (_gesture == Gesture.Pan && interactionArguments.MouseButton == MouseButtons.Left)
             {
                 var ext = _start.CurrentExtent;
                 double dx = (interactionArguments.ScreenX - _start.ScreenX) * ext.Width / _start.MapWidth;
