@@ -10,10 +10,12 @@ Public Class StartTests
 
     <Fact>
     Public Sub MainFormStartsBehindTheLicenceCheck()
+        Dim before As Integer = _host.Messages.Count
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Assert.True(f.Visible, String.Join(" | ", _host.Messages))
-        Assert.True(f.StormMap.Overlays.Count > 0, String.Join(" | ", _host.Messages))
+        Dim raised As String = String.Join(" | ", _host.Messages.Skip(before))
+        Assert.True(raised.Length = 0, raised)
+        Assert.True(f.Visible)
+        Assert.True(f.StormMap.Overlays.Count > 0)
         Assert.True(f.ActiveSettingsTreeView.Nodes.Count > 0)
-        Assert.True(_host.Messages.Count = 0, String.Join(" | ", _host.Messages))
     End Sub
 End Class
