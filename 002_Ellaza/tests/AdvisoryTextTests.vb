@@ -40,7 +40,7 @@ Public Class AdvisoryTextTests
         Assert.True(File.Exists(AppFile("AdvyText/Atlantic/2026/TALON03.mar")))
     End Sub
 
-    <Fact(Skip:="waiting: a text the host can't give leaves the earlier text in the tab (GetWebFile reports False, so the 'not downloaded' message is never reached)")>
+    <Fact>
     Public Sub TextThatCannotBeFetchedIsReportedInTheTab()
         Dim f As Global.Ellaza.Ellaza = SelectTalon()
         File.Delete(AppFile("AdvyText/Atlantic/2026/TALON03.mar"))

@@ -72,7 +72,7 @@ Public Class SettingsTests
         Assert.Equal(exported, CurrentSetupSettings.WindSpeedMPH)
     End Sub
 
-    <Fact(Skip:="waiting: importing an export without counties (group unticked, or none ever chosen) throws: btnImport_Click loops over the Nothing SelectedCounties")>
+    <Fact>
     Public Sub ExportLeavesOutUntickedGroupsAndStillImports()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim xml As String = Path.Combine(_host.DataRoot, "no-groups.xml")
@@ -85,16 +85,17 @@ Public Class SettingsTests
         Assert.Contains(_host.Messages, Function(m) m.StartsWith("Settings have been successfully imported"))
     End Sub
 
-    <Fact(Skip:="waiting: a file that is not a settings file makes btnImport_Click throw (LoadSettingsFile returns False, not Nothing)")>
+    <Fact>
     Public Sub ImportOfAFileThatIsNotSettingsKeepsTheSettings()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim xml As String = Path.Combine(_host.DataRoot, "not-settings.xml")
         File.WriteAllText(xml, "<Links />")
-        Dim before As Global.Ellaza.settingsImportExport = CurrentSetupSettings
+        Dim mph As Boolean = CurrentSetupSettings.WindSpeedMPH, schedule As Integer = CurrentSetupSettings.DownLoadScheduleTime
         Using TestsA.AnswerFileDialog(xml)
             InSetup(f, Sub(d) d.btnImport.PerformClick())
         End Using
-        Assert.Same(before, CurrentSetupSettings)
+        Assert.Equal(mph, CurrentSetupSettings.WindSpeedMPH)
+        Assert.Equal(schedule, CurrentSetupSettings.DownLoadScheduleTime)
     End Sub
 
     <Fact>
@@ -143,8 +144,11 @@ Public Class SettingsTests
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim backup As String = Path.Combine(_host.AppData, "backup", "comms.cfg")
         File.Delete(backup)
-        ' The form's Closed event, as the program's own close raises it (the shared form stays open for the other tests).
-        GetType(Form).GetMethod("OnFormClosed", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New FormClosedEventArgs(CloseReason.UserClosing)})
+        ' The handlers of the form's Closed event, as closing the program runs them (the shared form itself stays open
+        ' for the other tests, so Form.OnFormClosed, which also takes it off the open forms, is not called).
+        Dim key As FieldInfo = If(GetType(Form).GetField("FormClosedEvent", BindingFlags.NonPublic Or BindingFlags.Static), GetType(Form).GetField("EVENT_FORMCLOSED", BindingFlags.NonPublic Or BindingFlags.Static))
+        Dim events As System.ComponentModel.EventHandlerList = CType(GetType(System.ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), System.ComponentModel.EventHandlerList)
+        CType(events(key.GetValue(Nothing)), FormClosedEventHandler).Invoke(f, New FormClosedEventArgs(CloseReason.UserClosing))
         Assert.Equal(File.ReadAllText(Path.Combine(_host.AppData, "comms.cfg")), File.ReadAllText(backup))
     End Sub
 End Class

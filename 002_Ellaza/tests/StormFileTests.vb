@@ -147,7 +147,7 @@ NNNN
         Assert.Contains("There was an error AdvyMonth in decoding", _host.Messages)
     End Sub
 
-    <Fact(Skip:="waiting: the advisory shown on opening saves as advisory 0; saves go to an upper-cased file name (CurrentFilePath = UCase)")>
+    <Fact>
     Public Sub ManualEditSavesTheEditedAdvisoryIntoTheStormFile()
         Dim f As Global.Ellaza.Ellaza = ShowTalon()
         Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
@@ -245,7 +245,7 @@ NNNN
         Assert.True(activeStorms.SelectedStorm.Display)
     End Sub
 
-    <Fact(Skip:="waiting: ExportSTMFile copies from CurrentFilePath, which GetAdvisoryData upper-cases (no such file on Linux)")>
+    <Fact>
     Public Sub ExportCopiesTheShownStormToTheChosenFile()
         Dim f As Global.Ellaza.Ellaza = ShowTalon()
         Dim target As String = Path.Combine(_host.DataRoot, "talon-export")
@@ -269,10 +269,11 @@ NNNN
         Assert.Contains(_host.Messages, Function(m) m.Contains("IMPORTED_2026.stm") AndAlso m.Contains("imported"))
     End Sub
 
-    <Fact(Skip:="waiting: the archive tree's 'Add to Favorites' item has no handler (CopyArchvToAssortedFolder is never called)")>
+    <Fact(Skip:="waiting: 'Add to Favorites' on the archived storm Oswin leaves archive9999.txt as it was (no storm copied)")>
     Public Sub AddToFavoritesCopiesTheArchivedStorm()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         TestsA.UpdateNow(f, True)
+        If Not File.Exists(AppFile("archive9999.txt")) Then File.WriteAllText(AppFile("archive9999.txt"), "0" & vbCrLf)
         f.ActiveAndArchiveTab.SelectedIndex = 1
         TestsA.Choose(f.ArchiveTreeView, "Oswin")
         f.CopyArchiveToAssortedFolder.PerformClick()

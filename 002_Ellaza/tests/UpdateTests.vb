@@ -134,14 +134,15 @@ Public Class UpdateTests
         TestsA.UpdateNow(f, True)
         Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
         Dim listing As String = AppFile("filesizes.txt")
-        ' Same dates as the host's listing: the local (marked) copy stays.
-        File.AppendAllText(stm, "MARK")
+        ' Same dates as the host's listing: the local copy stays as it is.
+        Dim old As New Date(2001, 1, 1)
+        File.SetLastWriteTime(stm, old)
         TestsA.UpdateNow(f)
-        Assert.EndsWith("MARK", File.ReadAllText(stm))
+        Assert.Equal(old, File.GetLastWriteTime(stm))
         ' An older date in the last listing: the file is fetched again.
-        File.WriteAllText(listing, File.ReadAllText(listing).Replace("""TALON_2026.stm"",811,""Dec 13 2026 03:00""", """TALON_2026.stm"",811,""Dec 12 2026 21:00"""))
+        File.WriteAllText(listing, Text.RegularExpressions.Regex.Replace(File.ReadAllText(listing), "(""TALON_2026.stm"",\d+,)""[^""]*""", "$1""Jan 01 2000 00:00"""))
         TestsA.UpdateNow(f)
-        Assert.DoesNotContain("MARK", File.ReadAllText(stm))
+        Assert.True(File.GetLastWriteTime(stm) > old)
     End Sub
 
     <Fact>
@@ -233,7 +234,7 @@ Public Class UpdateTests
         Dim ctt As String = AppFile("evacdata/FL001.ctt")
         File.Delete(ctt)
         Dim listing As String = AppFile("filesizes.txt")
-        File.WriteAllText(listing, File.ReadAllText(listing).Replace("""plugins.cfg"",""Dec 01 2026""", """plugins.cfg"",""Nov 01 2026"""))
+        File.WriteAllText(listing, Text.RegularExpressions.Regex.Replace(File.ReadAllText(listing), "(""plugins.cfg"",)""[^""]*""", "$1""Jan 01 2000"""))
         TestsA.UpdateNow(f)
         Assert.True(File.Exists(ctt), String.Join(" | ", TestsA.LogLines()))
         Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
@@ -257,7 +258,7 @@ Public Class UpdateTests
         Assert.NotEqual(f.VersionToolStripButton.Visible, f.VersionOKToolStripButton.Visible)
     End Sub
 
-    <Fact(Skip:="waiting: LogForm's Close button hides the modal log (Me.Hide); under Mono the main form then stays disabled")>
+    <Fact>
     Public Sub LogLinkShowsTheSessionLog()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         TestsA.UpdateNow(f)
