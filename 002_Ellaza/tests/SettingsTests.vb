@@ -4,10 +4,26 @@ Imports Ellaza.A_PublicSubs
 
 <Collection("Program")>
 Public Class SettingsTests
+    Implements IDisposable
     Private ReadOnly _host As ProgramHost
+    Private ReadOnly _settings As Global.Ellaza.settingsImportExport, _counties() As Boolean, _file As String
 
+    ''' <summary>Keeps the settings, the chosen counties and UserSettings.xml, and puts them back after each test.</summary>
     Public Sub New(ByVal host As ProgramHost)
         _host = host
+        _host.MainForm()
+        _settings = CurrentSetupSettings.Clone()
+        _counties = If(EdgeCoordsArray, {}).Select(Function(c) c.DefaultCounty).ToArray()
+        _file = File.ReadAllText(Path.Combine(_host.AppData, "UserSettings.xml"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CurrentSetupSettings = _settings
+        For i As Integer = 0 To _counties.Length - 1
+            EdgeCoordsArray(i).DefaultCounty = _counties(i)
+            If TempCountyList IsNot Nothing AndAlso i < TempCountyList.Length Then TempCountyList(i).DefaultCounty = _counties(i)
+        Next
+        File.WriteAllText(Path.Combine(_host.AppData, "UserSettings.xml"), _file)
     End Sub
 
     ''' <summary>Opens Setup from the toolbar and, once the form has finished loading (its Idle step fills the
