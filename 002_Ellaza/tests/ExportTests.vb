@@ -24,7 +24,7 @@ Public Class ExportTests
         End Using
     End Function
 
-    <Fact(Skip:="waiting: passes alone; hangs when run after GisTests (a file dialog left waiting)")>
+    <Fact>
     Public Sub ReportGridIsExportedToAnXlsxWithItsCells()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         RunReport(f, "Storm Statistics")
