@@ -110,7 +110,7 @@ Public Class GisTests
             h.ScanExecuteBtn.PerformClick()
             Assert.Contains(h.ResultsList.Items.Cast(Of Object), Function(x) x.ToString().Contains("OSWIN"))
             h.DisplayTrackBtn.PerformClick()
-            Assert.True(f.StormMap.Overlays.OfType(Of LayerOverlay).Any(Function(o) o.IsVisible AndAlso HasVertexNear(o.Layers.OfType(Of InMemoryFeatureLayer).SelectMany(Function(l) l.InternalFeatures), 18.9, -62.0)), Dump(f.StormMap))
+            Assert.True(f.StormMap.Overlays.OfType(Of LayerOverlay).Any(Function(o) o.IsVisible AndAlso HasVertexNear(o.Layers.OfType(Of InMemoryFeatureLayer).SelectMany(Function(l) l.InternalFeatures), 18.9, -62.0)))
         Finally
             h.Close()
         End Try

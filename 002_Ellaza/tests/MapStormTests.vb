@@ -1,29 +1,27 @@
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports P = Ellaza.A_PublicSubs
 Imports Syncfusion.Windows.Forms.Tools
 Imports ThinkGeo.MapSuite.Core
 Imports ThinkGeo.MapSuite.DesktopEdition
 
-''' <summary>What the map tests share: ticking a tree node as the user does, and reading the map's features.</summary>
+''' <summary>What the map tests share: mouse actions and reading the map's features (x = longitude, y = latitude).</summary>
 Friend Module MapTestTools
-    ''' <summary>Raises a mouse event (OnMouseDown, OnMouseMove, ...) on a control or tool strip item at a point of it.</summary>
+    ''' <summary>Raises OnMouseDown, OnMouseMove... of a control at a point of it.</summary>
     Sub Mouse(ByVal target As Object, ByVal handler As String, Optional ByVal button As MouseButtons = MouseButtons.Left, Optional ByVal x As Integer = 5, Optional ByVal y As Integer = 5)
         target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(target, {New MouseEventArgs(button, 1, x, y, 0)})
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Presses a mouse button on a control or tool strip item, raising its MouseDown.</summary>
     Sub PressButton(ByVal target As Object, Optional ByVal button As MouseButtons = MouseButtons.Left)
         Mouse(target, "OnMouseDown", button)
     End Sub
 
-    ''' <summary>Where a map position is on the map control.</summary>
     Function ScreenOf(ByVal map As WinformsMap, ByVal lat As Double, ByVal lon As Double) As Drawing.Point
         Dim p As ScreenPointF = ExtentHelper.ToScreenCoordinate(map.CurrentExtent, lon, lat, map.Width, map.Height)
         Return New Drawing.Point(CInt(p.X), CInt(p.Y))
     End Function
 
-    ''' <summary>Clicks the map at a position, as a user does (down, up, click).</summary>
     Sub ClickMap(ByVal map As WinformsMap, ByVal lat As Double, ByVal lon As Double, Optional ByVal button As MouseButtons = MouseButtons.Left)
         Dim p As Drawing.Point = ScreenOf(map, lat, lon)
         For Each h As String In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
@@ -31,13 +29,12 @@ Friend Module MapTestTools
         Next
     End Sub
 
-    ''' <summary>Sets a check box node as wanted by clicking it when it differs.</summary>
     Sub SetChecked(ByVal tree As TreeViewAdv, ByVal text As String, ByVal wanted As Boolean)
         Dim n As TreeNodeAdv = TestsA.NodeWith(tree.Nodes, text)
         If n.Checked <> wanted Then Click(tree, n)
     End Sub
 
-    ''' <summary>Leaves the archived storms and shows the current storm again, as the user unticks the archive items and clicks TALON.</summary>
+    ''' <summary>Unticks the archived storms and clicks TALON again, as the user does.</summary>
     Sub BackToCurrentStorm(ByVal f As Global.Ellaza.Ellaza)
         SetChecked(f.ArchiveTreeView, "NESSA", False)
         SetChecked(f.ArchiveTreeView, "OSWIN", False)
@@ -51,7 +48,7 @@ Friend Module MapTestTools
         Threading.Thread.Sleep(1100)
     End Sub
 
-    ''' <summary>The features of the visible in-memory layers of the overlays whose name contains the given text.</summary>
+    ''' <summary>The features of the visible overlays whose name contains the text.</summary>
     Function Features(ByVal map As WinformsMap, Optional ByVal overlayName As String = "") As List(Of Feature)
         Dim list As New List(Of Feature)
         For Each o As Overlay In map.Overlays
@@ -66,40 +63,20 @@ Friend Module MapTestTools
         Return list
     End Function
 
-    ''' <summary>The vertices of a shape (x = longitude, y = latitude).</summary>
     Function Vertices(ByVal s As BaseShape) As List(Of PointShape)
         Dim v As New List(Of PointShape)
         If TypeOf s Is PointShape Then v.Add(s)
         If TypeOf s Is MultipointShape Then v.AddRange(CType(s, MultipointShape).Points)
         If TypeOf s Is LineShape Then v.AddRange(CType(s, LineShape).Vertices)
-        If TypeOf s Is RingShape Then v.AddRange(CType(s, RingShape).Vertices)
         If TypeOf s Is PolygonShape Then v.AddRange(CType(s, PolygonShape).OuterRing.Vertices)
         If TypeOf s Is EllipseShape Then v.Add(CType(s, EllipseShape).Center)
-        If TypeOf s Is RectangleShape Then
-            Dim r As RectangleShape = CType(s, RectangleShape)
-            v.Add(New PointShape((r.UpperLeftPoint.X + r.LowerRightPoint.X) / 2, (r.UpperLeftPoint.Y + r.LowerRightPoint.Y) / 2))
-        End If
+        Dim r As RectangleShape = TryCast(s, RectangleShape)
+        If r IsNot Nothing Then v.Add(New PointShape((r.UpperLeftPoint.X + r.LowerRightPoint.X) / 2, (r.UpperLeftPoint.Y + r.LowerRightPoint.Y) / 2))
         Return v
     End Function
 
     Function HasVertexNear(ByVal fs As IEnumerable(Of Feature), ByVal lat As Double, ByVal lon As Double, Optional ByVal tol As Double = 0.051) As Boolean
         Return fs.Any(Function(f) f.GetShape() IsNot Nothing AndAlso Vertices(f.GetShape()).Any(Function(p) Math.Abs(p.Y - lat) < tol AndAlso Math.Abs(p.X - lon) < tol))
-    End Function
-
-    Function Dump(ByVal map As WinformsMap) As String
-        Dim sb As New Text.StringBuilder
-        For Each o As Overlay In map.Overlays
-            sb.Append("OV " & o.Name & " " & o.GetType().Name & " vis=" & o.IsVisible)
-            Dim lo As LayerOverlay = TryCast(o, LayerOverlay)
-            If lo IsNot Nothing Then
-                For Each l As Layer In lo.Layers
-                    Dim ml As InMemoryFeatureLayer = TryCast(l, InMemoryFeatureLayer)
-                    sb.Append(" [" & l.Name & " " & l.GetType().Name & If(l.IsVisible, "", " HIDDEN") & If(ml Is Nothing, "", " n=" & ml.InternalFeatures.Count & " " & String.Join(";", ml.InternalFeatures.Take(3).Select(Function(f) If(f.GetShape() Is Nothing, "-", f.GetShape().GetType().Name & ":" & String.Join(" ", Vertices(f.GetShape()).Take(3).Select(Function(p) p.Y.ToString("0.00") & "/" & p.X.ToString("0.00"))))))) & "]")
-                Next
-            End If
-            sb.AppendLine()
-        Next
-        Return sb.ToString()
     End Function
 End Module
 
@@ -130,7 +107,7 @@ Public Class MapStormTests
         SetChecked(f.ActiveTreeView, "TALON", True)
         Dim track As List(Of Feature) = Features(f.StormMap, "TALON_3_ForecastTrack")
         Assert.True(HasVertexNear(track, 27.1, -86.5, 0.06) AndAlso HasVertexNear(track, 28.2, -86.3, 0.06) AndAlso
-                    HasVertexNear(track, 30.4, -85.5, 0.06), Dump(f.StormMap))
+                    HasVertexNear(track, 30.4, -85.5, 0.06))
         Assert.Contains(Features(f.StormMap, "TALON_3_0_WindElipse"), Function(r) TypeOf r.GetShape() Is PolygonShape)
         Assert.True(HasVertexNear(Features(f.StormMap, "TALON_3_Warnings"), 29.95, -85.4))
     End Sub
@@ -144,7 +121,7 @@ Public Class MapStormTests
         Try
             SetChecked(f.ArchiveTreeView, "2024", True)
             SetChecked(f.ArchiveTreeView, "NESSA", True)
-            Assert.True(HasVertexNear(Features(f.StormMap, "NESSA"), 14.0, -92.7), Dump(f.StormMap))
+            Assert.True(HasVertexNear(Features(f.StormMap, "NESSA"), 14.0, -92.7))
         Finally
             BackToCurrentStorm(f)
         End Try
@@ -156,7 +133,7 @@ Public Class MapStormTests
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", True)
         PressButton(f.PreviousAdvisoryButton)
-        Assert.True(HasVertexNear(Features(f.StormMap, "TALON_2_"), 26.2, -86.6, 0.06), Dump(f.StormMap))
+        Assert.True(HasVertexNear(Features(f.StormMap, "TALON_2_"), 26.2, -86.6, 0.06))
         Assert.Empty(Features(f.StormMap, "TALON_3_"))
         PressButton(f.NextAdvisoryButton)
         PressButton(f.TimeForwardButton, MouseButtons.Right)
@@ -189,9 +166,9 @@ Public Class MapStormTests
         Try
             Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Left"))
             SetChecked(t, "Alternate Track", True)
-            Assert.True(at12h().X < -86.35, Dump(f.StormMap))
+            Assert.True(at12h().X < -86.35)
             Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Right"))
-            Assert.True(at12h().X > -86.15, Dump(f.StormMap))
+            Assert.True(at12h().X > -86.15)
         Finally
             SetChecked(t, "Alternate Track", False)
             Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
@@ -252,8 +229,8 @@ Public Class MapStormTests
     <Fact(Skip:="waiting: Toggle Arc leaves SettingMenuValues set when it gives up")>
     Public Sub CancelledDecisionArcLeavesTheTreesWorking()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim chosen As Short = Global.Ellaza.A_PublicSubs.ChosenEvacLocation
-        Global.Ellaza.A_PublicSubs.ChosenEvacLocation = 0
+        Dim chosen As Short = P.ChosenEvacLocation
+        P.ChosenEvacLocation = 0
         Try
             Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d) d.CancelItButton.PerformClick())
                 SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", True)
@@ -262,8 +239,8 @@ Public Class MapStormTests
             Assert.False(f.StormMap.Overlays("layerCityNames").IsVisible)
         Finally
             ' Put back what a failing run leaves behind, so that the other tests still work.
-            Global.Ellaza.A_PublicSubs.SettingMenuValues = False
-            Global.Ellaza.A_PublicSubs.ChosenEvacLocation = chosen
+            P.SettingMenuValues = False
+            P.ChosenEvacLocation = chosen
             SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", False)
             SetChecked(f.ActiveSettingsTreeView, "City Names", True)
         End Try
@@ -275,7 +252,7 @@ Public Class MapStormTests
     Public Sub WindDecayGraphicIsDrawn()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Global.Ellaza.RiskProfile.LoadRiskProfile("FL")
-        Dim meow As Short = CShort(Array.FindIndex(Global.Ellaza.A_PublicSubs.RiskProfileStateReferences, Function(r) r.ActionString IsNot Nothing AndAlso r.ActionString.Trim.ToLower = "meow"))
+        Dim meow As Short = CShort(Array.FindIndex(P.RiskProfileStateReferences, Function(r) r.ActionString IsNot Nothing AndAlso r.ActionString.Trim.ToLower = "meow"))
         Using TestsA.WhenShown(Of Global.Ellaza.MEOWChooseForm)(Sub(d) d.OKButton.PerformClick())
             Global.Ellaza.mod_Miscellaneous.GetRPResourcesAction(meow)
         End Using

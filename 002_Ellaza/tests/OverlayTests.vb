@@ -23,7 +23,7 @@ Public Class OverlayTests
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         SetChecked(f.ActiveTreeView, "Rain", True)
         Try
-            Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_1"), 29.3, -87.0), Dump(f.StormMap))
+            Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_1"), 29.3, -87.0))
             Click(f.ActiveTreeView, TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes, "Day 2"))
             Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_2"), 30.0, -88.0))
             Assert.Empty(Features(f.StormMap, "_Rain_Day_Day_1"))
@@ -40,7 +40,7 @@ Public Class OverlayTests
         SetChecked(f.ActiveTreeView, "River Gages", True)
         Try
             Dim gages As List(Of Feature) = Features(f.StormMap, "_RiverGages")
-            Assert.True(HasVertexNear(gages, 30.4, -85.5) AndAlso HasVertexNear(gages, 30.55, -86.1), Dump(f.StormMap))
+            Assert.True(HasVertexNear(gages, 30.4, -85.5) AndAlso HasVertexNear(gages, 30.55, -86.1))
             ClickMap(f.StormMap, 30.4, -85.5)
             Dim w As Global.Ellaza.RiverGageForm = Application.OpenForms.OfType(Of Global.Ellaza.RiverGageForm)().FirstOrDefault()
             Assert.NotNull(w)
@@ -57,7 +57,7 @@ Public Class OverlayTests
         SetChecked(f.ActiveTreeView, "Flood Outlook", True)
         Try
             Dim areas As List(Of Feature) = Features(f.StormMap, "_Floods_")
-            Assert.True(HasVertexNear(areas, 30.6, -85.9) AndAlso HasVertexNear(areas, 31.2, -87.3), Dump(f.StormMap))
+            Assert.True(HasVertexNear(areas, 30.6, -85.9) AndAlso HasVertexNear(areas, 31.2, -87.3))
         Finally
             SetChecked(f.ActiveTreeView, "Flood Outlook", False)
         End Try
@@ -72,7 +72,7 @@ Public Class OverlayTests
         If Not File.Exists(Path.Combine(_host.AppData, "tides", "latest.tid")) Then TestsA.UpdateNow(f, True)
         SetChecked(f.ActiveTreeView, "Tide Gages", True)
         Try
-            Assert.True(HasVertexNear(Features(f.StormMap, "_Tides"), 30.05, -85.45), Dump(f.StormMap))
+            Assert.True(HasVertexNear(Features(f.StormMap, "_Tides"), 30.05, -85.45))
             ClickMap(f.StormMap, 30.05, -85.45)
             Dim w As Global.Ellaza.TideGageForm = Application.OpenForms.OfType(Of Global.Ellaza.TideGageForm)().FirstOrDefault()
             Assert.NotNull(w)
@@ -89,7 +89,7 @@ Public Class OverlayTests
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         SetChecked(f.ActiveTreeView, "Wind Probabilities", True)
         Try
-            Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01), Dump(f.StormMap))
+            Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01))
             ClickMap(f.StormMap, 29.5, -86.0)
             Assert.Equal("35.5", f.lblWindProb.Text)
         Finally
@@ -126,7 +126,7 @@ Public Class OverlayTests
         SaveAs(saved)
         Click(f.ArchiveTreeView, node)
         Try
-            Assert.True(HasVertexNear(Features(f.StormMap, "_archive_Rain_Day_"), 29.3, -87.0), Dump(f.StormMap))
+            Assert.True(HasVertexNear(Features(f.StormMap, "_archive_Rain_Day_"), 29.3, -87.0))
         Finally
             If node.Checked Then Click(f.ArchiveTreeView, node)
             BackToCurrentStorm(f)
