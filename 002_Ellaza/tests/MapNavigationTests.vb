@@ -24,7 +24,7 @@ Public Class MapNavigationTests
     End Sub
 
     ' Job 48: with the measurement window open, a click and a move one degree north read 60 nm (69 mi) due north.
-    <Fact(Skip:="waiting: the clicked start point is converted with a stale LatitudeHeight/LongitudeWidth")>
+    <Fact>
     Public Sub MeasuresDistanceAndBearingOfAMapSegment()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         PressButton(f.FullExtentButton)
@@ -36,7 +36,7 @@ Public Class MapNavigationTests
             Mouse(f.StormMap, "OnMouseMove", MouseButtons.None, b.X, b.Y)
             Assert.Equal("60", m.SegNauticalText.Text)
             Assert.Equal("69", m.SegStatuteText.Text)
-            Assert.StartsWith(" 0 deg. (N", m.BearingToText.Text)
+            Assert.StartsWith(" 360 deg. (N", m.BearingToText.Text)
         Finally
             m.Close()
         End Try

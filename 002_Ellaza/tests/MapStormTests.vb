@@ -248,7 +248,7 @@ Public Class MapStormTests
 
     ' Job 18: the risk profile's "Inland wind decay" resource asks for a wind-decay case and draws
     ' its decay areas over land.
-    <Fact(Skip:="waiting: data host gulf.mew areas miss the trace's start point (29.75N 85.55W)")>
+    <Fact>
     Public Sub WindDecayGraphicIsDrawn()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Global.Ellaza.RiskProfile.LoadRiskProfile("FL")

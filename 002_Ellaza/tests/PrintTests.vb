@@ -52,7 +52,7 @@ Public Class PrintTests
         End Using
     End Function
 
-    <Fact(Skip:="waiting: SetGraphicsPath returns Nothing for a path with '/' (PrintForm.vb:542)")>
+    <Fact>
     Public Sub ReportIsSavedAsTextFromThePrintForm()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         RunReport(f, "Rainfall For All Affected Areas")
@@ -67,7 +67,7 @@ Public Class PrintTests
         Assert.Contains("FL Bravo 0.00 Inches      0.50 to 1.00 Inc", text)
     End Sub
 
-    <Fact(Skip:="waiting: SetGraphicsPath returns Nothing for a path with '/' (PrintForm.vb:542)")>
+    <Fact>
     Public Sub MapIsSavedAsAnImage()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         f.TextAndMapTab.SelectedIndex = 0
