@@ -38,12 +38,7 @@ Friend Module ReportTestTools
 
     ''' <summary>Answers the next file dialog with the path, as the user types it and presses Save.</summary>
     Sub SaveAs(ByVal path As String)
-        WhenOpen("DialogForm", Sub(f)
-            Dim d As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-            Dim field As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
-            CType(field("fileNameComboBox"), ComboBox).Text = path
-            CType(field("openSaveButton"), Button).PerformClick()
-        End Sub)
+        WhenOpen("DialogForm", Sub(f) TestsA.TypeIntoFileDialog(f, path))
     End Sub
 
     ''' <summary>Clicks the named button of a form.</summary>

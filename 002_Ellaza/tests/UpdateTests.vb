@@ -32,12 +32,16 @@ Friend NotInheritable Class TestsA
     Shared Function AnswerFileDialog(ByVal fileName As String) As IDisposable
         Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         Return Watch(Function(f) f.GetType().Name = "DialogForm" AndAlso TypeOf f.GetType().GetField("owner", Hidden).GetValue(f) Is FileDialog,
-                     Sub(f)
-                         Dim dialog As Object = f.GetType().GetField("owner", Hidden).GetValue(f)
-                         CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(dialog), ComboBox).Text = fileName
-                         CType(GetType(FileDialog).GetField("openSaveButton", Hidden).GetValue(dialog), Button).PerformClick()
-                     End Sub)
+                     Sub(f) TypeIntoFileDialog(f, fileName))
     End Function
+
+    ''' <summary>Types the path into a shown file dialog (Mono's DialogForm) and presses Open or Save, as the user does.</summary>
+    Shared Sub TypeIntoFileDialog(ByVal f As Form, ByVal fileName As String)
+        Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim dialog As Object = f.GetType().GetField("owner", Hidden).GetValue(f)
+        CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(dialog), ComboBox).Text = fileName
+        CType(GetType(FileDialog).GetField("openSaveButton", Hidden).GetValue(dialog), Button).PerformClick()
+    End Sub
 
     Private Shared Function Watch(ByVal wanted As Func(Of Form, Boolean), ByVal handle As Action(Of Form)) As IDisposable
         Dim timer As New Timer With {.Interval = 60}
