@@ -419,7 +419,7 @@ Partial Public Class Ellaza
             Case "toggle arc"
                 AnimateTimer.Enabled = False 'Late addition, To prevent two decision arcs from being created during Maximized Mode
                 ' These flags are set while the decision arc is toggled and are cleared at the end
-                ' of this branch.
+                ' of this branch, or with the arc when it is given up.
                 SentFromDecArcToggle = True
                 SettingMenuValues = True
                 _mapMaster.MapDisplaySettings.DisplayDecisionArc = clickedNode.Checked
@@ -430,6 +430,9 @@ Partial Public Class Ellaza
                     If TotalEvacScenarios = 0 Then
                         CurrentItem = "There were no evacuation data files found..check Setup | Plugins"
                         MsgBox(CurrentItem)
+                        _mapMaster.MapDisplaySettings.DisplayDecisionArc = False
+                        SettingMenuValues = False
+                        SentFromDecArcToggle = False
                         Exit Sub
                     End If
                     ' A ChosenEvacLocation of 0 means none has been chosen yet. Cancelling the
@@ -437,6 +440,9 @@ Partial Public Class Ellaza
                     If ChosenEvacLocation = 0 Then
                         EvacScenarioSelectForm.ShowDialog()
                         If EvacScenarioSelectForm.DialogResult = Windows.Forms.DialogResult.Cancel Then
+                            _mapMaster.MapDisplaySettings.DisplayDecisionArc = False
+                            SettingMenuValues = False
+                            SentFromDecArcToggle = False
                             Exit Sub
                         End If
                     End If

@@ -390,7 +390,7 @@ Partial Public Class Ellaza
                         'Note: we assume that the files are unique for drive,directory, and the file name within the directory
                         NewSTMFileSourcePath = TempFileName
 
-                        NewSTMFile = FileStringFromPath(NewSTMFileSourcePath, "\")
+                        NewSTMFile = FileStringFromPath(NewSTMFileSourcePath, System.IO.Path.DirectorySeparatorChar)
 
                     Else
 

@@ -217,8 +217,8 @@ Retry:
         newTab.Controls.Add(newWebBrowser)
         newTab.Text = title
         ' Each call adds another tab; earlier ones are not reused, and every browser gets the same
-        ' Name.
-        TextAndMapTab.TabPages.Add(newTab)
+        ' Name. The "(+)" tab stays last.
+        TextAndMapTab.TabPages.Insert(TextAndMapTab.TabPages.Count - 1, newTab)
         TextAndMapTab.SelectedTab = newTab
 
     End Sub

@@ -205,7 +205,7 @@ Partial Public Class Ellaza
     End Sub
 
     ''' <summary>
-    ''' This method changes only the settings and the advisory selection; it reloads no shapes and
+    ''' This method changes the settings and the advisory selection and reloads the shapes; it
     ''' leaves AlternateTrackOn as it is.
     ''' </summary>
     Private Sub SetNormalTrack()
@@ -214,6 +214,8 @@ Partial Public Class Ellaza
 
         If activeStorms.Display Then activeStorms.SelectedStorm.RestoreStandardAdvisoryAsSelection()
         If archiveStorms.Display Then archiveStorms.SelectedStorm.RestoreStandardAdvisoryAsSelection()
+        PreviousAdvyRecord = 0 'default to 0 so it can be redetermined
+        LoadAllStormShapes(True)
 
     End Sub
 
@@ -290,6 +292,27 @@ Partial Public Class Ellaza
         ExerciseForm1.mapConnector = _mapMaster
         ExerciseForm1.TopMost = True
         ExerciseForm1.Show()
+    End Sub
+
+    ''' <summary>
+    ''' The counterpart of ShowExerciseWizard, called by the wizard forms when the wizard ends: the
+    ''' kept display settings and the storms it hid are put back, and the polling goes on.
+    ''' </summary>
+    Friend Sub HideExerciseWizard()
+        If Not _exWizOn Then Exit Sub
+        _exWizOn = False
+        _mapMaster.MapDisplaySettings = _exWizDisplayHolder
+        For Each activeStorm As Storm In activeStorms
+            If _activeStormsShowing IsNot Nothing AndAlso _activeStormsShowing.Contains(activeStorm.StormFileFullPath) Then activeStorm.Display = True
+        Next
+        For Each arcStorm As Storm In archiveStorms
+            If _archiveStormsShowing IsNot Nothing AndAlso _archiveStormsShowing.Contains(arcStorm.StormFileFullPath) Then arcStorm.Display = True
+        Next
+        _activeStormsShowing = Nothing
+        _archiveStormsShowing = Nothing
+        FinalizeMap(False)
+        ' MainTimer_Tick switched the polling off while the wizard was on.
+        MainTimer.Enabled = CurrentSetupSettings.AutoStatusCheck
     End Sub
     Private Sub ShowLocalMap()
         StormMap.CurrentExtent = MapLocalExtent

@@ -18,7 +18,7 @@ Public Class ExerciseForm1
     '----------------------------------------------------------------------------------------------------------------------------
     Private Sub ExerciseForm1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If ExerciseWizardOn = False Or MovingBetweenExerWizardForms = False Then
-
+            Ellaza.HideExerciseWizard()
         End If
     End Sub
     '----------------------------------------------------------------------------------------------------------------------------

@@ -23,6 +23,7 @@ Public Class ExerciseForm2
     Private Sub ExerciseForm2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If Not A_PublicSubs.ExerciseWizardOn Or Not A_PublicSubs.MovingBetweenExerWizardForms Then
+            My.Forms.Ellaza.HideExerciseWizard()
         End If
     End Sub
 

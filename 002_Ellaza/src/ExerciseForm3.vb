@@ -22,12 +22,14 @@ Public Class ExerciseForm3
        Handles Me.FormClosing
 
         If ExerciseWizardOn = False Then
+            Ellaza.HideExerciseWizard()
             Exit Sub
         End If
 
         If MovingBetweenExerWizardForms = True Then
             Exit Sub
         End If
+        Ellaza.HideExerciseWizard()
     End Sub
 
 

@@ -37,6 +37,7 @@ Public Class ExerciseForm4
 
     Private Sub ExerciseForm4_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If ExerciseWizardOn = False Or MovingBetweenExerWizardForms = False Then
+            Ellaza.HideExerciseWizard()
         End If
     End Sub
 

@@ -57,7 +57,7 @@ Public Class ExerciseForm5
     Private Sub ExerciseForm5_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If Not ExerciseWizardOn Or Not MovingBetweenExerWizardForms Then
-
+            Ellaza.HideExerciseWizard()
         Else
         End If
     End Sub

@@ -698,6 +698,7 @@ SkipOneQPFPolygon:
                     pnts2(Hr).Lon = FcstLon(ForecastedHours(Hr + 1))
 
                     CurrentStmDate = Trim(FcstHourDateTime(ForecastedHours(Hr + 1)))
+                    If InStr(CurrentStmDate, ":") = 0 Then CurrentStmDate = CurrentStmDate & " 12:00:00 AM"
                     TimeAMPM = Microsoft.VisualBasic.Right(CurrentStmDate, 2)
                     Tsug2(Hr).Text = RSet(Microsoft.VisualBasic.Left(CurrentStmDate, InStr(CurrentStmDate, ":") - 1) & " " & TimeAMPM, 22)
                     Tsug2(Hr).Num = MaxWind(ForecastedHours(Hr + 1)) * 1.15

@@ -715,7 +715,7 @@ Public Class HistoricalScanForm
                     If HistoricScanHit(i + 1).BeginLine = -1 Then
 
                         'Check atcf folders 
-                        tmpFile = (scanDirectory & RTrim(HistoricScanHit(i + 1).RefFile) & ".stm")
+                        tmpFile = (scanDirectory & "\" & RTrim(HistoricScanHit(i + 1).RefFile) & ".stm")
                         ' GetAdvisoryData replaces Advisory1 and CurrentStormTotalRecords. The
                         ' loop below copies them before the next hit reloads them.
                         GetAdvisoryData(tmpFile)
@@ -990,13 +990,13 @@ Public Class HistoricalScanForm
 
                     If DefaultBasin = 4 Then filespec = "T??_" & LTrim(Str(yearNum)) & ".stm"
 
-                    filePath = curScanFile & filespec
+                    filePath = curScanFile & "\" & filespec
 
                     fName = Dir(filePath, FileAttribute.Normal)
 
                     Do While Not fName = ""
 
-                        ErrorMessage = curScanFile & fName
+                        ErrorMessage = curScanFile & "\" & fName
                         tmpCurLine = tmpCurLine + 1
 
                         ' This replaces the currently loaded advisory data. tmpFile

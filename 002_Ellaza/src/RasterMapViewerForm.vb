@@ -174,7 +174,7 @@ SkipAhead2:
 
         MapsPictureBox.SizeMode = PictureBoxSizeMode.StretchImage
 
-        MyImage = New Bitmap(Temp)
+        MyImage = New Bitmap(IO.Path.GetFullPath(Temp))
         MapsPictureBox.Image = MyImage
 
         ' Records the designer sizes that the Original Size button restores.
@@ -276,7 +276,7 @@ SkipAhead2:
 
             ' The new bitmap is built before the old one is disposed. If the file cannot be read,
             ' the current image stays on screen and the error is dropped.
-            Dim NewImage As New Bitmap(ThisMap)
+            Dim NewImage As New Bitmap(IO.Path.GetFullPath(ThisMap))
             If Not (MyImage Is Nothing) Then
                 MyImage.Dispose()
             End If
@@ -303,6 +303,8 @@ SkipAhead2:
 
         RasterFil = LTrim(Strings.Left(MapsCombo.Items(MapsCombo.SelectedIndex), 12))
         If InStr(RasterFil, "NONE") > 0 Then Exit Sub
+        ' The entry shows the name upper-cased; the map loads from the file's own name.
+        RasterFil = IO.Path.GetFileName(Array.Find(IO.Directory.GetFiles(MapsDir), Function(m) UCase(IO.Path.GetFileName(m)) = RasterFil))
 
         CurrentRasterFil = RasterFil
         DefaultRasterFil = RasterFil

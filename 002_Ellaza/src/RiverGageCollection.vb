@@ -209,7 +209,7 @@ Public Class RiverGageCollection
     ''' </summary>
     Public Sub LoadRiverGageData(riverGageFile As String)
         Dim temp As String, plotFSPointer As Decimal
-        Dim river As RiverGageData, hrFromFloodOffset As Integer
+        Dim river As RiverGageData, hrFromFloodOffset As Decimal
 
         ' Gages absent from this file stay marked invalid.
         For Each one In Me.List
@@ -241,7 +241,7 @@ Public Class RiverGageCollection
                 river.ForecastDataOffsetHours = CInt(temp)
                 For j = 0 To 20
                     temp = rfile.ReadLine
-                    river.ForecastData.Add(CInt(temp))
+                    river.ForecastData.Add(CDec(temp))
                     If (river.ForecastData(j) <> 0) Then ForecastData = True
                 Next
                 If (OBSData = True And ForecastData = False) Then
@@ -269,12 +269,12 @@ Public Class RiverGageCollection
                         river.RiverState = RiverGages.RiverCondition.Below5BelowFloodStage
                     Case (obsCurrent >= (river.FloodStage - 5)) And (obsCurrent < river.FloodStage)
                         river.RiverState = RiverGages.RiverCondition.BelowFloodStage
+                    Case obsCurrent >= river.FloodCategoryMajorFeet And river.FloodCategoryMajorFeet > river.FloodStage
+                        river.RiverState = RiverGages.RiverCondition.MajorFlood
+                    Case obsCurrent >= river.FloodCategoryModerateFeet And river.FloodCategoryModerateFeet > river.FloodStage
+                        river.RiverState = RiverGages.RiverCondition.ModerateFlood
                     Case obsCurrent >= river.FloodStage
                         river.RiverState = RiverGages.RiverCondition.MinorFlood
-                    Case obsCurrent >= river.FloodCategoryModerateFeet
-                        If river.FloodCategoryModerateFeet > river.FloodStage Then river.RiverState = RiverGages.RiverCondition.ModerateFlood
-                    Case obsCurrent >= river.FloodCategoryMajorFeet
-                        If river.FloodCategoryModerateFeet > river.FloodStage Then river.RiverState = RiverGages.RiverCondition.MajorFlood
                 End Select
 
                 plotFSPointer = 0.2D
@@ -282,9 +282,7 @@ Public Class RiverGageCollection
                 If (river.OBSData(0) = 0 Or river.OBSData(6) = 0) Then
                     river.RiverTrend = 0
                 Else
-                    ' CInt rounds the difference, so a rise of 0.4 counts as steady and 0.6 as
-                    ' rising.
-                    hrFromFloodOffset = CInt(river.OBSData(0) - river.OBSData(6))
+                    hrFromFloodOffset = river.OBSData(0) - river.OBSData(6)
                     If hrFromFloodOffset > plotFSPointer Then river.RiverTrend = 1
                     If hrFromFloodOffset < (-plotFSPointer) Then river.RiverTrend = -1
                     If hrFromFloodOffset >= (-plotFSPointer) And hrFromFloodOffset <= plotFSPointer Then river.RiverTrend = 0

@@ -68,6 +68,7 @@ Partial Module mod_MapDrawingRoutines
                 Else
                     Col = System.Drawing.Color.Black
                 End If
+                DrawLine(-HistoricPlotData(i).Lon, HistoricPlotData(i).Lat, -HistoricPlotData(i + 1).Lon, HistoricPlotData(i + 1).Lat, 1, Col)
 
 line10:
             Next

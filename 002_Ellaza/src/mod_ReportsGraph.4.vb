@@ -116,9 +116,9 @@ Partial Module mod_ReportsGraph
             Dim ReportCaption As String = "NWS River Flood Outlook (Composite from River Forecast Centers)"
             ActiveReportTitle = ReportCaption
             HeadlineLabel.Text = ReportCaption
-            ' Subtracts one row for the grid's trailing new-row entry, since AllowUserToAddRows is
-            ' not turned off here. Str adds a leading space, for example "( 4 Items)".
-            TypeLabel.Text = "NWS Flood Outlook (" & Str(.RowCount - 1) & " Items)"
+            ' The grid has no new-row entry (AllowUserToAddRows is off); row 0 stays blank only when
+            ' no county is listed. Str adds a leading space, for example "( 4 Items)".
+            TypeLabel.Text = "NWS Flood Outlook (" & Str(If(.Rows(0).Cells(0).Value Is Nothing, 0, .RowCount)) & " Items)"
 
             thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
         End With
@@ -297,8 +297,8 @@ Partial Module mod_ReportsGraph
 
             HeadlineLabel.Text = ReportCaption
             ' The format adds thousands separators, for example 1234 items shows "1,234". The grid
-            ' has no new-row entry (AllowUserToAddRows is off), so every row is a county.
-            TypeLabel.Text = "Rainfall Report (" & .RowCount.ToString("###,##0") & " Items)"
+            ' has no new-row entry (AllowUserToAddRows is off); row 0 stays blank only when no county is listed.
+            TypeLabel.Text = "Rainfall Report (" & If(.Rows(0).Cells(0).Value Is Nothing, 0, .RowCount).ToString("###,##0") & " Items)"
 
             thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
         End With

@@ -82,7 +82,7 @@ Public Class GisTests
 
     ' GIS rule: the forecast track exports its forecast points and line (.gen: one "id, lon,lat" line
     ' per point) at the forecast positions, also when a forecast time falls at midnight.
-    <Fact(Skip:="waiting: forecast track export fails on a midnight forecast time")>
+    <Fact>
     Public Sub ForecastTrackExportsTheForecastPositions()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         SetChecked(f.ActiveTreeView, "TALON", True)
@@ -96,7 +96,7 @@ Public Class GisTests
 
     ' Job 46: a scan by name finds a storm of a season's .stm files and draws its track (OSWIN 2024:
     ' 18.9N 62.0W at its second advisory).
-    <Fact(Skip:="waiting: the scan joins the STMFiles folder and the .stm pattern without a separator")>
+    <Fact>
     Public Sub HistoricalScanFindsAndDrawsAStorm()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         File.Copy(Path.Combine(_host.RepoRoot, "stubs", "datahost", "site", "STMFiles", "Atlantic", "OSWIN_2024.stm"),
@@ -117,7 +117,7 @@ Public Class GisTests
     End Sub
 
     ' Job 47: the graphics viewer lists a county's surge map of the maps folder and shows it.
-    <Fact(Skip:="waiting: the viewer loads the map from its upper-cased name (case-sensitive under Mono)")>
+    <Fact>
     Public Sub RasterViewerShowsACountyMap()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim maps As String = Path.Combine(_host.AppData, "maps")
@@ -136,7 +136,7 @@ Public Class GisTests
     End Sub
 
     ' Job 49: a BROWSERS link opens its web page in a new tab beside the map.
-    <Fact(Skip:="waiting: passes alone; Mono's WebBrowser (no engine here) stalls the tests that follow")>
+    <Fact>
     Public Sub BrowserLinkOpensAWebTab()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveSettingsTreeView.Nodes, "Historical Hurricane Tracks")
@@ -146,6 +146,11 @@ Public Class GisTests
             Assert.Equal("Historical Hurricane Tracks", tab.Text)
             Assert.Single(tab.Controls.OfType(Of WebBrowser)())
         Finally
+            ' The tab menu's Remove This Tab closes the web tab (after asking): a tab left after "(+)"
+            ' would make the next report select "(+)" and ask for a report again.
+            _host.Answer = "OK"
+            If tab.Controls.OfType(Of WebBrowser)().Any() Then f.RemoveTab.PerformClick()
+            _host.Answer = Nothing
             f.TextAndMapTab.SelectedIndex = 0
             f.ActiveSettingsTreeView.SelectedNode = n.Parent
         End Try

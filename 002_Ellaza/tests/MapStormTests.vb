@@ -226,7 +226,7 @@ Public Class MapStormTests
 
     ' Job 17, error path: giving up the arc (no scenario chosen) leaves the trees working; the toggle
     ' sets SettingMenuValues, under which every tree handler ignores clicks.
-    <Fact(Skip:="waiting: Toggle Arc leaves SettingMenuValues set when it gives up")>
+    <Fact>
     Public Sub CancelledDecisionArcLeavesTheTreesWorking()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim chosen As Short = P.ChosenEvacLocation

@@ -139,10 +139,10 @@ Public Class OverlayTests
     ' the trend from the latest reading against the one 6 hours before, steady within 0.2 ft.
     <Theory>
     <InlineData(6.0, 7.0, 6.0, 1, -1)>
-    <InlineData(11.0, 10.0, 11.6, 2, 1, Skip:="waiting: forecasts read with CInt")>
-    <InlineData(11.0, 10.7, 13.0, 3, 1, Skip:="waiting: trend of a 0.3-ft rise rounded by CInt")>
-    <InlineData(11.0, 11.0, 16.0, 4, 0, Skip:="waiting: minor flood case tested before moderate/major")>
-    <InlineData(11.0, 11.0, 19.0, 5, 0, Skip:="waiting: minor flood case tested before moderate/major")>
+    <InlineData(11.0, 10.0, 11.6, 2, 1)>
+    <InlineData(11.0, 10.7, 13.0, 3, 1)>
+    <InlineData(11.0, 11.0, 16.0, 4, 0)>
+    <InlineData(11.0, 11.0, 19.0, 5, 0)>
     Public Sub RiverGageStateAndTrendFollowTheReadings(ByVal latest As Double, ByVal sixHoursBefore As Double, ByVal peak As Double, ByVal state As Integer, ByVal trend As Integer)
         _host.MainForm()
         Dim inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture

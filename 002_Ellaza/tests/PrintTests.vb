@@ -171,16 +171,17 @@ Public Class MainWindowTests
         Assert.EndsWith(".chm", shown)
     End Sub
 
-    <Fact(Skip:="waiting: OriginalPanelHeight/Width/Location are never set")>
+    <Fact>
     Public Sub PanelShrinksAndIsRestored()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         f.WindowState = FormWindowState.Normal
-        Dim size As Size = f.Size
+        Dim before As Rectangle = f.Bounds
+        Dim tab As Integer = f.TextAndMapTab.Height
         f.MinimizePanelButton.PerformClick()
-        Assert.Equal(size.Height - f.TextAndMapTab.Height, f.Height)
+        Assert.Equal(before.Height - tab, f.Height)
         Assert.Equal({True, False}, {f.DropDownButton.Enabled, f.MinimizePanelButton.Enabled})
         f.DropDownButton.PerformClick()
-        Assert.Equal(size, f.Size)
+        Assert.Equal(before, f.Bounds)
         Assert.Equal({False, True}, {f.DropDownButton.Enabled, f.MinimizePanelButton.Enabled})
     End Sub
 

@@ -164,7 +164,7 @@ Public Class ReportTests
         Assert.Equal("13", Row(tab, "FL Alpha")(3))
     End Sub
 
-    <Fact(Skip:="waiting: passes alone; in the whole suite an earlier test leaves another storm and county choice behind")>
+    <Fact>
     Public Sub WindTimingListsTheArrivalOfEachStrength()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Wind Timing All Affected Areas")
         Dim rows As List(Of String()) = Cells(Grid(tab))
@@ -219,7 +219,7 @@ Public Class ReportTests
         Assert.Equal({"0.00 Inches", "0.50 to 1.00 Inches", "0.00 Inches", "0.50 Inches or more"}, Row(tab, "AL Charlie").Skip(1))
     End Sub
 
-    <Fact(Skip:="waiting: the rainfall title counts one county short (mod_ReportsGraph.4.vb:301)")>
+    <Fact>
     Public Sub RainfallTitleCountsTheListedCounties()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Rainfall For All Affected Areas")
         Assert.Equal("Rainfall Report (2 Items)", tab.Controls("typeofreportlabel").Text)

@@ -205,7 +205,7 @@ NNNN
         Assert.DoesNotContain(_host.Messages, Function(m) m.StartsWith("Programmer Options"))
     End Sub
 
-    <Fact(Skip:="waiting: after the wizard the map stays in exercise-only display with the active storms hidden (ShowExerciseWizard's holders are never put back)")>
+    <Fact>
     Public Sub ExerciseWizardSavesTheTrackAsAnExerciseStorm()
         Dim f As Global.Ellaza.Ellaza = ShowTalon()
         Dim shown As Boolean = activeStorms.SelectedStorm.Display
@@ -256,7 +256,7 @@ NNNN
         Assert.Equal(File.ReadAllText(AppFile("STMFiles/Atlantic/TALON_2026.stm")), File.ReadAllText(target & ".stm"))
     End Sub
 
-    <Fact(Skip:="waiting: Import takes the file name after the last '\', which a Linux path from the dialog lacks (the copy is named ' ')")>
+    <Fact>
     Public Sub ImportPutsTheChosenFileIntoTheExerciseBasinFolder()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim source As String = Path.Combine(_host.DataRoot, "IMPORTED_2026.stm")
@@ -269,15 +269,24 @@ NNNN
         Assert.Contains(_host.Messages, Function(m) m.Contains("IMPORTED_2026.stm") AndAlso m.Contains("imported"))
     End Sub
 
-    <Fact(Skip:="waiting: 'Add to Favorites' on the archived storm Oswin leaves archive9999.txt as it was (no storm copied)")>
+    <Fact>
     Public Sub AddToFavoritesCopiesTheArchivedStorm()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         TestsA.UpdateNow(f, True)
-        If Not File.Exists(AppFile("archive9999.txt")) Then File.WriteAllText(AppFile("archive9999.txt"), "0" & vbCrLf)
+        File.WriteAllText(AppFile("archive9999.txt"), "0" & vbCrLf)
         f.ActiveAndArchiveTab.SelectedIndex = 1
+        ' The tree's pop-up items are enabled for a ticked storm only.
+        SetChecked(f.ArchiveTreeView, "2024", True)
+        SetChecked(f.ArchiveTreeView, "OSWIN", True)
         TestsA.Choose(f.ArchiveTreeView, "Oswin")
-        f.CopyArchiveToAssortedFolder.PerformClick()
-        Assert.Contains("OSWIN", File.ReadAllText(AppFile("archive9999.txt")).ToUpper())
-        Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Favorites").Nodes, "Oswin"))
+        Try
+            f.CopyArchiveToAssortedFolder.PerformClick()
+            Assert.Contains("OSWIN", File.ReadAllText(AppFile("archive9999.txt")).ToUpper())
+            Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Favorites").Nodes, "Oswin"))
+        Finally
+            File.Delete(AppFile("archive9999.txt"))
+            f.InitializeArchiveTreeView()
+            BackToCurrentStorm(f)
+        End Try
     End Sub
 End Class
