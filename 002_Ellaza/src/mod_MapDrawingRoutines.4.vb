@@ -5,7 +5,8 @@ Partial Module mod_MapDrawingRoutines
 
     Public Sub DrawCircleMapShape(ByVal Lat As Single, ByVal Lon As Single, ByVal radius As Single, _
                                      ByVal TransparentVal As Short, ByVal FillColor As System.Drawing.Color, ByVal PenColor As System.Drawing.Color)
-
+        ' TransparentVal is the fill's opacity (0-255); west longitudes are negated for the map.
+        DrawArea(New ThinkGeo.MapSuite.Core.EllipseShape(New ThinkGeo.MapSuite.Core.PointShape(-Abs(Lon), Lat), radius), "CIRCLE " & Lat & " " & Lon & " " & radius, 1, PenColor, System.Drawing.Color.FromArgb(TransparentVal, FillColor))
     End Sub
     ''' <summary>
     ''' Draws each selected historic storm in HistoricPlotIndex. With zero hits it restores the

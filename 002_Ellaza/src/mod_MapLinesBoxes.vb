@@ -698,7 +698,25 @@ Module mod_MapLinesBoxes
         'NOTE - for BorderWidth, setting a border color AND width makes line black in Map Suite
 
         Dim fillbrush As New SolidBrush(FillColor)
+        DrawArea(New RectangleShape(ULX, ULY, LRX, LRY), "BOX " & ULX & " " & ULY & " " & LRX & " " & LRY, BorderWidth, BorderColor, FillColor)
+    End Sub
 
+    ''' <summary>
+    ''' Puts a filled shape on the map overlay of DrawLine, one layer for each fill and border.
+    ''' </summary>
+    Sub DrawArea(ByVal shape As BaseShape, ByVal key As String, ByVal BorderWidth As Short, ByVal BorderColor As Color, ByVal FillColor As Color)
+        Dim styleName As String = "Area" & FillColor.ToArgb() & "_" & BorderColor.ToArgb() & "_" & BorderWidth
+        Dim linesOverlay As LayerOverlay = MapLinesOverlay()
+        If Not linesOverlay.Layers.Contains(styleName) Then
+            Dim areaLayer As New InMemoryFeatureLayer
+            areaLayer.Name = styleName
+            areaLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+            areaLayer.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle = New AreaStyle(New GeoPen(GeoColor.FromArgb(BorderColor.A, BorderColor.R, BorderColor.G, BorderColor.B), BorderWidth), New GeoSolidBrush(GeoColor.FromArgb(FillColor.A, FillColor.R, FillColor.G, FillColor.B)))
+            linesOverlay.Layers.Add(styleName, areaLayer)
+        End If
+        With CType(linesOverlay.Layers(styleName), InMemoryFeatureLayer).InternalFeatures
+            If Not .Contains(key) Then .Add(key, New Feature(shape))
+        End With
     End Sub
 
     ''' <summary>

@@ -225,6 +225,8 @@ NNNN
         End With
         Global.Ellaza.My.MyProject.Forms.ExerciseForm3.NextStepBtn.PerformClick()
         Global.Ellaza.My.MyProject.Forms.ExerciseForm4.NextStepBtn.PerformClick()
+        ' The last step's map marks each advisory position with a circle, the first at the start.
+        Assert.True(HasVertexNear(Features(f.StormMap, "_MapLines").Where(Function(x) TypeOf x.GetShape() Is ThinkGeo.MapSuite.Core.EllipseShape), 25.0, -70.0))
         _host.Answer = "Yes"
         Try
             With Global.Ellaza.My.MyProject.Forms.ExerciseForm5
