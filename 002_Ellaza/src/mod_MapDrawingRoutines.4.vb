@@ -92,6 +92,7 @@ line10:
 
                     Dim RadiusSize As Single
                     RadiusSize = 0.05
+                    If HistoricPlotData(i).Lon <> 0 Then DrawCircleMapShape(HistoricPlotData(i).Lat, HistoricPlotData(i).Lon, RadiusSize, 255, Col, System.Drawing.Color.Black)
 
                 Next i
 
