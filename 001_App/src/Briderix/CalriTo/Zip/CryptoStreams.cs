@@ -52,7 +52,7 @@ namespace Briderix.CalriTo.Zip
 	/// Encrypts with the standard zip encryption what is written to it; the 12-byte encryption
 	/// header, whose last byte is the high byte of the CRC, is written first.
 	/// </summary>
-	internal class ZipEncryptingStream : Stream
+	internal class ZipEncryptingStream : ForwardOnlyStream
 	{
 		private Stream inner;
 		private ZipCryptoKeys keys;
@@ -76,13 +76,7 @@ namespace Briderix.CalriTo.Zip
 
 		public override void Flush() { inner.Flush(); }
 		public override bool CanRead { get { return false; } }
-		public override bool CanSeek { get { return false; } }
 		public override bool CanWrite { get { return true; } }
-		public override long Length { get { throw new NotSupportedException(); } }
-		public override long Position { get { throw new NotSupportedException(); } set { throw new NotSupportedException(); } }
-		public override int Read(byte[] buffer, int offset, int count) { throw new NotSupportedException(); }
-		public override long Seek(long offset, SeekOrigin origin) { throw new NotSupportedException(); }
-		public override void SetLength(long value) { throw new NotSupportedException(); }
 	}
 
 	/// <summary>
@@ -90,7 +84,7 @@ namespace Briderix.CalriTo.Zip
 	/// or what is read through it. A wrong password shows in the last header byte, which must equal
 	/// the high byte of the CRC: it is refused with InvalidPassword.
 	/// </summary>
-	internal class ZipDecryptingStream : Stream
+	internal class ZipDecryptingStream : ForwardOnlyStream
 	{
 		private Stream inner;
 		private ZipCryptoKeys keys;
@@ -145,12 +139,7 @@ namespace Briderix.CalriTo.Zip
 
 		public override void Flush() { inner.Flush(); }
 		public override bool CanRead { get { return inner != null && inner.CanRead; } }
-		public override bool CanSeek { get { return false; } }
 		public override bool CanWrite { get { return inner != null && inner.CanWrite; } }
-		public override long Length { get { throw new NotSupportedException(); } }
-		public override long Position { get { throw new NotSupportedException(); } set { throw new NotSupportedException(); } }
-		public override long Seek(long offset, SeekOrigin origin) { throw new NotSupportedException(); }
-		public override void SetLength(long value) { throw new NotSupportedException(); }
 
 		protected override void Dispose(bool disposing)
 		{
@@ -244,7 +233,7 @@ namespace Briderix.CalriTo.Zip
 	/// Encrypts with WinZip AES what is written to it: salt and verifier first, the authentication
 	/// code when flushed.
 	/// </summary>
-	internal class AesEncryptingStream : Stream
+	internal class AesEncryptingStream : ForwardOnlyStream
 	{
 		private Stream inner;
 		private AesCtrTransform transform;
@@ -281,13 +270,7 @@ namespace Briderix.CalriTo.Zip
 		}
 
 		public override bool CanRead { get { return false; } }
-		public override bool CanSeek { get { return false; } }
 		public override bool CanWrite { get { return true; } }
-		public override long Length { get { throw new NotSupportedException(); } }
-		public override long Position { get { throw new NotSupportedException(); } set { throw new NotSupportedException(); } }
-		public override int Read(byte[] buffer, int offset, int count) { throw new NotSupportedException(); }
-		public override long Seek(long offset, SeekOrigin origin) { throw new NotSupportedException(); }
-		public override void SetLength(long value) { throw new NotSupportedException(); }
 	}
 
 	/// <summary>
@@ -295,7 +278,7 @@ namespace Briderix.CalriTo.Zip
 	/// through it. The last 10 bytes are the authentication code, so they are held back until the
 	/// end. A wrong password is refused with InvalidPassword, altered data with CorruptData.
 	/// </summary>
-	internal class AesDecryptingStream : Stream
+	internal class AesDecryptingStream : ForwardOnlyStream
 	{
 		private Stream inner;
 		private string password;
@@ -399,12 +382,7 @@ namespace Briderix.CalriTo.Zip
 		}
 
 		public override bool CanRead { get { return inner != null && inner.CanRead; } }
-		public override bool CanSeek { get { return false; } }
 		public override bool CanWrite { get { return inner != null && inner.CanWrite; } }
-		public override long Length { get { throw new NotSupportedException(); } }
-		public override long Position { get { throw new NotSupportedException(); } set { throw new NotSupportedException(); } }
-		public override long Seek(long offset, SeekOrigin origin) { throw new NotSupportedException(); }
-		public override void SetLength(long value) { throw new NotSupportedException(); }
 
 		protected override void Dispose(bool disposing)
 		{

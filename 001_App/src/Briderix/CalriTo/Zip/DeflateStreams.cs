@@ -9,7 +9,7 @@ namespace Briderix.CalriTo.Zip
 	/// <summary>
 	/// Deflates the bytes written to it into another stream. Flush ends the deflated data.
 	/// </summary>
-	internal class CompressingStream : Stream
+	internal class CompressingStream : ForwardOnlyStream
 	{
 		private Stream inner;
 		private DeflateStream deflater;
@@ -41,13 +41,7 @@ namespace Briderix.CalriTo.Zip
 		}
 
 		public override bool CanRead { get { return false; } }
-		public override bool CanSeek { get { return false; } }
 		public override bool CanWrite { get { return true; } }
-		public override long Length { get { throw new NotSupportedException(); } }
-		public override long Position { get { throw new NotSupportedException(); } set { throw new NotSupportedException(); } }
-		public override int Read(byte[] buffer, int offset, int count) { throw new NotSupportedException(); }
-		public override long Seek(long offset, SeekOrigin origin) { throw new NotSupportedException(); }
-		public override void SetLength(long value) { throw new NotSupportedException(); }
 
 		protected override void Dispose(bool disposing)
 		{
@@ -66,7 +60,7 @@ namespace Briderix.CalriTo.Zip
 	/// deflated bytes and writes the inflated bytes to the inner stream (a worker thread runs the
 	/// inflater over the written bytes), and Flush waits until all of them are written.
 	/// </summary>
-	internal class InflatingStream : Stream
+	internal class InflatingStream : ForwardOnlyStream
 	{
 		private Stream inner;
 		private bool leaveOpen;
@@ -147,12 +141,7 @@ namespace Briderix.CalriTo.Zip
 		}
 
 		public override bool CanRead { get { return inner != null && inner.CanRead; } }
-		public override bool CanSeek { get { return false; } }
 		public override bool CanWrite { get { return inner != null && inner.CanWrite; } }
-		public override long Length { get { throw new NotSupportedException(); } }
-		public override long Position { get { throw new NotSupportedException(); } set { throw new NotSupportedException(); } }
-		public override long Seek(long offset, SeekOrigin origin) { throw new NotSupportedException(); }
-		public override void SetLength(long value) { throw new NotSupportedException(); }
 
 		protected override void Dispose(bool disposing)
 		{
@@ -173,7 +162,7 @@ namespace Briderix.CalriTo.Zip
 		}
 
 		// Hands chunks from the writing thread to the inflater's thread, holding a few at most.
-		private class BytePipe : Stream
+		private class BytePipe : ForwardOnlyStream
 		{
 			private const int MaxChunks = 16;
 			private readonly Queue<byte[]> chunks = new Queue<byte[]>();
@@ -235,14 +224,8 @@ namespace Briderix.CalriTo.Zip
 			}
 
 			public override bool CanRead { get { return true; } }
-			public override bool CanSeek { get { return false; } }
 			public override bool CanWrite { get { return false; } }
-			public override long Length { get { throw new NotSupportedException(); } }
-			public override long Position { get { throw new NotSupportedException(); } set { throw new NotSupportedException(); } }
 			public override void Flush() { }
-			public override long Seek(long offset, SeekOrigin origin) { throw new NotSupportedException(); }
-			public override void SetLength(long value) { throw new NotSupportedException(); }
-			public override void Write(byte[] buffer, int offset, int count) { throw new NotSupportedException(); }
 		}
 	}
 }
