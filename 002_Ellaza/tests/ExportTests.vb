@@ -15,15 +15,6 @@ Public Class ExportTests
         Tidy(_host)
     End Sub
 
-    ''' <summary>Every XML part of an .xlsx (a zip), as the unzip tool lists them.</summary>
-    Private Shared Function XlsxText(ByVal file As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("unzip", "-p """ & file & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim text As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return text
-        End Using
-    End Function
-
     <Fact>
     Public Sub ReportGridIsExportedToAnXlsxWithItsCells()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -36,7 +27,7 @@ Public Class ExportTests
         Finally
             GemBox.Spreadsheet.SpreadsheetInfo.Licensed = False
         End Try
-        Dim text As String = XlsxText(xlsx)
+        Dim text As String = ToolOutput("unzip", "-p """ & xlsx & """")
         For Each cell As String In {"Storm Statistics", "Date/Time", "Data From", "Advisory # 1", "25.4 N", " 0 hr fcst"}
             Assert.Contains(">" & cell & "<", text)
         Next

@@ -43,15 +43,6 @@ Public Class PrintTests
         End Try
     End Sub
 
-    ''' <summary>The text of a PDF file, as pdftotext reads it.</summary>
-    Private Shared Function PdfText(ByVal file As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim text As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return text
-        End Using
-    End Function
-
     <Fact>
     Public Sub ReportIsSavedAsTextFromThePrintForm()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -97,7 +88,7 @@ Public Class PrintTests
                 d.Show()
                 d.CreateReportButton.PerformClick()
             End Using
-            Assert.Contains("Hello World!", PdfText(Path.Combine(drive, "HelloWorld.pdf")))
+            Assert.Contains("Hello World!", ToolOutput("pdftotext", """" & Path.Combine(drive, "HelloWorld.pdf") & """ -"))
         Finally
             EO.Pdf.Runtime.Licensed = False
             Directory.Delete(drive, True)
@@ -114,7 +105,7 @@ Public Class PrintTests
         Finally
             EO.Pdf.Runtime.Licensed = False
         End Try
-        Dim text As String = PdfText(pdf)
+        Dim text As String = ToolOutput("pdftotext", """" & pdf & """ -")
         Assert.Contains("HURRICANE TALON Advisory Number 3", text)
         Assert.Contains("A Hurricane Warning is in effect from Cape Alpha to Bravo Inlet.", text)
     End Sub

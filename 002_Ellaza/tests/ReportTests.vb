@@ -113,6 +113,15 @@ Friend Module ReportTestTools
     Function Cells(ByVal g As DataGridView) As List(Of String())
         Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) Trim(CStr(c.Value & ""))).ToArray()).ToList()
     End Function
+
+    ''' <summary>What a command-line tool prints: the text of a saved file as unzip -p (an .xlsx's XML parts) or pdftotext reads it.</summary>
+    Function ToolOutput(ByVal tool As String, ByVal arguments As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo(tool, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim text As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return text
+        End Using
+    End Function
 End Module
 
 
