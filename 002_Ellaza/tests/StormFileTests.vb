@@ -102,13 +102,8 @@ NNNN
         Next
     End Sub
 
-    <Fact>
-    Public Sub DecoderWritesTheForecastAdvisoryAsAnExerciseStormRecord()
-        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim text As String = Path.Combine(_host.DataRoot, "zelda12.txt")
-        File.WriteAllText(text, ForecastAdvisory.Replace(vbLf, vbCrLf))
-        Dim stm As String = AppFile("ExerciseSTMFiles/Atlantic/Z_2026.STM")
-        File.Delete(stm)
+    ''' <summary>Opens the decoder from the settings tree and decodes the advisory text file, as the user does.</summary>
+    Private Shared Sub Decode(ByVal f As Global.Ellaza.Ellaza, ByVal text As String)
         Using TestsA.WhenShown(Of Global.Ellaza.DecodeForm)(Sub(d)
                                                                 d.FAText.Text = text
                                                                 d.DecodeBtn.PerformClick()
@@ -116,6 +111,16 @@ NNNN
                                                             End Sub)
             TestsA.Choose(f.ActiveSettingsTreeView, "Advy Decoder...")
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub DecoderWritesTheForecastAdvisoryAsAnExerciseStormRecord()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim text As String = Path.Combine(_host.DataRoot, "zelda12.txt")
+        File.WriteAllText(text, ForecastAdvisory.Replace(vbLf, vbCrLf))
+        Dim stm As String = AppFile("ExerciseSTMFiles/Atlantic/Z_2026.STM")
+        File.Delete(stm)
+        Decode(f, text)
         Assert.Contains(_host.Messages, Function(m) m.Contains("Z_2026.STM") AndAlso m.Contains("was saved"))
         Global.Ellaza.mod_MapRoutines.GetAdvisoryData(stm)
         With Advisory1(1)
@@ -137,13 +142,7 @@ NNNN
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim text As String = Path.Combine(_host.DataRoot, "zelda12-nodate.txt")
         File.WriteAllText(text, ForecastAdvisory.Replace("NWS NATIONAL HURRICANE CENTER MIAMI FL       AL992026" & vbLf & "2100 UTC SAT AUG 22 2026" & vbLf, "").Replace(vbLf, vbCrLf))
-        Using TestsA.WhenShown(Of Global.Ellaza.DecodeForm)(Sub(d)
-                                                                d.FAText.Text = text
-                                                                d.DecodeBtn.PerformClick()
-                                                                If d.Visible Then d.Close()
-                                                            End Sub)
-            TestsA.Choose(f.ActiveSettingsTreeView, "Advy Decoder...")
-        End Using
+        Decode(f, text)
         Assert.Contains("There was an error AdvyMonth in decoding", _host.Messages)
     End Sub
 
