@@ -47,7 +47,7 @@ Partial Public Class Ellaza
         StatusURL = mod_TextFunctions.FileStringFromPath(GetURL,"/")
         Try
             DownloadFile(GetURL, FSizeFil)
-            CheckDownloadedFileForHTTP(FSizeFil)
+            HttpError = CheckDownloadedFileForHTTP(FSizeFil)
         Catch ex As Exception
             ErrorMessage = "There was an error connecting to the website " & vbCrLf & ex.Message & vbCrLf & FSizeFil & vbCrLf & GetURL
             ErrorMessage += vbCrLf & "If internet connection OK, check Connection Settings in Setup" & vbCrLf

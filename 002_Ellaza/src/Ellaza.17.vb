@@ -309,6 +309,9 @@ Partial Public Class Ellaza
                         Input(1, StatusDate)
 
                         STCount = STCount + 1
+                        STMFileSizes(STCount) = STMFileSize
+                        TextFileSizes(STCount) = TextFileSize
+                        StatusFileSizes(STCount) = StatusFileSize
                         Select Case True
                             Case InStr(UCase(StormLine), "ATL") > 0
                                 StormBasinPath(STCount) = Folders.STMFileDirectoryATL
@@ -793,7 +796,6 @@ Partial Public Class Ellaza
                     NumberOfFiles = NumberOfFiles + 1
                     TotalBytes = TotalBytes + OutlookSize
                 End If
-                LoadTropicalOutlookText()
             End If
 
             '---------------QPF-------------------
@@ -819,6 +821,7 @@ Partial Public Class Ellaza
                     TotalBytes = TotalBytes + DiscussionSize
                 End If
             End If
+            If DownloadFilesNeeded.Outlook Or DownloadFilesNeeded.RainDiscuss Then LoadTropicalOutlookText()
 
             '---------------- FLOOD-----------
             If DownloadFilesNeeded.Flood = True Then

@@ -200,7 +200,7 @@ Module mod_TextFunctions
     End Sub
 
 
-    Sub CheckDownloadedFileForHTTP(ByVal FileToCheck As String)
+    Function CheckDownloadedFileForHTTP(ByVal FileToCheck As String) As String
 
         Dim TempZipFound As String = ""
         Dim TempHTMString As String = ""
@@ -215,6 +215,7 @@ Module mod_TextFunctions
                 FileClose()
 
                 If InStr(TempHTMString, "<!DOCTYPE") > 0 Then
+                    CheckDownloadedFileForHTTP = TempHTMString
                     DownloadErrorForm.Label2.Text = "Downloaded File is at: " & FileToCheck
                     DownloadErrorForm.ErrorTextBox.LoadFile(FileToCheck, RichTextBoxStreamType.PlainText)
                     DownloadErrorForm.ShowDialog()
@@ -224,7 +225,7 @@ Module mod_TextFunctions
             FileClose()
         End Try
 
-    End Sub
+    End Function
 
 
     Function CapFirstLetter(ByVal InpStr As String) As String

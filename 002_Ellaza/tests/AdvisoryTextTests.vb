@@ -57,7 +57,7 @@ Public Class AdvisoryTextTests
     <Fact>
     Public Sub OutlookTabJoinsTheOutlookAndTheRainDiscussion()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        For Each name As String In {"AdvyText/OUTLOOK.txt", "AdvyText/Outlook.txt", "AdvyText/OutlookDisc.txt"}
+        For Each name As String In {"AdvyText/OUTLOOK.txt", "AdvyText/Outlook.txt", "AdvyText/OutlookDisc.txt", "rain/qpfdisc.txt"}
             File.Delete(AppFile(name))
         Next
         f.TropOutlookTextBox.Clear()

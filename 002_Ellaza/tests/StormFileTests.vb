@@ -100,6 +100,8 @@ NNNN
         For i As Integer = 1 To a.Length - 1
             Assert.Equal(Left(a(i), 253), Left(b(i), 253))
         Next
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(written)
+        Assert.Equal({40, 30}, {CInt(Advisory1(3).WindProb34kt(1)), CInt(Advisory1(3).WindProb34kt(2))})
     End Sub
 
     ''' <summary>Opens the decoder from the settings tree and decodes the advisory text file, as the user does.</summary>
@@ -274,7 +276,6 @@ NNNN
     Public Sub AddToFavoritesCopiesTheArchivedStorm()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         TestsA.UpdateNow(f, True)
-        File.WriteAllText(AppFile("archive9999.txt"), "0" & vbCrLf)
         f.ActiveAndArchiveTab.SelectedIndex = 1
         ' The tree's pop-up items are enabled for a ticked storm only.
         SetChecked(f.ArchiveTreeView, "2024", True)

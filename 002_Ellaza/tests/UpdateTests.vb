@@ -16,7 +16,7 @@ Friend NotInheritable Class TestsA
     End Sub
 
     ''' <summary>Presses Update Now (right button: force every item), closing the program's download-error dialog if
-    ''' one opens (a forced update asks for this year's archive, which the data host does not hold).</summary>
+    ''' one opens.</summary>
     Shared Sub UpdateNow(ByVal f As Global.Ellaza.Ellaza, Optional ByVal force As Boolean = False)
         Using WhenShown(Of Global.Ellaza.DownloadErrorForm)(Sub(d) d.Close())
             ClickTool(f.btnUpdateNow, If(force, MouseButtons.Right, MouseButtons.Left))
@@ -121,15 +121,17 @@ Public Class UpdateTests
     <Fact>
     Public Sub UpdateNowRightClickFetchesEveryListedFile()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "flood/LATEST.rfo", "tides/latest.tid"}
+        For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "flood/LATEST.rfo", "tides/latest.tid", "archive2026.txt"}
             File.Delete(AppFile(name))
         Next
         TestsA.UpdateNow(f, True)
-        For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "flood/LATEST.rfo", "tides/latest.tid", "AdvyText/Atlantic/2026/TALON03.pub"}
+        For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "flood/LATEST.rfo", "tides/latest.tid", "AdvyText/Atlantic/2026/TALON03.pub", "archive2026.txt"}
             Assert.True(File.Exists(AppFile(name)), name & ": " & String.Join(" | ", TestsA.LogLines()))
         Next
         Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
-        Assert.Contains(TestsA.LogLines(), Function(l) l.Contains(" bytes in "))
+        ' Forced again: the listed sizes of the outlook, rain discussion, flood, river, tide and the storm's three files.
+        TestsA.UpdateNow(f, True)
+        Assert.EndsWith("6,318 bytes in  8 files", TestsA.LogLines().Last(Function(l) l.Contains(" bytes in ")))
     End Sub
 
     <Fact>
@@ -311,5 +313,6 @@ Public Class UpdateTests
         End Try
         Assert.NotNull(shown)
         Assert.EndsWith("filesizes.txt", shown)
+        Assert.NotNull(TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON"))
     End Sub
 End Class
