@@ -55,7 +55,7 @@ Partial Public Class ManualEntryForm
         WindProbs = True
 
         If AdvisoryNumberCombo.Enabled = True Then
-            TestAdvyNum = previousAdvNumber
+            TestAdvyNum = Val(AdvisoryNumberCombo.Text)
             newFilename = UCase$(AdvisoryNumberCombo.Text)
             TestAdvyType = 1
             ' The letter suffix sets the type: A=3, B=4, C=5, none=1. The checks run in order, so

@@ -148,18 +148,38 @@ NNNN
         Assert.Contains("There was an error AdvyMonth in decoding", _host.Messages)
     End Sub
 
-    <Fact>
-    Public Sub ManualEditSavesTheEditedAdvisoryIntoTheStormFile()
-        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+    ''' <summary>Opens Manual Edit from the settings tree, makes the edit and saves it, as the user does.</summary>
+    Private Shared Sub SaveManualEdit(ByVal f As Global.Ellaza.Ellaza, ByVal edit As Action(Of Global.Ellaza.ManualEntryForm))
         Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
-                                                                     d.MaxWindInit.Text = "80"
+                                                                     edit(d)
                                                                      d.SaveButton.PerformClick()
                                                                      If d.Visible Then d.Close()
                                                                  End Sub)
             TestsA.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManualEditSavesTheEditedAdvisoryIntoTheStormFile()
+        SaveManualEdit(ShowTalon(), Sub(d) d.MaxWindInit.Text = "80")
         Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
         Assert.Equal(80, CInt(Advisory1(3).InitMaxWind))
+    End Sub
+
+    <Fact>
+    Public Sub ManualEditAddsTheAdvisoryOfATypedNumber()
+        Try
+            SaveManualEdit(ShowTalon(), Sub(d)
+                                            d.AdvisoryNumberCombo.Text = "4"
+                                            d.AdvyDateCombo.SelectedIndex -= 1
+                                        End Sub)
+            Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
+            ' Advisory 4 is added a day after advisory 3, which keeps its own date.
+            Assert.Equal({1, 2, 3, 4}, Enumerable.Range(1, CInt(CurrentStormTotalRecords)).Select(Function(i) CInt(Advisory1(i).AdvyNumber)))
+            Assert.Equal(CInt(Advisory1(3).AdvyDate) + 1, CInt(Advisory1(4).AdvyDate))
+        Finally
+            ShowTalon()
+        End Try
     End Sub
 
     <Fact>
