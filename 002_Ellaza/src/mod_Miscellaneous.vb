@@ -137,7 +137,8 @@ Module mod_Miscellaneous
                     lat2 = ExerWizard4Fcsts(i, j).Lat
                     lon2 = ExerWizard4Fcsts(i, j).Lon
 
-                    Call ComputeAzimuth(lat1, lon1, lat2, lon2, crs, Answer)
+                    ' The azimuth routines take west longitudes as positive; the wizard keeps them negative.
+                    Call ComputeAzimuth(lat1, -lon1, lat2, -lon2, crs, Answer)
                     ' Headings within 1 degree of the first point's heading are snapped to it, so
                     ' a straight track stays straight after the Short rounding.
                     If j = 1 Then
@@ -189,7 +190,8 @@ Module mod_Miscellaneous
                     ' The new point replaces point j in ExerWizard4Fcsts before the rounding
                     ' below. The stored position keeps full precision while the form shows one
                     ' decimal.
-                    ComputeAzRanLatLon(ct, cs, lat1, lon1, z, w)
+                    ComputeAzRanLatLon(ct, cs, lat1, -lon1, z, w)
+                    w = -w
                     ExerWizard4Fcsts(i, j).Lat = z
                     ExerWizard4Fcsts(i, j).Lon = w
 

@@ -245,7 +245,13 @@ NNNN
             .NextBtn.PerformClick()
         End With
         Global.Ellaza.My.MyProject.Forms.ExerciseForm3.NextStepBtn.PerformClick()
-        Global.Ellaza.My.MyProject.Forms.ExerciseForm4.NextStepBtn.PerformClick()
+        With Global.Ellaza.My.MyProject.Forms.ExerciseForm4
+            ' Rotated right (clockwise), the north-westward forecast track ends further north.
+            Dim lat As Double = Val(.LatText6.Text)
+            .RotateRightBtn.PerformClick()
+            Assert.True(Val(.LatText6.Text) > lat, .LatText6.Text & " after " & lat)
+            .NextStepBtn.PerformClick()
+        End With
         ' The last step's map marks each advisory position with a circle, the first at the start.
         Assert.True(HasVertexNear(Features(f.StormMap, "_MapLines").Where(Function(x) TypeOf x.GetShape() Is ThinkGeo.MapSuite.Core.EllipseShape), 25.0, -70.0))
         _host.Answer = "Yes"
