@@ -340,6 +340,7 @@ Partial Public Class Ellaza
         'DropDownButton
         '
         Me.DropDownButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.DropDownButton.Enabled = False
         Me.DropDownButton.Image = CType(resources.GetObject("DropDownButton.Image"), System.Drawing.Image)
         Me.DropDownButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.DropDownButton.Name = "DropDownButton"

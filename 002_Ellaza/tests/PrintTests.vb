@@ -168,6 +168,7 @@ Public Class MainWindowTests
         f.WindowState = FormWindowState.Normal
         Dim before As Rectangle = f.Bounds
         Dim tab As Integer = f.TextAndMapTab.Height
+        Assert.Equal({False, True}, {f.DropDownButton.Enabled, f.MinimizePanelButton.Enabled})
         f.MinimizePanelButton.PerformClick()
         Assert.Equal(before.Height - tab, f.Height)
         Assert.Equal({True, False}, {f.DropDownButton.Enabled, f.MinimizePanelButton.Enabled})
