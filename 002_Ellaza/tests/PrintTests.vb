@@ -183,15 +183,17 @@ Public Class MainWindowTests
         Dim press As Action = Sub() GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ErrorEllipseButton, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
         P.DontRemindMeHowErrorEllipseWorks = False
         If P.AnalyzedStorm_WantedItems.ErrorEllipse Then press()
-        Dim shown As Integer = 0
+        Dim shown As Integer = 0, text As String = ""
         WhenOpen("InfoForm1", Sub(d)
             shown += 1
+            text = CType(d, InfoForm1).Label1.Text
             CType(d, InfoForm1).DontRemindCheckBox.Checked = True
             CType(d, InfoForm1).Button1.PerformClick()
         End Sub)
         press()
         Rethrow()
         Assert.Equal(1, shown)
+        Assert.Contains("error ellipse", text)
         Assert.True(P.DontRemindMeHowErrorEllipseWorks)
         Assert.True(P.AnalyzedStorm_WantedItems.ErrorEllipse)
         press()
