@@ -40,11 +40,9 @@ Partial Public Class mapDraw_ThinkGeoV6
         End If
 
         layerName = "_windTags"
-        ' An existing overlay is only made visible again. Tags and speeds are not recomputed, so
-        ' new positions or hours appear only after "_windTags" is gone.
-        If Map.Overlays.Contains(layerName) Then
-            Map.Overlays(layerName).IsVisible = True
-        Else
+        ' The overlay is rebuilt from the stored tags each time.
+        If Map.Overlays.Contains(layerName) Then Map.Overlays.Remove(layerName)
+        If Not Map.Overlays.Contains(layerName) Then
             lo = New LayerOverlay
             bitmapStream = New IO.MemoryStream
             ' One bitmap stream and GeoImage are shared by every arrow layer in this overlay.

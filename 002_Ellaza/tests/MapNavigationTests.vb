@@ -41,4 +41,25 @@ Public Class MapNavigationTests
             m.Close()
         End Try
     End Sub
+
+    ' Job 15: every wind tag placed from the map's menu is drawn; after Delete ALL only the tags placed later.
+    <Fact>
+    Public Sub EveryWindTagIsDrawnUntilDeleted()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim place = Sub(lat As Double, lon As Double)
+                        ClickMap(f.StormMap, lat, lon)
+                        f.PlaceWindTagHere.PerformClick()
+                    End Sub
+        Try
+            place(28, -88)
+            place(29, -89)
+            Assert.True(HasVertexNear(Features(f.StormMap, "_windTags"), 28, -88, 0.2) AndAlso HasVertexNear(Features(f.StormMap, "_windTags"), 29, -89, 0.2))
+            f.popDeleteAllWindTags.PerformClick()
+            place(27, -87)
+            Assert.True(HasVertexNear(Features(f.StormMap, "_windTags"), 27, -87, 0.2))
+            Assert.False(HasVertexNear(Features(f.StormMap, "_windTags"), 28, -88, 0.2))
+        Finally
+            f.popDeleteAllWindTags.PerformClick()
+        End Try
+    End Sub
 End Class
