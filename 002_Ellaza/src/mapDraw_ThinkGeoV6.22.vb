@@ -246,20 +246,20 @@ Partial Public Class mapDraw_ThinkGeoV6
             Dim SearchFeaturesFound As Collection(Of Feature)
             Dim distance As Double
 
-            ' Only the first overlay found is searched, in this order: live 34, 50, 64, then
+            ' Only the first shown overlay is searched, in this order: live 34, 50, 64, then
             ' archived 34, 50, 64.
             Select Case overlayFound
-                Case Map.Overlays.Contains("_WindProbabilities34")
+                Case Map.Overlays.Contains("_WindProbabilities34") AndAlso Map.Overlays("_WindProbabilities34").IsVisible
                     winMemOverlay = Map.Overlays("_WindProbabilities34")
-                Case Map.Overlays.Contains("_WindProbabilities50")
+                Case Map.Overlays.Contains("_WindProbabilities50") AndAlso Map.Overlays("_WindProbabilities50").IsVisible
                     winMemOverlay = Map.Overlays("_WindProbabilities50")
-                Case Map.Overlays.Contains("_WindProbabilities64")
+                Case Map.Overlays.Contains("_WindProbabilities64") AndAlso Map.Overlays("_WindProbabilities64").IsVisible
                     winMemOverlay = Map.Overlays("_WindProbabilities64")
-                Case Map.Overlays.Contains(CurrentArchivedWindProbsFile + "_WindProbabilities34")
+                Case Map.Overlays.Contains(CurrentArchivedWindProbsFile + "_WindProbabilities34") AndAlso Map.Overlays(CurrentArchivedWindProbsFile + "_WindProbabilities34").IsVisible
                     winMemOverlay = Map.Overlays(CurrentArchivedWindProbsFile + "_WindProbabilities34")
-                Case Map.Overlays.Contains(CurrentArchivedWindProbsFile + "_WindProbabilities50")
+                Case Map.Overlays.Contains(CurrentArchivedWindProbsFile + "_WindProbabilities50") AndAlso Map.Overlays(CurrentArchivedWindProbsFile + "_WindProbabilities50").IsVisible
                     winMemOverlay = Map.Overlays(CurrentArchivedWindProbsFile + "_WindProbabilities50")
-                Case Map.Overlays.Contains(CurrentArchivedWindProbsFile + "_WindProbabilities64")
+                Case Map.Overlays.Contains(CurrentArchivedWindProbsFile + "_WindProbabilities64") AndAlso Map.Overlays(CurrentArchivedWindProbsFile + "_WindProbabilities64").IsVisible
                     winMemOverlay = Map.Overlays(CurrentArchivedWindProbsFile + "_WindProbabilities64")
             End Select
 

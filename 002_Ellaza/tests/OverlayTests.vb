@@ -92,7 +92,11 @@ Public Class OverlayTests
             Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01))
             ClickMap(f.StormMap, 29.5, -86.0)
             Assert.Equal("35.5", f.lblWindProb.Text)
+            Click(f.ActiveTreeView, TestsA.NodeWith(f.ActiveTreeView.Nodes, "64 kt"))
+            ClickMap(f.StormMap, 29.5, -86.0)
+            Assert.Equal("10", f.lblWindProb.Text)
         Finally
+            Click(f.ActiveTreeView, TestsA.NodeWith(f.ActiveTreeView.Nodes, "34 kt"))
             SetChecked(f.ActiveTreeView, "Wind Probabilities", False)
         End Try
     End Sub
