@@ -116,7 +116,7 @@ Partial Public Class Ellaza
         WaitCursorIsOn = True
     End Sub
 
-    Private Sub FinalizeMap(Optional ByVal record As Boolean = False)
+    Friend Sub FinalizeMap(Optional ByVal record As Boolean = False)
         ' Guards against re-entry: a nested call while a redraw is under way returns at once and
         ' does nothing. The flag is set before any work and cleared only near the end.
         If _inFinalize Then Exit Sub

@@ -675,6 +675,7 @@ Module mod_Miscellaneous
                         DoWindDecayGraphic()
                         LabelsWanted.MEOWLegend = True
                         DoMEOWLegend()
+                        My.Forms.Ellaza.FinalizeMap(False)
                         My.Forms.Ellaza.TextAndMapTab.SelectedIndex = 0
                     Case "decisionarc"
                         Dim ErrString As String

@@ -257,5 +257,6 @@ Public Class MapStormTests
             Global.Ellaza.mod_Miscellaneous.GetRPResourcesAction(meow)
         End Using
         Assert.NotEmpty(Features(f.StormMap, "_MEOW"))
+        Assert.Contains(f.StormMap.AdornmentOverlay.Layers, Function(l) l.IsVisible AndAlso l.Name = "_WindDecayLegend")
     End Sub
 End Class
