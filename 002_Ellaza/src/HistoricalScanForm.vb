@@ -459,6 +459,8 @@ Public Class HistoricalScanForm
         ' Controls are only read while the form is shown. Otherwise the historical plot is
         ' switched off.
         If Me.Visible Then
+            ' The basin is the form's own; its storm reloads set the shared one to the reloaded storm's.
+            DefaultBasin = IIf(EastPacBasinButton.Checked, 2, 1)
             ' Val turns an item such as " 1987" into 1987.
             HistoricScanFirstYear = Val(ScanYearFromList.Items(ScanYearFromList.SelectedIndex))
             HistoricScanLastYear = Val(ScanYearToList.Items(ScanYearToList.SelectedIndex))

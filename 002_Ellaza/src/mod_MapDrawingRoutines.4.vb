@@ -32,6 +32,8 @@ Partial Module mod_MapDrawingRoutines
         LastMonthDate = ""
         Dim PosVal As Single
         PosVal = CInt(100 / ScreenWidth)
+        ' The previous scan's tracks go first.
+        MapLinesOverlay().Layers.Clear()
 
         If HistoricScanSelectedHits = 0 Then
             Ellaza.MainTimer.Enabled = DrawingTimerEnabledNow
@@ -108,18 +110,7 @@ line10:
                     Else
                         GoTo line9
                     End If
-                    Dim table As System.Data.DataTable = New System.Data.DataTable()
-                    Dim column As System.Data.DataColumn
-
-                    column = New System.Data.DataColumn("Name")
-                    column.DataType = System.Type.GetType("System.String")
-                    table.Columns.Add(column)
-
-
-                    Dim row As System.Data.DataRow = table.NewRow()
-                    row("Name") = LabelString
-
-                    table.Rows.Add(row)
+                    If HistoricPlotData(i).Lon <> 0 Then DrawLabel(-HistoricPlotData(i).Lon, HistoricPlotData(i).Lat, LabelString, "ScanNames")
 line9:
                 Next
 
@@ -132,18 +123,7 @@ line9:
 
                     End If
 
-                    Dim table As System.Data.DataTable = New System.Data.DataTable()
-                    Dim column As System.Data.DataColumn
-
-                    column = New System.Data.DataColumn("Name")
-                    column.DataType = System.Type.GetType("System.String")
-                    table.Columns.Add(column)
-
-
-                    Dim row As System.Data.DataRow = table.NewRow()
-                    row("Name") = LabelString
-
-                    table.Rows.Add(row)
+                    If HistoricPlotData(i).Lon <> 0 Then DrawLabel(-HistoricPlotData(i).Lon, HistoricPlotData(i).Lat, LabelString, "ScanNames")
 line9a:
                 Next
 

@@ -413,6 +413,8 @@ StormShapeDone:
         Try
             If ScanTargetRectangleShapeIsOn = True Then
                 ScanTargetRectangleShapeIsOn = False
+                ' The box is the only shape DrawFilledBox draws red-bordered and transparent.
+                MapLinesOverlay().Layers.Remove("Area" & Color.Transparent.ToArgb() & "_" & Color.Red.ToArgb() & "_2")
                 Ellaza.StormMap.Refresh()
             End If
         Catch ex As Exception
@@ -435,6 +437,7 @@ StormShapeDone:
             ' from centre. For example, 120 minutes gives 1 degree either side.
             Dim HistorySizeX As Single = HistoricScanAreaWidth / 60 / 2 ' hist scan is this many degss arc wide
             Dim HistorySizeY As Single = HistoricScanAreaHeight / 60 / 2 ' hist scan is this many degss arc high
+            DrawFilledBox(HistoricScanPlacement.Lon - HistorySizeX, HistoricScanPlacement.Lat + HistorySizeY, HistoricScanPlacement.Lon + HistorySizeX, HistoricScanPlacement.Lat - HistorySizeY, 2, Color.Red, AreaColor)
             ' The flag is set before the refresh so the redraw includes the rectangle.
             ScanTargetRectangleShapeIsOn = True
             A_PublicSubs.HistoricScanAreaPlaced = True

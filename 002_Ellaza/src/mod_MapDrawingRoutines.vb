@@ -100,9 +100,8 @@ Partial Module mod_MapDrawingRoutines
 
 
         Try
-            'Erase Coordinates Measurement circles and line
-            For LineI = 1 To NumberCoordinatesMeasurementLineShapes
-            Next LineI
+            'Erase Coordinates Measurement circles and line (the only lines DrawLine draws red, 2 wide)
+            If NumberCoordinatesMeasurementLineShapes > 0 Then MapLinesOverlay().Layers.Remove("Pen" & Color.Red.ToArgb() & "_2")
 
             NumberCoordinatesMeasurementLineShapes = 0
 
@@ -142,6 +141,7 @@ Partial Module mod_MapDrawingRoutines
                 End If
 
                 NumberCoordinatesMeasurementLineShapes = NumberCoordinatesMeasurementLineShapes + 1
+                DrawLine(LonFrom, LatFrom, LonTo, LatTo, 2, Color.Red)
 
                 DottedBrush = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
                 NumberCoordinatesMeasurementCircleShapes = NumberCoordinatesMeasurementCircleShapes + 1
@@ -556,22 +556,30 @@ jjj:
         'This is here so that an exercise can show covering the observed "Best Track"
         ' The forecast point carries its advisory number as a label, as the advisory overlays do.
         ' West longitudes are negated for the map, as in the wizard's own drawing.
-        Dim fcstKey As String = Advy & " " & Lat & " " & -Abs(Lon)
+        DrawLabel(-Abs(Lon), Lat, Advy, "ExerFcst")
+    End Sub
+
+    ''' <summary>
+    ''' Puts a text at a map point on the overlay of DrawLine, in the layer named. A text drawn
+    ''' again at the same point is kept once.
+    ''' </summary>
+    Public Sub DrawLabel(ByVal X As Single, ByVal Y As Single, ByVal ThisText As String, ByVal LayerName As String)
+        Dim labelKey As String = ThisText & " " & Y & " " & X
         Dim linesOverlay As LayerOverlay = MapLinesOverlay()
-        If Not linesOverlay.Layers.Contains("ExerFcst") Then
-            Dim fcstLayer As New InMemoryFeatureLayer
-            fcstLayer.Name = "ExerFcst"
-            fcstLayer.Open()
-            fcstLayer.Columns.Add(New FeatureSourceColumn("advisoryNumber"))
-            fcstLayer.Close()
-            fcstLayer.ZoomLevelSet.ZoomLevel01.DefaultTextStyle = New TextStyle("advisoryNumber", New GeoFont("Arial", 7, DrawingFontStyles.Bold), New GeoSolidBrush(GeoColor.StandardColors.Black))
-            fcstLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
-            linesOverlay.Layers.Add("ExerFcst", fcstLayer)
+        If Not linesOverlay.Layers.Contains(LayerName) Then
+            Dim labelLayer As New InMemoryFeatureLayer
+            labelLayer.Name = LayerName
+            labelLayer.Open()
+            labelLayer.Columns.Add(New FeatureSourceColumn("label"))
+            labelLayer.Close()
+            labelLayer.ZoomLevelSet.ZoomLevel01.DefaultTextStyle = New TextStyle("label", New GeoFont("Arial", 7, DrawingFontStyles.Bold), New GeoSolidBrush(GeoColor.StandardColors.Black))
+            labelLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+            linesOverlay.Layers.Add(LayerName, labelLayer)
         End If
-        With CType(linesOverlay.Layers("ExerFcst"), InMemoryFeatureLayer).InternalFeatures
-            If Not .Contains(fcstKey) Then
-                .Add(fcstKey, New Feature(New PointShape(-Abs(Lon), Lat)))
-                .Item(fcstKey).ColumnValues("advisoryNumber") = Advy
+        With CType(linesOverlay.Layers(LayerName), InMemoryFeatureLayer).InternalFeatures
+            If Not .Contains(labelKey) Then
+                .Add(labelKey, New Feature(New PointShape(X, Y)))
+                .Item(labelKey).ColumnValues("label") = ThisText
             End If
         End With
     End Sub

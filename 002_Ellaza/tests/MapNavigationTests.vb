@@ -37,6 +37,7 @@ Public Class MapNavigationTests
             Assert.Equal("60", m.SegNauticalText.Text)
             Assert.Equal("69", m.SegStatuteText.Text)
             Assert.StartsWith(" 360 deg. (N", m.BearingToText.Text)
+            Assert.True(HasVertexNear(Features(f.StormMap, "_MapLines"), 28, -86, 0.2))
         Finally
             m.Close()
         End Try
@@ -60,6 +61,41 @@ Public Class MapNavigationTests
             Assert.False(HasVertexNear(Features(f.StormMap, "_windTags"), 28, -88, 0.2))
         Finally
             f.popDeleteAllWindTags.PerformClick()
+        End Try
+    End Sub
+
+    ' Job 46: the target box is drawn where the map is clicked; a name scan of the other basin then draws its
+    ' storm with its date tags (00Z, here put first), in place of the last scan's tracks (OSWIN 2024, Atlantic:
+    ' 18.9N 62.0W; NESSA 2024, East Pacific: 00Z 14.0N 92.7W).
+    <Fact>
+    Public Sub HistoricScanDrawsItsBoxTagsAndBasin()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim site As String = Path.Combine(_host.RepoRoot, "stubs", "datahost", "site", "STMFiles")
+        Dim nessa As String = Path.Combine(_host.AppData, "STMFiles", "EastPac", "NESSA_2024.stm")
+        Dim l As String() = File.ReadAllText(Path.Combine(site, "EastPac", "NESSA_2024.stm")).Split({vbCrLf}, StringSplitOptions.None)
+        File.WriteAllText(nessa, String.Join(vbCrLf, {l(0), l(3), l(1), l(2)}.Concat(l.Skip(4))))
+        File.Copy(Path.Combine(site, "Atlantic", "OSWIN_2024.stm"), Path.Combine(_host.AppData, "STMFiles", "Atlantic", "OSWIN_2024.stm"), True)
+        Dim h As Global.Ellaza.HistoricalScanForm = Global.Ellaza.My.MyProject.Forms.HistoricalScanForm
+        h.Show()
+        Try
+            h.AllAreasCheck.Checked = False
+            ClickMap(f.StormMap, 25, -80)
+            Assert.Contains(Features(f.StormMap, "_MapLines"), Function(x) TypeOf x.GetShape() Is RectangleShape AndAlso HasVertexNear({x}, 25, -80, 0.2))
+            h.StormNameCheck.Checked = True
+            For Each storm As String In {"Oswin", "Nessa"}
+                If storm = "Nessa" Then h.EastPacBasinButton.Checked = True
+                h.ScanYearFromList.SelectedItem = h.ScanYearFromList.Items.Cast(Of Object).First(Function(x) x.ToString().Trim = "2024")
+                h.ScanYearToList.SelectedItem = h.ScanYearFromList.SelectedItem
+                h.StormNameText.Text = storm
+                h.ScanExecuteBtn.PerformClick()
+                h.DisplayTrackBtn.PerformClick()
+            Next
+            Dim drawn As List(Of Feature) = Features(f.StormMap, "_MapLines")
+            Assert.True(HasVertexNear(drawn, 12.5, -92.1) AndAlso Not HasVertexNear(drawn, 18.9, -62.0))
+            Assert.True(HasVertexNear(drawn.Where(Function(x) x.ColumnValues.ContainsKey("label")), 14.0, -92.7))
+        Finally
+            h.Close()
+            File.Copy(Path.Combine(site, "EastPac", "NESSA_2024.stm"), nessa, True)
         End Try
     End Sub
 End Class
