@@ -118,10 +118,11 @@ Partial Public Class Ellaza
 
     Friend Sub FinalizeMap(Optional ByVal record As Boolean = False)
         ' Guards against re-entry: a nested call while a redraw is under way returns at once and
-        ' does nothing. The flag is set before any work and cleared only near the end.
+        ' does nothing. The flag is set before any work and cleared at the end, even after a throw.
         If _inFinalize Then Exit Sub
 
         _inFinalize = True
+        Try
         WaitCursorOn()
         ' Layout is suspended for both the map and the form during the redraw and resumed before
         ' the refresh below.
@@ -304,7 +305,9 @@ Partial Public Class Ellaza
 
         WaitCursorOff()
 
-        _inFinalize = False
+        Finally
+            _inFinalize = False
+        End Try
         Me.StormMap.ResumeLayout()
         Me.ResumeLayout()
         Me.StormMap.Refresh()

@@ -98,4 +98,25 @@ Public Class MapNavigationTests
             File.Copy(Path.Combine(site, "EastPac", "NESSA_2024.stm"), nessa, True)
         End Try
     End Sub
+
+    ' A drawing step that throws (a rain area of two points) leaves the later redraws working.
+    <Fact>
+    Public Sub RedrawsGoOnAfterAFailedDrawingStep()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim qpf As String = Path.Combine(_host.AppData, "rain", "LATEST.qpf")
+        Dim good As String = File.ReadAllText(qpf)
+        File.WriteAllText(qpf, "QPF 12/13/2026 12 DTG" & vbLf & "QPFTLN QP VT 12/14/2026 12Z" & vbLf & " 0.50 250120 260120" & vbLf)
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() SetChecked(f.ActiveTreeView, "Rain", True))
+            SetChecked(f.ActiveTreeView, "Rain", False)
+            SetChecked(f.ActiveSettingsTreeView, "City Names", False)
+            Assert.False(f.StormMap.Overlays("layerCityNames").IsVisible)
+        Finally
+            File.WriteAllText(qpf, good)
+            SetChecked(f.ActiveSettingsTreeView, "City Names", True)
+            ' The failed redraw left its layout suspended.
+            f.StormMap.ResumeLayout()
+            f.ResumeLayout()
+        End Try
+    End Sub
 End Class
