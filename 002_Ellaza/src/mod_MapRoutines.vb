@@ -363,13 +363,14 @@ Module mod_MapRoutines
                 ClosedPolygon.CloseFigure()
 
                 Dim QPFPolyRegion As Region
-                ' The region is in plain degrees with negated longitude, and the county points are
+                ' The region is in degrees ×100 with negated longitude, and the county points are
                 ' tested in that same form.
                 QPFPolyRegion = New System.Drawing.Region(ClosedPolygon)
+                QPFPolyRegion.Transform(New System.Drawing.Drawing2D.Matrix(100, 0, 0, 100, 0, 0))
                 For PolySide = 0 To NumCountiesWithWindsComputed - 1
                     For QPFSamplingPoint = 0 To 4
                         ' PolySide runs over county entries, not polygon sides.
-                        If QPFPolyRegion.IsVisible(-EdgeCoordsArray(PolySide).Lon(QPFSamplingPoint), EdgeCoordsArray(PolySide).Lat(QPFSamplingPoint)) Then
+                        If QPFPolyRegion.IsVisible(-EdgeCoordsArray(PolySide).Lon(QPFSamplingPoint) * 100, EdgeCoordsArray(PolySide).Lat(QPFSamplingPoint) * 100) Then
                             ' A rain amount of "2.5" becomes 250. Text that Val cannot read
                             ' becomes 0.
                             RainTotalHundredsOfInches = CShort(Val(QPFPolyRainAmount(PolyCenter)) * 100)

@@ -48,6 +48,28 @@ Module mod_Miscellaneous
     End Sub
 
     ''' <summary>
+    ''' Sorts grid rows on one column through DataGridView_SortCompare, as the grid's own column sort
+    ''' does where it raises SortCompare (Mono's grid never does); pass it to the grid's Sort.
+    ''' </summary>
+    Public Class GridSortComparer
+        Implements IComparer
+        Private ReadOnly SortColumn As DataGridViewColumn
+        Private ReadOnly SortDirection As ListSortDirection
+
+        Public Sub New(ByVal column As DataGridViewColumn, ByVal direction As ListSortDirection)
+            SortColumn = column
+            SortDirection = direction
+        End Sub
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+            Dim e As New DataGridViewSortCompareEventArgs(SortColumn, x.Cells(SortColumn.Index).Value, y.Cells(SortColumn.Index).Value, x.Index, y.Index)
+            DataGridView_SortCompare(Nothing, e)
+            If Not e.Handled Then e.SortResult = Comparer.Default.Compare(e.CellValue1, e.CellValue2)
+            Return If(SortDirection = ListSortDirection.Descending, -e.SortResult, e.SortResult)
+        End Function
+    End Class
+
+    ''' <summary>
     ''' Three-letter day name for 0 (Sunday) to 6 (Saturday), the same numbering as DayOfWeek. Any
     ''' other number gives an empty string.
     ''' </summary>
@@ -2704,7 +2726,7 @@ Module mod_Miscellaneous
                 ThisDirection = ListSortDirection.Ascending
 
         End Select
-        ThisGrid.Sort(ThisColumn, ThisDirection)
+        ThisGrid.Sort(New GridSortComparer(ThisColumn, ThisDirection))
 
     End Sub
 

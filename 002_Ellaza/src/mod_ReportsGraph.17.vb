@@ -304,10 +304,12 @@ Partial Module mod_ReportsGraph
         Dim county As Short
         ' Process each MEOW cat breaking into counties
         Try
+            MEOWReg.Transform(New System.Drawing.Drawing2D.Matrix(100, 0, 0, 100, 0, 0))
             For county = 0 To NumCountiesWithWindsComputed - 1
                 For coord = 0 To 4
-                    ' Longitude is the x argument and latitude is the y argument of the hit test.
-                    If MEOWReg.IsVisible(EdgeCoordsArray(county).Lon(coord), EdgeCoordsArray(county).Lat(coord)) Then
+                    ' Longitude is the x argument and latitude is the y argument of the hit test, both
+                    ' ×100 as the region is.
+                    If MEOWReg.IsVisible(EdgeCoordsArray(county).Lon(coord) * 100, EdgeCoordsArray(county).Lat(coord) * 100) Then
                         EdgeCoordsArray(county).MaxMEOWCat = ThisMEOWCat
                         Exit For
                     End If

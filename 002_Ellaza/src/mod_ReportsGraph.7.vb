@@ -308,7 +308,7 @@ Partial Module mod_ReportsGraph
                 myCol = ThisGrid.Columns(0)
                 myDir = System.ComponentModel.ListSortDirection.Ascending
         End Select
-        If myCol.Index > -1 Then ThisGrid.Sort(myCol, myDir)
+        If myCol.Index > -1 Then ThisGrid.Sort(New GridSortComparer(myCol, myDir))
     End Sub
 
     ''' <summary>

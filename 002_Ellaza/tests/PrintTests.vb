@@ -55,7 +55,7 @@ Public Class PrintTests
                  End Sub)
         Dim text As String = File.ReadAllText(txt)
         Assert.Contains("Rainfall Report", text)
-        Assert.Contains("FL Bravo 0.00 Inches      0.50 to 1.00 Inc", text)
+        Assert.Contains("FL Bravo 1.00 to 1.50 Inc 0.50 to 1.00 Inc", text)
     End Sub
 
     <Fact>

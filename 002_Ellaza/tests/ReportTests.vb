@@ -196,6 +196,15 @@ Public Class ReportTests
         Assert.Equal({"10 or less", "10 or less", "In County"}, {Row(tab, "FL Alpha")(1), Row(tab, "FL Alpha")(2), Row(tab, "FL Alpha")(4)})
         Assert.Equal({"13", "15", "ESE"}, {Row(tab, "FL Bravo")(1), Row(tab, "FL Bravo")(2), Row(tab, "FL Bravo")(5)})
         Assert.Equal({"104", "120", "E"}, {Row(tab, "AL Charlie")(1), Row(tab, "AL Charlie")(2), Row(tab, "AL Charlie")(5)})
+        ' Closest puts the nearest first, whatever the order before. The sort buttons' choice holds for later reports.
+        Dim sortType As Short = P.AnalysisSortType
+        Try
+            CType(tab.Controls("bottombuttonsortalphabetical"), Button).PerformClick()
+            CType(tab.Controls("bottombuttonsortclosest"), Button).PerformClick()
+        Finally
+            P.AnalysisSortType = sortType
+        End Try
+        Assert.Equal({"FL Alpha", "FL Bravo", "AL Charlie"}, Cells(Grid(tab)).Select(Function(r) r(0)))
     End Sub
 
     <Fact>
@@ -224,14 +233,28 @@ Public Class ReportTests
     <Fact>
     Public Sub RainfallReportGivesTheDailyRainOfEachCounty()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Rainfall For All Affected Areas")
-        Assert.Equal({"FL Bravo", "AL Charlie"}, Cells(Grid(tab)).Select(Function(r) r(0)))
+        Assert.Equal({"AL Charlie", "FL Alpha", "FL Bravo"}, Cells(Grid(tab)).Select(Function(r) r(0)).OrderBy(Function(s) s))
+        Assert.Equal({"1.00 to 1.50 Inches", "0.50 to 1.00 Inches", "0.00 Inches", "1.50 Inches or more"}, Row(tab, "FL Bravo").Skip(1))
         Assert.Equal({"0.00 Inches", "0.50 to 1.00 Inches", "0.00 Inches", "0.50 Inches or more"}, Row(tab, "AL Charlie").Skip(1))
+        ' Most Rain puts the largest totals first, whatever the order before.
+        CType(tab.Controls("bottombuttonsortalphabeticalrain"), Button).PerformClick()
+        CType(tab.Controls("bottombuttonsortbyraintotal"), Button).PerformClick()
+        Assert.Equal("AL Charlie", Cells(Grid(tab)).Last()(0))
+    End Sub
+
+    <Fact>
+    Public Sub WindDecayListsTheCountiesInTheDecayArea()
+        WhenOpen("MEOWChooseForm", Sub(d) PressNamed(d, "OKButton"))
+        Dim tab As TabPageAdv = RunReport(Talon(_host), "Wind Decay Affected Areas")
+        ' The category 2 area of gulf.mew covers Alpha and Bravo; Charlie lies west of both areas.
+        Assert.Equal({"FL Alpha", "FL Bravo"}, Cells(Grid(tab)).Select(Function(r) r(0)))
+        Assert.Equal(">=050 knots (58mph) and <65 knots (75mph)", Row(tab, "FL Alpha")(1))
     End Sub
 
     <Fact>
     Public Sub RainfallTitleCountsTheListedCounties()
         Dim tab As TabPageAdv = RunReport(Talon(_host), "Rainfall For All Affected Areas")
-        Assert.Equal("Rainfall Report (2 Items)", tab.Controls("typeofreportlabel").Text)
+        Assert.Equal("Rainfall Report (3 Items)", tab.Controls("typeofreportlabel").Text)
     End Sub
 
     <Fact>
