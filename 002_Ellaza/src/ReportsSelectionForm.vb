@@ -55,7 +55,7 @@ Public Class ReportsSelectionForm
         End If
 
         If ReportLocation3.Checked = True Then
-            If PreviousTextAndMapTabIndex <> TotalTabs - 1 Then
+            If Ellaza.TextAndMapTab.SelectedIndex = TotalTabs - 1 AndAlso PreviousTextAndMapTabIndex <> TotalTabs - 1 Then
                 Ellaza.TextAndMapTab.SelectedIndex = PreviousTextAndMapTabIndex
             Else
                 'Sub CloseTab does the work for OK clicked on Tab Selected if Floating is Chosen

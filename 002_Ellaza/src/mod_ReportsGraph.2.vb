@@ -363,11 +363,11 @@ SkipOfficialLineGraph:
             If Stats(sa).Movement < MPHPos + 1 Then Stats(sa).Movement = MPHPos + 1
             ' The forward speed axis maps 0 to 100 mph over the full height, but only 0 to 60
             ' is labelled.
-            yy = bottomside - ((Stats(sa).Movement - MPHPos) / TSpos * mydelta_y)
+            yy = bottomside - ((Stats(sa).Movement * 1.1508 - MPHPos) / TSpos * mydelta_y)
 
             sb = leftside + (Stats(sa + 1).GraphPoint * incr2)
             If Stats(sa + 1).Movement < MPHPos + 1 Then Stats(sa + 1).Movement = MPHPos + 1
-            sd = bottomside - ((Stats(sa + 1).Movement - MPHPos) / TSpos * mydelta_y)
+            sd = bottomside - ((Stats(sa + 1).Movement * 1.1508 - MPHPos) / TSpos * mydelta_y)
             DrawGraph.DrawLine(OutLinePen, xx, yy, sb, sd)
             OutLinePen.Width = 1
 
@@ -381,11 +381,11 @@ SkipMovementLine:
             If sa <> CurrentStorm + (EOW - 6) Then
                 xx = leftside + (Stats(sa).GraphPoint * incr2)
                 If Stats(sa).Movement < MPHPos + 1 Then Stats(sa).Movement = MPHPos + 1
-                yy = bottomside - ((Stats(sa).Movement - MPHPos) / TSpos * mydelta_y)
+                yy = bottomside - ((Stats(sa).Movement * 1.1508 - MPHPos) / TSpos * mydelta_y)
 
                 sb = leftside + (Stats(sa + 6).GraphPoint * incr2)
                 If Stats(sa + 6).Movement < MPHPos + 1 Then Stats(sa + 6).Movement = MPHPos + 1
-                sd = bottomside - ((Stats(sa + 6).Movement - MPHPos) / TSpos * mydelta_y)
+                sd = bottomside - ((Stats(sa + 6).Movement * 1.1508 - MPHPos) / TSpos * mydelta_y)
                 ' Forecast speed is drawn dashed, without markers.
                 DrawGraph.DrawLine(cDash, xx, yy, sb, sd)
             End If

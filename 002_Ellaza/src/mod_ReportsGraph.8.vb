@@ -184,6 +184,7 @@ NextCounty:
                 If (EvacEffectsErrorCone OrElse EvacEffectsLocalAreas) Then
                     CurrEdgeCoordsNumber = EvacScenario(EvacNum).EdgeCoordsNumber
                     ComputeCountyInErrorCone(1.0!, ReturnLetter, CurrEdgeCoordsNumber)
+                    If EvacEffectsErrorCone AndAlso ReturnLetter < 0 Then GoTo NextEvac
                 ElseIf Not EdgeCoordsArray(EvacScenario(EvacNum).EdgeCoordsNumber).InErrorPlus34Kt Then
                     GoTo NextEvac
                 End If
@@ -317,9 +318,9 @@ SkipTimeColumn:
                 Next
 NextEvac:
             Next
-            If GridItemNum = 0 Then
+            If GridItemNum = -1 Then
                 GridRow = 0
-                ItemCount = 1
+                ItemCount = 0
                 TextLine = "No Local "
                 PutEvacOnGrid(ThisGrid, ItemCount, GridRow, TextLine)
                 GridRow = 1

@@ -137,7 +137,7 @@ Partial Module mod_ReportsGraph
 
             ' The report is written into whichever tab is selected once loading is done.
             rptTabPage = Ellaza.TextAndMapTab.SelectedTab
-            rptTabPage.AccessibleName = CurrentReportName
+            If CurrentReportLocation < ReportLocation.Floating Then rptTabPage.AccessibleName = CurrentReportName
 
             If reply = System.Windows.Forms.DialogResult.OK Then
 
@@ -343,7 +343,7 @@ Partial Module mod_ReportsGraph
                         ReportClosestApproachAllAreasList(rptTabPage)
                 End Select
 
-                rptTabPage.Text = ReportTabText()
+                If CurrentReportLocation < ReportLocation.Floating Then rptTabPage.Text = ReportTabText()
 
                 Dim rpProf As String = ""
                 If InStr(CurrentReportName, "Risk Profile") > 0 Then

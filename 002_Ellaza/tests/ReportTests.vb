@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Syncfusion.Windows.Forms.Tools
@@ -69,12 +70,13 @@ Friend Module ReportTestTools
         If s IsNot Nothing Then P.CurrentSetupSettings = s
     End Sub
 
-    ''' <summary>Runs a report as the toolbar's report button does, choosing it in the selection dialog; returns its tab.</summary>
-    Function RunReport(ByVal f As Global.Ellaza.Ellaza, ByVal name As String) As TabPageAdv
+    ''' <summary>Runs a report as the toolbar's report button does, choosing it and its location (the dialog's button
+    ''' ReportLocation1 a new tab, ReportLocation3 the floating window) in the selection dialog; returns the selected tab.</summary>
+    Function RunReport(ByVal f As Global.Ellaza.Ellaza, ByVal name As String, Optional ByVal location As String = "ReportLocation1") As TabPageAdv
         WhenOpen("ReportsSelectionForm", Sub(d)
             Dim l As ListBox = CType(d.Controls.Find("ReportsList", True)(0), ListBox)
             l.SelectedItem = l.Items.Cast(Of Object).First(Function(i) CStr(i).StartsWith(name))
-            CType(d.Controls.Find("ReportLocation1", True)(0), RadioButton).Checked = True
+            CType(d.Controls.Find(location, True)(0), RadioButton).Checked = True
             PressNamed(d, "OKButton")
         End Sub)
         f.AnalysisButton.PerformClick()
@@ -171,6 +173,22 @@ Public Class ReportTests
         Next
         ' A clearance of 12.5 h (Alpha Zone A, category 2, medium response and occupancy) counts as 13, not 12.
         Assert.Equal("13", Row(tab, "FL Alpha")(3))
+        ' In Error Cone leaves out Charlie, which lies outside the cone; All Items lists it again.
+        CType(tab.Controls("bottombuttonerrorcone"), Button).PerformClick()
+        Assert.Equal({"ALPA", "BRVA", "BRVB"}, Cells(Grid(tab)).Select(Function(r) r(1)).OrderBy(Function(s) s))
+        CType(tab.Controls("bottombuttonallitems"), Button).PerformClick()
+        Assert.Equal(5, Cells(Grid(tab)).Count)
+        ' With Alpha the only local county, the local report lists its one scenario.
+        Dim alpha As Integer = Array.FindIndex(P.EdgeCoordsArray, Function(c) Trim(c.CountyName) = "Alpha")
+        Dim logged As Integer = TestsA.LogLines().Count
+        P.EdgeCoordsArray(alpha).DefaultCounty = True
+        Try
+            tab = RunReport(Talon(_host), "Evacuation Timing Local Areas")
+        Finally
+            P.EdgeCoordsArray(alpha).DefaultCounty = False
+        End Try
+        Assert.Equal({"ALPA"}, Cells(Grid(tab)).Select(Function(r) r(1)))
+        Assert.Empty(TestsA.LogLines().Skip(logged))
     End Sub
 
     <Fact>
@@ -187,6 +205,36 @@ Public Class ReportTests
             Next
         Next
         Assert.StartsWith("77kt", Row(tab, "FL Alpha")(7))
+        ' One county in the floating window, from the map tab reached from the outlook tab: the wind direction is named
+        ' by its compass point, and the main tabs keep their names and selection.
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        f.TextAndMapTab.SelectedIndex = 2
+        f.TextAndMapTab.SelectedIndex = 0
+        Dim tabs As String() = f.TextAndMapTab.TabPages.Cast(Of TabPageAdv).Select(Function(t) t.Text).ToArray()
+        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
+        WhenOpen("SelectCountyForm", Sub(d) PressNamed(d, "OKButton"))
+        Try
+            RunReport(f, "Wind Timing for Single Location", "ReportLocation3")
+            Dim directions As List(Of String) = Cells(Grid(floating)).Where(Function(r) r(0) <> "").Select(Function(r) r(2)).ToList()
+            Assert.NotEmpty(directions)
+            Assert.All(directions, Sub(d) Assert.Matches("^(Variable|[NESW]{1,3} \(\d{3}\))$", d))
+        Finally
+            floating.Close()
+        End Try
+        Assert.Equal(0, f.TextAndMapTab.SelectedIndex)
+        Assert.Equal(tabs, f.TextAndMapTab.TabPages.Cast(Of TabPageAdv).Select(Function(t) t.Text))
+    End Sub
+
+    <Fact>
+    Public Sub StatisticsGraphPlotsForwardSpeedInMph()
+        Dim g As PictureBox = RunReport(Talon(_host), "Storm Statistics Graph").Controls.OfType(Of PictureBox)().First()
+        ' The plot spans 12 to 90 % of the width and 12 to 80 % of the height; its speed axis (mph) runs from 0 at the
+        ' bottom to 100 at the top. Advisories 1 and 2 moved at the same speed (knots): a flat line between them.
+        Dim s As P.OldStormStats() = P.Stats, left As Integer = CInt(g.Width * 0.12), bottom As Integer = CInt(g.Height * 0.8)
+        Dim x As Integer = CInt(left + (CInt(g.Width * 0.9) - left) / P.GraphDays / 4 * (s(1).GraphPoint + s(2).GraphPoint) / 2)
+        Dim y As Integer = Enumerable.Range(bottom - 60, 59).First(Function(r) CType(g.Image, Bitmap).GetPixel(x, r).ToArgb() = Color.Black.ToArgb())
+        Dim mph As Double = s(1).Movement * 1.1508 / 100 * (bottom - CInt(g.Height * 0.12))
+        Assert.InRange(bottom - y, mph - 1.5, mph + 1.5)
     End Sub
 
     <Fact>
