@@ -153,6 +153,10 @@ Partial Public Class Ellaza
         A_PublicSubs.PrintSelection = A_PublicSubs.TypeOfPrint.PrintMap
     End Sub
 
+    Private Sub AdvisoryTextTab_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles AdvisoryTextTab.Enter
+        A_PublicSubs.PrintSelection = A_PublicSubs.TypeOfPrint.PrintAdvisoryText
+    End Sub
+
     Private Sub txtAdvNumber_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txtAdvisoryNumber.GotFocus
         txtAdvisoryNumber.SelectionStart = 0
         txtAdvisoryNumber.SelectionLength = txtAdvisoryNumber.Text.Length

@@ -623,9 +623,7 @@ Public Class PrintForm
                 ' data row.
                 strRecord = strRecord.Remove(strRecord.Length - 1, 1)
                 w.WriteLine(strRecord)
-                ' The loop stops at Rows.Count - 2, so the last grid row is not written to the CSV
-                ' file.
-                For rowindex = 0 To x.Rows.Count - 2
+                For rowindex = 0 To x.Rows.Count - 1
                     strRecord = String.Empty
                     For colindex = 0 To x.Columns.Count - 1
                         ' DBNull cells become empty fields, and every other value is trimmed

@@ -1,6 +1,7 @@
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports Syncfusion.Windows.Forms.Tools
 Imports Ellaza
 Imports P = Ellaza.A_PublicSubs
 
@@ -23,6 +24,20 @@ Public Class PrintTests
         WhenOpen("PrintForm", Sub(d) action(CType(d, PrintForm)))
         f.PrintToolStripButton.PerformClick()
         Rethrow()
+    End Sub
+
+    ''' <summary>Shows the tab as entering it does and saves to the file what the print form offers there, checking first
+    ''' that the choice given is the one offered.</summary>
+    Private Shared Sub SaveFromTab(ByVal f As Global.Ellaza.Ellaza, ByVal tab As TabPageAdv, ByVal target As String, ByVal offered As Func(Of PrintForm, RadioButton))
+        f.TextAndMapTab.SelectedTab = tab
+        GetType(Control).GetMethod("OnEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tab, {EventArgs.Empty})
+        Print(f, Sub(d)
+                     Assert.True(offered(d).Checked)
+                     d.PrintOutput2.Checked = True
+                     SaveAs(target)
+                     d.OKButton.PerformClick()
+                     d.Close()
+                 End Sub)
     End Sub
 
     ''' <summary>Opens the storm summary from the toolbar, creates its PDF under the name given and closes it; the map,
@@ -56,21 +71,31 @@ Public Class PrintTests
         Dim text As String = File.ReadAllText(txt)
         Assert.Contains("Rainfall Report", text)
         Assert.Contains("FL Bravo 1.00 to 1.50 Inc 0.50 to 1.00 Inc", text)
+        ' As CSV: the header and every county.
+        Dim csv As String = Path.Combine(_host.DataRoot, "rain.csv")
+        Print(f, Sub(d)
+                     d.PrintOutput2.Checked = True
+                     d.optCSV.Checked = True
+                     SaveAs(csv)
+                     d.OKButton.PerformClick()
+                 End Sub)
+        Dim lines As String() = File.ReadAllLines(csv)
+        Assert.Equal({"Location", "AL Charlie", "FL Alpha", "FL Bravo"}, lines.Take(1).Concat(lines.Skip(1).OrderBy(Function(l) l)).Select(Function(l) l.Split(","c)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub AdvisoryTextIsSavedFromThePrintForm()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim txt As String = Path.Combine(_host.DataRoot, "advisory.txt")
+        SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
+        Assert.Equal(File.ReadAllText(P.AdvisoryTextFile), File.ReadAllText(txt))
     End Sub
 
     <Fact>
     Public Sub MapIsSavedAsAnImage()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        f.TextAndMapTab.SelectedIndex = 0
-        GetType(Control).GetMethod("OnEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.StormMapTab, {EventArgs.Empty})
         Dim png As String = Path.Combine(_host.DataRoot, "map.png")
-        Print(f, Sub(d)
-                     Assert.True(d.PrintWhatOption2.Checked)
-                     d.PrintOutput2.Checked = True
-                     SaveAs(png)
-                     d.OKButton.PerformClick()
-                     d.Close()
-                 End Sub)
+        SaveFromTab(f, f.StormMapTab, png, Function(d) d.PrintWhatOption2)
         Using img As Image = Image.FromFile(png)
             Assert.Equal(f.StormMap.Size, img.Size)
             Assert.Equal(Imaging.ImageFormat.Png, img.RawFormat)
