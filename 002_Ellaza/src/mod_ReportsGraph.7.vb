@@ -73,7 +73,7 @@ Partial Module mod_ReportsGraph
 
         myGraph = New Chart
         myGraph.Series.Clear()
-        myGraph.ChartAreas.Add("WP")
+        myGraph.ChartAreas.Add(New ChartArea("WP"))
         myGraph.Top = 85
         myGraph.Left = 10
         myGraph.Width = 652
@@ -102,7 +102,7 @@ Partial Module mod_ReportsGraph
         ' Controls(1) is found by position, not by name, so the order of controls on the page
         ' matters here.
         thisTabPage.Controls(1).Text = thisTabPage.Controls(1).Text.Replace("Report ", String.Empty)
-        myGraph.Titles.Add(WPTitleLabel.Text)
+        myGraph.Titles.Add(New Title(WPTitleLabel.Text))
         thisTabPage.Tag = "graph"
         thisTabPage.ToolTipText = WPDiscLabel.Text & CRLF(1) & WPTitleLabel.Text
 
