@@ -22,6 +22,7 @@ Public Class EvacOptionsForm
     Dim TempRPCatChanged() As Boolean
 
     Dim TempOccupancy() As Integer
+    Dim TempBufferHrs() As Short
 
     ''' <summary>
     ''' Any exception here is reported as a plugin problem, and the form closes.
@@ -38,6 +39,7 @@ Public Class EvacOptionsForm
 
         ReDim TempResponse(TotalEvacScenarios)
         ReDim TempOccupancy(TotalEvacScenarios)
+        ReDim TempBufferHrs(TotalEvacScenarios)
         ReDim TempUserSSCat(TotalEvacScenarios)
         ReDim TempRPCatChanged(TotalEvacScenarios)
         ReDim DataIndex(TotalEvacScenarios)
@@ -147,6 +149,7 @@ Public Class EvacOptionsForm
                 TempOccupancy(Temp) = EvacScenario(Temp).Occupancy
                 TempResponse(Temp) = EvacScenario(Temp).Response
                 TempUserSSCat(Temp) = EvacScenario(Temp).UserSSCat
+                TempBufferHrs(Temp) = EvacScenario(Temp).BufferHrs
 
                 ' The form starts on the highest user category among non-facility scenarios. If
                 ' there are none, this stays 0 and no category option is checked.
@@ -427,11 +430,12 @@ Public Class EvacOptionsForm
 
         If Changed = True Then
             For Temp = 0 To TotalEvacScenarios - 1
+                If EvacScenario(Temp).Facility = True Then Continue For
                 EvacScenario(Temp).Occupancy = TempOccupancy(Temp)
                 EvacScenario(Temp).Response = TempResponse(Temp)
-                ' SSCat is reset to the saved user category, not to its own earlier value. Only
-                ' these five fields were snapshotted in Load, so BufferHrs is not restored here.
+                ' SSCat is reset to the saved user category, not to its own earlier value.
                 EvacScenario(Temp).UserSSCat = TempUserSSCat(Temp)
+                EvacScenario(Temp).BufferHrs = TempBufferHrs(Temp)
                 EvacScenario(Temp).SSCat = TempUserSSCat(Temp)
                 EvacScenario(Temp).RPCatChanged = TempRPCatChanged(Temp)
             Next Temp

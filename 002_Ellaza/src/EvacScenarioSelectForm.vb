@@ -79,9 +79,9 @@ Public Class EvacScenarioSelectForm
 
             EvacSelectGrid.ClearSelection()
 
-            If DefaultDecArcListItem < 1 Then
+            If DefaultDecArcListItem < 0 Then
                 ' no current dec arc; select first row 
-                DefaultDecArcListItem = 1
+                DefaultDecArcListItem = 0
             End If
             If DefaultDecArcListItem > EvacSelectGrid.RowCount - 2 Then
                 ' make sure we can select it... since it has "All Locations" we are 2 rows less than count
@@ -175,6 +175,7 @@ Public Class EvacScenarioSelectForm
 
         Dim i As Int32
         Dim S As String
+        StateList.Items.Clear()
         For i = 0 To TotalEvacScenarios - 1
             S = GetStateName(EvacScenario(i).StateAbbrev)
             If Not StateList.Items.Contains(S) Then
@@ -238,6 +239,7 @@ Public Class EvacScenarioSelectForm
     Private Sub FilterRows()
         Dim dv As DataView = EvacSelectGrid.DataSource
 
+        If StateList.SelectedItem Is Nothing Then Exit Sub
         If StateList.SelectedItem.ToString() = "   All Scenarios" Then
             ' With a trailing asterisk, LIKE is a prefix match on the full state name; a lone
             ' asterisk matches every row.

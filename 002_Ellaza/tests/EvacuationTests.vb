@@ -84,9 +84,11 @@ Public Class EvacuationTests
     <Fact>
     Public Sub EvacOptionsApplyToAllScenariosAndCancelRestores()
         Talon(_host)
+        Dim was As String = Nothing
         Using d As New EvacOptionsForm
             d.Show()
             _host.Pump()
+            was = String.Join(";", P.EvacScenario.Select(Function(s) String.Join(",", s.SSCat, s.Occupancy, s.Response, s.BufferHrs)))
             Try
                 Assert.Equal(5, d.EvacOptionsGrid.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(1).Value & "") <> ""))
                 d.SSCat3Option.Checked = True
@@ -105,24 +107,35 @@ Public Class EvacuationTests
                 d.EvacOptionsCancelBtn.PerformClick()
             End Try
         End Using
-        Assert.Equal({2S, 3S}, {CShort(P.EvacScenario(Scenario("CHRA")).Occupancy), CShort(P.EvacScenario(Scenario("CHRA")).Response)})
+        ' Cancel puts back every scenario as it was, the facility's and the buffer too.
+        Assert.Equal(was, String.Join(";", P.EvacScenario.Select(Function(s) String.Join(",", s.SSCat, s.Occupancy, s.Response, s.BufferHrs))))
     End Sub
 
     <Fact>
     Public Sub ScenarioChosenInTheSelectDialogBecomesTheEvacLocation()
         Talon(_host)
+        Dim shown As Func(Of EvacScenarioSelectForm, List(Of DataGridViewRow)) = Function(d) d.EvacSelectGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
         Using d As New EvacScenarioSelectForm
-            d.Show()
-            _host.Pump()
-            d.StateList.SelectedItem = "Alabama"
-            Dim shown As List(Of DataGridViewRow) = d.EvacSelectGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
-            Assert.Equal({"AL Charlie", "AL Charlie"}, shown.Select(Function(r) CStr(r.Cells(0).Value)))
-            d.EvacSelectGrid.ClearSelection()
-            shown.First(Function(r) CStr(r.Cells(1).Value) = "CHRB").Selected = True
-            d.ContinueButton.PerformClick()
-            Assert.Equal(DialogResult.OK, d.DialogResult)
+            WhenOpen("EvacScenarioSelectForm", Sub(x)
+                d.StateList.SelectedItem = "Alabama"
+                Assert.Equal({"AL Charlie", "AL Charlie"}, shown(d).Select(Function(r) CStr(r.Cells(0).Value)))
+                d.EvacSelectGrid.ClearSelection()
+                shown(d).First(Function(r) CStr(r.Cells(1).Value) = "CHRA").Selected = True
+                d.ContinueButton.PerformClick()
+            End Sub)
+            Assert.Equal(DialogResult.OK, d.ShowDialog())
+            Rethrow()
+            Assert.Equal(Scenario("CHRA"), CInt(P.ChosenEvacLocation))
+            ' Opened again, it lists every state once and every scenario, with the choice (the first row) selected.
+            WhenOpen("EvacScenarioSelectForm", Sub(x)
+                Assert.Equal({"   All Scenarios", "Alabama", "Florida"}, d.StateList.Items.Cast(Of String))
+                Assert.Equal({"CHRA"}, shown(d).Where(Function(r) r.Selected).Select(Function(r) CStr(r.Cells(1).Value)))
+                Assert.Equal(6, shown(d).Count)
+                d.CancelItButton.PerformClick()
+            End Sub)
+            d.ShowDialog()
+            Rethrow()
         End Using
-        Assert.Equal(Scenario("CHRB"), CInt(P.ChosenEvacLocation))
     End Sub
 
     <Fact>
