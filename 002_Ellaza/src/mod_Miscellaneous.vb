@@ -2418,7 +2418,7 @@ Module mod_Miscellaneous
                         ctBox.AppendText(HolderString & CRLF)
                         HolderString = TheseNotes
                         ctBox.AppendText(HolderString & CRLF)
-                        ctBox.AppendText(" " & vbCr)
+                        ctBox.AppendText(" " & CRLF)
                         Matched = True
                     End If
                     NumCounties = CShort(NumCounties + 1)
@@ -2427,53 +2427,53 @@ Module mod_Miscellaneous
 
                     HolderString = " SCENARIO:  " & EvacScenario(Rec).ScenarioName
                     ctBox.AppendText(HolderString & CRLF)
-                    ctBox.AppendText(" " & vbCr)
+                    ctBox.AppendText(" " & CRLF)
 
                     For i = 1 To 5
                         HolderString = " SS CAT OF STORM:" & Str(i) & "  Scenario:" & EvacScenario(Rec).ScenarioAbbrev
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
 
                         HolderString = "                         OCCUPANCY"
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
 
                         HolderString = "                Low    Med    High   Worst"
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
 
                         HolderString = " RESPONSE"
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
                         ' ClrTime is indexed by response, occupancy and category, each counted
                         ' from 0.
                         For ThisResponse = 1 To 4
                             Values(ThisResponse) = Format(EvacScenario(Rec).ClrTime(0, (ThisResponse - 1), (i - 1)), "00.00")
                         Next ThisResponse
                         HolderString = " Immediate       " & Values(1) & "  " & Values(2) & "  " & Values(3) & "  " & Values(4)
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
 
                         For ThisResponse = 1 To 4
                             Values(ThisResponse) = Format(EvacScenario(Rec).ClrTime(1, (ThisResponse - 1), (i - 1)), "00.00")
                         Next ThisResponse
                         HolderString = " Rapid           " & Values(1) & "  " & Values(2) & "  " & Values(3) & "  " & Values(4)
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
 
                         For ThisResponse = 1 To 4
                             Values(ThisResponse) = Format(EvacScenario(Rec).ClrTime(2, (ThisResponse - 1), (i - 1)), "00.00")
                         Next ThisResponse
                         HolderString = " Medium          " & Values(1) & "  " & Values(2) & "  " & Values(3) & "  " & Values(4)
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
 
                         For ThisResponse = 1 To 4
                             Values(ThisResponse) = Format(EvacScenario(Rec).ClrTime(3, (ThisResponse - 1), (i - 1)), "00.00")
                         Next ThisResponse
                         HolderString = " Slow            " & Values(1) & "  " & Values(2) & "  " & Values(3) & "  " & Values(4)
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
                         HolderString = " "
-                        ctBox.AppendText(HolderString & vbCr)
+                        ctBox.AppendText(HolderString & CRLF)
                     Next i
 
                     HolderString = " "
-                    ctBox.AppendText(HolderString & vbCr)
+                    ctBox.AppendText(HolderString & CRLF)
                     HolderString = " - - - - - - - - - - - - - - - - - - - - - - - - - "
-                    ctBox.AppendText(HolderString & vbCr)
+                    ctBox.AppendText(HolderString & CRLF)
                 End If
             End If
         Next Rec

@@ -150,6 +150,8 @@ Public Class EvacuationTests
             Assert.Equal("Clearance Times (hours) for FL Alpha", b.Text)
             Assert.Contains("Alpha Zone A", b.ClrTimeTextBox.Text)
             Assert.DoesNotContain("Bravo", b.ClrTimeTextBox.Text)
+            ' One row a line: Alpha Zone A's hours for a category 1 storm and an immediate response.
+            Assert.Contains(" Immediate       06.00  07.00  08.00  09.00", b.ClrTimeTextBox.Lines)
         Finally
             b.Close()
         End Try
