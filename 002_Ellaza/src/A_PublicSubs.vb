@@ -1763,9 +1763,9 @@ Module A_PublicSubs
     End Structure
 
     ''' <summary>
-    ''' EvacTime is three-dimensional, but OriginalEvacTime and PreviousEvacTime are
-    ''' one-dimensional, so one cannot be assigned to the other. Saving or restoring evacuation
-    ''' times needs an element-by-element copy. For the other arrays, assigning MobilizeTime to
+    ''' EvacTime and PreviousEvacTime are three-dimensional, but OriginalEvacTime is
+    ''' one-dimensional, so one cannot be assigned to the other. For the other arrays,
+    ''' assigning MobilizeTime to
     ''' OriginalMobilizeTime makes both names share one array, so later edits change both unless the
     ''' array is cloned.
     ''' </summary>
@@ -1790,7 +1790,7 @@ Module A_PublicSubs
         Public OriginalEvacTime() As Single
         Public OriginalCloseTime() As Single
         Public PreviousMobilizeTime() As Single
-        Public PreviousEvacTime() As Single
+        Public PreviousEvacTime(,,) As Single
         Public PreviousCloseTime() As Single
         Public PreLandfallHazards() As Single
         Public FloodHrsBefore(,) As Single

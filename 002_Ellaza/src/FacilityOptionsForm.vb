@@ -673,10 +673,7 @@ NextEvacCountry:
                 A_PublicSubs.FacilityData(FacilityNumber).PreviousMobilizeTime(SSCatNumber) = A_PublicSubs.FacilityData(FacilityNumber).MobilizeTime(SSCatNumber)
                 For ResponseIndex = 0 To 3
                     For OccupancyIndex = 0 To 3
-                        ' PreviousEvacTime holds one value per window. Because the loop runs over
-                        ' all sixteen response/occupancy cells, the value kept is EvacTime(3, 3,
-                        ' window), the last one visited.
-                        A_PublicSubs.FacilityData(FacilityNumber).PreviousEvacTime(SSCatNumber) = A_PublicSubs.FacilityData(FacilityNumber).EvacTime(ResponseIndex, OccupancyIndex, SSCatNumber)
+                        A_PublicSubs.FacilityData(FacilityNumber).PreviousEvacTime(ResponseIndex, OccupancyIndex, SSCatNumber) = A_PublicSubs.FacilityData(FacilityNumber).EvacTime(ResponseIndex, OccupancyIndex, SSCatNumber)
                     Next
                 Next
             Next
@@ -708,9 +705,7 @@ NextEvacCountry:
                 A_PublicSubs.FacilityData(FacilityNumber).MobilizeTime(SSCatNumber) = A_PublicSubs.FacilityData(FacilityNumber).PreviousMobilizeTime(SSCatNumber)
                 For ResponseIndex = 0 To 3
                     For OccupancyIndex = 0 To 3
-                        ' That single saved value is written back to all sixteen
-                        ' response/occupancy cells of the window.
-                        A_PublicSubs.FacilityData(FacilityNumber).EvacTime(ResponseIndex, OccupancyIndex, SSCatNumber) = A_PublicSubs.FacilityData(FacilityNumber).PreviousEvacTime(SSCatNumber)
+                        A_PublicSubs.FacilityData(FacilityNumber).EvacTime(ResponseIndex, OccupancyIndex, SSCatNumber) = A_PublicSubs.FacilityData(FacilityNumber).PreviousEvacTime(ResponseIndex, OccupancyIndex, SSCatNumber)
                     Next
                 Next
             Next

@@ -502,17 +502,16 @@ Module mod_DefaultSettings
                             Next Resp
                         Next Cat
                         ' The original and previous times start as copies; the options form
-                        ' compares them with the edited ones. The evacuation copies keep the
-                        ' Immediate/Low column.
+                        ' compares them with the edited ones. The original evacuation copy keeps
+                        ' the Immediate/Low column.
                         ThisFacility.OriginalMobilizeTime = ThisFacility.MobilizeTime.Clone
                         ThisFacility.PreviousMobilizeTime = ThisFacility.MobilizeTime.Clone
                         ThisFacility.OriginalCloseTime = ThisFacility.CloseTime.Clone
                         ThisFacility.PreviousCloseTime = ThisFacility.CloseTime.Clone
+                        ThisFacility.PreviousEvacTime = ThisFacility.EvacTime.Clone
                         ReDim ThisFacility.OriginalEvacTime(4)
-                        ReDim ThisFacility.PreviousEvacTime(4)
                         For Cat = 0 To 4
                             ThisFacility.OriginalEvacTime(Cat) = ThisFacility.EvacTime(0, 0, Cat)
-                            ThisFacility.PreviousEvacTime(Cat) = ThisFacility.EvacTime(0, 0, Cat)
                         Next Cat
                         ThisScenario.CountyName = ThisFacility.AbbrevFacilityName
                         ThisScenario.ScenarioName = ThisFacility.FullFacilityName

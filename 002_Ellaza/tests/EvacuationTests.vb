@@ -177,6 +177,22 @@ Public Class EvacuationTests
     End Sub
 
     <Fact>
+    Public Sub FacilityOptionsCancelPutsBackEveryEvacuationHour()
+        Dim tab As Control = RunReport(Talon(_host), "Facility Timing Details")
+        Dim was As Single(,,) = CType(P.FacilityData(0).EvacTime.Clone(), Single(,,))
+        WhenOpen("FacilityOptionsForm", Sub(d)
+            Dim fo As FacilityOptionsForm = CType(d, FacilityOptionsForm)
+            fo.EvacButton.Checked = True
+            fo.EvacTextBox.Text = "2"
+            fo.ApplyToAllButton.PerformClick()
+            fo.CancelBtn.PerformClick()
+        End Sub)
+        CType(tab.Controls("bottombuttonfacilityoptions"), Button).PerformClick()
+        Rethrow()
+        Assert.Equal(was, P.FacilityData(0).EvacTime)
+    End Sub
+
+    <Fact>
     Public Sub FacilityFilterListsOnlyTheTickedJurisdictions()
         Dim tab As Control = RunReport(Talon(_host), "Facility Timing Details")
         Try
