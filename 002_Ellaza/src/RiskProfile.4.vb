@@ -377,7 +377,6 @@ Partial Module RiskProfile
                     If InStr(UCase(EvacScenario(InxScen).CountyName), UCase(RPCounty)) Then
                         'this is the one
                         MaxZoneXsAffect = RPMaxAdjustedCat - 1 'ajdust for array loc
-                        MaxClearCatInx = InxScen
                         If EvacScenario(InxScen).RPCatChanged Then
                             MaxZoneXsAffect = EvacScenario(InxScen).UserSSCat - 1
                         End If
@@ -407,6 +406,7 @@ Partial Module RiskProfile
                             ' never picked, which leaves MaxWindIndex at 0.
                             If DataHrs > MaxClearance Then
                                 MaxClearance = DataHrs
+                                MaxClearCatInx = InxScen
                                 MaxWindIndex = MaxZoneXsAffect + 1 'back into scenario indexes from 0 based arrays to 1 based scenarios
                             End If
 

@@ -411,6 +411,10 @@ Partial Module RiskProfile2
             RPEvacCharacteristics.Text = TextArray(3)
             RPOtherConsiderations.Text = TextArray(4)
             RPOneWays.Text = TextArray(5)
+            riskstormbutton.Visible = NumberStateGroups > 1
+            RPEvacCharacteristics.Visible = NumberStateGroups > 2
+            RPOtherConsiderations.Visible = NumberStateGroups > 3
+            RPOneWays.Visible = NumberStateGroups > 4
 
 
         Catch ex As Exception

@@ -242,6 +242,33 @@ Public Class EvacuationTests
     End Sub
 
     <Fact>
+    Public Sub CountyProfileNamesTheScenarioOfTheLongestClearance()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' For a while a made-up FL profile: one state group, and a county group that asks for the clearance time.
+        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
+        Dim was As String = File.ReadAllText(rsk)
+        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1",
+            """Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", """Any"","">=0"","""",""green"",0",
+            "local,1", """County"",1", """Clearance time"",""COUNTYGETCLEARANCETIME"",""FL"",1", """Any"","">=0"","""",""green"",0",
+            "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Bravo""", "watchwarncounties,1", """FL"",""Bravo"",2.5,3.5",
+            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""})
+        Try
+            ' Zone A set to Worst / Slow has the longest time; the later Zones A and B keeps Medium / Medium.
+            P.EvacScenario(Scenario("BRVA")).Occupancy = 4 : P.EvacScenario(Scenario("BRVA")).Response = 4
+            Dim tab As Control = RunReport(f, "Risk Profile for FL")
+            ' Only the profile's one state group has a button.
+            Assert.Equal({True, False, False, False, False}, {"riskareadefinition", "stormintensity", "evaccharacteristics", "otherconsiderations", "onewayconcerns"}.Select(Function(n) tab.Controls("riskprofilebutton" & n).Visible))
+            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
+            list.SelectedIndex = list.FindString("FL Bravo")
+            _host.Pump()
+            Assert.Contains(" Worst Occ. / Slow Resp.", P.LocalResultAmount(1, 1))
+        Finally
+            File.WriteAllText(rsk, was)
+            ReadSetup()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MissingRiskProfileFileIsReported()
         Talon(_host)
         RiskProfile.LoadRiskProfile("GA")
