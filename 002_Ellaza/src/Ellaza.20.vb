@@ -82,6 +82,8 @@ Partial Public Class Ellaza
                 End If
             End If
         Next
+        ' The evacuation data unzipped here is read as at the start.
+        If StatesAlreadyDoneArrayList.Count > 0 Then DefaultSetup_EvacData()
     End Sub
 
     Private Sub ComputeAlternateDirectHit()

@@ -430,7 +430,7 @@ Module mod_DefaultSettings
     ''' scenario's. Each facility is also listed as a scenario under its location name, after
     ''' all files' ordinary scenarios (the evacuation options grid takes the index as its row).
     ''' </summary>
-    Private Sub DefaultSetup_EvacData()
+    Public Sub DefaultSetup_EvacData()
         Dim CTTFiles() As String
         Dim StateAbbrev As String = ""
         Dim CountyName As String = ""

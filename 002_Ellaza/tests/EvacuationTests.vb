@@ -82,6 +82,22 @@ Public Class EvacuationTests
     End Sub
 
     <Fact>
+    Public Sub NewerEvacDataFromUpdateNowIsReadAtOnce()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' The local FL003.ctt is older than the plug-in list's date and names its first zone otherwise.
+        Dim ctt As String = Path.Combine(_host.AppData, "evacdata", "FL003.ctt")
+        File.WriteAllText(ctt, File.ReadAllText(ctt).Replace("Bravo Zone A", "Bravo Zone Old"))
+        File.SetLastWriteTime(ctt, New Date(2020, 1, 1))
+        ReadSetup()
+        Assert.Contains(P.EvacScenario, Function(s) s.ScenarioName = "Bravo Zone Old")
+        ' An older plugins.cfg in the last listing: Update Now fetches it, then the newer FL evacuation zip.
+        Dim listing As String = Path.Combine(_host.AppData, "filesizes.txt")
+        File.WriteAllText(listing, File.ReadAllText(listing).Replace("""plugins.cfg"",""Dec 01 2026""", """plugins.cfg"",""Nov 01 2026"""))
+        TestsA.UpdateNow(f)
+        Assert.Contains(P.EvacScenario, Function(s) s.ScenarioName = "Bravo Zone A")
+    End Sub
+
+    <Fact>
     Public Sub EvacOptionsApplyToAllScenariosAndCancelRestores()
         Talon(_host)
         Dim was As String = Nothing
