@@ -13,7 +13,7 @@ Public Class GageViewerForm
         If Not MyImage Is Nothing Then MyImage.Dispose()
         GagePictureBox.SizeMode = PictureBoxSizeMode.StretchImage
         'open the jpg from the file
-        MyImage = New Bitmap(GageViewerFileToLoad)
+        MyImage = New Bitmap(IO.File.OpenRead(GageViewerFileToLoad))
 
         GagePictureBox.Image = MyImage
         ' Always set size mode to  stretch because otherwise load needs to know the original size of the previous file

@@ -225,6 +225,7 @@ Public Class RiverGageCollection
                 ' Unknown IDs are still read into a throwaway object so the following records stay
                 ' aligned.
                 If river Is Nothing Then river = New RiverGageData
+                river.OBSData.Clear() : river.ForecastData.Clear() : river.OBSRainData.Clear() : river.ForecastRainData.Clear()
                 river.ObsDataLatestDTG = rfile.ReadLine() '--- is dtg
                 river.ObsDataLatestDTG = river.ObsDataLatestDTG.Replace("""", String.Empty)
                 Dim OBSData As Boolean = False

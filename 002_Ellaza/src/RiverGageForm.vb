@@ -325,9 +325,9 @@ Public Class RiverGageForm
                 TimeString = "FLOOD = " + Str(RiverGage(thisGage).FloodStage) + " ft (" + Str(RiverGage(thisGage).FloodStage + RiverGage(thisGage).MSL) + " MSL)"
                 objGraphics.DrawString(TimeString, arialFont, Brushes.Black, BoxUprLeftX + (XPos * 62), YPos * 2.0!)
 
-                TimeString = "LATEST Stage =" + Str(RiverGage(thisGage).ObsData(1)) + " ft  (" + Str(RiverGage(thisGage).ObsData(1) + _
+                TimeString = "LATEST Stage =" + Str(RiverGage(thisGage).ObsData(0)) + " ft  (" + Str(RiverGage(thisGage).ObsData(0) + _
                                 RiverGage(thisGage).MSL) + " MSL)"
-                ObsRainDate = Strings.Left(ObsDataDTG(0), 4)
+                ObsRainDate = Strings.Left(ObsDataDTG(0), 5)
                 TimeString = TimeString + "           AT " + Strings.Left(ObsRainDate, 2) + "/" + Strings.Right(ObsRainDate, 2) + _
                                 "  " + Strings.Right(ObsDataDTG(0), 4)
 

@@ -26,7 +26,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         tidesLayer.DrawingQuality = Core.DrawingQuality.HighQuality
 
         Dim tidePointShape As Core.EllipseShape
-        For i = 1 To A_PublicSubs.NumberDALMELIATideRecords - 1
+        For i = 1 To A_PublicSubs.NumberDALMELIATideRecords
             Dim tides_from_NDBC As Boolean = False
             Dim dbl_tide_layer_radius As Single = 0.075
             ' Val gives 0 for a gauge ID that does not start with a number. Those stations are

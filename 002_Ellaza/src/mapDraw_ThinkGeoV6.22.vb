@@ -182,7 +182,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             Case MapDisplaySettings.DisplayTides, MapDisplaySettings.DisplayArchivedTides
                 screenSize = 0.05D
                 formCtr = 0
-                For i = 0 To NumberDALMELIATideRecords - 1
+                For i = 1 To NumberDALMELIATideRecords
                     ' Stored longitudes are negated before comparing. A gage matches inside a
                     ' 0.05-degree box on both axes, and the lowest index wins.
                     If Math.Abs(e.WorldX - (-DALMELIATidalLocs(i).Lon)) < screenSize AndAlso _
@@ -196,12 +196,13 @@ Partial Public Class mapDraw_ThinkGeoV6
                         End If
                         For Each f As Form In My.Application.OpenForms
                             ' -CShort(True) is 1, so this counts already open forms with that
-                            ' name, case-insensitively. With two open, the new form is placed at
-                            ' (48, 48).
+                            ' name, case-insensitively. The one open window is closed below and
+                            ' opened again at (24, 24) for the clicked gage.
                             formCtr += -CShort(f.Name.ToLower = "tidegageform")
                         Next
 
-                        Dim tidef As New TideGageForm
+                        If My.Forms.TideGageForm.Visible Then My.Forms.TideGageForm.Close()
+                        Dim tidef As TideGageForm = My.Forms.TideGageForm
                         tidef.Show()
                         tidef.Location = New Drawing.Point(formCtr * 24, formCtr * 24)
                         ' Opening a gage form ends the click, so wind probabilities are not looked
@@ -219,7 +220,8 @@ Partial Public Class mapDraw_ThinkGeoV6
                         For Each f As Form In My.Application.OpenForms
                             formCtr += -CShort(f.Name.ToLower = "rivergageform")
                         Next
-                        Dim river_f As RiverGageForm = New RiverGageForm()
+                        If My.Forms.RiverGageForm.Visible Then My.Forms.RiverGageForm.Close()
+                        Dim river_f As RiverGageForm = My.Forms.RiverGageForm
                         river_f.Show()
                         river_f.Location = New Drawing.Point(formCtr * 24, formCtr * 24)
                         Exit Sub

@@ -44,7 +44,8 @@ Module mod_RiversTidesFloods
             For rcdSeek = 1 To test
                 Input(1, JustID)
                 ' The record's ID is matched against the gage table loaded from config. ValidData
-                ' becomes True only on a match.
+                ' becomes True only on a match; an unmatched record is read into the unused slot 0.
+                RiverCount = 0
                 For LocCount = 1 To TotalRiverGageCount
                     If RiverGage(LocCount).ID = JustID Then
                         RiverCount = LocCount
@@ -889,7 +890,8 @@ Module mod_RiversTidesFloods
         End If
 
         FileStr = A_PublicSubs.Folders.TidesDirectory & "\latest.tid"
-        ' latest.tid must exist, because FileDateTime raises otherwise.
+        ' latest.tid is fetched when missing, as the rain, flood and river files are.
+        If Not System.IO.File.Exists(FileStr) Then GetLatestFileVersion(PrimaryWebSiteURL & "/Tides/LATEST.tid", FileStr)
         LastDALMELIATideGageDT = FileDateTime(FileStr)
         Dim lastTide As Integer
         lastTide = DateDiff("n", LastDALMELIATideGageDT, Now)

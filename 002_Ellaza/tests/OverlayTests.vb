@@ -33,10 +33,27 @@ Public Class OverlayTests
         End Try
     End Sub
 
-    ' Job 38: River Gages draws the gages of FL.rvr; a click on one opens its gage window.
+    ''' <summary>Presses a gage window's Print button and saves its graph as the PNG file from the print form.</summary>
+    Private Sub PrintToFile(ByVal printButton As Button, ByVal png As String)
+        WhenOpen("PrintForm", Sub(d)
+                                  Dim p As Global.Ellaza.PrintForm = CType(d, Global.Ellaza.PrintForm)
+                                  p.PrintOutput2.Checked = True
+                                  SaveAs(png)
+                                  p.OKButton.PerformClick()
+                                  p.Close()
+                              End Sub)
+        printButton.PerformClick()
+        Rethrow()
+        Assert.True(File.Exists(png))
+    End Sub
+
+    ' Job 38: River Gages draws the gages of FL.rvr; a click on one opens its gage window, whose Print
+    ' saves the graph as an image and whose Map button shows the gage's map of the maps folder.
     <Fact>
     Public Sub RiverGagesShowAndOpenTheGageWindow()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Directory.CreateDirectory(Path.Combine(_host.AppData, "maps"))
+        File.Copy(Path.Combine(_host.RepoRoot, "stubs", "datahost", "zips", "Maps", "FL", "FLgagemaps1", "ALFR1.jpg"), Path.Combine(_host.AppData, "maps", "ALFR1.jpg"), True)
         SetChecked(f.ActiveTreeView, "River Gages", True)
         Try
             Dim gages As List(Of Feature) = Features(f.StormMap, "_RiverGages")
@@ -44,9 +61,36 @@ Public Class OverlayTests
             ClickMap(f.StormMap, 30.4, -85.5)
             Dim w As Global.Ellaza.RiverGageForm = Application.OpenForms.OfType(Of Global.Ellaza.RiverGageForm)().FirstOrDefault()
             Assert.NotNull(w)
+            PrintToFile(w.PrintBtn, Path.Combine(_host.DataRoot, "river.png"))
+            w.MapBtn.PerformClick()
+            Dim v As Global.Ellaza.GageViewerForm = Global.Ellaza.My.MyProject.Forms.GageViewerForm
+            Assert.Equal(New Drawing.Size(24, 16), v.GagePictureBox.Image.Size)
+            v.Close()
             w.Close()
         Finally
             SetChecked(f.ActiveTreeView, "River Gages", False)
+        End Try
+    End Sub
+
+    ' River gages read again: ticking River Gages once more reads the changed latest.riv afresh, so
+    ' ALFR1 (flood stage 12, major 18) is drawn in major flooding at 19 ft; a gage that no .rvr file
+    ' lists (XXXX1, after ALFR1) leaves ALFR1's readings alone.
+    <Fact>
+    Public Sub RiverGagesShowTheReadingsOfEachLoad()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim riv As String = Path.Combine(_host.AppData, "rivers", "latest.riv")
+        Dim record = Function(id As String, level As String) {"""" & id & """", """" & Now.ToString("MM\/dd HH") & """"}.Concat(Enumerable.Repeat(level, 37)).Concat({"6"}).Concat(Enumerable.Repeat(level, 21)).Concat({"0", "0", "0", "0", "0", "6", "0", "0", "0", "0"})
+        SetChecked(f.ActiveTreeView, "River Gages", True)
+        SetChecked(f.ActiveTreeView, "River Gages", False)
+        File.WriteAllText(riv, String.Join(vbCrLf, {"2"}.Concat(record("ALFR1", "19")).Concat(record("XXXX1", "1"))))
+        SetChecked(f.ActiveTreeView, "River Gages", True)
+        Try
+            Dim alfr1 As InMemoryFeatureLayer = CType(f.StormMap.Overlays("_RiverGages"), LayerOverlay).Layers.OfType(Of InMemoryFeatureLayer).First(Function(l) HasVertexNear(l.InternalFeatures, 30.4, -85.5))
+            Assert.Equal(Global.Ellaza.mapDraw_ThinkGeoV6.RIVER_GAGES_MAJOR_FLOODING_COLOR, alfr1.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.FillSolidBrush.Color)
+            Assert.Equal(19.0!, Global.Ellaza.A_PublicSubs.RiverGage.First(Function(g) Trim(g.ID) = "ALFR1").ObsData(0))
+        Finally
+            SetChecked(f.ActiveTreeView, "River Gages", False)
+            File.Delete(riv)
         End Try
     End Sub
 
@@ -64,18 +108,20 @@ Public Class OverlayTests
         Assert.Empty(Features(f.StormMap, "_Floods_"))
     End Sub
 
-    ' Job 40: after a forced update (which alone fetches tides\latest.tid), Tide Gages draws the gages of
-    ' noaatide.cfg; a click on Alpha Pier opens its tide window.
+    ' Job 40: Tide Gages fetches tides\latest.tid when it is missing and draws both gages of noaatide.cfg;
+    ' a click on the second, Charlie Harbor, opens its tide window, whose Print saves the graph as an image.
     <Fact>
     Public Sub TideGagesShowAndOpenTheTideWindow()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        If Not File.Exists(Path.Combine(_host.AppData, "tides", "latest.tid")) Then TestsA.UpdateNow(f, True)
+        File.Delete(Path.Combine(_host.AppData, "tides", "latest.tid"))
         SetChecked(f.ActiveTreeView, "Tide Gages", True)
         Try
-            Assert.True(HasVertexNear(Features(f.StormMap, "_Tides"), 30.05, -85.45))
-            ClickMap(f.StormMap, 30.05, -85.45)
+            Dim tides As List(Of Feature) = Features(f.StormMap, "_Tides")
+            Assert.True(HasVertexNear(tides, 30.05, -85.45) AndAlso HasVertexNear(tides, 30.22, -87.75))
+            ClickMap(f.StormMap, 30.22, -87.75)
             Dim w As Global.Ellaza.TideGageForm = Application.OpenForms.OfType(Of Global.Ellaza.TideGageForm)().FirstOrDefault()
             Assert.NotNull(w)
+            PrintToFile(w.PrintBtn, Path.Combine(_host.DataRoot, "tide.png"))
             w.Close()
         Finally
             SetChecked(f.ActiveTreeView, "Tide Gages", False)
