@@ -234,7 +234,6 @@ Retry:
         Dim currentFiles() As String
         Dim currentWindProbsFile As String
         Dim currentWindProbsFileName As String
-        Dim currentProbFileSegments() As String
         Dim finalProbFileNameSegments() As String
         Dim lastWindProbsFile As String = String.Empty
         currentFiles = Directory.GetFiles(A_PublicSubs.Folders.WindProbabilitiesDirectory)
@@ -242,8 +241,7 @@ Retry:
         'check to see if there are any "new" wind files in the directory
         For Each currentWindProbsFile In currentFiles
             If currentWindProbsFile.Contains("tpcprblty") Then 'small chance something other files could get written in the directory
-                currentProbFileSegments = currentWindProbsFile.Split("\"c)
-                currentWindProbsFileName = currentProbFileSegments(currentWindProbsFile.Split("\"c).Length - 1)
+                currentWindProbsFileName = Path.GetFileName(currentWindProbsFile)
                 currentWindProbsFileName = currentWindProbsFileName.Replace("tpcprblty.", String.Empty)
                 currentWindProbsFileName = currentWindProbsFileName.Replace(".zip", String.Empty)
                 If IsNumeric(currentWindProbsFileName) Then 'shouldn't happen since I already checked for tpcprblty in string
@@ -274,8 +272,7 @@ Retry:
         currentWindProbsFileName = currentWindProbsFileName.Replace(".zip", String.Empty)
         A_PublicSubs.CurrentSetupSettings.LastWindProbabilitiesFileName = currentWindProbsFileName
 
-        Dim lastWindProbFilePathSegments() As String = lastWindProbsFile.Split("\"c)
-        Dim lastWindProbFileNameSegments() As String = lastWindProbFilePathSegments(lastWindProbFilePathSegments.Length - 1).Split("."c)
+        Dim lastWindProbFileNameSegments() As String = Path.GetFileName(lastWindProbsFile).Split("."c)
 
         ' The name must split into exactly three dot parts: prefix, timestamp and zip. Otherwise
         ' nothing is recorded or deleted.

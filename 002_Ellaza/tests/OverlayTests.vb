@@ -128,13 +128,17 @@ Public Class OverlayTests
         End Try
     End Sub
 
-    ' Jobs 41 and 16: Wind Probabilities draws the 34-kt probabilities of the downloaded zip, and a click
-    ' at a grid point shows its probability in the status bar (Latest_34k.csv: 29.5N 86.0W, 35.5 %).
+    ' Jobs 41 and 16: Wind Probabilities draws the 34-kt probabilities of the downloaded zip, dated by the
+    ' issue time that its tpcprblty.2026121303.zip names, and a click at a grid point shows its
+    ' probability in the status bar (Latest_34k.csv: 29.5N 86.0W, 35.5 %).
     <Fact>
     Public Sub WindProbabilitiesShowAndReadAtTheClickedPoint()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        File.Delete(Path.Combine(_host.AppData, "WindProbs", "LatestWindProbs.zip"))
         SetChecked(f.ActiveTreeView, "Wind Probabilities", True)
         Try
+            Assert.Equal(New Date(2026, 12, 13, 3, 0, 0), Global.Ellaza.A_PublicSubs.CurrentSetupSettings.LastWindProbabilities)
+            Assert.Equal("2026121303", Global.Ellaza.A_PublicSubs.CurrentSetupSettings.LastWindProbabilitiesFileName)
             Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01))
             ClickMap(f.StormMap, 29.5, -86.0)
             Assert.Equal("35.5", f.lblWindProb.Text)
