@@ -69,6 +69,7 @@ Public Class GISFileForm
             End If
         End If
         ' A QPFDayChosen of 0 means no rainfall day is displayed.
+        QPFDayChosen = If(PlotIsForActives, ActiveQPFDayChosen, ArcQPFDayChosen)
         If QPFDayChosen > 0 Then
             TextPrefix = "HPC rainfall forecast - Day " & LTrim(Str(QPFDayChosen)) & " (polygons)"
             GISFieldList.Items.Add(TextPrefix)

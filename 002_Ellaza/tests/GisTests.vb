@@ -94,6 +94,20 @@ Public Class GisTests
         Assert.Contains("-85.90,29.30", pts)
     End Sub
 
+    ' GIS rule: the rain day shown (Rain ticked: day 1 of LATEST.qpf) is offered and exports its
+    ' polygons (.gen: one "id, lon,lat" line per point, the first at 29.3N 87.0W).
+    <Fact>
+    Public Sub ShownRainDayExportsItsPolygons()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        SetChecked(f.ActiveTreeView, "Rain", True)
+        Try
+            Dim target As String = ExportItem(f, "HPC rainfall forecast - Day 1", Path.Combine(_host.DataRoot, "gisrain", "rain.gen"))
+            Assert.Contains("-87.00,29.30", File.ReadAllText(target))
+        Finally
+            SetChecked(f.ActiveTreeView, "Rain", False)
+        End Try
+    End Sub
+
     ' Job 46: a scan by name finds a storm of a season's .stm files and draws its track (OSWIN 2024:
     ' 18.9N 62.0W at its second advisory).
     <Fact>
