@@ -262,7 +262,7 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
             ' The last county is recorded before the PlugInWanted check, so an unwanted entry
             ' still counts as the previous county.
             LastCountyDir = ThisCountyDir
-            ThisCountyDir = AvailableInundationMaps(mapNdx).County ' e.g., AlleghenyCountyPA, PushmatahaCountyMS, etc.
+            ThisCountyDir = AvailableInundationMaps(mapNdx).County ' the county's FIPS code, e.g., FL001
 
             If AvailableInundationMaps(mapNdx).PlugInWanted = False Then Continue For
 
@@ -275,9 +275,9 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
                 FipCode = Microsoft.VisualBasic.Right("0" & Trim(Str(Ndx)), 2)
                 imapTypeFile = AvailableInundationMaps(mapNdx).TypeFile
 
-                ' The name is upper-cased. For example, county AlleghenyCountyPA, file 1 and type
-                ' zip give "ALLEGHENYCOUNTYPAS01.ZIP".
-                FileName = UCase(AvailableInundationMaps(mapNdx).County & "S" & FipCode & "." & imapTypeFile) ' - this is used for inundationmaps (local and full) after introduction of polygons replacing the 1/18/2011
+                ' The name is upper-cased and the type kept as listed: county FL001, file 1 and type
+                ' png give "FL001S01.png", which the raster map viewer lists (*.png).
+                FileName = UCase(AvailableInundationMaps(mapNdx).County & "S" & FipCode) & "." & imapTypeFile ' - this is used for inundationmaps (local and full) after introduction of polygons replacing the 1/18/2011
 
                 LocalMapFile = Folders.MapsFileDirectory & "\" & FileName
                 webFileSrc = WebSite & "/" & State & "/" & FileName

@@ -130,22 +130,28 @@ Public Class GisTests
         End Try
     End Sub
 
-    ' Job 47: the graphics viewer lists a county's surge map of the maps folder and shows it.
+    ' Job 47: the surge map that Setup downloads for a ticked county (Florida, Alpha) is listed by the
+    ' graphics viewer and shown.
     <Fact>
     Public Sub RasterViewerShowsACountyMap()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim maps As String = Path.Combine(_host.AppData, "maps")
-        Directory.CreateDirectory(maps)
-        Using b As New Bitmap(6, 4)
-            b.Save(Path.Combine(maps, "FL001S01.png"), Imaging.ImageFormat.Png)
+        Using TestsA.WhenShown(Of Global.Ellaza.SetupForm)(Sub(d)
+                                                               If d.txtInterval.Text = "" Then Return
+                                                               d.InundationMapListBox.SelectedItem = "Florida"
+                                                               d.InundationMapCountiesListBox.SelectedIndex = 0
+                                                               d.InundationMapCountiesListBox.SetItemChecked(0, True)
+                                                               d.btnClose.PerformClick()
+                                                           End Sub)
+            f.SetupButton.PerformClick()
         End Using
         Dim v As Global.Ellaza.RasterMapViewerForm = Global.Ellaza.My.MyProject.Forms.RasterMapViewerForm
         v.Show()
         Try
             Assert.Equal("FL001S01.PNG - FL Alpha Surge Map", v.MapsCombo.Items(0).ToString().Trim)
-            Assert.Equal(New Size(6, 4), v.MapsPictureBox.Image.Size)
+            Assert.Equal(New Size(24, 16), v.MapsPictureBox.Image.Size)
         Finally
             v.Close()
+            Global.Ellaza.A_PublicSubs.AvailableInundationMaps(1).PlugInWanted = False
         End Try
     End Sub
 
