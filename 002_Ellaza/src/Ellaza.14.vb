@@ -291,19 +291,18 @@ Partial Public Class Ellaza
                 If Not clickedNode.Checked Then
                     SetNormalTrack()
                 Else
-                    ' The mapping depends on child order, not child text: index 0 is direct hit, 1
-                    ' is left, 2 is right, and any further child resets to the normal track.
-                    ' Reordering the children in the tree changes which track is drawn.
+                    ' The optioned child is picked by its text, since the two settings trees list
+                    ' the children in different orders; any other child resets to the normal track.
                     For lcntr As Integer = 0 To clickedNode.Nodes.Count - 1
                         If clickedNode.Nodes(lcntr).Optioned Then
-                            Select Case lcntr
-                                Case 0
+                            Select Case clickedNode.Nodes(lcntr).Text.Trim.ToLower
+                                Case "direct hit"
                                     _mapMaster.MapDisplaySettings.ForecastType = DisplaySettings.Forecast_Types.Alternate_DirectHit
                                     SetDirectHitAltTrack()
-                                Case 1
+                                Case "avg error left"
                                     _mapMaster.MapDisplaySettings.ForecastType = DisplaySettings.Forecast_Types.Alternate_Left
                                     SetLeftAltTrack()
-                                Case 2
+                                Case "avg error right"
                                     _mapMaster.MapDisplaySettings.ForecastType = DisplaySettings.Forecast_Types.Alternate_Right
                                     SetRightAltTrack()
                                 Case Else

@@ -477,7 +477,8 @@ Partial Public Class Ellaza
     Private Function IsCurrentStormInView(ByVal theStorm As Storm) As Boolean
 
         Dim stormLat As Single = theStorm.SelectedAdvisory.CurrentLocation.Lat
-        Dim stormLon As Single = theStorm.SelectedAdvisory.CurrentLocation.Lon
+        ' Longitude is negated for the map's X, as in ZoomMapToStorm.
+        Dim stormLon As Single = -theStorm.SelectedAdvisory.CurrentLocation.Lon
 
         'check latitude
         If stormLat > StormMap.CurrentExtent.UpperLeftPoint.Y Then Return False

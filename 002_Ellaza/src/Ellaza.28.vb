@@ -113,7 +113,8 @@ Partial Public Class Ellaza
     End Sub
     ''' <summary>
     ''' The forecast type and track selection change before any of the early exits below, so they
-    ''' stay on direct hit even when no storm is loaded or the county dialog is cancelled.
+    ''' stay on direct hit when no storm is loaded. Cancelling the county dialog goes back to the
+    ''' normal track, as unticking Alternate Track does.
     ''' </summary>
     Private Sub SetDirectHitAltTrack()
         _mapMaster.MapDisplaySettings.ForecastType = DisplaySettings.Forecast_Types.Alternate_DirectHit
@@ -124,7 +125,11 @@ Partial Public Class Ellaza
         ' A blank name in Advisory1(1) means no storm is loaded.
         If Trim(Advisory1(1).StormName) = "" Then Exit Sub
         SelectCountyForm.ShowDialog()
-        If SelectCountyForm.DialogResult = DialogResult.Cancel Then Exit Sub
+        If SelectCountyForm.DialogResult = DialogResult.Cancel Then
+            _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
+            SetNormalTrack()
+            Exit Sub
+        End If
         ' The original track is saved only on the first switch into an alternate track, so an
         ' alternate never overwrites it.
         If AlternateTrackOn = False Then
@@ -206,11 +211,12 @@ Partial Public Class Ellaza
 
     ''' <summary>
     ''' This method changes the settings and the advisory selection and reloads the shapes; it
-    ''' leaves AlternateTrackOn as it is.
+    ''' clears AlternateTrackOn, so the menus show the alternate track off.
     ''' </summary>
     Private Sub SetNormalTrack()
         _mapMaster.MapDisplaySettings.ForecastType = DisplaySettings.Forecast_Types.Normal
         _mapMaster.AlternateTrackSelection = mapDraw_ThinkGeoV6.AlternateTrack.Normal
+        AlternateTrackOn = False
 
         If activeStorms.Display Then activeStorms.SelectedStorm.RestoreStandardAdvisoryAsSelection()
         If archiveStorms.Display Then archiveStorms.SelectedStorm.RestoreStandardAdvisoryAsSelection()

@@ -283,9 +283,11 @@ Partial Public Class Ellaza
             AnimateTimer.Enabled = False
             A_PublicSubs.FcstHour = 0
             A_PublicSubs.EllipseHr = A_PublicSubs.FcstHour
+            If A_PublicSubs.activeStorms.Display AndAlso A_PublicSubs.activeStorms.HasSelectedStorm Then A_PublicSubs.activeStorms.SelectedStorm.SelectedAdvisory.SelectHour(0)
+            If A_PublicSubs.archiveStorms.Display AndAlso A_PublicSubs.archiveStorms.HasSelectedStorm Then A_PublicSubs.archiveStorms.SelectedStorm.SelectedAdvisory.SelectHour(0)
 
 
-            ' With the ellipse shown, stopping only resets the hours and does not replot here.
+            ' With the ellipse shown, stopping only resets the hours and does not run the analysis plot.
             If A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse Then
 
             Else
@@ -294,6 +296,7 @@ Partial Public Class Ellaza
                 A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = False
                 DoAnalysisPlot()
             End If
+            FinalizeMap(False)
         Else
             AnimateButton.BorderStyleAdv = ButtonAdvBorderStyle.Flat
             AnimateButton.Appearance = Syncfusion.Windows.Forms.ButtonAppearance.Flat
@@ -571,6 +574,8 @@ Partial Public Class Ellaza
         If A_PublicSubs.AlternateTrackOn Then
             A_PublicSubs.AlternateTrackOn = False
             RestoreOriginalTrack()
+            _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
+            SetNormalTrack()
             SetMenuValues()
         End If
 

@@ -31,6 +31,8 @@ Partial Public Class Ellaza
         If AlternateTrackOn Then
             AlternateTrackOn = False
             RestoreOriginalTrack()
+            _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
+            SetNormalTrack()
             SetMenuValues()
         End If
         FcstHour = 0

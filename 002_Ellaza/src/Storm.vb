@@ -486,8 +486,8 @@ Public Class Storm
         _altRightAdvisorySelected = False
         _regularSelectedAdvisory.ReloadAdvisory()
         SelectedAdvisory = _regularSelectedAdvisory
-        ' OfficialForecasts must hold at least eight entries, since indexes 1 to 7 are copied into
-        ' the 12 to 120 hour fields below.
+        ' Indexes 1 to 7 of OfficialForecasts go into the 12 to 120 hour fields below; the 96 and
+        ' 120 hour fields only when the advisory has a five-day forecast.
         SelectedAdvisory.CurrentHour = 0
         'update the forecast hours back to regular values
         A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F12HrLat = SelectedAdvisory.OfficialForecasts(1).LatLon.Lat
@@ -500,13 +500,15 @@ Public Class Storm
         A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F48HrLon = SelectedAdvisory.OfficialForecasts(4).LatLon.Lon
         A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F72HrLat = SelectedAdvisory.OfficialForecasts(5).LatLon.Lat
         A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F72HrLon = SelectedAdvisory.OfficialForecasts(5).LatLon.Lon
-        A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F96HrLat = SelectedAdvisory.OfficialForecasts(6).LatLon.Lat
-        A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F96HrLon = SelectedAdvisory.OfficialForecasts(6).LatLon.Lon
-        A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F120HrLat = SelectedAdvisory.OfficialForecasts(7).LatLon.Lat
-        A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F120HrLon = SelectedAdvisory.OfficialForecasts(7).LatLon.Lon
+        If SelectedAdvisory.OfficialForecasts.Count > 7 Then
+            A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F96HrLat = SelectedAdvisory.OfficialForecasts(6).LatLon.Lat
+            A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F96HrLon = SelectedAdvisory.OfficialForecasts(6).LatLon.Lon
+            A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F120HrLat = SelectedAdvisory.OfficialForecasts(7).LatLon.Lat
+            A_PublicSubs.Advisory1(A_PublicSubs.CurrentStormThisRecord).F120HrLon = SelectedAdvisory.OfficialForecasts(7).LatLon.Lon
+        End If
 
         For i As Integer = 0 To SelectedAdvisory.OfficialForecasts.Count - 1
-            A_PublicSubs.ForecastedHours(i) = SelectedAdvisory.OfficialForecasts(i).Hour
+            A_PublicSubs.ForecastedHours(i + 1) = SelectedAdvisory.OfficialForecasts(i).Hour
         Next
 
         For i As Integer = 0 To SelectedAdvisory.Forecasts.Count - 1
@@ -2195,10 +2197,12 @@ Public Class Storm
             altAdvisory.OfficialForecasts(4).LatLon.Lon = AvgErrorTrack(5).lonLeft
             altAdvisory.OfficialForecasts(5).LatLon.Lat = AvgErrorTrack(6).LatLeft
             altAdvisory.OfficialForecasts(5).LatLon.Lon = AvgErrorTrack(6).lonLeft
-            altAdvisory.OfficialForecasts(6).LatLon.Lat = AvgErrorTrack(7).LatLeft
-            altAdvisory.OfficialForecasts(6).LatLon.Lon = AvgErrorTrack(7).lonLeft
-            altAdvisory.OfficialForecasts(7).LatLon.Lat = AvgErrorTrack(8).LatLeft
-            altAdvisory.OfficialForecasts(7).LatLon.Lon = AvgErrorTrack(8).lonLeft
+            If altAdvisory.OfficialForecasts.Count > 7 Then
+                altAdvisory.OfficialForecasts(6).LatLon.Lat = AvgErrorTrack(7).LatLeft
+                altAdvisory.OfficialForecasts(6).LatLon.Lon = AvgErrorTrack(7).lonLeft
+                altAdvisory.OfficialForecasts(7).LatLon.Lat = AvgErrorTrack(8).LatLeft
+                altAdvisory.OfficialForecasts(7).LatLon.Lon = AvgErrorTrack(8).lonLeft
+            End If
 
             Advisory1(index).F12HrLat = AvgErrorTrack(2).LatLeft
             Advisory1(index).F12HrLon = AvgErrorTrack(2).lonLeft
@@ -2227,10 +2231,12 @@ Public Class Storm
             altAdvisory.OfficialForecasts(4).LatLon.Lon = AvgErrorTrack(5).lonRight
             altAdvisory.OfficialForecasts(5).LatLon.Lat = AvgErrorTrack(6).LatRight
             altAdvisory.OfficialForecasts(5).LatLon.Lon = AvgErrorTrack(6).lonRight
-            altAdvisory.OfficialForecasts(6).LatLon.Lat = AvgErrorTrack(7).LatRight
-            altAdvisory.OfficialForecasts(6).LatLon.Lon = AvgErrorTrack(7).lonRight
-            altAdvisory.OfficialForecasts(7).LatLon.Lat = AvgErrorTrack(8).LatRight
-            altAdvisory.OfficialForecasts(7).LatLon.Lon = AvgErrorTrack(8).lonRight
+            If altAdvisory.OfficialForecasts.Count > 7 Then
+                altAdvisory.OfficialForecasts(6).LatLon.Lat = AvgErrorTrack(7).LatRight
+                altAdvisory.OfficialForecasts(6).LatLon.Lon = AvgErrorTrack(7).lonRight
+                altAdvisory.OfficialForecasts(7).LatLon.Lat = AvgErrorTrack(8).LatRight
+                altAdvisory.OfficialForecasts(7).LatLon.Lon = AvgErrorTrack(8).lonRight
+            End If
 
             Advisory1(index).F12HrLat = AvgErrorTrack(2).LatRight
             Advisory1(index).F12HrLon = AvgErrorTrack(2).lonRight
@@ -2291,7 +2297,7 @@ Public Class Storm
         Next
 
         For i As Integer = 0 To altAdvisory.OfficialForecasts.Count - 1
-            ForecastedHours(i) = altAdvisory.OfficialForecasts(i).Hour
+            ForecastedHours(i + 1) = altAdvisory.OfficialForecasts(i).Hour
         Next
 
         For i As Integer = 0 To altAdvisory.Forecasts.Count - 1
@@ -2426,8 +2432,8 @@ Public Class Storm
         tempLatLon(1).Lat = SelectedAdvisory.Forecasts(0).LatLon.Lat
         tempLatLon(1).Lon = SelectedAdvisory.Forecasts(0).LatLon.Lon
 
-        ' Without a five-day forecast only entries 2 to 6 are computed. Entries 7 and 8 are still
-        ' copied into OfficialForecasts(6) and (7) below without being set here.
+        ' Without a five-day forecast only entries 2 to 6 are computed, and OfficialForecasts(6)
+        ' and (7) do not exist.
         If Has5DayFcst Then
             NumPoints = 8
         Else
@@ -2484,7 +2490,7 @@ Public Class Storm
         ' The clone is taken after the track is computed, while SelectedAdvisory is still the
         ' advisory the track started from.
         _directHitAdvisory = SelectedAdvisory.Clone()
-        _directHitAdvisory.AdvisoryID = "_" & _directHitAdvisory.AdvID & "_ALTDirectHit "
+        _directHitAdvisory.AdvisoryID = "_" & _directHitAdvisory.AdvID & "_ALTDirectHit " & SelectedCounty
 
         _directHitAdvisory.OfficialForecasts(1).LatLon.Lat = tempLatLon(2).Lat
         _directHitAdvisory.OfficialForecasts(1).LatLon.Lon = tempLatLon(2).Lon
@@ -2496,10 +2502,12 @@ Public Class Storm
         _directHitAdvisory.OfficialForecasts(4).LatLon.Lon = tempLatLon(5).Lon
         _directHitAdvisory.OfficialForecasts(5).LatLon.Lat = tempLatLon(6).Lat
         _directHitAdvisory.OfficialForecasts(5).LatLon.Lon = tempLatLon(6).Lon
-        _directHitAdvisory.OfficialForecasts(6).LatLon.Lat = tempLatLon(7).Lat
-        _directHitAdvisory.OfficialForecasts(6).LatLon.Lon = tempLatLon(7).Lon
-        _directHitAdvisory.OfficialForecasts(7).LatLon.Lat = tempLatLon(8).Lat
-        _directHitAdvisory.OfficialForecasts(7).LatLon.Lon = tempLatLon(8).Lon
+        If _directHitAdvisory.OfficialForecasts.Count > 7 Then
+            _directHitAdvisory.OfficialForecasts(6).LatLon.Lat = tempLatLon(7).Lat
+            _directHitAdvisory.OfficialForecasts(6).LatLon.Lon = tempLatLon(7).Lon
+            _directHitAdvisory.OfficialForecasts(7).LatLon.Lat = tempLatLon(8).Lat
+            _directHitAdvisory.OfficialForecasts(7).LatLon.Lon = tempLatLon(8).Lon
+        End If
 
         Advisory1(index).F12HrLat = tempLatLon(2).Lat
         Advisory1(index).F12HrLon = tempLatLon(2).Lon
@@ -2561,7 +2569,7 @@ Public Class Storm
         Next
 
         For i As Integer = 0 To _directHitAdvisory.OfficialForecasts.Count - 1
-            ForecastedHours(i) = _directHitAdvisory.OfficialForecasts(i).Hour
+            ForecastedHours(i + 1) = _directHitAdvisory.OfficialForecasts(i).Hour
         Next
 
         ' The shared arrays run j from 1 to 36 while the compass point lists are 0-based, hence j

@@ -380,6 +380,25 @@ Partial Public Class mapDraw_ThinkGeoV6
         End If
 
         If MapDisplaySettings.DisplayErrorCone Then theAdvisory.Storm.ShowErrorCone(theAdvisory.Storm.SelectedAdvisory)
+        ' The error ellipse at EllipseHr: 36 points per hour, from AvgErrPlot up to hour 69 and from
+        ' AvgErrPlotEXT (hours 70 to 118) after, as PlotAvgError and PlotAvgErrorExtended leave them.
+        Dim ellipseName As String = theAdvisory.StormName & "_" & theAdvisory.AdvisoryNumber & "_ErrorEllipse"
+        RemoveExistingMapLayer(ellipseName)
+        If AnalyzedStorm_WantedItems.ErrorEllipse AndAlso EllipseHr <= 118 Then
+            Dim ellipse As New LatLonPointCollection
+            For n As Integer = 0 To 35
+                Dim p As LatLon = If(EllipseHr < 70, AvgErrPlot(EllipseHr * 36 + n), AvgErrPlotEXT((EllipseHr - 70) * 36 + n))
+                ellipse.Add(New LatLonPoint(p.Lat, p.Lon))
+            Next
+            Dim ellipseLayer As New InMemoryFeatureLayer
+            ellipseLayer.InternalFeatures.Add("ErrorEllipse", New Feature(BaseShape.CreateShapeFromWellKnownData("POLYGON((" & LatLonPointsAsWellKnownData(ellipse, True) & "))")))
+            ellipseLayer.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.FillSolidBrush.Color = ERROR_CONE_COLOR
+            ellipseLayer.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.OutlinePen.Color = GeoColor.StandardColors.Black
+            ellipseLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+            Dim ellipseOverlay As New LayerOverlay With {.Name = ellipseName}
+            ellipseOverlay.Layers.Add(ellipseLayer)
+            Map.Overlays.Add(ellipseName, ellipseOverlay)
+        End If
         If MapDisplaySettings.DisplayWindRings Then theAdvisory.Storm.ShowWindRings(theAdvisory.Storm.SelectedAdvisory)
         If MapDisplaySettings.DisplayWindSwath Then theAdvisory.Storm.ShowWindSwath(theAdvisory.Storm.SelectedAdvisory)
 

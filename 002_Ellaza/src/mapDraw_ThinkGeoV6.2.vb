@@ -47,7 +47,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 Case curOverlay.Name = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_ErrorCone34k"
                     curOverlay.IsVisible = MapDisplaySettings.DisplayErrorCone34k
                 Case curOverlay.Name = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_Warnings"
-                    curOverlay.IsVisible = MapDisplaySettings.DisplayWatchesWarnings
+                    curOverlay.IsVisible = MapDisplaySettings.DisplayWatchesWarnings AndAlso MapDisplaySettings.DisplayWatchesWarningsLines
                 Case curOverlay.Name = theAdvisory.StormName & "_" & theAdvisory.AdvisoryNumber & "_WarningsFlags"
                     curOverlay.IsVisible = MapDisplaySettings.DisplayWatchesWarningsFlags
                 Case curOverlay.Name = theAdvisory.AdvisoryNumber & "_WindProbLocations"

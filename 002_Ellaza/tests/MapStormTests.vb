@@ -127,6 +127,19 @@ Public Class MapStormTests
         End Try
     End Sub
 
+    ' Job 8: clicking a storm that is already in view keeps the user's view (the basin's node sets its own).
+    <Fact>
+    Public Sub ClickingAStormInViewKeepsTheView()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        f.ActiveTreeView.SelectedNode = n.Parent
+        f.StormMap.CurrentExtent = New RectangleShape(-95, 35, -80, 20)
+        Dim wanted As RectangleShape = f.StormMap.CurrentExtent
+        f.ActiveTreeView.SelectedNode = n
+        Assert.Equal(wanted.UpperLeftPoint.X, f.StormMap.CurrentExtent.UpperLeftPoint.X, 3)
+        Assert.Equal(wanted.UpperLeftPoint.Y, f.StormMap.CurrentExtent.UpperLeftPoint.Y, 3)
+    End Sub
+
     ' Job 10: the previous advisory, the next forecast hours and the animation redraw the storm.
     <Fact>
     Public Sub StepsAdvisoriesHoursAndAnimates()
@@ -144,6 +157,10 @@ Public Class MapStormTests
         _host.Pump(1600)
         PressButton(f.AnimateButton)
         Assert.False(f.AnimateTimer.Enabled)
+        ' Stopping puts the storm back on hour 0, so the next step shows hour 1.
+        PressButton(f.TimeForwardButton)
+        Assert.NotEmpty(Features(f.StormMap, "TALON_3_1_WindElipse"))
+        PressButton(f.TimeBackButton)
     End Sub
 
     ' Job 11: "120-hr Error Swath" shows the forecast-error cone of the storm, and hides it again.
@@ -156,8 +173,37 @@ Public Class MapStormTests
         Assert.Empty(Features(f.StormMap, "TALON_3_ErrorCone"))
     End Sub
 
+    ' Job 11: "flags only" (the warnings button's right click after lines only) hides the warning lines,
+    ' and the error-ellipse button draws the error ellipse round the storm's position at hour 9.
+    <Fact>
+    Public Sub WarningFlagsOnlyAndErrorEllipseAreShown()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        SetChecked(f.ActiveSettingsTreeView, "Watches/Warnings", True)
+        PressButton(f.WarningsButton, MouseButtons.Right)
+        Try
+            Assert.False(f.StormMap.Overlays("TALON_3_Warnings").IsVisible)
+        Finally
+            PressButton(f.WarningsButton, MouseButtons.Right)
+            PressButton(f.WarningsButton, MouseButtons.Right)
+        End Try
+        Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
+            PressButton(f.ErrorEllipseButton)
+        End Using
+        Try
+            Dim at9 As Global.Ellaza.LatLonPoint = P.activeStorms.SelectedStorm.SelectedAdvisory.Forecasts(9).LatLon
+            Dim ring As List(Of PointShape) = Vertices(Features(f.StormMap, "TALON_3_ErrorEllipse").Single().GetShape())
+            Assert.Equal(at9.Lat, (ring.Max(Function(v) v.Y) + ring.Min(Function(v) v.Y)) / 2, 0.2)
+            Assert.Equal(-at9.Lon, (ring.Max(Function(v) v.X) + ring.Min(Function(v) v.X)) / 2, 0.2)
+        Finally
+            PressButton(f.ErrorEllipseButton)
+        End Try
+        Assert.Empty(Features(f.StormMap, "TALON_3_ErrorEllipse"))
+    End Sub
+
     ' Job 12: the alternate tracks of the average error lie left (west) and right (east) of the
-    ' official track of a storm moving north (12 h: 28.2N 86.25W).
+    ' official track of a storm moving north (12 h: 28.2N 86.25W), with legs as long as the official
+    ' ones (36-48 h: 1.39 degrees, 96-120 h: 4.0). Stepping the advisory either way goes back to the
+    ' official track, and unticking leaves the item off.
     <Fact>
     Public Sub AlternateTracksLieEitherSideOfTheOfficialTrack()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -169,11 +215,68 @@ Public Class MapStormTests
             Assert.True(at12h().X < -86.35)
             Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Right"))
             Assert.True(at12h().X > -86.15)
+            Dim boxes As List(Of PointShape) = Features(f.StormMap, "ForecastTrackAlternate").Select(Function(x) x.GetShape()).OfType(Of RectangleShape).Where(Function(r) r.Width > 0.15).Select(Function(r) Vertices(r)(0)).ToList()
+            Dim leg = Function(i As Integer) Math.Sqrt((boxes(i).X - boxes(i - 1).X) ^ 2 + (boxes(i).Y - boxes(i - 1).Y) ^ 2)
+            Assert.InRange(leg(4), 1.2, 1.6)
+            Assert.InRange(leg(7), 3.4, 4.4)
+            SetChecked(t, "Alternate Track", False)
+            Assert.False(TestsA.NodeWith(t.Nodes, "Alternate Track").Checked)
+            For Each b As Object In {f.NextAdvisoryButton, f.PreviousAdvisoryButton}
+                SetChecked(t, "Alternate Track", True)
+                PressButton(b)
+                Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
+            Next
+            PressButton(f.NextAdvisoryButton)
         Finally
             SetChecked(t, "Alternate Track", False)
-            Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
+            Using TestsA.WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(d) d.CancelBtn.PerformClick())
+                Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
+            End Using
         End Try
         Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
+    End Sub
+
+    ' Job 12 in the archive tree, on a storm without a five-day forecast (NESSA 2024, moving
+    ' north-north-west: 6 h at 14.8N 93.0W, right track 14.85N 92.81W): "Avg Error Right" draws the
+    ' right-hand track; a cancelled county dialog leaves no alternate track; a second direct hit
+    ' labels its own track.
+    <Fact>
+    Public Sub ArchivedStormAlternateTracks()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim t As TreeViewAdv = f.ArchiveSettingsTreeView
+        Dim county = Function(state As String, name As String) TestsA.WhenShown(Of Global.Ellaza.SelectCountyForm)(
+            Sub(d)
+                If name Is Nothing Then d.CancelBtn.PerformClick() : Return
+                d.StateList.SelectedIndex = d.StateList.FindString(state)
+                Mouse(d.StateList, "OnClick")
+                d.CountyList.SelectedIndex = d.CountyList.FindString(name)
+                d.OKButton.PerformClick()
+            End Sub)
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        Try
+            SetChecked(f.ArchiveTreeView, "2024", True)
+            SetChecked(f.ArchiveTreeView, "NESSA", True)
+            TestsA.Choose(f.ArchiveTreeView, "NESSA")
+            Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Right"))
+            SetChecked(t, "Alternate Track", True)
+            Assert.True(HasVertexNear(Features(f.StormMap, "ForecastTrackAlternate"), 14.85, -92.81))
+            Using county(Nothing, Nothing)
+                Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
+            End Using
+            Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
+            For Each c As String() In {New String() {"Florida", "Alpha"}, New String() {"Alabama", "Charlie"}}
+                SetChecked(t, "Alternate Track", False)
+                Using county(c(0), c(1))
+                    SetChecked(t, "Alternate Track", True)
+                End Using
+            Next
+            Dim track As List(Of Feature) = Features(f.StormMap, "ForecastTrackAlternate")
+            Dim labels As List(Of PointShape) = Features(f.StormMap, "_ForecastLabels").Select(Function(l) CType(l.GetShape(), PointShape)).ToList()
+            Assert.True(labels.Count > 0 AndAlso labels.All(Function(p) HasVertexNear(track, p.Y, p.X, 0.01)))
+        Finally
+            SetChecked(t, "Alternate Track", False)
+            BackToCurrentStorm(f)
+        End Try
     End Sub
 
     ' Job 14: the city names follow their annotation item, and the storm information legend names the
