@@ -106,12 +106,19 @@ NNNN
 
     ''' <summary>Opens the decoder from the settings tree and decodes the advisory text file, as the user does.</summary>
     Private Shared Sub Decode(ByVal f As Global.Ellaza.Ellaza, ByVal text As String)
-        Using TestsA.WhenShown(Of Global.Ellaza.DecodeForm)(Sub(d)
-                                                                d.FAText.Text = text
-                                                                d.DecodeBtn.PerformClick()
-                                                                If d.Visible Then d.Close()
-                                                            End Sub)
-            TestsA.Choose(f.ActiveSettingsTreeView, "Advy Decoder...")
+        UseFromTree(Of Global.Ellaza.DecodeForm)(f, "Advy Decoder...", Sub(d)
+                                                                          d.FAText.Text = text
+                                                                          d.DecodeBtn.PerformClick()
+                                                                      End Sub)
+    End Sub
+
+    ''' <summary>Opens a form from the settings tree item, acts on it and closes it if it is still open, as the user does.</summary>
+    Private Shared Sub UseFromTree(Of T As Windows.Forms.Form)(ByVal f As Global.Ellaza.Ellaza, ByVal item As String, ByVal act As Action(Of T))
+        Using TestsA.WhenShown(Of T)(Sub(d)
+                                         act(d)
+                                         If d.Visible Then d.Close()
+                                     End Sub)
+            TestsA.Choose(f.ActiveSettingsTreeView, item)
         End Using
     End Sub
 
@@ -150,13 +157,10 @@ NNNN
 
     ''' <summary>Opens Manual Edit from the settings tree, makes the edit and saves it, as the user does.</summary>
     Private Shared Sub SaveManualEdit(ByVal f As Global.Ellaza.Ellaza, ByVal edit As Action(Of Global.Ellaza.ManualEntryForm))
-        Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
-                                                                     edit(d)
-                                                                     d.SaveButton.PerformClick()
-                                                                     If d.Visible Then d.Close()
-                                                                 End Sub)
-            TestsA.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
-        End Using
+        UseFromTree(Of Global.Ellaza.ManualEntryForm)(f, "Manual Edit...", Sub(d)
+                                                                              edit(d)
+                                                                              d.SaveButton.PerformClick()
+                                                                          End Sub)
     End Sub
 
     <Fact>
@@ -188,14 +192,11 @@ NNNN
         Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
         Dim before As String = File.ReadAllText(stm)
         Dim stayedOpen As Boolean
-        Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
-                                                                     d.InitLat.Text = ""
-                                                                     d.SaveButton.PerformClick()
-                                                                     stayedOpen = d.Visible
-                                                                     d.Close()
-                                                                 End Sub)
-            TestsA.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
-        End Using
+        UseFromTree(Of Global.Ellaza.ManualEntryForm)(f, "Manual Edit...", Sub(d)
+                                                                              d.InitLat.Text = ""
+                                                                              d.SaveButton.PerformClick()
+                                                                              stayedOpen = d.Visible
+                                                                          End Sub)
         Assert.True(stayedOpen)
         Assert.Contains(_host.Messages, Function(m) m.StartsWith("There are some missing storm positions"))
         Assert.Equal(before, File.ReadAllText(stm))
