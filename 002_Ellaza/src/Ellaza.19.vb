@@ -307,9 +307,9 @@ Partial Public Class Ellaza
 
         Finally
             _inFinalize = False
+            Me.StormMap.ResumeLayout()
+            Me.ResumeLayout()
         End Try
-        Me.StormMap.ResumeLayout()
-        Me.ResumeLayout()
         Me.StormMap.Refresh()
 
         System.GC.Collect()

@@ -831,6 +831,7 @@ Module mod_DefaultSettings
             FileOpen(1, TextDir, OpenMode.Input)
             Input(1, TotalGulfMEOWItems)
             ReDim GulfMEOWArray(TotalGulfMEOWItems - 1)
+            NumMEOWTitles = 0
 
             Dim tempTitle As String = ""
             Do
@@ -847,8 +848,8 @@ Module mod_DefaultSettings
                         Right("  " & Str(CInt(WindSpd * 1.1508)), 3) & "mph)" & _
                         "     Forward Spd " & Right("  " & Str(FwdSpeed), 2) & "kt (" & _
                         Right("  " & Str(CInt(FwdSpeed * 1.1508)), 2) & "mph)"
-                    ' NumMEOWTitles is not reset here, so titles from the three files accumulate
-                    ' in one list.
+                    ' Titles from the three files accumulate in one list, counted from the zero
+                    ' set above.
                     NumMEOWTitles = NumMEOWTitles + 1
                     ' Key example: wind 85 and forward speed 5 give "GULF08505".
                     MEOWKey(NumMEOWTitles) = "GULF" & Right("0" & LTrim(Str(WindSpd)), 3) & Right("0" & LTrim(Str(FwdSpeed)), 2)

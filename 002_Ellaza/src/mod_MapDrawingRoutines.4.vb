@@ -115,7 +115,7 @@ line9:
                 Next
 
                 For i = i1 To i2 - 1
-                    If (i / 12) = Int(i / 12) Then
+                    If ((i - i1) / 12) = Int((i - i1) / 12) Then
                         LabelString = HistoricPlotIndex(j).StormName & " " _
                             & Trim(Str(HistoricPlotIndex(j).StormYear))
                     Else

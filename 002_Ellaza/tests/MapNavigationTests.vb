@@ -65,8 +65,8 @@ Public Class MapNavigationTests
     End Sub
 
     ' Job 46: the target box is drawn where the map is clicked; a name scan of the other basin then draws its
-    ' storm with its date tags (00Z, here put first), in place of the last scan's tracks (OSWIN 2024, Atlantic:
-    ' 18.9N 62.0W; NESSA 2024, East Pacific: 00Z 14.0N 92.7W).
+    ' storm with its date tags (00Z, here put first) and its name tag on its first fix, in place of the last
+    ' scan's tracks (OSWIN 2024, Atlantic: 18.9N 62.0W; NESSA 2024, East Pacific: 00Z 14.0N 92.7W).
     <Fact>
     Public Sub HistoricScanDrawsItsBoxTagsAndBasin()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
@@ -93,13 +93,14 @@ Public Class MapNavigationTests
             Dim drawn As List(Of Feature) = Features(f.StormMap, "_MapLines")
             Assert.True(HasVertexNear(drawn, 12.5, -92.1) AndAlso Not HasVertexNear(drawn, 18.9, -62.0))
             Assert.True(HasVertexNear(drawn.Where(Function(x) x.ColumnValues.ContainsKey("label")), 14.0, -92.7))
+            Assert.True(HasVertexNear(drawn.Where(Function(x) x.ColumnValues.ContainsKey("label") AndAlso x.ColumnValues("label").StartsWith("NESSA")), 14.0, -92.7))
         Finally
             h.Close()
             File.Copy(Path.Combine(site, "EastPac", "NESSA_2024.stm"), nessa, True)
         End Try
     End Sub
 
-    ' A drawing step that throws (a rain area of two points) leaves the later redraws working.
+    ' A drawing step that throws (a rain area of two points) leaves the later redraws and the layout working.
     <Fact>
     Public Sub RedrawsGoOnAfterAFailedDrawingStep()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
@@ -111,12 +112,13 @@ Public Class MapNavigationTests
             SetChecked(f.ActiveTreeView, "Rain", False)
             SetChecked(f.ActiveSettingsTreeView, "City Names", False)
             Assert.False(f.StormMap.Overlays("layerCityNames").IsVisible)
+            Dim w As Integer = f.StormMap.Width
+            f.Width -= 200
+            Assert.Equal(w - 200, f.StormMap.Width)
         Finally
+            f.Width += 200
             File.WriteAllText(qpf, good)
             SetChecked(f.ActiveSettingsTreeView, "City Names", True)
-            ' The failed redraw left its layout suspended.
-            f.StormMap.ResumeLayout()
-            f.ResumeLayout()
         End Try
     End Sub
 End Class

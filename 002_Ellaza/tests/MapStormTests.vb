@@ -349,16 +349,21 @@ Public Class MapStormTests
         End Try
     End Sub
 
-    ' Job 18: the risk profile's "Inland wind decay" resource asks for a wind-decay case and draws
+    ' Job 18: the risk profile's "Inland wind decay" resource asks for a wind-decay case (each listed once) and draws
     ' its decay areas over land.
     <Fact>
     Public Sub WindDecayGraphicIsDrawn()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Global.Ellaza.RiskProfile.LoadRiskProfile("FL")
         Dim meow As Short = CShort(Array.FindIndex(P.RiskProfileStateReferences, Function(r) r.ActionString IsNot Nothing AndAlso r.ActionString.Trim.ToLower = "meow"))
-        Using TestsA.WhenShown(Of Global.Ellaza.MEOWChooseForm)(Sub(d) d.OKButton.PerformClick())
+        Dim cases As New List(Of String)
+        Using TestsA.WhenShown(Of Global.Ellaza.MEOWChooseForm)(Sub(d)
+                                                                    cases.AddRange(d.MEOWSelectList.Items.Cast(Of Object).Select(Function(x) x.ToString()))
+                                                                    d.OKButton.PerformClick()
+                                                                End Sub)
             Global.Ellaza.mod_Miscellaneous.GetRPResourcesAction(meow)
         End Using
+        Assert.Equal(cases.Distinct().Count(), cases.Count)
         Assert.NotEmpty(Features(f.StormMap, "_MEOW"))
         Assert.Contains(f.StormMap.AdornmentOverlay.Layers, Function(l) l.IsVisible AndAlso l.Name = "_WindDecayLegend")
     End Sub
