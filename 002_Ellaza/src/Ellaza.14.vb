@@ -123,10 +123,8 @@ Partial Public Class Ellaza
                 Exit Sub
             Case "hourly error ellipses"
                 If clickedNode.Checked Then
-                    ' Forecast hour and ellipse hour start equal, so the first ellipse drawn
-                    ' matches the displayed forecast hour.
-                    FcstHour = 9
-                    EllipseHr = 9
+                    ' The ellipse starts on the displayed forecast hour.
+                    EllipseHr = FcstHour
                     ' The dialog is modal, so the ellipse flags below are set only after the user
                     ' closes it.
                     If Not DontRemindMeHowErrorEllipseWorks Then Call InfoForm1.ShowDialog()

@@ -468,9 +468,7 @@ Partial Public Class Ellaza
                 ' otherwise it is lost.
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
                 A_PublicSubs.WindDisplayType = 0
-                ' Both FcstHour and EllipseHr start at 9 whenever the ellipse is turned on.
-                A_PublicSubs.FcstHour = 9
-                A_PublicSubs.EllipseHr = 9
+                A_PublicSubs.EllipseHr = A_PublicSubs.FcstHour
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             Else
                 A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse = False
@@ -484,8 +482,7 @@ Partial Public Class Ellaza
                 A_PublicSubs.AnalyzedStorm_WantedItems.WindDonutEllipse = False
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
                 A_PublicSubs.WindDisplayType = 0
-                A_PublicSubs.FcstHour = 9
-                A_PublicSubs.EllipseHr = 9
+                A_PublicSubs.EllipseHr = A_PublicSubs.FcstHour
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             End If
             A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = Not A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34

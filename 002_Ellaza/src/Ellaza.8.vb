@@ -88,7 +88,6 @@ Partial Public Class Ellaza
             End If
         End If
 
-        ' EllipseHr follows FcstHour on the back step only.
         EllipseHr = FcstHour
         FinalizeMap(False)
 
@@ -108,6 +107,7 @@ Partial Public Class Ellaza
             FcstHour = archiveStorms.SelectedStorm.SelectedAdvisory.CurrentHour
         End If
 
+        EllipseHr = FcstHour
         FinalizeMap(False)
 
     End Sub

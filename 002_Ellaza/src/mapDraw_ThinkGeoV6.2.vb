@@ -49,7 +49,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 Case curOverlay.Name = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_Warnings"
                     curOverlay.IsVisible = MapDisplaySettings.DisplayWatchesWarnings AndAlso MapDisplaySettings.DisplayWatchesWarningsLines
                 Case curOverlay.Name = theAdvisory.StormName & "_" & theAdvisory.AdvisoryNumber & "_WarningsFlags"
-                    curOverlay.IsVisible = MapDisplaySettings.DisplayWatchesWarningsFlags
+                    curOverlay.IsVisible = MapDisplaySettings.DisplayWatchesWarnings AndAlso MapDisplaySettings.DisplayWatchesWarningsFlags
                 Case curOverlay.Name = theAdvisory.AdvisoryNumber & "_WindProbLocations"
                     curOverlay.IsVisible = MapDisplaySettings.DisplayWindProbabilityLocations
                 Case curOverlay.Name = theAdvisory.StormName & "_" & theAdvisory.AdvisoryNumber & "_WindSwath"

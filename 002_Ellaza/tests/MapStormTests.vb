@@ -174,7 +174,8 @@ Public Class MapStormTests
     End Sub
 
     ' Job 11: "flags only" (the warnings button's right click after lines only) hides the warning lines,
-    ' and the error-ellipse button draws the error ellipse round the storm's position at hour 9.
+    ' and unticking Watches/Warnings hides the flags too. The error-ellipse button draws the error
+    ' ellipse round the storm's position at the hour shown, and the time buttons step both together.
     <Fact>
     Public Sub WarningFlagsOnlyAndErrorEllipseAreShown()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -182,20 +183,34 @@ Public Class MapStormTests
         PressButton(f.WarningsButton, MouseButtons.Right)
         Try
             Assert.False(f.StormMap.Overlays("TALON_3_Warnings").IsVisible)
+            Assert.True(f.StormMap.Overlays("TALON_3_WarningsFlags").IsVisible)
+            SetChecked(f.ActiveSettingsTreeView, "Watches/Warnings", False)
+            Assert.False(f.StormMap.Overlays("TALON_3_WarningsFlags").IsVisible)
         Finally
+            SetChecked(f.ActiveSettingsTreeView, "Watches/Warnings", True)
             PressButton(f.WarningsButton, MouseButtons.Right)
             PressButton(f.WarningsButton, MouseButtons.Right)
         End Try
+        Dim centredOn = Sub(h As Integer)
+                            Dim at As Global.Ellaza.LatLonPoint = P.activeStorms.SelectedStorm.SelectedAdvisory.Forecasts(h).LatLon
+                            Dim ring As List(Of PointShape) = Vertices(Features(f.StormMap, "TALON_3_ErrorEllipse").Single().GetShape())
+                            Assert.Equal(at.Lat, (ring.Max(Function(v) v.Y) + ring.Min(Function(v) v.Y)) / 2, 0.2)
+                            Assert.Equal(-at.Lon, (ring.Max(Function(v) v.X) + ring.Min(Function(v) v.X)) / 2, 0.2)
+                        End Sub
         Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
             PressButton(f.ErrorEllipseButton)
         End Using
         Try
-            Dim at9 As Global.Ellaza.LatLonPoint = P.activeStorms.SelectedStorm.SelectedAdvisory.Forecasts(9).LatLon
-            Dim ring As List(Of PointShape) = Vertices(Features(f.StormMap, "TALON_3_ErrorEllipse").Single().GetShape())
-            Assert.Equal(at9.Lat, (ring.Max(Function(v) v.Y) + ring.Min(Function(v) v.Y)) / 2, 0.2)
-            Assert.Equal(-at9.Lon, (ring.Max(Function(v) v.X) + ring.Min(Function(v) v.X)) / 2, 0.2)
+            centredOn(0)
+            For i As Integer = 1 To 3
+                PressButton(f.TimeForwardButton, MouseButtons.Right)
+            Next
+            centredOn(18)
         Finally
             PressButton(f.ErrorEllipseButton)
+            For i As Integer = 1 To 3
+                PressButton(f.TimeBackButton, MouseButtons.Right)
+            Next
         End Try
         Assert.Empty(Features(f.StormMap, "TALON_3_ErrorEllipse"))
     End Sub
