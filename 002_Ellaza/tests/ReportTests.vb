@@ -1,6 +1,7 @@
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports System.Windows.Forms.DataVisualization.Charting
 Imports Syncfusion.Windows.Forms.Tools
 Imports P = Ellaza.A_PublicSubs
 
@@ -276,6 +277,46 @@ Public Class ReportTests
                 Assert.Equal(total, CInt(c.Split("("c)(1).TrimEnd(")"c)))
             Next
         Next
+    End Sub
+
+    <Fact>
+    Public Sub WindProbabilityGraphChartsEachPeriodOfTheCounty()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
+        If Not n.Checked Then Click(f.ActiveTreeView, n)
+        WhenOpen("SelectCountyForm", Sub(d)
+            Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
+            c.StateList.SelectedIndex = c.StateList.FindString("Florida")
+            Mouse(c.StateList, "OnClick")
+            c.CountyList.SelectedIndex = c.CountyList.FindString("Alpha")
+            c.OKButton.PerformClick()
+        End Sub)
+        Dim tab As TabPageAdv
+        Try
+            tab = RunReport(f, "Wind Probabilities Single Location Graph")
+        Finally
+            Click(f.ActiveTreeView, n)
+        End Try
+        ' Alpha's highest point, 30.2N 85.5W, lies 2/5 of the way from 30.0N to 30.5N: in the first 6 h 7.8 to 8.4 % (34 kt)
+        ' gives 8.04, 4.5 to 4.9 (50 kt) 4.66, 2.2 to 2.4 (64 kt) 2.28, rounded 8, 5 and 2. The periods add up to the
+        ' chance by 48 h: 62.8 to 67.4 gives 64.64, 65 %.
+        Dim s As Series() = CType(tab.Controls("reportchart"), Chart).Series.ToArray()
+        Assert.Equal({"WindProbs34", "WindProbs50", "WindProbs64"}, s.Select(Function(x) x.Name))
+        Assert.All(s, Sub(x) Assert.Equal(20, x.Points.Count))
+        Assert.Equal({8.0, 5.0, 2.0}, s.Select(Function(x) x.Points(0).YValues(0)))
+        Assert.Equal(65.0, s(0).Points.Sum(Function(p) p.YValues(0)))
+        ' Saved from the print form as a graphics file: the chart's image.
+        Dim bmp As String = Path.Combine(_host.DataRoot, "windprobs.bmp")
+        WhenOpen("PrintForm", Sub(d)
+            CType(d, Global.Ellaza.PrintForm).PrintOutput2.Checked = True
+            SaveAs(bmp)
+            PressNamed(d, "OKButton")
+        End Sub)
+        f.PrintToolStripButton.PerformClick()
+        Rethrow()
+        Using img As Image = Image.FromFile(bmp)
+            Assert.Equal(tab.Controls("reportchart").Size, img.Size)
+        End Using
     End Sub
 
     <Fact>
