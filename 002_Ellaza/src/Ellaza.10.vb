@@ -354,14 +354,11 @@ CheckLeafNodeClicked:
                         Case Else
                             'else we can work with the qpf file opened in the dialog box hopefully
                             ArcQPFDataLoaded = False
-                            ' Starts at day 1, then the RainDay flags override it. If several
-                            ' flags are set, the later test wins: day 3 over day 2 over day 1.
+                            ' Starts at day 1, then the optioned day node shown on the map
+                            ' overrides it.
                             ArcQPFDayChosen = 1
                             LabelsWanted.QPFLegend = True
                             _oldRain = New Rain(FileToLoad)
-                            If OtherWantedItems.RainDay1 Then ArcQPFDayChosen = 1
-                            If OtherWantedItems.RainDay2 Then ArcQPFDayChosen = 2
-                            If OtherWantedItems.RainDay3 Then ArcQPFDayChosen = 3
 
                             LabelsWanted.QPFLegend = True
 
@@ -386,6 +383,7 @@ CheckLeafNodeClicked:
 
                                     End If
                                 Next
+                                ArcQPFDayChosen = _oldRain.CurrentDisplayDay
 
                                 _mapMaster.MapDisplaySettings.DisplayArchivedRain = True
                                 Call FinalizeMap(False)

@@ -269,8 +269,7 @@ Retry:
         End If
 
 
-        currentWindProbsFileName = currentWindProbsFileName.Replace(".zip", String.Empty)
-        A_PublicSubs.CurrentSetupSettings.LastWindProbabilitiesFileName = currentWindProbsFileName
+        A_PublicSubs.CurrentSetupSettings.LastWindProbabilitiesFileName = Path.GetFileName(lastWindProbsFile).Replace("tpcprblty.", String.Empty).Replace(".zip", String.Empty)
 
         Dim lastWindProbFileNameSegments() As String = Path.GetFileName(lastWindProbsFile).Split("."c)
 
@@ -286,6 +285,7 @@ Retry:
                 File.Delete(lastWindProbsFile)
             End If
         End If
+        xmlFiles.SaveSettingsFile(CurrentUserFolders.HurrevacAppDataDirectory & "\UserSettings.xml", A_PublicSubs.CurrentSetupSettings)
 
 
     End Sub

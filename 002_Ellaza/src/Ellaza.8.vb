@@ -298,19 +298,7 @@ Partial Public Class Ellaza
                             End If
                         Next
 
-                        ' ActiveQPFDayChosen follows the OtherWantedItems flags, not the tree. If
-                        ' several flags are set, the highest day wins.
-                        If OtherWantedItems.RainDay1 Then
-                            ActiveQPFDayChosen = 1
-                        End If
-
-                        If OtherWantedItems.RainDay2 Then
-                            ActiveQPFDayChosen = 2
-                        End If
-
-                        If OtherWantedItems.RainDay3 Then
-                            ActiveQPFDayChosen = 3
-                        End If
+                        ActiveQPFDayChosen = _rain.CurrentDisplayDay
 
                         LabelsWanted.QPFLegend = True
                     Else

@@ -245,9 +245,7 @@ Public Class RiverGageCollection
                     river.ForecastData.Add(CDec(temp))
                     If (river.ForecastData(j) <> 0) Then ForecastData = True
                 Next
-                If (OBSData = True And ForecastData = False) Then
-                    river.OBSDataOnly = True
-                End If
+                river.OBSDataOnly = (OBSData = True And ForecastData = False)
 
                 If (OBSData = True Or ForecastData = True) Then
                     river.ValidData = True

@@ -122,6 +122,7 @@ Public Class RiverGageForm
     End Sub
 
     Private Sub MapBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MapBtn.Click
+        If GageViewerForm.Visible Then GageViewerForm.Close()
         GageViewerForm.Show()
         GageViewerForm.TopMost = True
 

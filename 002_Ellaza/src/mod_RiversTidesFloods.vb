@@ -73,9 +73,7 @@ Module mod_RiversTidesFloods
                     End If
                 Next ObsBeg
 
-                ' ObsDataOnly is only ever set here, never cleared, so it keeps a True from an
-                ' earlier load of the same gage.
-                If HourlyFileUpdate And Not FileExistHour Then RiverGage(RiverCount).ObsDataOnly = True
+                RiverGage(RiverCount).ObsDataOnly = HourlyFileUpdate And Not FileExistHour
                 If Not HourlyFileUpdate And Not FileExistHour Then RiverGage(RiverCount).ValidData = False
                 ' The peak starts at ObsData(0) and is raised by any larger forecast value, so a
                 ' gage with no forecast is classified on that single observation.

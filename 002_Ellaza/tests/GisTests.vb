@@ -94,17 +94,40 @@ Public Class GisTests
         Assert.Contains("-85.90,29.30", pts)
     End Sub
 
-    ' GIS rule: the rain day shown (Rain ticked: day 1 of LATEST.qpf) is offered and exports its
-    ' polygons (.gen: one "id, lon,lat" line per point, the first at 29.3N 87.0W).
+    ' GIS rule: the rain day shown is offered and exports its polygons (.gen: one "id, lon,lat" line
+    ' per point): Rain ticked, day 1 of LATEST.qpf (first point 29.3N 87.0W); Day 2 chosen before Rain
+    ' is ticked, day 2 (30.0N 88.0W); an archived rain file, its day 1 also after Day 3 was shown in
+    ' the Current tree.
     <Fact>
     Public Sub ShownRainDayExportsItsPolygons()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim days As TreeNodeAdvCollection = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes
         SetChecked(f.ActiveTreeView, "Rain", True)
         Try
             Dim target As String = ExportItem(f, "HPC rainfall forecast - Day 1", Path.Combine(_host.DataRoot, "gisrain", "rain.gen"))
             Assert.Contains("-87.00,29.30", File.ReadAllText(target))
+            SetChecked(f.ActiveTreeView, "Rain", False)
+            Click(f.ActiveTreeView, TestsA.NodeWith(days, "Day 2"))
+            SetChecked(f.ActiveTreeView, "Rain", True)
+            Assert.Contains("-88.00,30.00", File.ReadAllText(ExportItem(f, "HPC rainfall forecast - Day 2", Path.Combine(_host.DataRoot, "gisrain", "rain2.gen"))))
+            Click(f.ActiveTreeView, TestsA.NodeWith(days, "Day 3"))
         Finally
             SetChecked(f.ActiveTreeView, "Rain", False)
+            Click(f.ActiveTreeView, TestsA.NodeWith(days, "Day 1"))
+        End Try
+        Dim saved As String = Path.Combine(_host.DataRoot, "121312z_2026.qpf")
+        File.Copy(Path.Combine(_host.AppData, "rain", "LATEST.qpf"), saved, True)
+        Dim node As TreeNodeAdv = TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        SetChecked(f.ArchiveTreeView, "2024", True)
+        SetChecked(f.ArchiveTreeView, "OSWIN", True)
+        SaveAs(saved)
+        Click(f.ArchiveTreeView, node)
+        Try
+            Assert.Contains("-87.00,29.30", File.ReadAllText(ExportItem(f, "HPC rainfall forecast - Day 1", Path.Combine(_host.DataRoot, "gisrain", "rain3.gen"))))
+        Finally
+            If node.Checked Then Click(f.ArchiveTreeView, node)
+            BackToCurrentStorm(f)
         End Try
     End Sub
 

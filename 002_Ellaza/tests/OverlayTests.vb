@@ -48,12 +48,14 @@ Public Class OverlayTests
     End Sub
 
     ' Job 38: River Gages draws the gages of FL.rvr; a click on one opens its gage window, whose Print
-    ' saves the graph as an image and whose Map button shows the gage's map of the maps folder.
+    ' saves the graph as an image and whose Map button shows the gage's map of the maps folder; the
+    ' map viewer, left open, shows the map of the next gage whose Map is pressed (BRVR1, 30 x 20).
     <Fact>
     Public Sub RiverGagesShowAndOpenTheGageWindow()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Directory.CreateDirectory(Path.Combine(_host.AppData, "maps"))
         File.Copy(Path.Combine(_host.RepoRoot, "stubs", "datahost", "zips", "Maps", "FL", "FLgagemaps1", "ALFR1.jpg"), Path.Combine(_host.AppData, "maps", "ALFR1.jpg"), True)
+        Using b As New Drawing.Bitmap(30, 20) : b.Save(Path.Combine(_host.AppData, "maps", "BRVR1.jpg"), Drawing.Imaging.ImageFormat.Jpeg) : End Using
         SetChecked(f.ActiveTreeView, "River Gages", True)
         Try
             Dim gages As List(Of Feature) = Features(f.StormMap, "_RiverGages")
@@ -63,8 +65,12 @@ Public Class OverlayTests
             Assert.NotNull(w)
             PrintToFile(w.PrintBtn, Path.Combine(_host.DataRoot, "river.png"))
             w.MapBtn.PerformClick()
+            Assert.Equal(New Drawing.Size(24, 16), Global.Ellaza.My.MyProject.Forms.GageViewerForm.GagePictureBox.Image.Size)
+            ClickMap(f.StormMap, 30.55, -86.1)
+            w = Application.OpenForms.OfType(Of Global.Ellaza.RiverGageForm)().First()
+            w.MapBtn.PerformClick()
             Dim v As Global.Ellaza.GageViewerForm = Global.Ellaza.My.MyProject.Forms.GageViewerForm
-            Assert.Equal(New Drawing.Size(24, 16), v.GagePictureBox.Image.Size)
+            Assert.Equal(New Drawing.Size(30, 20), v.GagePictureBox.Image.Size)
             v.Close()
             w.Close()
         Finally
@@ -73,21 +79,27 @@ Public Class OverlayTests
     End Sub
 
     ' River gages read again: ticking River Gages once more reads the changed latest.riv afresh, so
-    ' ALFR1 (flood stage 12, major 18) is drawn in major flooding at 19 ft; a gage that no .rvr file
+    ' ALFR1 (flood stage 12, major 18) is drawn in major flooding at 19 ft, and as a forecast gage
+    ' (a circle, no longer the square of the earlier observed-only load); a gage that no .rvr file
     ' lists (XXXX1, after ALFR1) leaves ALFR1's readings alone.
     <Fact>
     Public Sub RiverGagesShowTheReadingsOfEachLoad()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim riv As String = Path.Combine(_host.AppData, "rivers", "latest.riv")
-        Dim record = Function(id As String, level As String) {"""" & id & """", """" & Now.ToString("MM\/dd HH") & """"}.Concat(Enumerable.Repeat(level, 37)).Concat({"6"}).Concat(Enumerable.Repeat(level, 21)).Concat({"0", "0", "0", "0", "0", "6", "0", "0", "0", "0"})
+        Dim record = Function(id As String, level As String, forecast As String) {"""" & id & """", """" & Now.ToString("MM\/dd HH") & """"}.Concat(Enumerable.Repeat(level, 37)).Concat({"6"}).Concat(Enumerable.Repeat(forecast, 21)).Concat({"0", "0", "0", "0", "0", "6", "0", "0", "0", "0"})
         SetChecked(f.ActiveTreeView, "River Gages", True)
         SetChecked(f.ActiveTreeView, "River Gages", False)
-        File.WriteAllText(riv, String.Join(vbCrLf, {"2"}.Concat(record("ALFR1", "19")).Concat(record("XXXX1", "1"))))
+        File.WriteAllText(riv, String.Join(vbCrLf, {"1"}.Concat(record("ALFR1", "19", "0"))))
+        SetChecked(f.ActiveTreeView, "River Gages", True)
+        SetChecked(f.ActiveTreeView, "River Gages", False)
+        File.WriteAllText(riv, String.Join(vbCrLf, {"2"}.Concat(record("ALFR1", "19", "19")).Concat(record("XXXX1", "1", "1"))))
         SetChecked(f.ActiveTreeView, "River Gages", True)
         Try
             Dim alfr1 As InMemoryFeatureLayer = CType(f.StormMap.Overlays("_RiverGages"), LayerOverlay).Layers.OfType(Of InMemoryFeatureLayer).First(Function(l) HasVertexNear(l.InternalFeatures, 30.4, -85.5))
             Assert.Equal(Global.Ellaza.mapDraw_ThinkGeoV6.RIVER_GAGES_MAJOR_FLOODING_COLOR, alfr1.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.FillSolidBrush.Color)
+            Assert.IsType(Of EllipseShape)(alfr1.InternalFeatures.First().GetShape())
             Assert.Equal(19.0!, Global.Ellaza.A_PublicSubs.RiverGage.First(Function(g) Trim(g.ID) = "ALFR1").ObsData(0))
+            Assert.False(Global.Ellaza.A_PublicSubs.RiverGage.First(Function(g) Trim(g.ID) = "ALFR1").ObsDataOnly)
         Finally
             SetChecked(f.ActiveTreeView, "River Gages", False)
             File.Delete(riv)
@@ -129,16 +141,27 @@ Public Class OverlayTests
     End Sub
 
     ' Jobs 41 and 16: Wind Probabilities draws the 34-kt probabilities of the downloaded zip, dated by the
-    ' issue time that its tpcprblty.2026121303.zip names, and a click at a grid point shows its
+    ' issue time that its tpcprblty.2026121303.zip names (the newest, also beside older ones left in the
+    ' folder; kept in UserSettings.xml for the next start), and a click at a grid point shows its
     ' probability in the status bar (Latest_34k.csv: 29.5N 86.0W, 35.5 %).
     <Fact>
     Public Sub WindProbabilitiesShowAndReadAtTheClickedPoint()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        File.Delete(Path.Combine(_host.AppData, "WindProbs", "LatestWindProbs.zip"))
+        Dim probs As String = Path.Combine(_host.AppData, "WindProbs")
+        Dim settings As String = Path.Combine(_host.AppData, "UserSettings.xml")
+        File.Delete(Path.Combine(probs, "LatestWindProbs.zip"))
+        File.Delete(settings)
+        ' The newest name is made first, so that an older one follows it in the folder's listing.
+        For Each stamp As String In {"2026121303", "2026121221", "2026121215", "2026121209"}
+            File.WriteAllText(Path.Combine(probs, "tpcprblty." & stamp & ".zip"), "")
+        Next
         SetChecked(f.ActiveTreeView, "Wind Probabilities", True)
         Try
             Assert.Equal(New Date(2026, 12, 13, 3, 0, 0), Global.Ellaza.A_PublicSubs.CurrentSetupSettings.LastWindProbabilities)
             Assert.Equal("2026121303", Global.Ellaza.A_PublicSubs.CurrentSetupSettings.LastWindProbabilitiesFileName)
+            Dim saved As Global.Ellaza.settingsImportExport = Global.Ellaza.xmlFiles.LoadSettingsFile(settings, New Global.Ellaza.settingsImportExport)
+            Assert.Equal(New Date(2026, 12, 13, 3, 0, 0), saved.LastWindProbabilities)
+            Assert.Equal("2026121303", saved.LastWindProbabilitiesFileName)
             Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01))
             ClickMap(f.StormMap, 29.5, -86.0)
             Assert.Equal("35.5", f.lblWindProb.Text)
@@ -148,6 +171,9 @@ Public Class OverlayTests
         Finally
             Click(f.ActiveTreeView, TestsA.NodeWith(f.ActiveTreeView.Nodes, "34 kt"))
             SetChecked(f.ActiveTreeView, "Wind Probabilities", False)
+            For Each older As String In Directory.GetFiles(probs, "tpcprblty.*")
+                File.Delete(older)
+            Next
         End Try
     End Sub
 
