@@ -184,6 +184,15 @@ Partial Public Class Ellaza
             ' Else and are discarded.
             Case e.KeyChar = "a", e.KeyChar = "b", IsNumeric(e.KeyChar)
             Case e.KeyChar = ControlChars.Cr
+                ' A new advisory drops any alternate track and goes back to the normal track
+                ' before the record moves, as the next and previous buttons do.
+                If A_PublicSubs.AlternateTrackOn Then
+                    A_PublicSubs.AlternateTrackOn = False
+                    mod_Miscellaneous.RestoreOriginalTrack()
+                    _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
+                    SetNormalTrack()
+                    mod_Miscellaneous.SetMenuValues()
+                End If
                 savedRecord = A_PublicSubs.CurrentStormThisRecord
                 found = False
                 advNumber = txtAdvisoryNumber.Text.Trim.ToLower
@@ -230,14 +239,6 @@ Partial Public Class Ellaza
                     ' advisory unchanged.
                     A_PublicSubs.CurrentStormThisRecord = savedRecord
                     Exit Sub
-                End If
-
-                ' A new advisory drops any alternate track and restores the original track
-                ' before the menus are refreshed.
-                If A_PublicSubs.AlternateTrackOn Then
-                    A_PublicSubs.AlternateTrackOn = False
-                    mod_Miscellaneous.RestoreOriginalTrack()
-                    mod_Miscellaneous.SetMenuValues()
                 End If
 
                 ' Animation is stopped, and the forecast and ellipse hours are reset to 0 for

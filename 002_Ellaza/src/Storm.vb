@@ -467,9 +467,10 @@ Public Class Storm
     End Function
 
     ''' <summary>
-    ''' Returns from an alternate track to the advisory saved when the alternate was first shown.
-    ''' The advisory is reloaded, and the shared Advisory1, forecast and compass arrays are
-    ''' rewritten from it before replotting.
+    ''' Returns from an alternate track to the advisory saved when the alternate was first shown,
+    ''' then forgets it, so the next return takes the selection of that time. The advisory is
+    ''' reloaded, and the shared Advisory1, forecast and compass arrays are rewritten from it
+    ''' before replotting.
     ''' </summary>
     Public Sub RestoreStandardAdvisoryAsSelection()
 
@@ -486,6 +487,7 @@ Public Class Storm
         _altRightAdvisorySelected = False
         _regularSelectedAdvisory.ReloadAdvisory()
         SelectedAdvisory = _regularSelectedAdvisory
+        _regularSelectedAdvisory = Nothing
         ' Indexes 1 to 7 of OfficialForecasts go into the 12 to 120 hour fields below; the 96 and
         ' 120 hour fields only when the advisory has a five-day forecast.
         SelectedAdvisory.CurrentHour = 0
@@ -2172,6 +2174,7 @@ Public Class Storm
         Dim index As Short = CurrentStormThisRecord
         AlternateTrackOn = True
         Dim altAdvisory As Advisory = SelectedAdvisory.Clone()
+        altAdvisory.ReloadAdvisory()
 
         Dim CatRng34 As Short
         Dim CatRng50 As Short
@@ -2490,6 +2493,7 @@ Public Class Storm
         ' The clone is taken after the track is computed, while SelectedAdvisory is still the
         ' advisory the track started from.
         _directHitAdvisory = SelectedAdvisory.Clone()
+        _directHitAdvisory.ReloadAdvisory()
         _directHitAdvisory.AdvisoryID = "_" & _directHitAdvisory.AdvID & "_ALTDirectHit " & SelectedCounty
 
         _directHitAdvisory.OfficialForecasts(1).LatLon.Lat = tempLatLon(2).Lat

@@ -218,7 +218,8 @@ Public Class MapStormTests
     ' Job 12: the alternate tracks of the average error lie left (west) and right (east) of the
     ' official track of a storm moving north (12 h: 28.2N 86.25W), with legs as long as the official
     ' ones (36-48 h: 1.39 degrees, 96-120 h: 4.0). Stepping the advisory either way goes back to the
-    ' official track, and unticking leaves the item off.
+    ' official track, and unticking leaves the item off. An alternate chosen after Previous is built
+    ' from advisory 2; "Specific Advisory" 3 goes back to the official track, drawn on its own points.
     <Fact>
     Public Sub AlternateTracksLieEitherSideOfTheOfficialTrack()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -241,8 +242,15 @@ Public Class MapStormTests
                 PressButton(b)
                 Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
             Next
-            PressButton(f.NextAdvisoryButton)
+            SetChecked(t, "Alternate Track", True)
+            Assert.NotEmpty(Features(f.StormMap, "TALON__2_ALTright_ForecastTrackAlternate"))
+            f.txtAdvisoryNumber.Text = "3"
+            f.txtAdvisoryNumber.TextBox.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtAdvisoryNumber.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
+            Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
+            SetChecked(t, "Hourly Forecast Positions", False)
+            Assert.True(HasVertexNear(Features(f.StormMap, "TALON_3_ForecastTrackOfficial"), 28.2, -86.25))
         Finally
+            SetChecked(t, "Hourly Forecast Positions", True)
             SetChecked(t, "Alternate Track", False)
             Using TestsA.WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(d) d.CancelBtn.PerformClick())
                 Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
@@ -254,7 +262,8 @@ Public Class MapStormTests
     ' Job 12 in the archive tree, on a storm without a five-day forecast (NESSA 2024, moving
     ' north-north-west: 6 h at 14.8N 93.0W, right track 14.85N 92.81W): "Avg Error Right" draws the
     ' right-hand track; a cancelled county dialog leaves no alternate track; a second direct hit
-    ' labels its own track.
+    ' labels its own track; after a direct hit, Previous and Next draw the official track on its own
+    ' points.
     <Fact>
     Public Sub ArchivedStormAlternateTracks()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
@@ -288,7 +297,17 @@ Public Class MapStormTests
             Dim track As List(Of Feature) = Features(f.StormMap, "ForecastTrackAlternate")
             Dim labels As List(Of PointShape) = Features(f.StormMap, "_ForecastLabels").Select(Function(l) CType(l.GetShape(), PointShape)).ToList()
             Assert.True(labels.Count > 0 AndAlso labels.All(Function(p) HasVertexNear(track, p.Y, p.X, 0.01)))
+            PressButton(f.PreviousAdvisoryButton)
+            PressButton(f.NextAdvisoryButton)
+            Using county("Florida", "Alpha")
+                SetChecked(t, "Alternate Track", True)
+            End Using
+            PressButton(f.PreviousAdvisoryButton)
+            PressButton(f.NextAdvisoryButton)
+            SetChecked(t, "Hourly Forecast Positions", False)
+            Assert.True(HasVertexNear(Features(f.StormMap, "NESSA_3_ForecastTrackOfficial"), 14.8, -93.0))
         Finally
+            SetChecked(t, "Hourly Forecast Positions", True)
             SetChecked(t, "Alternate Track", False)
             BackToCurrentStorm(f)
         End Try
