@@ -2175,6 +2175,7 @@ Public Class Storm
         AlternateTrackOn = True
         Dim altAdvisory As Advisory = SelectedAdvisory.Clone()
         altAdvisory.ReloadAdvisory()
+        altAdvisory.ComputeMissingWindRanges()
 
         Dim CatRng34 As Short
         Dim CatRng50 As Short
@@ -2494,6 +2495,7 @@ Public Class Storm
         ' advisory the track started from.
         _directHitAdvisory = SelectedAdvisory.Clone()
         _directHitAdvisory.ReloadAdvisory()
+        _directHitAdvisory.ComputeMissingWindRanges()
         _directHitAdvisory.AdvisoryID = "_" & _directHitAdvisory.AdvID & "_ALTDirectHit " & SelectedCounty
 
         _directHitAdvisory.OfficialForecasts(1).LatLon.Lat = tempLatLon(2).Lat
