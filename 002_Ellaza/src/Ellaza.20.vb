@@ -82,8 +82,11 @@ Partial Public Class Ellaza
                 End If
             End If
         Next
-        ' The evacuation data unzipped here is read as at the start.
-        If StatesAlreadyDoneArrayList.Count > 0 Then DefaultSetup_EvacData()
+        ' The evacuation data and risk profiles unzipped here are read as at the start.
+        If StatesAlreadyDoneArrayList.Count > 0 Then
+            DefaultSetup_EvacData()
+            RiskProfile.CheckForRiskProfiles()
+        End If
     End Sub
 
     Private Sub ComputeAlternateDirectHit()

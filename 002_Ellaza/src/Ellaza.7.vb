@@ -84,10 +84,15 @@ Partial Public Class Ellaza
                     HeadLineLabel = DirectCast(riskprofilecontrol, Label)
                 End If
             Next
+            ' Buttons 2 to 4 likewise follow the chosen level's group count.
+            Dim LevelGroups As Integer = If(RPLocalOrState = "State", NumberStateGroups, NumberLocalGroups)
             For Each riskprofilecontrol As Control In CurrentTextAndMapTab.Controls
                 If riskprofilecontrol.Name = "riskprofilebuttononewayconcerns" Then
                     riskprofilecontrol.Visible = DoRepeatReport
                 End If
+                If riskprofilecontrol.Name = "riskprofilebuttonstormintensity" Then riskprofilecontrol.Visible = LevelGroups > 1
+                If riskprofilecontrol.Name = "riskprofilebuttonevaccharacteristics" Then riskprofilecontrol.Visible = LevelGroups > 2
+                If riskprofilecontrol.Name = "riskprofilebuttonotherconsiderations" Then riskprofilecontrol.Visible = LevelGroups > 3
             Next
             ' Choosing a county restarts at group 1, with the summary off and its results marked
             ' not done.

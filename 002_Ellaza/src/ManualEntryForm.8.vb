@@ -83,6 +83,7 @@ Partial Public Class ManualEntryForm
 
             If (Val(AdvisoryNumberCombo.Text) = 0) Then
                 MsgBox("You haven't entered an Advisory Number!")
+                Exit Sub
             End If
         End If
 

@@ -71,6 +71,10 @@ Partial Public Class ManualEntryForm
             A_PublicSubs.AdvisoryTemp(NewRecord).F72HrMaxWind = Val(MaxWindBox(5))
             A_PublicSubs.AdvisoryTemp(NewRecord).F96HrMaxWind = Val(MaxWindBox(6))
             A_PublicSubs.AdvisoryTemp(NewRecord).F120HrMaxWind = Val(MaxWindBox(7))
+            ' The status follows the initial wind: 1 depression, 2 tropical storm, 3 hurricane.
+            If A_PublicSubs.AdvisoryTemp(NewRecord).InitMaxWind < 34 Then A_PublicSubs.AdvisoryTemp(NewRecord).StatusOfStorm = 1
+            If A_PublicSubs.AdvisoryTemp(NewRecord).InitMaxWind >= 34 Then A_PublicSubs.AdvisoryTemp(NewRecord).StatusOfStorm = 2
+            If A_PublicSubs.AdvisoryTemp(NewRecord).InitMaxWind >= 64 Then A_PublicSubs.AdvisoryTemp(NewRecord).StatusOfStorm = 3
 
             ' radii stop at 72 hr. The 96 and 120 hr slots used by the track have no wind radius
             ' fields here.

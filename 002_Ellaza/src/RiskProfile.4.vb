@@ -397,7 +397,6 @@ Partial Module RiskProfile
 
                             If UseEvacBuffer = True Then
                                 DataHrs = EvacScenario(InxScen).ClrTime(AdjResp, AdjOcc, MaxZoneXsAffect) + EvacScenario(InxScen).BufferHrs
-                                If EvacScenario(InxScen).BufferHrs > 0 Then LookUp = "(includes" & Str(EvacScenario(InxScen).BufferHrs) & " hrs buffer)"
                             Else
                                 DataHrs = EvacScenario(InxScen).ClrTime(AdjResp, AdjOcc, MaxZoneXsAffect)
                             End If
@@ -407,6 +406,8 @@ Partial Module RiskProfile
                             If DataHrs > MaxClearance Then
                                 MaxClearance = DataHrs
                                 MaxClearCatInx = InxScen
+                                LookUp = ""
+                                If UseEvacBuffer = True And EvacScenario(InxScen).BufferHrs > 0 Then LookUp = "(includes" & Str(EvacScenario(InxScen).BufferHrs) & " hrs buffer)"
                                 MaxWindIndex = MaxZoneXsAffect + 1 'back into scenario indexes from 0 based arrays to 1 based scenarios
                             End If
 

@@ -260,25 +260,32 @@ Public Class EvacuationTests
     <Fact>
     Public Sub CountyProfileNamesTheScenarioOfTheLongestClearance()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        ' For a while a made-up FL profile: one state group, and a county group that asks for the clearance time.
+        ' For a while a made-up FL profile: two state groups, and one county group that asks for the clearance time.
         Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
-        Dim was As String = File.ReadAllText(rsk)
-        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1",
-            """Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", """Any"","">=0"","""",""green"",0",
+        Dim was As String = File.ReadAllText(rsk), buffer As Boolean = P.UseEvacBuffer
+        Dim category() As String = {"""Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", """Any"","">=0"","""",""green"",0"}
+        File.WriteAllLines(rsk, {"statename,""Florida""", "state,2", """Statewide"",1", """Storm"",1"}.Concat(category).Concat(category).Concat({
             "local,1", """County"",1", """Clearance time"",""COUNTYGETCLEARANCETIME"",""FL"",1", """Any"","">=0"","""",""green"",0",
             "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Bravo""", "watchwarncounties,1", """FL"",""Bravo"",2.5,3.5",
-            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""})
+            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""}))
         Try
-            ' Zone A set to Worst / Slow has the longest time; the later Zones A and B keeps Medium / Medium.
-            P.EvacScenario(Scenario("BRVA")).Occupancy = 4 : P.EvacScenario(Scenario("BRVA")).Response = 4
+            ' Zone A set to Worst / Slow with a 1 hour buffer has the longest time; the later Zones A and B, set to
+            ' Low / Immediate with a 4 hour buffer, stays shorter.
+            P.UseEvacBuffer = True
+            P.EvacScenario(Scenario("BRVA")).Occupancy = 4 : P.EvacScenario(Scenario("BRVA")).Response = 4 : P.EvacScenario(Scenario("BRVA")).BufferHrs = 1
+            P.EvacScenario(Scenario("BRVB")).Occupancy = 1 : P.EvacScenario(Scenario("BRVB")).Response = 1 : P.EvacScenario(Scenario("BRVB")).BufferHrs = 4
             Dim tab As Control = RunReport(f, "Risk Profile for FL")
-            ' Only the profile's one state group has a button.
-            Assert.Equal({True, False, False, False, False}, {"riskareadefinition", "stormintensity", "evaccharacteristics", "otherconsiderations", "onewayconcerns"}.Select(Function(n) tab.Controls("riskprofilebutton" & n).Visible))
+            ' Each level shows a button for each of its groups: two at the state, one at a county.
+            Dim buttons As Func(Of IEnumerable(Of Boolean)) = Function() {"riskareadefinition", "stormintensity", "evaccharacteristics", "otherconsiderations", "onewayconcerns"}.Select(Function(n) tab.Controls("riskprofilebutton" & n).Visible)
+            Assert.Equal({True, True, False, False, False}, buttons())
             Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
             list.SelectedIndex = list.FindString("FL Bravo")
             _host.Pump()
+            Assert.Equal({True, False, False, False, False}, buttons())
             Assert.Contains(" Worst Occ. / Slow Resp.", P.LocalResultAmount(1, 1))
+            Assert.EndsWith(" (includes 1 hrs buffer)", P.LocalResultAmount(1, 1))
         Finally
+            P.UseEvacBuffer = buffer
             File.WriteAllText(rsk, was)
             ReadSetup()
         End Try

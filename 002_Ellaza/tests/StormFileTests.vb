@@ -178,28 +178,37 @@ NNNN
                                             d.AdvyDateCombo.SelectedIndex -= 1
                                         End Sub)
             Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
-            ' Advisory 4 is added a day after advisory 3, which keeps its own date.
+            ' Advisory 4 is added a day after advisory 3, which keeps its own date; its 75 kt make it a hurricane (3).
             Assert.Equal({1, 2, 3, 4}, Enumerable.Range(1, CInt(CurrentStormTotalRecords)).Select(Function(i) CInt(Advisory1(i).AdvyNumber)))
             Assert.Equal(CInt(Advisory1(3).AdvyDate) + 1, CInt(Advisory1(4).AdvyDate))
+            Assert.Equal(3, CInt(Advisory1(4).StatusOfStorm))
         Finally
             ShowTalon()
         End Try
     End Sub
 
     <Fact>
-    Public Sub ManualEditRefusesAnEmptyPosition()
+    Public Sub ManualEditRefusesAnEmptyPositionOrAdvisoryNumber()
         Dim f As Global.Ellaza.Ellaza = ShowTalon()
         Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
         Dim before As String = File.ReadAllText(stm)
-        Dim stayedOpen As Boolean
-        UseFromTree(Of Global.Ellaza.ManualEntryForm)(f, "Manual Edit...", Sub(d)
-                                                                              d.InitLat.Text = ""
-                                                                              d.SaveButton.PerformClick()
-                                                                              stayedOpen = d.Visible
-                                                                          End Sub)
-        Assert.True(stayedOpen)
+        ' An empty position; an empty advisory number, on a day before advisory 1 (so that no other check stops the save).
+        For Each blank As Action(Of Global.Ellaza.ManualEntryForm) In New Action(Of Global.Ellaza.ManualEntryForm)() {Sub(d) d.InitLat.Text = "",
+                Sub(d)
+                    d.AdvisoryNumberCombo.Text = ""
+                    d.AdvyDateCombo.SelectedIndex += 2
+                End Sub}
+            Dim stayedOpen As Boolean = False
+            UseFromTree(Of Global.Ellaza.ManualEntryForm)(f, "Manual Edit...", Sub(d)
+                                                                                  blank(d)
+                                                                                  d.SaveButton.PerformClick()
+                                                                                  stayedOpen = d.Visible
+                                                                              End Sub)
+            Assert.True(stayedOpen)
+            Assert.Equal(before, File.ReadAllText(stm))
+        Next
         Assert.Contains(_host.Messages, Function(m) m.StartsWith("There are some missing storm positions"))
-        Assert.Equal(before, File.ReadAllText(stm))
+        Assert.Contains("You haven't entered an Advisory Number!", _host.Messages)
     End Sub
 
     <Fact>

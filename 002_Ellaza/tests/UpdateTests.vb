@@ -235,8 +235,12 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub ChangedPluginListFetchesTheStateEvacuationData()
-        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
         TestsA.UpdateNow(f, True)
+        ' The program starts without the FL risk profile, which is then fetched in the state's zip.
+        File.Delete(AppFile("evacdata/flrisk.rsk"))
+        ReadSetup()
+        Assert.Throws(Of Exception)(Sub() RunReport(f, "Risk Profile for FL"))
         Dim ctt As String = AppFile("evacdata/FL001.ctt")
         File.Delete(ctt)
         Dim listing As String = AppFile("filesizes.txt")
@@ -244,6 +248,8 @@ Public Class UpdateTests
         TestsA.UpdateNow(f)
         Assert.True(File.Exists(ctt), String.Join(" | ", TestsA.LogLines()))
         Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
+        Assert.Equal("risk profile", CStr(RunReport(f, "Risk Profile for FL").Tag))
+        Tidy(_host)
     End Sub
 
     <Fact>
