@@ -86,6 +86,7 @@ Partial Public Class Ellaza
         If StatesAlreadyDoneArrayList.Count > 0 Then
             DefaultSetup_EvacData()
             RiskProfile.CheckForRiskProfiles()
+            RPNamesAddedAlready = False
         End If
     End Sub
 

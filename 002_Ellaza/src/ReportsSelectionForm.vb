@@ -96,22 +96,25 @@ Public Class ReportsSelectionForm
                 End If
             Next
 
-            ' The risk profiles read last are listed in place of those listed before.
-            For i As Int16 = ReportsList.Items.Count - 1 To 0 Step -1
-                If InStr(ReportsList.Items(i), "Risk Profile for") = 1 Then ReportsList.Items.RemoveAt(i)
-            Next
+            If RPNamesAddedAlready = False Then
+                ' After a plug-in update the profiles listed before give way to those read then.
+                For i As Int16 = ReportsList.Items.Count - 1 To 0 Step -1
+                    If InStr(ReportsList.Items(i), "Risk Profile for") = 1 Then ReportsList.Items.RemoveAt(i)
+                Next
 
-            For c As Int16 = 1 To NumberOfRiskProfiles
-                Dim saveReportPreference As String = ""
+                For c As Int16 = 1 To NumberOfRiskProfiles
+                    Dim saveReportPreference As String = ""
 
-                saveReportPreference = RiskProfileReportNames(c)
-                If InStr(saveReportPreference, "for VA") > 0 Then
-                    ' This suffix is display only; OKButton_Click strips it before the name is
-                    ' used.
-                    saveReportPreference = saveReportPreference & " (+n.e. NC)"
-                End If
-                ReportsList.Items.Add(saveReportPreference)
-            Next
+                    saveReportPreference = RiskProfileReportNames(c)
+                    If InStr(saveReportPreference, "for VA") > 0 Then
+                        ' This suffix is display only; OKButton_Click strips it before the name is
+                        ' used.
+                        saveReportPreference = saveReportPreference & " (+n.e. NC)"
+                    End If
+                    ReportsList.Items.Add(saveReportPreference)
+                Next
+                RPNamesAddedAlready = True
+            End If
 
             'Remove facility times from list of reports when there are no facilities.
             If TotalFacilities = 0 Then

@@ -238,8 +238,10 @@ Public Class UpdateTests
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         TestsA.UpdateNow(f, True)
         ' The program starts without the FL risk profile, which is then fetched in the state's zip.
+        Assert.Equal("risk profile", CStr(RunReport(f, "Risk Profile for FL").Tag))
         File.Delete(AppFile("evacdata/flrisk.rsk"))
         ReadSetup()
+        RPNamesAddedAlready = False
         Assert.Throws(Of Exception)(Sub() RunReport(f, "Risk Profile for FL"))
         Dim ctt As String = AppFile("evacdata/FL001.ctt")
         File.Delete(ctt)
