@@ -1216,7 +1216,7 @@ Module A_PublicSubs
     Public TempFcstLat(120) As Single
     Public TempFcstLon(120) As Single
     Public MaxWind(120) As Short
-    Public WindDirection() As String = {"N", "N", "NNE", "NNE", "NE", "NE", "NE", "ENE", "ENE", "E", "E", "ESE", "ESE", "SE", "SE", "SE", "SSE", "SSE", "S", "S", "SSW", "SSW", "SW", "SW", "SW", "WSW", "WSW", "W", "W", "WNW", "WNW", "NW", "NW", "NW", "NNW", "N", "N"}
+    Public WindDirection() As String = {"N", "N", "NNE", "NNE", "NE", "NE", "ENE", "ENE", "E", "E", "E", "ESE", "ESE", "SE", "SE", "SSE", "SSE", "S", "S", "S", "SSW", "SSW", "SW", "SW", "WSW", "WSW", "W", "W", "W", "WNW", "WNW", "NW", "NW", "NNW", "NNW", "N", "N"}
 
     ' Stats from past advisories
     Public Fcst64Kt(120, 36) As Short

@@ -570,6 +570,7 @@ Partial Public Class Ellaza
                 ' The file is shown first. If it turns out to be the server's error page, the
                 ' message below replaces it.
                 AdvisoryTextBox.LoadFile(LocalFil, RichTextBoxStreamType.PlainText)
+                AdvisoryTextFile = LocalFil
                 ' Only the first line is read, which is enough to find DOCTYPE in an HTML error
                 ' page. FileClose with no arguments closes every file opened with FileOpen.
                 FileOpen(1, LocalFil, OpenMode.Input)

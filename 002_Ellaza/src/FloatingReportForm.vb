@@ -32,9 +32,8 @@ Public Class FloatingReportForm
         HeadlineLabel = Nothing
 
         CurrentReportLocation = 2 '0-hidden, 1-In Ellaza report tab., 2=In floating Report form
-        ' Only the refresh buttons are given an AccessibleName in LoadAnalysisForm, so the report
-        ' name here follows whichever control raised the event.
-        CurrentReportName = sender.AccessibleName
+        ' The form's AccessibleName holds the report it shows (LoadAnalysisForm).
+        CurrentReportName = Me.AccessibleName
 
         ' DatGrid stays Nothing when no control is named reportlist. The sort branches below pass
         ' it on as it is.

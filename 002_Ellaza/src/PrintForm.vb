@@ -972,10 +972,12 @@ Public Class PrintForm
             PrintSelection = TypeOfPrint.PrintReport
             CurrentReportName = My.Forms.Ellaza.TextAndMapTab.SelectedTab.ToolTipText
         End If
-        ' These name tests run after the tab test and override it. "risk profile" is tested last,
-        ' so it wins over "Graph".
-        If InStr(CurrentReportName, "Graph") > 0 Then PrintSelection = TypeOfPrint.PrintReportGraph
-        If InStr(LCase(CurrentReportName), "risk profile") > 0 Then PrintSelection = TypeOfPrint.PrintRiskProfile
+        ' Where the report is what is printed (a report tab, or the floating window's print), these
+        ' name tests override the tab test. "risk profile" is tested last, so it wins over "Graph".
+        If InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport Then
+            If InStr(CurrentReportName, "Graph") > 0 Then PrintSelection = TypeOfPrint.PrintReportGraph
+            If InStr(LCase(CurrentReportName), "risk profile") > 0 Then PrintSelection = TypeOfPrint.PrintRiskProfile
+        End If
         Select Case PrintSelection
             ' A zero selection is treated the same as the storm map.
             Case 0, TypeOfPrint.PrintMap

@@ -45,9 +45,8 @@ Public Class ReportsSelectionForm
         Ellaza.TextAndMapTab.Focus()
 
         If DialogResult = Windows.Forms.DialogResult.Cancel Then
-            ' TotalTabs - 1 is the last tab's index; when the previous tab was the last one, the
-            ' selection is left unchanged.
-            If PreviousTextAndMapTabIndex <> TotalTabs - 1 Then
+            ' Only a dialog opened from the (+) tab, the last one, goes back to the tab shown before.
+            If Ellaza.TextAndMapTab.SelectedIndex = TotalTabs - 1 AndAlso PreviousTextAndMapTabIndex <> TotalTabs - 1 Then
                 Ellaza.TextAndMapTab.SelectedIndex = PreviousTextAndMapTabIndex
             End If
             Close()

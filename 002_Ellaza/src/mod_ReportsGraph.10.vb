@@ -189,9 +189,9 @@ Partial Module mod_ReportsGraph
 Skip2End:
         Next
 
-        ' ThisItem ends as the last row index, or -1 when no county qualified. The title never
-        ' shows less than 0.
-        AffectedThisMEOW = ThisItem
+        ' ThisItem ends as the last row index, or -1 when no county qualified; the title shows the
+        ' row count.
+        AffectedThisMEOW = ThisItem + 1
         If AffectedThisMEOW < 0 Then AffectedThisMEOW = 0
 
         TypeDesc = ""

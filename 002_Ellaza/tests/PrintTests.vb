@@ -86,14 +86,30 @@ Public Class PrintTests
     <Fact>
     Public Sub AdvisoryTextIsSavedFromThePrintForm()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        TestsA.Choose(f.ActiveTreeView, "TALON")
         Dim txt As String = Path.Combine(_host.DataRoot, "advisory.txt")
         SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
         Assert.Equal(File.ReadAllText(P.AdvisoryTextFile), File.ReadAllText(txt))
+        ' The text of the storm shown next (NESSA), fetched from the host as its public advisory is shown, is the one saved.
+        Dim nessa As String = Path.Combine(_host.DataRoot, "nessa.txt")
+        File.Delete(Path.Combine(_host.AppData, "AdvyText", "EastPac", "2024", "NESSA03.pub"))
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        Try
+            SetChecked(f.ArchiveTreeView, "2024", True)
+            SetChecked(f.ArchiveTreeView, "NESSA", True)
+            f.rdoPubAdv.PerformClick()
+            SaveFromTab(f, f.AdvisoryTextTab, nessa, Function(d) d.PrintWhatOption1)
+        Finally
+            BackToCurrentStorm(f)
+        End Try
+        Assert.Equal(File.ReadAllText(Path.Combine(_host.RepoRoot, "stubs", "datahost", "site", "AdvyText", "EastPac", "2024", "NESSA03.pub")), File.ReadAllText(nessa))
     End Sub
 
     <Fact>
     Public Sub MapIsSavedAsAnImage()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' A graph report shown before leaves the map's choice as it is.
+        RunReport(f, "Storm Statistics Graph")
         Dim png As String = Path.Combine(_host.DataRoot, "map.png")
         SaveFromTab(f, f.StormMapTab, png, Function(d) d.PrintWhatOption2)
         Using img As Image = Image.FromFile(png)

@@ -157,6 +157,12 @@ Public Class ReportTests
         Dim rows As List(Of String()) = Cells(Grid(tab))
         Assert.Equal({"Advisory # 1", "25.4 N", "86.6 W"}, rows(0).Skip(1).Take(3))
         Assert.Equal({"27.1 N", "86.5 W"}, rows.First(Function(r) r(1) = "0 hr fcst").Skip(2).Take(2))
+        ' Cancel in the dialog opened from the toolbar's Go leaves the map shown, though the report tab was shown before.
+        f.TextAndMapTab.SelectedIndex = 0
+        WhenOpen("ReportsSelectionForm", Sub(d) PressNamed(d, "CancelBtn"))
+        f.AnalysisButton.PerformClick()
+        Rethrow()
+        Assert.Equal(0, f.TextAndMapTab.SelectedIndex)
     End Sub
 
     <Fact>
@@ -190,6 +196,9 @@ Public Class ReportTests
         End Try
         Assert.Equal({"ALPA"}, Cells(Grid(tab)).Select(Function(r) r(1)))
         Assert.Empty(TestsA.LogLines().Skip(logged))
+        ' Refreshed with no local county left, it says so, with no times of the scenario listed before.
+        CType(tab.Controls("bottombuttonrefresh"), Button).PerformClick()
+        Assert.Equal({"No Local", "Evac Times", "", "", "", "", "", "", "", ""}, Cells(Grid(tab)).Single())
     End Sub
 
     <Fact>
@@ -219,6 +228,9 @@ Public Class ReportTests
             Dim directions As List(Of String) = Cells(Grid(floating)).Where(Function(r) r(0) <> "").Select(Function(r) r(2)).ToList()
             Assert.NotEmpty(directions)
             Assert.All(directions, Sub(d) Assert.Matches("^(Variable|[NESW]{1,3} \(\d{3}\))$", d))
+            ' The name is the 16-point one of the bearing (330 is NNW).
+            Dim points As String() = Split("N NNE NE ENE E ESE SE SSE S SSW SW WSW W WNW NW NNW")
+            Assert.All(directions.Where(Function(d) d <> "Variable"), Sub(d) Assert.Equal(points(CInt(CInt(d.Substring(d.Length - 4, 3)) / 22.5) Mod 16), d.Split(" "c)(0)))
         Finally
             floating.Close()
         End Try
@@ -338,6 +350,7 @@ Public Class ReportTests
         ' The category 2 area of gulf.mew covers Alpha and Bravo; Charlie lies west of both areas.
         Assert.Equal({"FL Alpha", "FL Bravo"}, Cells(Grid(tab)).Select(Function(r) r(0)))
         Assert.Equal(">=050 knots (58mph) and <65 knots (75mph)", Row(tab, "FL Alpha")(1))
+        Assert.EndsWith("( 2 Items)", tab.Controls("typeofreportlabel").Text)
     End Sub
 
     <Fact>
@@ -368,5 +381,21 @@ Public Class ReportTests
         End Try
         Assert.Empty(f.TextAndMapTab.TabPages.Cast(Of TabPageAdv).Where(Function(t) CStr(t.Tag) = "report"))
         Assert.Equal({0, 0}, {CInt(P.AnalysisTabCount), f.TextAndMapTab.SelectedIndex})
+    End Sub
+
+    <Fact>
+    Public Sub FloatingReportButtonsRedoTheList()
+        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
+        Dim listed As Integer
+        Try
+            RunReport(Talon(_host), "Evacuation Timing All Affected Areas", "ReportLocation3")
+            ' In Error Cone leaves out Charlie, which lies outside the cone.
+            PressNamed(floating, "bottombuttonerrorcone")
+            listed = Cells(Grid(floating)).Count
+        Finally
+            PressNamed(floating, "bottombuttonallitems")
+            floating.Close()
+        End Try
+        Assert.Equal(3, listed)
     End Sub
 End Class
