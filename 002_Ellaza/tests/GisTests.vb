@@ -117,12 +117,7 @@ Public Class GisTests
         End Try
         Dim saved As String = Path.Combine(_host.DataRoot, "121312z_2026.qpf")
         File.Copy(Path.Combine(_host.AppData, "rain", "LATEST.qpf"), saved, True)
-        Dim node As TreeNodeAdv = TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
-        f.ActiveAndArchiveTab.SelectedIndex = 1
-        SetChecked(f.ArchiveTreeView, "2024", True)
-        SetChecked(f.ArchiveTreeView, "OSWIN", True)
-        SaveAs(saved)
-        Click(f.ArchiveTreeView, node)
+        Dim node As TreeNodeAdv = ShowArchivedRain(f, saved)
         Try
             Assert.Contains("-87.00,29.30", File.ReadAllText(ExportItem(f, "HPC rainfall forecast - Day 1", Path.Combine(_host.DataRoot, "gisrain", "rain3.gen"))))
         Finally

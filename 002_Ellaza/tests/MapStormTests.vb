@@ -34,6 +34,17 @@ Friend Module MapTestTools
         If n.Checked <> wanted Then Click(tree, n)
     End Sub
 
+    ''' <summary>Shows archived OSWIN 2024 and opens the saved rain file under "Other Archived Data"; returns its node.</summary>
+    Function ShowArchivedRain(ByVal f As Global.Ellaza.Ellaza, ByVal saved As String) As TreeNodeAdv
+        Dim node As TreeNodeAdv = TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        SetChecked(f.ArchiveTreeView, "2024", True)
+        SetChecked(f.ArchiveTreeView, "OSWIN", True)
+        SaveAs(saved)
+        Click(f.ArchiveTreeView, node)
+        Return node
+    End Function
+
     ''' <summary>Unticks the archived storms and clicks TALON again, as the user does.</summary>
     Sub BackToCurrentStorm(ByVal f As Global.Ellaza.Ellaza)
         SetChecked(f.ArchiveTreeView, "NESSA", False)

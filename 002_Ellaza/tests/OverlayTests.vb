@@ -199,12 +199,7 @@ Public Class OverlayTests
     Public Sub ArchivedRainFileIsDrawn()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim saved As String = TempFile("121312z_2026.qpf", File.ReadAllText(Path.Combine(_host.AppData, "rain", "LATEST.qpf")))
-        Dim node As TreeNodeAdv = TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
-        f.ActiveAndArchiveTab.SelectedIndex = 1
-        SetChecked(f.ArchiveTreeView, "2024", True)
-        SetChecked(f.ArchiveTreeView, "OSWIN", True)
-        SaveAs(saved)
-        Click(f.ArchiveTreeView, node)
+        Dim node As TreeNodeAdv = ShowArchivedRain(f, saved)
         Try
             Assert.True(HasVertexNear(Features(f.StormMap, "_archive_Rain_Day_"), 29.3, -87.0))
         Finally

@@ -146,6 +146,17 @@ Public Class ReportTests
         Return Cells(Grid(tab)).First(Function(r) r(0) = first)
     End Function
 
+    ''' <summary>Runs a report with the Wind Probabilities overlay shown, as it must be, and hides it again.</summary>
+    Private Shared Function RunWithWindProbabilities(ByVal f As Global.Ellaza.Ellaza, ByVal name As String) As TabPageAdv
+        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
+        If Not n.Checked Then Click(f.ActiveTreeView, n)
+        Try
+            Return RunReport(f, name)
+        Finally
+            Click(f.ActiveTreeView, n)
+        End Try
+    End Function
+
     <Fact>
     Public Sub ReportChosenInTheSelectionDialogOpensInANewTab()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -271,14 +282,7 @@ Public Class ReportTests
     <Fact>
     Public Sub WindProbabilitiesAddUpOverThePeriods()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
-        If Not n.Checked Then Click(f.ActiveTreeView, n)
-        Dim tab As TabPageAdv
-        Try
-            tab = RunReport(f, "Wind Probabilities All Affected Areas")
-        Finally
-            Click(f.ActiveTreeView, n)
-        End Try
+        Dim tab As TabPageAdv = RunWithWindProbabilities(f, "Wind Probabilities All Affected Areas")
         Dim rows As List(Of String()) = Cells(Grid(tab))
         Assert.Equal("16 (16)|16 (32)|16 (48)|17 (65)", String.Join("|", Row(tab, "FL Alpha - 34kt").Skip(1).Take(4)).Replace("  ", " ").Replace("  ", " "))
         ' Each period gives its own chance and, in brackets, the chance so far.
@@ -294,8 +298,6 @@ Public Class ReportTests
     <Fact>
     Public Sub WindProbabilityGraphChartsEachPeriodOfTheCounty()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
-        If Not n.Checked Then Click(f.ActiveTreeView, n)
         WhenOpen("SelectCountyForm", Sub(d)
             Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
             c.StateList.SelectedIndex = c.StateList.FindString("Florida")
@@ -303,12 +305,7 @@ Public Class ReportTests
             c.CountyList.SelectedIndex = c.CountyList.FindString("Alpha")
             c.OKButton.PerformClick()
         End Sub)
-        Dim tab As TabPageAdv
-        Try
-            tab = RunReport(f, "Wind Probabilities Single Location Graph")
-        Finally
-            Click(f.ActiveTreeView, n)
-        End Try
+        Dim tab As TabPageAdv = RunWithWindProbabilities(f, "Wind Probabilities Single Location Graph")
         ' Alpha's highest point, 30.2N 85.5W, lies 2/5 of the way from 30.0N to 30.5N: in the first 6 h 7.8 to 8.4 % (34 kt)
         ' gives 8.04, 4.5 to 4.9 (50 kt) 4.66, 2.2 to 2.4 (64 kt) 2.28, rounded 8, 5 and 2. The periods add up to the
         ' chance by 48 h: 62.8 to 67.4 gives 64.64, 65 %.
