@@ -236,8 +236,9 @@ Partial Public Class Ellaza
                 If Not found Then
                     MsgBox("Advisory '" & advNumber & "' does not exist", MsgBoxStyle.OkOnly)
                     ' The record position is restored so a failed lookup leaves the current
-                    ' advisory unchanged.
+                    ' advisory unchanged; the map is redrawn, as any alternate track was dropped above.
                     A_PublicSubs.CurrentStormThisRecord = savedRecord
+                    FinalizeMap(False)
                     Exit Sub
                 End If
 

@@ -468,7 +468,7 @@ Partial Public Class Ellaza
                 ' otherwise it is lost.
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
                 A_PublicSubs.WindDisplayType = 0
-                A_PublicSubs.EllipseHr = A_PublicSubs.FcstHour
+                A_PublicSubs.EllipseHr = If(A_PublicSubs.activeStorms.Display, A_PublicSubs.activeStorms, A_PublicSubs.archiveStorms).SelectedStorm.SelectedAdvisory.CurrentHour
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             Else
                 A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse = False
@@ -482,7 +482,7 @@ Partial Public Class Ellaza
                 A_PublicSubs.AnalyzedStorm_WantedItems.WindDonutEllipse = False
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
                 A_PublicSubs.WindDisplayType = 0
-                A_PublicSubs.EllipseHr = A_PublicSubs.FcstHour
+                A_PublicSubs.EllipseHr = If(A_PublicSubs.activeStorms.Display, A_PublicSubs.activeStorms, A_PublicSubs.archiveStorms).SelectedStorm.SelectedAdvisory.CurrentHour
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             End If
             A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = Not A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34

@@ -204,6 +204,7 @@ Partial Public Class Ellaza
 
                     currentActiveStorm = CType(activeStorms.Item(ClickedNode.Tag), Storm)
                     activeStorms.SelectStorm(activeStorms.Item(ClickedNode.Tag))
+                    activeStorms.SelectedStorm.SelectSpecificAdvisory(activeStorms.SelectedStorm.CurrentAdvisory.AdvisoryNumber)
                     ' The storm's display follows the node's check box, and an unchecked storm has
                     ' its layers taken off the map.
                     activeStorms.SelectedStorm.Display = ClickedNode.Checked

@@ -159,6 +159,10 @@ Public Class MapStormTests
         PressButton(f.PreviousAdvisoryButton)
         Assert.True(HasVertexNear(Features(f.StormMap, "TALON_2_"), 26.2, -86.6, 0.06))
         Assert.Empty(Features(f.StormMap, "TALON_3_"))
+        ' Clicking the storm's name shows its last advisory.
+        TestsA.Choose(f.ActiveTreeView, "TALON")
+        Assert.Empty(Features(f.StormMap, "TALON_2_"))
+        PressButton(f.PreviousAdvisoryButton)
         PressButton(f.NextAdvisoryButton)
         PressButton(f.TimeForwardButton, MouseButtons.Right)
         Assert.NotEmpty(Features(f.StormMap, "TALON_3_6_WindElipse"))
@@ -208,12 +212,16 @@ Public Class MapStormTests
                             Assert.Equal(at.Lat, (ring.Max(Function(v) v.Y) + ring.Min(Function(v) v.Y)) / 2, 0.2)
                             Assert.Equal(-at.Lon, (ring.Max(Function(v) v.X) + ring.Min(Function(v) v.X)) / 2, 0.2)
                         End Sub
+        ' Re-ticking Hourly Wind Ranges leaves the storm on its hour, and the ellipse takes that hour.
+        PressButton(f.TimeForwardButton, MouseButtons.Right)
+        SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", False)
+        SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", True)
         Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
             PressButton(f.ErrorEllipseButton)
         End Using
         Try
-            centredOn(0)
-            For i As Integer = 1 To 3
+            centredOn(6)
+            For i As Integer = 1 To 2
                 PressButton(f.TimeForwardButton, MouseButtons.Right)
             Next
             centredOn(18)
@@ -255,9 +263,13 @@ Public Class MapStormTests
             Next
             SetChecked(t, "Alternate Track", True)
             Assert.NotEmpty(Features(f.StormMap, "TALON__2_ALTright_ForecastTrackAlternate"))
-            f.txtAdvisoryNumber.Text = "3"
-            f.txtAdvisoryNumber.TextBox.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtAdvisoryNumber.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
-            Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
+            ' Advisory 9 does not exist: the alternate is dropped all the same, also on the map.
+            For Each n As String In {"9", "3"}
+                SetChecked(t, "Alternate Track", True)
+                f.txtAdvisoryNumber.Text = n
+                f.txtAdvisoryNumber.TextBox.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtAdvisoryNumber.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
+                Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
+            Next
             SetChecked(t, "Hourly Forecast Positions", False)
             Assert.True(HasVertexNear(Features(f.StormMap, "TALON_3_ForecastTrackOfficial"), 28.2, -86.25))
         Finally
