@@ -498,7 +498,7 @@ LowerYears:
     ''' Rebuilds the active tree from scratch. It adds five basin roots, then the layer roots, then
     ''' the storm nodes from LoadActiveStormsNodes, then the counts on the basin labels.
     ''' </summary>
-    Private Sub InitializeTreeViews(ByVal initialLoad As Boolean)
+    Friend Sub InitializeTreeViews(ByVal initialLoad As Boolean)
 
         Dim FontRegular As Drawing.Font
         Dim SavedExtent As ThinkGeo.MapSuite.Core.RectangleShape

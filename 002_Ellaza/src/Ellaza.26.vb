@@ -16,7 +16,7 @@ Partial Public Class Ellaza
     ''' </summary>
     ''' <remarks></remarks>
 
-    Private Sub LoadStatusFile()
+    Friend Sub LoadStatusFile()
 
         Dim FilNum As Integer
         Dim ErrFileName As String

@@ -55,8 +55,18 @@ Partial Public Class ManualEntryForm
             If (CurrentStormThisRecord < 1) Then CurrentStormThisRecord = 1
 
             CurrentStormThisRecord += 1
-            ' The map is redrawn only after the record index is settled, so it shows the advisory
+            ' With the active storms shown, they are read again from their files and the status and
+            ' tree rebuilt, as Update Now does, so the tree, the storm and the map show the advisory
             ' that was just saved.
+            If activeStorms.Display Then
+                For Each x As Storm In activeStorms
+                    x.RemoveStormLayers(x)
+                    x.UpdateStormFromFile()
+                    x.SelectedAdvisory = x.Advisories.Item(x.Advisories.Count - 1)
+                Next
+                My.Forms.Ellaza.LoadStatusFile()
+                My.Forms.Ellaza.InitializeTreeViews(False)
+            End If
             My.Forms.Ellaza.StormMap.Refresh()
 
             If ActiveStormShapesAreLoaded = True Then SelectedStorm.AdvisoryNumber = AdvisoryStats(SelectedStorm.ActiveIndex, CurrentStormThisRecord).AdvisoryNumber

@@ -177,6 +177,11 @@ NNNN
                                             d.AdvisoryNumberCombo.Text = "4"
                                             d.AdvyDateCombo.SelectedIndex -= 1
                                         End Sub)
+            ' The same session shows the saved advisory: in the tree, in the storm and on the map.
+            Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+            Assert.NotNull(TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON #4"))
+            Assert.Equal(4, activeStorms.SelectedStorm.SelectedAdvisory.AdvisoryNumber)
+            Assert.NotEmpty(Features(f.StormMap, "TALON_4_"))
             Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
             ' Advisory 4 is added a day after advisory 3, which keeps its own date; its 75 kt make it a hurricane (3).
             Assert.Equal({1, 2, 3, 4}, Enumerable.Range(1, CInt(CurrentStormTotalRecords)).Select(Function(i) CInt(Advisory1(i).AdvyNumber)))
