@@ -320,13 +320,13 @@ GotoSkip:
         If AnalysisSortType = 0 Then AnalysisSortType = 6
         Select Case AnalysisSortType
             Case 6
-                mcolumn = ThisGrid.Columns(1)
-                mdirection = ListSortDirection.Descending
+                mcolumn = ThisGrid.Columns(4)
+                mdirection = ListSortDirection.Ascending
             Case 3
                 mcolumn = ThisGrid.Columns(0)
                 mdirection = ListSortDirection.Ascending
         End Select
-        ThisGrid.Sort(mcolumn, mdirection)
+        ThisGrid.Sort(New GridSortComparer(mcolumn, mdirection))
 
     End Sub
 

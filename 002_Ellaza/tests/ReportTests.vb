@@ -338,6 +338,19 @@ Public Class ReportTests
         CType(tab.Controls("bottombuttonsortalphabeticalrain"), Button).PerformClick()
         CType(tab.Controls("bottombuttonsortbyraintotal"), Button).PerformClick()
         Assert.Equal("AL Charlie", Cells(Grid(tab)).Last()(0))
+        ' Refresh sorts as Most Rain does, whichever sort a wind report chose last.
+        Dim sortType As Short = P.AnalysisSortType, f As Global.Ellaza.Ellaza = _host.MainForm(), wind As TabPageAdv = RunReport(f, "Wind Timing All Affected Areas")
+        Try
+            For Each sort As String In {"bottombuttonsortstrongest", "bottombuttonsortearliest"}
+                f.TextAndMapTab.SelectedTab = wind
+                CType(wind.Controls(sort), Button).PerformClick()
+                f.TextAndMapTab.SelectedTab = tab
+                CType(tab.Controls("bottombuttonrefresh"), Button).PerformClick()
+                Assert.Equal("AL Charlie", Cells(Grid(tab)).Last()(0))
+            Next
+        Finally
+            P.AnalysisSortType = sortType
+        End Try
     End Sub
 
     <Fact>
