@@ -125,6 +125,8 @@ Public Class ReportsSelectionForm
                         Exit For
                     End If
                 Next
+            ElseIf Not ReportsList.Items.Contains("Facility Timing Details") Then
+                ReportsList.Items.Insert(ReportsList.Items.IndexOf("Evacuation Timing Single Location") + 1, "Facility Timing Details")
             End If
 
         Catch ex As Exception

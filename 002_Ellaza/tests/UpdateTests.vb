@@ -240,17 +240,22 @@ Public Class UpdateTests
         ' The program starts without the FL risk profile, which is then fetched in the state's zip.
         Assert.Equal("risk profile", CStr(RunReport(f, "Risk Profile for FL").Tag))
         File.Delete(AppFile("evacdata/flrisk.rsk"))
+        ' FL001.ctt holds the one facility, so the report dialog then leaves out Facility Timing Details.
+        Dim ctt As String = AppFile("evacdata/FL001.ctt")
+        File.Delete(ctt)
         ReadSetup()
         RPNamesAddedAlready = False
         Assert.Throws(Of Exception)(Sub() RunReport(f, "Risk Profile for FL"))
-        Dim ctt As String = AppFile("evacdata/FL001.ctt")
-        File.Delete(ctt)
+        Assert.Throws(Of Exception)(Sub() RunReport(f, "Facility Timing Details"))
         Dim listing As String = AppFile("filesizes.txt")
         File.WriteAllText(listing, Text.RegularExpressions.Regex.Replace(File.ReadAllText(listing), "(""plugins.cfg"",)""[^""]*""", "$1""Jan 01 2000"""))
         TestsA.UpdateNow(f)
         Assert.True(File.Exists(ctt), String.Join(" | ", TestsA.LogLines()))
         Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
         Assert.Equal("risk profile", CStr(RunReport(f, "Risk Profile for FL").Tag))
+        ' The facility fetched is listed again, in its place.
+        Dim reports As ListBox.ObjectCollection = Global.Ellaza.My.MyProject.Forms.ReportsSelectionForm.ReportsList.Items
+        Assert.Equal("Facility Timing Details", reports(reports.IndexOf("Evacuation Timing Single Location") + 1))
         Tidy(_host)
     End Sub
 
