@@ -114,8 +114,10 @@ Partial Public Class Ellaza
 
         Try
             Step_Renamed = "initialize tree views"
-            InitializeTreeViews(True)
+            ' The archive tree first: its year node, selected last, sets the plot for archives, and
+            ' the active storms, loaded after it, set it back for the storm shown.
             InitializeArchiveTreeView()
+            InitializeTreeViews(True)
 
             Step_Renamed = "default storm displays"
             DefaultStormDisplays()

@@ -206,6 +206,7 @@ Partial Public Class Ellaza
                     If A_PublicSubs.activeStorms.SelectedStorm().SelectSpecificAdvisory(txtAdvisoryNumber.Text.Trim.ToLower) Then
                         A_PublicSubs.activeStorms.SelectedStorm().SelectedAdvisory = A_PublicSubs.activeStorms.SelectedStorm().Advisories.AdvisoryByNumber(txtAdvisoryNumber.Text.Trim.ToLower)
                         A_PublicSubs.CurrentStormThisRecord = A_PublicSubs.activeStorms.SelectedStorm().SelectedAdvisory.AdvisoryCountPosition
+                        A_PublicSubs.PlotIsForActives = True
                         ' The analysis is plotted once with ErrorEllipsePlus34 set and once
                         ' with it cleared, which leaves the flag False.
                         A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = True

@@ -597,6 +597,7 @@ Partial Public Class Ellaza
             ' 3 only for the right button, so a middle click differs between the two.
             A_PublicSubs.activeStorms.SelectedStorm.SelectNextAdvisory(CInt(IIf(e.Button = MouseButtons.Left, 1, 3)))
             A_PublicSubs.CurrentStormThisRecord = A_PublicSubs.activeStorms.SelectedStorm.SelectedAdvisory.AdvisoryCountPosition
+            A_PublicSubs.PlotIsForActives = True
 
 
             A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = True

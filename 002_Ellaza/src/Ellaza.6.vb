@@ -61,6 +61,7 @@ Partial Public Class Ellaza
             ' worked out above.
             activeStorms.SelectedStorm().SelectPreviousAdvisory(IIf(e.Button = Windows.Forms.MouseButtons.Left, 1, 3))
             CurrentStormThisRecord = activeStorms.SelectedStorm().SelectedAdvisory.AdvisoryCountPosition
+            PlotIsForActives = True
             ' The flag is on only for the first plot and is reset before the second, so it is left
             ' False afterwards.
             AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = True

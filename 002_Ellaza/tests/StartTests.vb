@@ -1,4 +1,7 @@
 Imports System.ComponentModel
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports P = Ellaza.A_PublicSubs
 
 <Collection("Program")>
 Public Class StartTests
@@ -17,5 +20,40 @@ Public Class StartTests
         Assert.True(f.Visible)
         Assert.True(f.StormMap.Overlays.Count > 0)
         Assert.True(f.ActiveSettingsTreeView.Nodes.Count > 0)
+    End Sub
+
+    ' Issue 27: the start leaves the plot on the active storm it shows, so the map menu's Select Advisory >
+    ' Nearest Advisory draws advisory 2's error cone; after a click on an archive year, Previous, Next and
+    ' Specific Advisory on the Active tab draw the error ellipse at hour 0 of the advisory they show. A form
+    ' already up is closed first, as a user restarts the program, so the storm is as the start leaves it.
+    <Fact>
+    Public Sub ActiveStormIsPlottedAfterTheStartAndAfterAnArchiveYear()
+        With Global.Ellaza.My.MyProject.Forms
+            If .m_Ellaza IsNot Nothing Then .m_Ellaza.Close() : .Ellaza = Nothing
+        End With
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        ClickMap(f.StormMap, 26.2, -86.55, MouseButtons.Right)
+        f.tsNearestAdv.PerformClick()
+        Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
+            PressButton(f.ErrorEllipseButton)
+        End Using
+        Dim specific3 As Action = Sub()
+                                      f.txtAdvisoryNumber.Text = "3"
+                                      f.txtAdvisoryNumber.TextBox.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtAdvisoryNumber.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
+                                  End Sub
+        Try
+            Assert.NotEmpty(Features(f.StormMap, "TALON_2_ErrorCone"))
+            For Each stepTo As Action In {Sub() PressButton(f.PreviousAdvisoryButton), Sub() PressButton(f.NextAdvisoryButton), specific3}
+                f.ActiveAndArchiveTab.SelectedIndex = 1
+                TestsA.Choose(f.ArchiveTreeView, "2024")
+                f.ActiveAndArchiveTab.SelectedIndex = 0
+                stepTo()
+                Dim ring = Vertices(Features(f.StormMap, "_ErrorEllipse").Single().GetShape())
+                Assert.Equal(P.activeStorms.SelectedStorm.SelectedAdvisory.Forecasts(0).LatLon.Lat, (ring.Max(Function(v) v.Y) + ring.Min(Function(v) v.Y)) / 2, 0.2)
+            Next
+        Finally
+            PressButton(f.ErrorEllipseButton)
+            BackToCurrentStorm(f)
+        End Try
     End Sub
 End Class
