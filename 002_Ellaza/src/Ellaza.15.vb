@@ -584,6 +584,7 @@ Partial Public Class Ellaza
             If FileNotFound Then
                 AdvisoryTextBox.Text = CRLF(1) + "The Advisory Text for " + SelectedStorm.StormName + " Advisory " + SelectedStorm.AdvisoryNumber + " was not found on the Hurrevac Server." + CRLF(1) + "If this is a current storm you can try again later with Update Now button."
                 RetrieveTextButton.Enabled = True
+                AdvisoryTextFile = ""
             End If
         End If
     End Sub

@@ -1050,7 +1050,7 @@ Public Class PrintForm
         ' text mode.
         If PrintWhatOption1.Checked = True And InStr(PrintWhatOption1.Text, "Graphic") = 0 Then
             PrintSelection = CType(EntryPrintTextSelection, TypeOfPrint)
-            If InStr(CurrentReportName, "Graph") > 0 Then PrintSelection = TypeOfPrint.PrintReportGraph
+            If (InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport) AndAlso InStr(CurrentReportName, "Graph") > 0 Then PrintSelection = TypeOfPrint.PrintReportGraph
         Else
             ' When the option is unchecked or shows a graphic, the saved graphic selection is
             ' restored.
@@ -1093,9 +1093,9 @@ Public Class PrintForm
 
 
     Private Sub PrintPreviewButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewButton.Click
-        ' Graph and risk profile reports are previewed as graphics even when the first option is
-        ' checked, based on the report name.
-        If PrintWhatOption1.Checked = True And InStr(CurrentReportName, "Graph") = 0 And InStr(LCase(CurrentReportName), "risk profile") = 0 Then
+        ' Where a report is printed (a report tab, or the floating window's print), graph and risk
+        ' profile reports are previewed as graphics even when the first option is checked.
+        If PrintWhatOption1.Checked = True And (Not (InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport) OrElse (InStr(CurrentReportName, "Graph") = 0 And InStr(LCase(CurrentReportName), "risk profile") = 0)) Then
             Select Case PrintSelection
                 Case TypeOfPrint.PrintAdvisoryText
                     If AdvisoryTextFile = "" Then

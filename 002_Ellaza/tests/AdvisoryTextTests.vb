@@ -27,6 +27,24 @@ Public Class AdvisoryTextTests
         Return f
     End Function
 
+    ''' <summary>Enters the Advisory tab and saves to the file what the print form offers there, after choosing Storm Map
+    ''' and then Report Text again when asked.</summary>
+    Private Shared Sub SaveFromAdvisoryTab(ByVal f As Global.Ellaza.Ellaza, ByVal target As String, ByVal mapFirst As Boolean)
+        f.TextAndMapTab.SelectedTab = f.AdvisoryTextTab
+        GetType(System.Windows.Forms.Control).GetMethod("OnEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.AdvisoryTextTab, {EventArgs.Empty})
+        WhenOpen("PrintForm", Sub(d)
+            Dim p As Global.Ellaza.PrintForm = CType(d, Global.Ellaza.PrintForm)
+            p.PrintWhatOption2.Checked = mapFirst
+            p.PrintWhatOption1.Checked = True
+            p.PrintOutput2.Checked = True
+            SaveAs(target)
+            p.OKButton.PerformClick()
+            p.Close()
+        End Sub)
+        f.PrintToolStripButton.PerformClick()
+        Rethrow()
+    End Sub
+
     <Fact>
     Public Sub AdvisoryTabShowsTheSelectedStormsPublicAndForecastText()
         _host.MainForm()
@@ -52,6 +70,33 @@ Public Class AdvisoryTextTests
             PrimaryWebSiteURL = site
         End Try
         Assert.Contains("was not downloaded", f.AdvisoryTextBox.Text)
+        ' OSWIN's forecast advisory is not on the host, which answers with its error page: Save finds no file.
+        Dim txt As String = Path.Combine(_host.DataRoot, "oswin.txt")
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        Try
+            SetChecked(f.ArchiveTreeView, "2024", True)
+            SetChecked(f.ArchiveTreeView, "OSWIN", True)
+            f.rdoForecast.PerformClick()
+            Assert.Contains("was not found", f.AdvisoryTextBox.Text)
+            SaveFromAdvisoryTab(f, txt, False)
+        Finally
+            BackToCurrentStorm(f)
+        End Try
+        Assert.False(File.Exists(txt))
+    End Sub
+
+    <Fact>
+    Public Sub AdvisoryTextIsSavedAfterAGraphReportFromReportTextChosenAgain()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        TestsA.Choose(f.ActiveTreeView, "TALON")
+        Dim txt As String = Path.Combine(_host.DataRoot, "aftergraph.txt")
+        Try
+            RunReport(f, "Storm Statistics Graph")
+            SaveFromAdvisoryTab(f, txt, True)
+        Finally
+            Tidy(_host)
+        End Try
+        Assert.Equal(File.ReadAllText(AdvisoryTextFile), File.ReadAllText(txt))
     End Sub
 
     <Fact>
