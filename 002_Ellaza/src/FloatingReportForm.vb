@@ -51,9 +51,12 @@ Public Class FloatingReportForm
         End If
 
         If sender.name = "printbutton" Then
+            ' The print form prints this window's report; the main window's print choice is put back after.
+            Dim MainPrintSelection As TypeOfPrint = PrintSelection
             PrintCalledFromFloatingReport = True
             PrintForm.ShowDialog()
             PrintCalledFromFloatingReport = False
+            PrintSelection = MainPrintSelection
             Return
         End If
 
@@ -963,6 +966,10 @@ Public Class FloatingReportForm
                 button2.Left = ReportListBox.Right - button2.Width - 16
                 button2.Text = "Refresh"
                 AddHandler button2.Click, AddressOf FloatingReportButtons_Click
+
+            Case "Wind Probabilities Single Location Graph"
+                ' The chart that the report puts here takes the hidden grid's place.
+                ReportListBox.Visible = False
 
             Case "Error Swath Affected Area"
                 Dim button1 As Windows.Forms.Button

@@ -325,10 +325,10 @@ Public Class PrintForm
                 Select Case PrintSelection
                     Case TypeOfPrint.PrintReportGraph
                         MapPictureBox = Nothing
-                        ' The first control named reportchart or reportgraph on the selected tab
-                        ' is used. A chart is rendered to a BMP in memory so it can be saved like
-                        ' a picture box image.
-                        For Each Ctrl As Control In My.Forms.Ellaza.TextAndMapTab.SelectedTab.Controls
+                        ' The first control named reportchart or reportgraph on the floating window
+                        ' (for its print) or the selected tab is used. A chart is rendered to a BMP
+                        ' in memory so it can be saved like a picture box image.
+                        For Each Ctrl As Control In If(PrintCalledFromFloatingReport, FloatingReportForm.Controls, My.Forms.Ellaza.TextAndMapTab.SelectedTab.Controls)
                             Select Case Ctrl.Name
                                 Case "reportchart"
                                     Dim tempStream As System.IO.MemoryStream = New System.IO.MemoryStream()
@@ -808,13 +808,19 @@ Public Class PrintForm
 
         If PrintCalledFromFloatingReport = True Then
             For Each CtrlName As Control In FloatingReportForm.Controls
-                ' Both names are tested in every pass with no Exit For, so the last matching
-                ' control on the floating report wins.
+                ' The names are tested in every pass with no Exit For, so the last matching
+                ' control on the floating report wins; a chart is rendered to a bitmap.
                 If CtrlName.Name = "reportgraph" Then
                     StatsGraph = CtrlName
                 End If
                 If CtrlName.Name = "riskprofilegraph" Then
                     StatsGraph = CtrlName
+                End If
+                If CtrlName.Name = "reportchart" Then
+                    Dim tempStream As New System.IO.MemoryStream()
+                    CType(CtrlName, Chart).SaveImage(tempStream, System.Drawing.Imaging.ImageFormat.Bmp)
+                    TObj = New Bitmap(tempStream)
+                    aspectRatio = CtrlName.Width / CtrlName.Height
                 End If
             Next
             If StatsGraph IsNot Nothing Then
@@ -967,10 +973,12 @@ Public Class PrintForm
         ' While this flag is set, the CheckedChanged handlers ignore the Checked values set in
         ' code below.
         LoadingPrintSelection = True
-        ' A report tab forces report printing and takes the report name from the tab's tooltip.
-        If InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 Then
+        ' A report tab, or a print from the floating window, forces report printing. A report tab takes
+        ' the report name from the tab's tooltip; the floating window's print keeps the name its button
+        ' set (the window's AccessibleName).
+        If InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport Then
             PrintSelection = TypeOfPrint.PrintReport
-            CurrentReportName = My.Forms.Ellaza.TextAndMapTab.SelectedTab.ToolTipText
+            If Not PrintCalledFromFloatingReport Then CurrentReportName = My.Forms.Ellaza.TextAndMapTab.SelectedTab.ToolTipText
         End If
         ' Where the report is what is printed (a report tab, or the floating window's print), these
         ' name tests override the tab test. "risk profile" is tested last, so it wins over "Graph".

@@ -42,12 +42,14 @@ Partial Module mod_ReportsGraph
         tellEm.Refresh()
 
         Dim myFloatingForm As Integer
-        ' Any value other than 2 or 3 uses the tab page's labels. myFloatingForm is an Integer
-        ' used as a Boolean, so any nonzero value takes the floating branch.
+        ' Any value other than 2 or 3 uses the tab page's labels and puts the chart on it. myFloatingForm
+        ' is an Integer used as a Boolean, so any nonzero value takes the floating branch.
         If CurrentReportLocation = 2 OrElse CurrentReportLocation = 3 Then myFloatingForm = 1
+        Dim myChartParent As Control = thisTabPage
 
         'set the labels for the floating or the docked report
         If myFloatingForm Then
+            myChartParent = FloatingReportForm
             If FloatingReportForm.Controls.ContainsKey("typeofreportlabel") Then WPTitleLabel = CType(FloatingReportForm.Controls.Item("typeofreportlabel"), Label)
             If FloatingReportForm.Controls.ContainsKey("headlinelabel") Then WPDiscLabel = CType(FloatingReportForm.Controls.Item("headlinelabel"), Label)
             If FloatingReportForm.Controls.ContainsKey("evacsettingslabel") Then WPInfoLabel = CType(FloatingReportForm.Controls.Item("evacsettingslabel"), Label)
@@ -82,7 +84,9 @@ Partial Module mod_ReportsGraph
         myGraph.Height = thisTabPage.Height - thisTabPage.Top - 100
         myGraph.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom
         myGraph.Name = "reportchart"
-        thisTabPage.Controls.Add(myGraph)
+        ' A refresh replaces the chart shown before.
+        If myChartParent.Controls.ContainsKey("reportchart") Then myChartParent.Controls("reportchart").Dispose()
+        myChartParent.Controls.Add(myGraph)
         ComputeWindProbabilitesSingleLocationGraph(SelectedCounty, myGraph)
 
         Dim myDir As String = windProbsDir
@@ -98,13 +102,14 @@ Partial Module mod_ReportsGraph
 
         WPTitleLabel.Text = "Percent Probabilities Graph for " & RTrim(EdgeCoordsArray(SelectedCounty).CountyName) & ", " & State(EdgeCoordsArray(SelectedCounty).StateNumber).Abbrev
 
-        thisTabPage.ToolTipText = WPTitleLabel.Text
+        ' The tab page is left as it is when the report is floating.
+        If myFloatingForm = 0 Then thisTabPage.ToolTipText = WPTitleLabel.Text
         ' Controls(1) is found by position, not by name, so the order of controls on the page
         ' matters here.
-        thisTabPage.Controls(1).Text = thisTabPage.Controls(1).Text.Replace("Report ", String.Empty)
+        If myFloatingForm = 0 Then thisTabPage.Controls(1).Text = thisTabPage.Controls(1).Text.Replace("Report ", String.Empty)
         myGraph.Titles.Add(New Title(WPTitleLabel.Text))
-        thisTabPage.Tag = "graph"
-        thisTabPage.ToolTipText = WPDiscLabel.Text & CRLF(1) & WPTitleLabel.Text
+        If myFloatingForm = 0 Then thisTabPage.Tag = "graph"
+        If myFloatingForm = 0 Then thisTabPage.ToolTipText = WPDiscLabel.Text & CRLF(1) & WPTitleLabel.Text
 
         tellEm.Dispose()
     End Sub

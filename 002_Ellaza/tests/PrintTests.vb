@@ -84,6 +84,61 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub FloatingWindowPrintSavesItsReportAndChart()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
+        Dim save As Action(Of String, Boolean) = Sub(target, asCsv)
+                WhenOpen("PrintForm", Sub(d)
+                    CType(d, PrintForm).PrintOutput2.Checked = True
+                    CType(d, PrintForm).optCSV.Checked = asCsv
+                    SaveAs(target)
+                    CType(d, PrintForm).OKButton.PerformClick()
+                    d.Close()
+                End Sub)
+                PressNamed(floating, "printbutton")
+                Rethrow()
+            End Sub
+        Dim csv As String = Path.Combine(_host.DataRoot, "floating.csv"), bmp As String = Path.Combine(_host.DataRoot, "floating.bmp")
+        Try
+            ' With the main window on the map tab (entered as SaveFromTab does), the floating window's Print saves the
+            ' floating report; the main window's Print still offers its map.
+            GetType(Control).GetMethod("OnEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.StormMapTab, {EventArgs.Empty})
+            RunReport(f, "Rainfall For All Affected Areas", "ReportLocation3")
+            save(csv, True)
+            Assert.Equal({"AL Charlie", "FL Alpha", "FL Bravo", "Location"}, File.ReadAllLines(csv).Select(Function(l) l.Split(","c)(0)).OrderBy(Function(l) l))
+            Print(f, Sub(d)
+                         Assert.True(d.PrintWhatOption2.Checked)
+                         d.Close()
+                     End Sub)
+            ' The graph's chart goes into the floating window in place of its grid, leaving the report tab shown as it
+            ' was, and is what Save writes.
+            Dim tab As TabPageAdv = RunReport(f, "Rainfall For All Affected Areas")
+            Dim shown As Func(Of String) = Function() tab.Tag & tab.ToolTipText & String.Join("|", tab.Controls.Cast(Of Control).Select(Function(c) c.Name & c.Text))
+            Dim before As String = shown()
+            WhenOpen("SelectCountyForm", Sub(d) PressNamed(d, "OKButton"))
+            ReportTests.RunWithWindProbabilities(f, "Wind Probabilities Single Location Graph", "ReportLocation3")
+            Assert.Equal(before, shown())
+            Assert.False(Grid(floating).Visible)
+            save(bmp, False)
+            Using img As Image = Image.FromFile(bmp)
+                Assert.Equal(floating.Controls("reportchart").Size, img.Size)
+            End Using
+        Finally
+            floating.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WindProbabilityGraphRefreshReplacesItsChart()
+        WhenOpen("SelectCountyForm", Sub(d) PressNamed(d, "OKButton"))
+        Dim tab As TabPageAdv = ReportTests.RunWithWindProbabilities(Talon(_host), "Wind Probabilities Single Location Graph")
+        Dim before As Control = tab.Controls("reportchart")
+        CType(tab.Controls("bottombuttonrefresh"), Button).PerformClick()
+        Assert.Equal(1, tab.Controls.Cast(Of Control).Count(Function(c) c.Name = "reportchart"))
+        Assert.NotSame(before, tab.Controls("reportchart"))
+    End Sub
+
+    <Fact>
     Public Sub AdvisoryTextIsSavedFromThePrintForm()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         TestsA.Choose(f.ActiveTreeView, "TALON")

@@ -147,11 +147,11 @@ Public Class ReportTests
     End Function
 
     ''' <summary>Runs a report with the Wind Probabilities overlay shown, as it must be, and hides it again.</summary>
-    Private Shared Function RunWithWindProbabilities(ByVal f As Global.Ellaza.Ellaza, ByVal name As String) As TabPageAdv
+    Friend Shared Function RunWithWindProbabilities(ByVal f As Global.Ellaza.Ellaza, ByVal name As String, Optional ByVal location As String = "ReportLocation1") As TabPageAdv
         Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
         If Not n.Checked Then Click(f.ActiveTreeView, n)
         Try
-            Return RunReport(f, name)
+            Return RunReport(f, name, location)
         Finally
             Click(f.ActiveTreeView, n)
         End Try
