@@ -27,24 +27,6 @@ Public Class AdvisoryTextTests
         Return f
     End Function
 
-    ''' <summary>Enters the Advisory tab and saves to the file what the print form offers there, after choosing Storm Map
-    ''' and then Report Text again when asked.</summary>
-    Private Shared Sub SaveFromAdvisoryTab(ByVal f As Global.Ellaza.Ellaza, ByVal target As String, ByVal mapFirst As Boolean)
-        f.TextAndMapTab.SelectedTab = f.AdvisoryTextTab
-        GetType(System.Windows.Forms.Control).GetMethod("OnEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.AdvisoryTextTab, {EventArgs.Empty})
-        WhenOpen("PrintForm", Sub(d)
-            Dim p As Global.Ellaza.PrintForm = CType(d, Global.Ellaza.PrintForm)
-            p.PrintWhatOption2.Checked = mapFirst
-            p.PrintWhatOption1.Checked = True
-            p.PrintOutput2.Checked = True
-            SaveAs(target)
-            p.OKButton.PerformClick()
-            p.Close()
-        End Sub)
-        f.PrintToolStripButton.PerformClick()
-        Rethrow()
-    End Sub
-
     <Fact>
     Public Sub AdvisoryTabShowsTheSelectedStormsPublicAndForecastText()
         _host.MainForm()
@@ -78,7 +60,7 @@ Public Class AdvisoryTextTests
             SetChecked(f.ArchiveTreeView, "OSWIN", True)
             f.rdoForecast.PerformClick()
             Assert.Contains("was not found", f.AdvisoryTextBox.Text)
-            SaveFromAdvisoryTab(f, txt, False)
+            PrintTests.SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
         Finally
             BackToCurrentStorm(f)
         End Try
@@ -92,7 +74,12 @@ Public Class AdvisoryTextTests
         Dim txt As String = Path.Combine(_host.DataRoot, "aftergraph.txt")
         Try
             RunReport(f, "Storm Statistics Graph")
-            SaveFromAdvisoryTab(f, txt, True)
+            ' Storm Map chosen, then Report Text again.
+            PrintTests.SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d)
+                                                                  d.PrintWhatOption2.Checked = True
+                                                                  d.PrintWhatOption1.Checked = True
+                                                                  Return d.PrintWhatOption1
+                                                              End Function)
         Finally
             Tidy(_host)
         End Try

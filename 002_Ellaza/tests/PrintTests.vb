@@ -28,7 +28,7 @@ Public Class PrintTests
 
     ''' <summary>Shows the tab as entering it does and saves to the file what the print form offers there, checking first
     ''' that the choice given is the one offered.</summary>
-    Private Shared Sub SaveFromTab(ByVal f As Global.Ellaza.Ellaza, ByVal tab As TabPageAdv, ByVal target As String, ByVal offered As Func(Of PrintForm, RadioButton))
+    Friend Shared Sub SaveFromTab(ByVal f As Global.Ellaza.Ellaza, ByVal tab As TabPageAdv, ByVal target As String, ByVal offered As Func(Of PrintForm, RadioButton))
         f.TextAndMapTab.SelectedTab = tab
         GetType(Control).GetMethod("OnEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tab, {EventArgs.Empty})
         Print(f, Sub(d)
