@@ -93,14 +93,7 @@ Partial Public Class Ellaza
             End If
 
             GetStatusFilesIfNeeded()
-            LoadStatusFile()
-            For Each x As Storm In activeStorms
-                x.RemoveStormLayers(x)
-                x.UpdateStormFromFile()
-                ' The latest advisory is the last one in the list. A storm with no advisories
-                ' makes this index -1.
-                x.SelectedAdvisory = x.Advisories.Item(x.Advisories.Count - 1)
-            Next
+            ReloadActiveStorms()
             SelectLegendCheckboxItems()
 
 
@@ -126,6 +119,21 @@ Partial Public Class Ellaza
             Me.ResumeLayout()
         End If
         MainTimer.Enabled = OldTimerState
+    End Sub
+
+    ''' <summary>
+    ''' Reads the status file again, then each active storm from its file, on its latest advisory.
+    ''' Update Now and the manual entry's Save call it.
+    ''' </summary>
+    Friend Sub ReloadActiveStorms()
+        LoadStatusFile()
+        For Each x As Storm In activeStorms
+            x.RemoveStormLayers(x)
+            x.UpdateStormFromFile()
+            ' The latest advisory is the last one in the list. A storm with no advisories
+            ' makes this index -1.
+            x.SelectedAdvisory = x.Advisories.Item(x.Advisories.Count - 1)
+        Next
     End Sub
 
 

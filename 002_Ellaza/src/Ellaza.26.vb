@@ -16,7 +16,7 @@ Partial Public Class Ellaza
     ''' </summary>
     ''' <remarks></remarks>
 
-    Friend Sub LoadStatusFile()
+    Private Sub LoadStatusFile()
 
         Dim FilNum As Integer
         Dim ErrFileName As String

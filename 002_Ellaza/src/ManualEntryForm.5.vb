@@ -59,12 +59,7 @@ Partial Public Class ManualEntryForm
             ' tree rebuilt, as Update Now does, so the tree, the storm and the map show the advisory
             ' that was just saved.
             If activeStorms.Display Then
-                For Each x As Storm In activeStorms
-                    x.RemoveStormLayers(x)
-                    x.UpdateStormFromFile()
-                    x.SelectedAdvisory = x.Advisories.Item(x.Advisories.Count - 1)
-                Next
-                My.Forms.Ellaza.LoadStatusFile()
+                My.Forms.Ellaza.ReloadActiveStorms()
                 My.Forms.Ellaza.InitializeTreeViews(False)
             End If
             My.Forms.Ellaza.StormMap.Refresh()
