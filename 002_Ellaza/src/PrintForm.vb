@@ -969,20 +969,23 @@ Public Class PrintForm
         e.Graphics.DrawString(message, DrawFont, Brushes.Black, 60, 60)
     End Sub
 
+    ''' <summary>True where a report is what is printed: a report tab is selected, or the floating
+    ''' window's Print opened this form.</summary>
+    Private Function ReportIsPrinted() As Boolean
+        Return InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport
+    End Function
+
     Private Sub PrintForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' While this flag is set, the CheckedChanged handlers ignore the Checked values set in
         ' code below.
         LoadingPrintSelection = True
         ' A report tab, or a print from the floating window, forces report printing. A report tab takes
         ' the report name from the tab's tooltip; the floating window's print keeps the name its button
-        ' set (the window's AccessibleName).
-        If InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport Then
+        ' set (the window's AccessibleName). The name tests below then override it. "risk profile" is
+        ' tested last, so it wins over "Graph".
+        If ReportIsPrinted() Then
             PrintSelection = TypeOfPrint.PrintReport
             If Not PrintCalledFromFloatingReport Then CurrentReportName = My.Forms.Ellaza.TextAndMapTab.SelectedTab.ToolTipText
-        End If
-        ' Where the report is what is printed (a report tab, or the floating window's print), these
-        ' name tests override the tab test. "risk profile" is tested last, so it wins over "Graph".
-        If InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport Then
             If InStr(CurrentReportName, "Graph") > 0 Then PrintSelection = TypeOfPrint.PrintReportGraph
             If InStr(LCase(CurrentReportName), "risk profile") > 0 Then PrintSelection = TypeOfPrint.PrintRiskProfile
         End If
@@ -1058,7 +1061,7 @@ Public Class PrintForm
         ' text mode.
         If PrintWhatOption1.Checked = True And InStr(PrintWhatOption1.Text, "Graphic") = 0 Then
             PrintSelection = CType(EntryPrintTextSelection, TypeOfPrint)
-            If (InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport) AndAlso InStr(CurrentReportName, "Graph") > 0 Then PrintSelection = TypeOfPrint.PrintReportGraph
+            If ReportIsPrinted() AndAlso InStr(CurrentReportName, "Graph") > 0 Then PrintSelection = TypeOfPrint.PrintReportGraph
         Else
             ' When the option is unchecked or shows a graphic, the saved graphic selection is
             ' restored.
@@ -1103,7 +1106,7 @@ Public Class PrintForm
     Private Sub PrintPreviewButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewButton.Click
         ' Where a report is printed (a report tab, or the floating window's print), graph and risk
         ' profile reports are previewed as graphics even when the first option is checked.
-        If PrintWhatOption1.Checked = True And (Not (InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 OrElse PrintCalledFromFloatingReport) OrElse (InStr(CurrentReportName, "Graph") = 0 And InStr(LCase(CurrentReportName), "risk profile") = 0)) Then
+        If PrintWhatOption1.Checked = True And (Not ReportIsPrinted() OrElse (InStr(CurrentReportName, "Graph") = 0 And InStr(LCase(CurrentReportName), "risk profile") = 0)) Then
             Select Case PrintSelection
                 Case TypeOfPrint.PrintAdvisoryText
                     If AdvisoryTextFile = "" Then
