@@ -68,25 +68,6 @@ Public Class AdvisoryTextTests
     End Sub
 
     <Fact>
-    Public Sub AdvisoryTextIsSavedAfterAGraphReportFromReportTextChosenAgain()
-        Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        TestsA.Choose(f.ActiveTreeView, "TALON")
-        Dim txt As String = Path.Combine(_host.DataRoot, "aftergraph.txt")
-        Try
-            RunReport(f, "Storm Statistics Graph")
-            ' Storm Map chosen, then Report Text again.
-            PrintTests.SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d)
-                                                                  d.PrintWhatOption2.Checked = True
-                                                                  d.PrintWhatOption1.Checked = True
-                                                                  Return d.PrintWhatOption1
-                                                              End Function)
-        Finally
-            Tidy(_host)
-        End Try
-        Assert.Equal(File.ReadAllText(AdvisoryTextFile), File.ReadAllText(txt))
-    End Sub
-
-    <Fact>
     Public Sub OutlookTabJoinsTheOutlookAndTheRainDiscussion()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         For Each name As String In {"AdvyText/OUTLOOK.txt", "AdvyText/Outlook.txt", "AdvyText/OutlookDisc.txt", "rain/qpfdisc.txt"}

@@ -158,6 +158,19 @@ Public Class PrintTests
             BackToCurrentStorm(f)
         End Try
         Assert.Equal(File.ReadAllText(Path.Combine(_host.RepoRoot, "stubs", "datahost", "site", "AdvyText", "EastPac", "2024", "NESSA03.pub")), File.ReadAllText(nessa))
+        ' After a graph report, Storm Map and then Report Text chosen again still save the advisory text.
+        Dim afterGraph As String = Path.Combine(_host.DataRoot, "aftergraph.txt")
+        Try
+            RunReport(f, "Storm Statistics Graph")
+            SaveFromTab(f, f.AdvisoryTextTab, afterGraph, Function(d)
+                                                               d.PrintWhatOption2.Checked = True
+                                                               d.PrintWhatOption1.Checked = True
+                                                               Return d.PrintWhatOption1
+                                                           End Function)
+        Finally
+            Tidy(_host)
+        End Try
+        Assert.Equal(File.ReadAllText(P.AdvisoryTextFile), File.ReadAllText(afterGraph))
     End Sub
 
     <Fact>
