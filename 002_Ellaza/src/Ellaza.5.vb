@@ -457,6 +457,7 @@ Partial Public Class Ellaza
     Private Sub ErrorEllipseButton_MouseDown1(ByVal sender As System.Object, _
                                               ByVal e As System.Windows.Forms.MouseEventArgs) Handles ErrorEllipseButton.MouseDown
 
+        Dim shown As StormCollection = If(A_PublicSubs.activeStorms.Display, A_PublicSubs.activeStorms, A_PublicSubs.archiveStorms)
         If e.Button = MouseButtons.Left Then
             If Not A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse Then
                 A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse = True
@@ -468,7 +469,7 @@ Partial Public Class Ellaza
                 ' otherwise it is lost.
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
                 A_PublicSubs.WindDisplayType = 0
-                A_PublicSubs.EllipseHr = If(A_PublicSubs.activeStorms.Display, A_PublicSubs.activeStorms, A_PublicSubs.archiveStorms).SelectedStorm.SelectedAdvisory.CurrentHour
+                A_PublicSubs.EllipseHr = If(shown.HasSelectedStorm, shown.SelectedStorm.SelectedAdvisory.CurrentHour, A_PublicSubs.FcstHour)
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             Else
                 A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse = False
@@ -482,7 +483,7 @@ Partial Public Class Ellaza
                 A_PublicSubs.AnalyzedStorm_WantedItems.WindDonutEllipse = False
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
                 A_PublicSubs.WindDisplayType = 0
-                A_PublicSubs.EllipseHr = If(A_PublicSubs.activeStorms.Display, A_PublicSubs.activeStorms, A_PublicSubs.archiveStorms).SelectedStorm.SelectedAdvisory.CurrentHour
+                A_PublicSubs.EllipseHr = If(shown.HasSelectedStorm, shown.SelectedStorm.SelectedAdvisory.CurrentHour, A_PublicSubs.FcstHour)
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             End If
             A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = Not A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34

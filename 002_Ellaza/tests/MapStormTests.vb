@@ -133,6 +133,12 @@ Public Class MapStormTests
             SetChecked(f.ArchiveTreeView, "2024", True)
             SetChecked(f.ArchiveTreeView, "NESSA", True)
             Assert.True(HasVertexNear(Features(f.StormMap, "NESSA"), 14.0, -92.7))
+            ' The error ellipse button with no storm shown turns the ellipse on and off.
+            SetChecked(f.ArchiveTreeView, "NESSA", False)
+            Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
+                PressButton(f.ErrorEllipseButton)
+            End Using
+            PressButton(f.ErrorEllipseButton)
         Finally
             BackToCurrentStorm(f)
         End Try
