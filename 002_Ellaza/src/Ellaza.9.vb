@@ -165,6 +165,14 @@ Partial Public Class Ellaza
                     lblStatusBar.Text = LocalFileName & " retrieved"
                 End If
 
+                ' Any alternate track is dropped first, also on the map, as the advisory buttons do.
+                If AlternateTrackOn Then
+                    AlternateTrackOn = False
+                    RestoreOriginalTrack()
+                    _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
+                    SetNormalTrack()
+                    SetMenuValues()
+                End If
                 activeStorms.Display = True
                 archiveStorms.Display = False
                 GetAdvisoryData(Filename, _mapMaster, activeStorms)
@@ -195,6 +203,7 @@ Partial Public Class Ellaza
                 ' The view starts at the last record, at forecast hour 0.
                 CurrentStormThisRecord = CurrentStormTotalRecords
                 FcstHour = 0
+                EllipseHr = 0
                 DisplayMode.WindEllipseON = True
                 ' Only the Active tab (index 0) plots. On other tabs the method returns here.
                 If ActiveAndArchiveTab.SelectedIndex = 0 Then

@@ -196,7 +196,8 @@ Public Class MapStormTests
 
     ' Job 11: "flags only" (the warnings button's right click after lines only) hides the warning lines,
     ' and unticking Watches/Warnings hides the flags too. The error-ellipse button draws the error
-    ' ellipse round the storm's position at the hour shown, and the time buttons step both together.
+    ' ellipse round the storm's position at the hour shown, and the time buttons step both together;
+    ' clicking the storm's name puts both back on hour 0.
     <Fact>
     Public Sub WarningFlagsOnlyAndErrorEllipseAreShown()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -231,6 +232,8 @@ Public Class MapStormTests
                 PressButton(f.TimeForwardButton, MouseButtons.Right)
             Next
             centredOn(18)
+            TestsA.Choose(f.ActiveTreeView, "TALON")
+            centredOn(0)
         Finally
             PressButton(f.ErrorEllipseButton)
             For i As Integer = 1 To 3
@@ -244,7 +247,8 @@ Public Class MapStormTests
     ' official track of a storm moving north (12 h: 28.2N 86.25W), with legs as long as the official
     ' ones (36-48 h: 1.39 degrees, 96-120 h: 4.0). Stepping the advisory either way goes back to the
     ' official track, and unticking leaves the item off. An alternate chosen after Previous is built
-    ' from advisory 2; "Specific Advisory" 3 goes back to the official track, drawn on its own points.
+    ' from advisory 2; "Specific Advisory" 3 and the storm's name go back to the official track, drawn
+    ' on its own points.
     <Fact>
     Public Sub AlternateTracksLieEitherSideOfTheOfficialTrack()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
@@ -276,6 +280,9 @@ Public Class MapStormTests
                 f.txtAdvisoryNumber.TextBox.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtAdvisoryNumber.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
                 Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
             Next
+            SetChecked(t, "Alternate Track", True)
+            TestsA.Choose(f.ActiveTreeView, "TALON")
+            Assert.Empty(Features(f.StormMap, "Alternate").Concat(Features(f.StormMap, "_ErrorCone_")))
             SetChecked(t, "Hourly Forecast Positions", False)
             Assert.True(HasVertexNear(Features(f.StormMap, "TALON_3_ForecastTrackOfficial"), 28.2, -86.25))
         Finally
