@@ -59,6 +59,7 @@ Partial Public Class Ellaza
       ' Read back from SelectedAdvisory after assigning it, so the record position always matches
       ' the advisory just selected.
       CurrentStormThisRecord = activeStorms.SelectedStorm.SelectedAdvisory.AdvisoryCountPosition
+      PlotIsForActives = True 'also for the plot of the menu's Nearest Advisory that raised this event
       ' The analysis is plotted twice, first with ErrorEllipsePlus34 on and then off, so the flag
       ' is left False for any later plot.
       AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = True

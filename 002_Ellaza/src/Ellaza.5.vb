@@ -291,6 +291,7 @@ Partial Public Class Ellaza
             If A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipse Then
 
             Else
+                If A_PublicSubs.activeStorms.Display Then A_PublicSubs.PlotIsForActives = True
                 A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = True
                 DoAnalysisPlot()
                 A_PublicSubs.AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = False

@@ -137,12 +137,13 @@ Line8:  Next j
 
     End Sub
     ''' <summary>
-    ''' Picks the active or archive loader from PlotIsForActives, then redraws the decay graphic,
-    ''' menus and map items on top.
+    ''' Picks the active or archive loader from PlotIsForActives, set for actives while they are
+    ''' shown, then redraws the decay graphic, menus and map items on top.
     ''' </summary>
     Public Sub LoadAllStormShapes(ByVal record As Boolean)
 
         'reload all layers when adding/deleting actives in order to increase transparency and reset colors
+        If activeStorms.Display Then PlotIsForActives = True
         If PlotIsForActives Then
             LoadMultipleStormShapes()
         Else
