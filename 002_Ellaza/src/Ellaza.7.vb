@@ -262,6 +262,8 @@ Partial Public Class Ellaza
                     SelectedCounty = Val(sender.AccessibleDefaultActionDescription)
                     ' A missing or non-numeric value gives 0, which is stored as -1.
                     If SelectedCounty = 0 Then SelectedCounty = -1
+                Case "wind probabilities single location", "wind probabilities single location graph"
+                    SelectedCounty = Val(sender.AccessibleDefaultActionDescription)
                 Case "facility timing details"
                     Dim ChosenCat As Short
                     For Each facilitycontrol As Control In CurrentTextAndMapTab.Controls

@@ -535,11 +535,12 @@ Partial Public Class Ellaza
 
                         archiveWindProbs = False
                         Dim files As String() = Directory.GetFiles(Folders.WindProbabilitiesDirectory & "\latest")
-                        ' windProbsDir is taken only when "latest" holds exactly one file, with
-                        ' its last four characters removed (for example "a.zip" gives "a"). With
-                        ' zero files or several, the previous value stays.
-                        If files.Length = 1 Then
-                            windProbsDir = files(0).Replace("/", "\").Substring(0, files(0).Length - 4)
+                        Array.Sort(files)
+                        ' windProbsDir is taken from the newest issue in "latest" (the names sort by
+                        ' issue time), with its last four characters removed (for example "a.zip"
+                        ' gives "a"). With no file, the previous value stays.
+                        If files.Length > 0 Then
+                            windProbsDir = files.Last.Replace("/", "\").Substring(0, files.Last.Length - 4)
                         End If
                         ' Clearing the archived location points the drawing at the latest files.
                         _basicItemsStorm.ArchivedWindProbsLocation = String.Empty

@@ -66,11 +66,12 @@ Partial Module mod_ReportsGraph
 
         'set up the chart
         If windProbsDir.Trim.Length = 0 Then
-            ' The directory is filled in only when "latest" holds exactly one file. The path is
-            ' that file's name minus its last four characters. With zero or several files,
-            ' windProbsDir stays empty.
+            ' The directory is filled in from the newest issue in "latest" (the names sort by
+            ' issue time). The path is that file's name minus its last four characters. With no
+            ' file, windProbsDir stays empty.
             Dim windProbsFiles() As String = System.IO.Directory.GetFiles(Folders.WindProbabilitiesDirectory + "\latest")
-            If windProbsFiles.Length = 1 Then windProbsDir = windProbsFiles(0).Replace("/", "\").Substring(0, windProbsFiles(0).Length - 4)
+            Array.Sort(windProbsFiles)
+            If windProbsFiles.Length > 0 Then windProbsDir = windProbsFiles.Last.Replace("/", "\").Substring(0, windProbsFiles.Last.Length - 4)
         End If
 
         myGraph = New Chart

@@ -298,14 +298,17 @@ Public Class ReportTests
     <Fact>
     Public Sub WindProbabilityGraphChartsEachPeriodOfTheCounty()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        WhenOpen("SelectCountyForm", Sub(d)
-            Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
-            c.StateList.SelectedIndex = c.StateList.FindString("Florida")
-            Mouse(c.StateList, "OnClick")
-            c.CountyList.SelectedIndex = c.CountyList.FindString("Alpha")
-            c.OKButton.PerformClick()
-        End Sub)
-        Dim tab As TabPageAdv = RunWithWindProbabilities(f, "Wind Probabilities Single Location Graph")
+        Dim graphOf As Func(Of String, TabPageAdv) = Function(county)
+            WhenOpen("SelectCountyForm", Sub(d)
+                Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
+                c.StateList.SelectedIndex = c.StateList.FindString("Florida")
+                Mouse(c.StateList, "OnClick")
+                c.CountyList.SelectedIndex = c.CountyList.FindString(county)
+                c.OKButton.PerformClick()
+            End Sub)
+            Return RunWithWindProbabilities(f, "Wind Probabilities Single Location Graph")
+        End Function
+        Dim tab As TabPageAdv = graphOf("Alpha")
         ' Alpha's highest point, 30.2N 85.5W, lies 2/5 of the way from 30.0N to 30.5N: in the first 6 h 7.8 to 8.4 % (34 kt)
         ' gives 8.04, 4.5 to 4.9 (50 kt) 4.66, 2.2 to 2.4 (64 kt) 2.28, rounded 8, 5 and 2. The periods add up to the
         ' chance by 48 h: 62.8 to 67.4 gives 64.64, 65 %.
@@ -326,6 +329,22 @@ Public Class ReportTests
         Using img As Image = Image.FromFile(bmp)
             Assert.Equal(tab.Controls("reportchart").Size, img.Size)
         End Using
+        ' With a later issue (09Z) unzipped beside the first, a new graph (Bravo's, on a new tab) and, as after a start,
+        ' a refreshed one chart from 09Z: their first period ends when the 03Z graph's second did. The refresh on
+        ' Alpha's tab charts Alpha again.
+        Dim latest As String = Path.Combine(_host.AppData, "WindProbs", "latest")
+        File.Copy(Path.Combine(latest, "tpcprblty.2026121303.zip"), Path.Combine(latest, "tpcprblty.2026121309.zip"))
+        Try
+            Dim at09Z As String = s(0).Points(1).AxisLabel
+            Assert.Equal(at09Z, CType(graphOf("Bravo").Controls("reportchart"), Chart).Series(0).Points(0).AxisLabel)
+            f.TextAndMapTab.SelectedTab = tab
+            P.windProbsDir = ""
+            CType(tab.Controls("bottombuttonrefresh"), Button).PerformClick()
+            Dim refreshed As Chart = CType(tab.Controls("reportchart"), Chart)
+            Assert.Equal({"Percent Probabilities Graph for Alpha, FL", at09Z}, {refreshed.Titles(0).Text, refreshed.Series(0).Points(0).AxisLabel})
+        Finally
+            File.Delete(Path.Combine(latest, "tpcprblty.2026121309.zip"))
+        End Try
     End Sub
 
     <Fact>
