@@ -300,7 +300,8 @@ Partial Module mod_ReportsGraph
             ' has no new-row entry (AllowUserToAddRows is off); row 0 stays blank only when no county is listed.
             TypeLabel.Text = "Rainfall Report (" & If(.Rows(0).Cells(0).Value Is Nothing, 0, .RowCount).ToString("###,##0") & " Items)"
 
-            thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+            ' The tab page is left as it is when the report is floating.
+            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
         End With
     End Sub
     ''' <summary>
@@ -342,8 +343,9 @@ Partial Module mod_ReportsGraph
         ' Reads ActiveReportTitle after the graph load, so it shows whatever the load left there.
         TypeLabel.Text = ActiveReportTitle
 
-        ThisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
-        ThisTabPage.Tag = "graph" 'Note it's a graph
+        ' The tab page is left as it is when the report is floating.
+        If CurrentReportLocation <> 2 Then ThisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+        If CurrentReportLocation <> 2 Then ThisTabPage.Tag = "graph" 'Note it's a graph
     End Sub
 
     ''' <summary>

@@ -112,7 +112,7 @@ Public Class PrintTests
                      End Sub)
             ' The graph's chart goes into the floating window in place of its grid, leaving the report tab shown as it
             ' was, and is what Save writes.
-            Dim tab As TabPageAdv = RunReport(f, "Rainfall For All Affected Areas")
+            Dim tab As TabPageAdv = RunReport(f, "Storm Statistics")
             Dim shown As Func(Of String) = Function() tab.Tag & tab.ToolTipText & String.Join("|", tab.Controls.Cast(Of Control).Select(Function(c) c.Name & c.Text))
             Dim before As String = shown()
             WhenOpen("SelectCountyForm", Sub(d) PressNamed(d, "OKButton"))
@@ -123,6 +123,10 @@ Public Class PrintTests
             Using img As Image = Image.FromFile(bmp)
                 Assert.Equal(floating.Controls("reportchart").Size, img.Size)
             End Using
+            ' Storm Statistics Graph and Rainfall floating leave the report tab as it was too.
+            RunReport(f, "Storm Statistics Graph", "ReportLocation3")
+            RunReport(f, "Rainfall For All Affected Areas", "ReportLocation3")
+            Assert.Equal(before, shown())
         Finally
             floating.Close()
         End Try
