@@ -245,6 +245,7 @@ Partial Public Class Ellaza
                                                          "     was not found on the Hurrevac Server. If this is a current storm" + vbCrLf + _
                                                          "     you can try again later with Get Text or Update buttons"
                                     RetrieveTextButton.Enabled = True
+                                    AdvisoryTextFile = ""
                                 End If
                                 rdoForecast.Enabled = True
                                 rdoPubAdv.Enabled = True

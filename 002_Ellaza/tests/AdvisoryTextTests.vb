@@ -52,13 +52,18 @@ Public Class AdvisoryTextTests
             PrimaryWebSiteURL = site
         End Try
         Assert.Contains("was not downloaded", f.AdvisoryTextBox.Text)
-        ' OSWIN's forecast advisory is not on the host, which answers with its error page: Save finds no file.
+        ' OSWIN's advisories are not on the host, which answers with its error page: Save finds no file.
         Dim txt As String = Path.Combine(_host.DataRoot, "oswin.txt")
         f.ActiveAndArchiveTab.SelectedIndex = 1
         Try
             SetChecked(f.ArchiveTreeView, "2024", True)
             SetChecked(f.ArchiveTreeView, "OSWIN", True)
             f.rdoForecast.PerformClick()
+            Assert.Contains("was not found", f.AdvisoryTextBox.Text)
+            PrintTests.SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
+            ' Nor is its Public Advisory: chosen a second time, it finds the error page saved the first time.
+            f.rdoPubAdv.PerformClick()
+            f.rdoPubAdv.PerformClick()
             Assert.Contains("was not found", f.AdvisoryTextBox.Text)
             PrintTests.SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
         Finally
