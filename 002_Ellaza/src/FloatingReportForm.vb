@@ -1512,6 +1512,9 @@ Public Class FloatingReportForm
                 bottombuttonfacilitybackward.Left = bottombuttonfacilityforward.Right + 5
                 AddHandler bottombuttonfacilitybackward.Click, AddressOf FloatingReportButtons_Click
 
+                ' Facility reports always open with sort type 0, as on a tab.
+                AnalysisSortType = 0
+
             Case "Closest Approach Of Storm Center"
 
                 Dim button1 As Windows.Forms.Button

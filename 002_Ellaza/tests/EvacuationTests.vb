@@ -190,6 +190,16 @@ Public Class EvacuationTests
         Assert.StartsWith("""Facility Location"",""EvacType""", lines(0))
         Assert.EndsWith("""Facility Name"",""Owner Usage"",""Hazard Type""", lines(0))
         Assert.EndsWith("""Alpha Shores Care Home (made up)"",""Nursing home"",""FLOOD""", lines(1))
+        ' Floating, it opens and refreshes with no error.
+        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm, logged As Integer = TestsA.LogLines().Count
+        Try
+            RunReport(f, "Facility Timing Details", "ReportLocation3")
+            PressNamed(floating, "bottombuttonrefresh")
+            Assert.Equal("Alpha", Cells(Grid(floating)).Single()(0))
+        Finally
+            floating.Close()
+        End Try
+        Assert.Empty(TestsA.LogLines().Skip(logged))
     End Sub
 
     <Fact>
