@@ -342,7 +342,8 @@ Partial Public Class Ellaza
         ElseIf sender.name = "bottombuttonsortbyraintotal" Then
             ' The grid sorts reorder rows already shown and do not rerun DoAnalysisReport.
             ' RiskProfileBoxCountyList is the tab's "reportlist" grid, or Nothing if the tab has
-            ' none.
+            ' none. The rain sorts record their sort type, which the report's Refresh keeps.
+            AnalysisSortType = 6
             SortThisGrid(RiskProfileBoxCountyList, 6, 4)
         ElseIf sender.name = "bottombuttonsortbyfloodtotal" Then
             SortThisGrid(RiskProfileBoxCountyList, 1, 1)
@@ -519,6 +520,7 @@ Partial Public Class Ellaza
             DoAnalysisReport(False)
             JustRefreshTheAnalysis = False
         ElseIf sender.name = "bottombuttonsortalphabeticalrain" Then
+            AnalysisSortType = 3
             SortThisGrid(RiskProfileBoxCountyList, 3, 0)
         ElseIf sender.name = "bottombuttonsortalphabeticalflood" Then
             SortThisGrid(RiskProfileBoxCountyList, 3, 0)

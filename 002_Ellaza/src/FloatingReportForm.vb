@@ -173,8 +173,10 @@ Public Class FloatingReportForm
         End If
 
         ' The rain and flood sorts reorder the existing grid in place with SortThisGrid and do not
-        ' rerun the analysis. Other reports sort by setting AnalysisSortType and rebuilding.
+        ' rerun the analysis. Other reports sort by setting AnalysisSortType and rebuilding; the rain
+        ' sorts record theirs too, which the report's Refresh keeps.
         If sender.name = "bottombuttonsortbyraintotal" Then
+            AnalysisSortType = 6
             SortThisGrid(DatGrid, 6, 4)
             Return
         End If
@@ -184,6 +186,7 @@ Public Class FloatingReportForm
         End If
         If sender.name = "bottombuttonsortalphabeticalrain" Then
             ' The alphabetical rain and flood buttons sort with the same arguments.
+            AnalysisSortType = 3
             SortThisGrid(DatGrid, 3, 0)
             Return
         End If

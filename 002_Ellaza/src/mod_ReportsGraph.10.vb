@@ -315,8 +315,9 @@ GotoSkip:
         Dim mcolumn As New DataGridViewColumn
         Dim mdirection As ListSortDirection
 
-        mcolumn = ThisGrid.Columns(1)
-        ' Same default and fallback as the wind report.
+        ' Any sort type but Alphabetical (3), such as another report's, takes the default, Most Rain
+        ' (the total, with mdirection's default Ascending, largest first through the comparer).
+        mcolumn = ThisGrid.Columns(4)
         If AnalysisSortType = 0 Then AnalysisSortType = 6
         Select Case AnalysisSortType
             Case 6

@@ -357,17 +357,22 @@ Public Class ReportTests
         CType(tab.Controls("bottombuttonsortalphabeticalrain"), Button).PerformClick()
         CType(tab.Controls("bottombuttonsortbyraintotal"), Button).PerformClick()
         Assert.Equal("AL Charlie", Cells(Grid(tab)).Last()(0))
-        ' Refresh sorts as Most Rain does, whichever sort a wind report chose last.
+        ' Refresh keeps the rain sort chosen last, and sorts as Most Rain does whichever sort a wind report chose last. A
+        ' third day of 3.00 over Bravo and Charlie: Most Rain gives Bravo 4.50, Charlie 3.50 (none on day 1), Alpha 1.50.
         Dim sortType As Short = P.AnalysisSortType, f As Global.Ellaza.Ellaza = _host.MainForm(), wind As TabPageAdv = RunReport(f, "Wind Timing All Affected Areas")
+        Dim qpf As String = Path.Combine(_host.AppData, "rain", "LATEST.qpf"), stock As String = File.ReadAllText(qpf)
         Try
-            For Each sort As String In {"bottombuttonsortstrongest", "bottombuttonsortearliest"}
-                f.TextAndMapTab.SelectedTab = wind
-                CType(wind.Controls(sort), Button).PerformClick()
+            File.AppendAllText(qpf, "QPFTLN QP VT 12/16/2026 12Z" & vbCrLf & " 3.00 300880 310880 310858 300858 300880" & vbCrLf)
+            For Each sort As String In {"bottombuttonsortstrongest", "bottombuttonsortearliest", "bottombuttonsortalphabeticalrain", "bottombuttonsortbyraintotal"}
+                Dim sorted As TabPageAdv = If(sort.Contains("rain"), tab, wind)
+                f.TextAndMapTab.SelectedTab = sorted
+                CType(sorted.Controls(sort), Button).PerformClick()
                 f.TextAndMapTab.SelectedTab = tab
                 CType(tab.Controls("bottombuttonrefresh"), Button).PerformClick()
-                Assert.Equal("AL Charlie", Cells(Grid(tab)).Last()(0))
+                Assert.Equal(If(sort.EndsWith("rain"), {"AL Charlie", "FL Alpha", "FL Bravo"}, {"FL Bravo", "AL Charlie", "FL Alpha"}), Cells(Grid(tab)).Select(Function(r) r(0)))
             Next
         Finally
+            File.WriteAllText(qpf, stock)
             P.AnalysisSortType = sortType
         End Try
     End Sub
@@ -426,5 +431,19 @@ Public Class ReportTests
             floating.Close()
         End Try
         Assert.Equal(3, listed)
+        ' Rainfall's Refresh keeps the order of the rain sort chosen last: Charlie first only after Alphabetical.
+        Dim sortType As Short = P.AnalysisSortType
+        Try
+            RunReport(Talon(_host), "Rainfall For All Affected Areas", "ReportLocation3")
+            floating = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
+            For Each sort As String In {"bottombuttonsortbyraintotal", "bottombuttonsortalphabeticalrain", "bottombuttonsortbyraintotal"}
+                PressNamed(floating, sort)
+                PressNamed(floating, "bottombuttonrefresh")
+                Assert.Equal(sort.EndsWith("rain"), Cells(Grid(floating))(0)(0) = "AL Charlie")
+            Next
+        Finally
+            floating.Close()
+            P.AnalysisSortType = sortType
+        End Try
     End Sub
 End Class
