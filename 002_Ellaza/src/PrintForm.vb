@@ -128,6 +128,10 @@ Public Class PrintForm
                 docToPrint.Print()
                 Me.Close()
             Case TypeOfPrint.PrintAdvisoryText
+                If AdvisoryTextFile = "" Then
+                    MsgBox("Advisory Text File not found", MsgBoxStyle.OkOnly, "File Not Found")
+                    Exit Sub
+                End If
                 ' Text jobs each use a new document. This local pd hides the shared field of the
                 ' same name.
                 Dim pd As New PrintDocument()

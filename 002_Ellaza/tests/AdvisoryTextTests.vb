@@ -66,6 +66,15 @@ Public Class AdvisoryTextTests
             f.rdoPubAdv.PerformClick()
             Assert.Contains("was not found", f.AdvisoryTextBox.Text)
             PrintTests.SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
+            ' To Printer says so as well, before any printing (there is no printer here), and the dialog stays open.
+            _host.Messages.Clear()
+            PrintTests.Print(f, Sub(d)
+                                    d.PrintOutput1.Checked = True
+                                    d.OKButton.PerformClick()
+                                    Assert.True(d.Visible)
+                                    d.Close()
+                                End Sub)
+            Assert.Contains("Advisory Text File not found", _host.Messages)
         Finally
             BackToCurrentStorm(f)
         End Try

@@ -20,7 +20,7 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>Presses the toolbar's Print button and acts on the print form the program shows.</summary>
-    Private Shared Sub Print(ByVal f As Global.Ellaza.Ellaza, ByVal action As Action(Of PrintForm))
+    Friend Shared Sub Print(ByVal f As Global.Ellaza.Ellaza, ByVal action As Action(Of PrintForm))
         WhenOpen("PrintForm", Sub(d) action(CType(d, PrintForm)))
         f.PrintToolStripButton.PerformClick()
         Rethrow()
