@@ -260,8 +260,6 @@ Partial Public Class Ellaza
                     Next
                 Case "wind timing for single location"
                     SelectedCounty = Val(sender.AccessibleDefaultActionDescription)
-                    ' A missing or non-numeric value gives 0, which is stored as -1.
-                    If SelectedCounty = 0 Then SelectedCounty = -1
                 Case "wind probabilities single location", "wind probabilities single location graph"
                     SelectedCounty = Val(sender.AccessibleDefaultActionDescription)
                 Case "facility timing details"

@@ -88,10 +88,7 @@ Public Class FloatingReportForm
                         End If
                     Next
                 Case "wind timing for single location"
-                    ' A result of 0, which Val returns for missing or non-numeric text, is stored
-                    ' as -1 instead.
                     SelectedCounty = CShort(Val(sender.AccessibleDefaultActionDescription))
-                    If SelectedCounty = 0 Then SelectedCounty = -1
                 Case "facility timing details"
                     For Each ctl In Me.Controls
                         If ctl.Name = "bottombuttonfacilitycategoryused" Then

@@ -247,6 +247,30 @@ Public Class ReportTests
         End Try
         Assert.Equal(0, f.TextAndMapTab.SelectedIndex)
         Assert.Equal(tabs, f.TextAndMapTab.TabPages.Cast(Of TabPageAdv).Select(Function(t) t.Text))
+        ' Refresh keeps the first county (Alpha, county 0) chosen before or after Bravo's, on its tab and in the floating window.
+        Dim timingOf As Func(Of String, String, TabPageAdv) = Function(county, location)
+            WhenOpen("SelectCountyForm", Sub(d)
+                Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
+                c.StateList.SelectedIndex = c.StateList.FindString("Florida")
+                Mouse(c.StateList, "OnClick")
+                c.CountyList.SelectedIndex = c.CountyList.FindString(county)
+                c.OKButton.PerformClick()
+            End Sub)
+            Return RunReport(f, "Wind Timing for Single Location", location)
+        End Function
+        Dim alpha As TabPageAdv = timingOf("Alpha", "ReportLocation1")
+        timingOf("Bravo", "ReportLocation1")
+        floating = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
+        Try
+            timingOf("Alpha", "ReportLocation3")
+            PressNamed(floating, "bottombuttonrefresh")
+            Assert.EndsWith("(FL Alpha)", floating.Controls("typeofreportlabel").Text)
+        Finally
+            floating.Close()
+        End Try
+        f.TextAndMapTab.SelectedTab = alpha
+        CType(alpha.Controls("bottombuttonrefresh"), Button).PerformClick()
+        Assert.Equal("Wind Timing (Alpha, FL)", alpha.Text)
     End Sub
 
     <Fact>
