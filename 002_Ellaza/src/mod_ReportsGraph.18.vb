@@ -310,11 +310,12 @@ Partial Module mod_ReportsGraph
         Dim ProbsDate As Date
 
         If path.Trim.Length = 0 Then
-            Files1 = Directory.GetFiles(Folders.WindProbabilitiesDirectory & "\Latest")
-            ' The latest file is used only when the folder holds exactly one. Otherwise path stays
-            ' empty and the default Date is returned.
-            If Files1.Length = 1 Then
-                path = Files1(0)
+            Files1 = Directory.GetFiles(Folders.WindProbabilitiesDirectory & "\latest")
+            Array.Sort(Files1)
+            ' The newest issue in "latest" is used (the names sort by issue time). With no file, path
+            ' stays empty and the default Date is returned.
+            If Files1.Length > 0 Then
+                path = Files1.Last
             End If
         End If
 

@@ -322,7 +322,7 @@ Public Class ReportTests
     <Fact>
     Public Sub WindProbabilityGraphChartsEachPeriodOfTheCounty()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim graphOf As Func(Of String, TabPageAdv) = Function(county)
+        Dim chooseCounty As Action(Of String) = Sub(county)
             WhenOpen("SelectCountyForm", Sub(d)
                 Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
                 c.StateList.SelectedIndex = c.StateList.FindString("Florida")
@@ -330,6 +330,9 @@ Public Class ReportTests
                 c.CountyList.SelectedIndex = c.CountyList.FindString(county)
                 c.OKButton.PerformClick()
             End Sub)
+        End Sub
+        Dim graphOf As Func(Of String, TabPageAdv) = Function(county)
+            chooseCounty(county)
             Return RunWithWindProbabilities(f, "Wind Probabilities Single Location Graph")
         End Function
         Dim tab As TabPageAdv = graphOf("Alpha")
@@ -366,6 +369,12 @@ Public Class ReportTests
             CType(tab.Controls("bottombuttonrefresh"), Button).PerformClick()
             Dim refreshed As Chart = CType(tab.Controls("reportchart"), Chart)
             Assert.Equal({"Percent Probabilities Graph for Alpha, FL", at09Z}, {refreshed.Titles(0).Text, refreshed.Series(0).Points(0).AxisLabel})
+            ' So does the text report after a start, before Wind Probabilities is ticked: Alpha's 8 % by 15Z.
+            P.windProbsDir = ""
+            chooseCounty("Alpha")
+            Dim at15Z As Date = New Date(2026, 12, 13, 15, 0, 0, DateTimeKind.Utc).ToLocalTime()
+            Assert.Equal(at15Z.ToShortDateString & " " & at15Z.Hour.ToString("00") & Global.Ellaza.mod_DefaultSettings.TimeZoneAbbreviation(at15Z) & "|8 (8)",
+                         Cells(Grid(RunReport(f, "Wind Probabilities Single Location"))).Select(Function(r) r(0) & "|" & r(1)).FirstOrDefault())
         Finally
             File.Delete(Path.Combine(latest, "tpcprblty.2026121309.zip"))
         End Try
