@@ -500,9 +500,8 @@ SkipMovementLine:
         Headerlabel.Text = GetReportHeadlineLabel()
         TypeReportLabel.Text = ActiveReportTitle
 
-        ' This runs in floating mode as well, so ThisTabPage must not be Nothing even when the
-        ' controls come from FloatingReportForm.
-        ThisTabPage.ToolTipText = GetReportHeadlineLabel() & CRLF(1) & ActiveReportTitle
+        ' The tab page is left as it is when the report is floating.
+        If CurrentReportLocation <> 2 Then ThisTabPage.ToolTipText = GetReportHeadlineLabel() & CRLF(1) & ActiveReportTitle
 
     End Sub
 

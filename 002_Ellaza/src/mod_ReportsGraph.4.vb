@@ -120,7 +120,7 @@ Partial Module mod_ReportsGraph
             ' no county is listed. Str adds a leading space, for example "( 4 Items)".
             TypeLabel.Text = "NWS Flood Outlook (" & Str(If(.Rows(0).Cells(0).Value Is Nothing, 0, .RowCount)) & " Items)"
 
-            thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
         End With
     End Sub
     ''' <summary>
@@ -425,7 +425,7 @@ Partial Module mod_ReportsGraph
             ' Shows whatever ActiveReportTitle holds after the grid load.
             TypeLabel.Text = ActiveReportTitle
 
-            thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
             AutoSizeColumns(ReportList, Nothing)
         End With
 

@@ -84,7 +84,7 @@ Partial Module mod_ReportsGraph
         controlTypeOf.Text = ActiveReportTitle
 
         ' The tooltip shows the headline and the report type on two lines.
-        thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
+        If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
 
     End Sub
 
@@ -328,11 +328,10 @@ Partial Module mod_ReportsGraph
             controlHeadline.Text &= dateEnd.ToLocalTime.ToShortDateString
 
 
-            thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
+            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
             ' Controls(1) is taken by position, so this relies on the second control of the tab
-            ' page being the report type label. This line uses the tab page even when the report
-            ' is floating.
-            thisTabPage.Controls(1).Text = "Percent Probabilities for All Affected Areas - Individual and (Cumulative) Time Periods"
+            ' page being the report type label.
+            If CurrentReportLocation <> 2 Then thisTabPage.Controls(1).Text = "Percent Probabilities for All Affected Areas - Individual and (Cumulative) Time Periods"
 
 
         Catch ex As Exception

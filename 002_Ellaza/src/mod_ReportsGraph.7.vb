@@ -188,7 +188,7 @@ Partial Module mod_ReportsGraph
         ReportHeadlineLabel.Text = GetReportHeadlineLabel()
         ReportTitleLabel.Text = ActiveReportTitle
 
-        thisTabPage.ToolTipText = ReportHeadlineLabel.Text & CRLF(1) & ReportTitleLabel.Text
+        If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = ReportHeadlineLabel.Text & CRLF(1) & ReportTitleLabel.Text
 
 
     End Sub

@@ -112,7 +112,7 @@ Public Class PrintTests
                      End Sub)
             ' The graph's chart goes into the floating window in place of its grid, leaving the report tab shown as it
             ' was, and is what Save writes.
-            Dim tab As TabPageAdv = RunReport(f, "Storm Statistics")
+            Dim tab As TabPageAdv = RunReport(f, "Storm Statistics Graph")
             Dim shown As Func(Of String) = Function() tab.Tag & tab.ToolTipText & String.Join("|", tab.Controls.Cast(Of Control).Select(Function(c) c.Name & c.Text))
             Dim before As String = shown()
             WhenOpen("SelectCountyForm", Sub(d) PressNamed(d, "OKButton"))
@@ -127,6 +127,24 @@ Public Class PrintTests
             RunReport(f, "Storm Statistics Graph", "ReportLocation3")
             RunReport(f, "Rainfall For All Affected Areas", "ReportLocation3")
             Assert.Equal(before, shown())
+            ' So do the other reports made floating (their dialogs answered with the first choice).
+            Using county As IDisposable = TestsA.WhenShown(Of SelectCountyForm)(Sub(d) d.OKButton.PerformClick()),
+                  decay As IDisposable = TestsA.WhenShown(Of MEOWChooseForm)(Sub(d) d.OKButton.PerformClick()),
+                  evac As IDisposable = TestsA.WhenShown(Of EvacScenarioSelectForm)(Sub(d)
+                                                                                       d.EvacSelectGrid.Rows(0).Selected = True
+                                                                                       d.ContinueButton.PerformClick()
+                                                                                   End Sub)
+                For Each name As String In {"Wind Probabilities Single Location", "Wind Probabilities All Affected Areas", "Wind Probabilities Local Areas", "Facility Timing Details", "Error Swath Affected Areas",
+                                            "Evacuation Timing All Affected Areas", "Evacuation Timing Single Location", "Flood Outlook For All Affected Areas", "Storm Statistics",
+                                            "Wind Decay Affected Areas", "Wind Timing All Affected Areas", "Wind Timing for Single Location"}
+                    ReportTests.RunWithWindProbabilities(f, name, "ReportLocation3")
+                    Assert.True(before = shown(), name & ": " & shown())
+                Next
+                ' Nor do they drop the "Report " of a rainfall tab's label.
+                Dim rain As TabPageAdv = RunReport(f, "Rainfall For All Affected Areas")
+                ReportTests.RunWithWindProbabilities(f, "Wind Probabilities Single Location", "ReportLocation3")
+                Assert.Equal("Rainfall Report (3 Items)", rain.Controls("typeofreportlabel").Text)
+            End Using
         Finally
             floating.Close()
         End Try
