@@ -210,20 +210,22 @@ namespace App.Tests
 			Assert.Equal(ErrorCode.EndOfCentralDirectoryNotFound, Assert.Throws<ZipException>(() => archive.Open(P("cut.zip"))).ErrorCode);
 		}
 
-		[Fact]
-		public void Corrupt_item_data_is_reported_and_the_rest_unzipped()
+		[Theory]
+		[InlineData(CompressionMethod.Store, ErrorCode.CRCMismatch)]
+		[InlineData(CompressionMethod.Deflate, ErrorCode.CorruptData)]
+		public void Corrupt_item_data_is_reported_and_the_rest_unzipped(CompressionMethod method, ErrorCode expected)
 		{
-			var archive = new Archive { IncludeSubs = true, DefaultCompressionMethod = CompressionMethod.Store };
+			var archive = new Archive { IncludeSubs = true, DefaultCompressionMethod = method };
 			archive.QuickZip(MakeSource(), P("ok.zip"));
 			byte[] zip = File.ReadAllBytes(P("ok.zip"));
-			int at = IndexOf(zip, text);
-			zip[at + 5] ^= 0xff;
+			// The first byte of a.txt's data, after its name: stored, 'h' turns 'n'; deflated, the block type turns the reserved 11.
+			zip[IndexOf(zip, System.Text.Encoding.ASCII.GetBytes("a.txt")) + 5] |= 6;
 			File.WriteAllBytes(P("bad.zip"), zip);
 
 			var warnings = new List<ErrorCode>();
 			archive.Exception += (s, e) => warnings.Add(((ZipException)e.Exception).ErrorCode);
 			archive.QuickUnzip(P("bad.zip"), P("out"));
-			Assert.Equal(new[] { ErrorCode.CRCMismatch }, warnings.ToArray());
+			Assert.Equal(new[] { expected }, warnings.ToArray());
 			Assert.Equal(binary, File.ReadAllBytes(P("out", "b.bin")));
 		}
 

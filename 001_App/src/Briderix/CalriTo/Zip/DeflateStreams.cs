@@ -102,7 +102,7 @@ namespace Briderix.CalriTo.Zip
 				{
 					byte[] buffer = new byte[8192];
 					int read;
-					while ((read = inflater.Read(buffer, 0, buffer.Length)) > 0)
+					while ((read = ReadInflated(inflater, buffer)) > 0)
 					{
 						inner.Write(buffer, 0, read);
 					}
@@ -115,6 +115,20 @@ namespace Briderix.CalriTo.Zip
 			finally
 			{
 				pipe.Abandon();
+			}
+		}
+
+		// Mono's inflater reports corrupt data as a plain IOException (the framework's as InvalidDataException);
+		// it reads only the pipe, which raises none, so an IOException of this read is the data's.
+		private static int ReadInflated(DeflateStream inflater, byte[] buffer)
+		{
+			try
+			{
+				return inflater.Read(buffer, 0, buffer.Length);
+			}
+			catch (IOException ex)
+			{
+				throw new ZipException(ErrorCode.CorruptData, ex);
 			}
 		}
 
