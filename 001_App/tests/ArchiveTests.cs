@@ -32,8 +32,8 @@ namespace App.Tests
 		}
 
 		private static readonly string MadeByZip = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "made-by-zip.zip");
-		// src/a.txt and src/sub/b.bin zipped once by this library with standard encryption and "s3cret".
-		private static readonly string StandardS3cret = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "standard-s3cret.zip");
+		// src/a.txt and src/sub/b.bin zipped once by this library with each encryption and "s3cret".
+		private static string S3cret(Encryption encryption) => Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", encryption.ToString().ToLower() + "-s3cret.zip");
 
 		private string P(params string[] parts) => Path.Combine(new[] { dir }.Concat(parts).ToArray());
 
@@ -169,14 +169,13 @@ namespace App.Tests
 			archive.Exception += (s, e) => warnings.Add(((ZipException)e.Exception).ErrorCode);
 			archive.Password = "wrong";
 			archive.QuickUnzip(P("enc.zip"), P("bad"));
-			// The standard header's one check byte lets a wrong password through 1 time in 256 per item; the
-			// inflater or the CRC then refuses the garbage. The kept archive's check bytes refuse "wrong".
+			// The random header's check (one byte standard, two AES) lets a wrong password through 1 time in 256
+			// (65,536) per item; the inflater, the CRC or the AES code then refuses the garbage. The kept
+			// archive's check bytes refuse "wrong".
 			Assert.Equal(2, warnings.Count);
-			Assert.All(warnings, code => Assert.True(code == ErrorCode.InvalidPassword
-				|| encryption == Encryption.Standard && (code == ErrorCode.CorruptData || code == ErrorCode.CRCMismatch)));
-			if (encryption != Encryption.Standard) return;
+			Assert.All(warnings, code => Assert.Contains(code, new[] { ErrorCode.InvalidPassword, ErrorCode.CorruptData, ErrorCode.CRCMismatch }));
 			warnings.Clear();
-			archive.QuickUnzip(StandardS3cret, P("bad2"));
+			archive.QuickUnzip(S3cret(encryption), P("bad2"));
 			Assert.Equal(new[] { ErrorCode.InvalidPassword, ErrorCode.InvalidPassword }, warnings.ToArray());
 		}
 
