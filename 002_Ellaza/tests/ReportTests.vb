@@ -86,6 +86,17 @@ Friend Module ReportTestTools
         Return f.TextAndMapTab.SelectedTab
     End Function
 
+    ''' <summary>Answers the next county dialog with that Florida county, picked as the user picks state and county.</summary>
+    Sub ChooseCounty(ByVal county As String)
+        WhenOpen("SelectCountyForm", Sub(d)
+            Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
+            c.StateList.SelectedIndex = c.StateList.FindString("Florida")
+            Mouse(c.StateList, "OnClick")
+            c.CountyList.SelectedIndex = c.CountyList.FindString(county)
+            c.OKButton.PerformClick()
+        End Sub)
+    End Sub
+
     ''' <summary>Ticks or unticks a node's check box as a mouse click does.</summary>
     Sub Click(ByVal tree As TreeViewAdv, ByVal n As TreeNodeAdv)
         GetType(TreeViewAdv).GetMethod("Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {n, TreeViewAdvAction.ByMouse})
@@ -249,13 +260,7 @@ Public Class ReportTests
         Assert.Equal(tabs, f.TextAndMapTab.TabPages.Cast(Of TabPageAdv).Select(Function(t) t.Text))
         ' Refresh keeps the first county (Alpha, county 0) chosen before or after Bravo's, on its tab and in the floating window.
         Dim timingOf As Func(Of String, String, TabPageAdv) = Function(county, location)
-            WhenOpen("SelectCountyForm", Sub(d)
-                Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
-                c.StateList.SelectedIndex = c.StateList.FindString("Florida")
-                Mouse(c.StateList, "OnClick")
-                c.CountyList.SelectedIndex = c.CountyList.FindString(county)
-                c.OKButton.PerformClick()
-            End Sub)
+            ChooseCounty(county)
             Return RunReport(f, "Wind Timing for Single Location", location)
         End Function
         Dim alpha As TabPageAdv = timingOf("Alpha", "ReportLocation1")
@@ -322,17 +327,8 @@ Public Class ReportTests
     <Fact>
     Public Sub WindProbabilityGraphChartsEachPeriodOfTheCounty()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim chooseCounty As Action(Of String) = Sub(county)
-            WhenOpen("SelectCountyForm", Sub(d)
-                Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
-                c.StateList.SelectedIndex = c.StateList.FindString("Florida")
-                Mouse(c.StateList, "OnClick")
-                c.CountyList.SelectedIndex = c.CountyList.FindString(county)
-                c.OKButton.PerformClick()
-            End Sub)
-        End Sub
         Dim graphOf As Func(Of String, TabPageAdv) = Function(county)
-            chooseCounty(county)
+            ChooseCounty(county)
             Return RunWithWindProbabilities(f, "Wind Probabilities Single Location Graph")
         End Function
         Dim tab As TabPageAdv = graphOf("Alpha")
@@ -371,7 +367,7 @@ Public Class ReportTests
             Assert.Equal({"Percent Probabilities Graph for Alpha, FL", at09Z}, {refreshed.Titles(0).Text, refreshed.Series(0).Points(0).AxisLabel})
             ' So does the text report after a start, before Wind Probabilities is ticked: Alpha's 8 % by 15Z.
             P.windProbsDir = ""
-            chooseCounty("Alpha")
+            ChooseCounty("Alpha")
             Dim at15Z As Date = New Date(2026, 12, 13, 15, 0, 0, DateTimeKind.Utc).ToLocalTime()
             Assert.Equal(at15Z.ToShortDateString & " " & at15Z.Hour.ToString("00") & Global.Ellaza.mod_DefaultSettings.TimeZoneAbbreviation(at15Z) & "|8 (8)",
                          Cells(Grid(RunReport(f, "Wind Probabilities Single Location"))).Select(Function(r) r(0) & "|" & r(1)).FirstOrDefault())
