@@ -177,6 +177,17 @@ namespace App.Tests
 			warnings.Clear();
 			archive.QuickUnzip(S3cret(encryption), P("bad2"));
 			Assert.Equal(new[] { ErrorCode.InvalidPassword, ErrorCode.InvalidPassword }, warnings.ToArray());
+			if (encryption != Encryption.Standard) return;
+			// a.txt and sub/b.bin zipped by `zip -P s3cret`: bit 3 set, so the header ends with the time's high byte, not the CRC's.
+			string byZip = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "made-by-zip-s3cret.zip");
+			warnings.Clear();
+			archive.Password = "s3cret";
+			archive.QuickUnzip(byZip, P("zip"));
+			Assert.Equal(text, File.ReadAllBytes(P("zip", "a.txt")));
+			Assert.Equal(binary, File.ReadAllBytes(P("zip", "b.bin")));
+			archive.Password = "wrong";
+			archive.QuickUnzip(byZip, P("bad3"));
+			Assert.Equal(new[] { ErrorCode.InvalidPassword, ErrorCode.InvalidPassword }, warnings.ToArray());
 		}
 
 		[Fact]

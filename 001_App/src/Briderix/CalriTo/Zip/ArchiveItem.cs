@@ -906,6 +906,17 @@ namespace Briderix.CalriTo.Zip
         }
    
         
+        // The last byte of the standard encryption header, read from the local header that was just loaded (its
+        // VersionNeeded holds the flag, CompressionMethod the DOS time): with bit 3 set, the time's high byte.
+        private byte PasswordCheck
+        {
+            get
+            {
+                CentralDirectoryHeader local = ((ZipEntryHeader)m_header).CurrLocalHeader;
+                return (byte)((local.VersionNeeded & 8) != 0 ? local.CompressionMethod >> 8 : m_header.CRC >> 24);
+            }
+        }
+
         internal ErrorCode WriteItem(Stream oStream, ZipEntryHeader zh)
         {
             ErrorCode ret;
@@ -967,7 +978,7 @@ namespace Briderix.CalriTo.Zip
                         // header and the authentication code.
                         unCompressedSize = m_header.CompressedSize - PathUtil.GetEncryptionHeaderSize(m_sourceEncryption) - PathUtil.GetAuthenticationCodeSize(m_sourceEncryption);
                         if (m_sourceEncryption == Encryption.Standard)
-                            m_uncompressedDataStream = new ZipDecryptingStream(m_uncompressedDataStream, this.Password, ((EntryHeader)zlh).CRC);
+                            m_uncompressedDataStream = new ZipDecryptingStream(m_uncompressedDataStream, this.Password, PasswordCheck);
                         else if (m_sourceEncryption != Encryption.None)
                             m_uncompressedDataStream = new AesDecryptingStream(m_uncompressedDataStream, m_sourceEncryption, this.Password);
                     }
@@ -975,7 +986,7 @@ namespace Briderix.CalriTo.Zip
                     {
                         unCompressedSize = m_header.Size;
                         if (m_sourceEncryption == Encryption.Standard)
-                            m_uncompressedDataStream = new ZipDecryptingStream(m_uncompressedDataStream, this.Password, ((EntryHeader)zlh).CRC);
+                            m_uncompressedDataStream = new ZipDecryptingStream(m_uncompressedDataStream, this.Password, PasswordCheck);
                         else if (m_sourceEncryption != Encryption.None)
                             m_uncompressedDataStream = new AesDecryptingStream(m_uncompressedDataStream, m_sourceEncryption, this.Password);
                         if (this.m_sourceCompressionMethod == Briderix.CalriTo.Zip.CompressionMethod.Deflate)
@@ -1258,7 +1269,7 @@ namespace Briderix.CalriTo.Zip
                     outStream = new InflatingStream(outStream, false);
 
                 if (m_sourceEncryption == Encryption.Standard)
-                    outStream = new ZipDecryptingStream(outStream, this.Password,m_header.CRC);
+                    outStream = new ZipDecryptingStream(outStream, this.Password, PasswordCheck);
                 else if (m_sourceEncryption != Encryption.None)
                     outStream = new AesDecryptingStream(outStream, this.Encryption, this.Password);
                 

@@ -82,7 +82,8 @@ namespace Briderix.CalriTo.Zip
 	/// <summary>
 	/// Decrypts the standard zip encryption, either what is written to it (into the inner stream)
 	/// or what is read through it. A wrong password shows in the last header byte, which must equal
-	/// the high byte of the CRC: it is refused with InvalidPassword.
+	/// the check byte the caller hands: the high byte of the CRC, or of the DOS modification time
+	/// where bit 3 of the flag is set (the zip tool's way): it is refused with InvalidPassword.
 	/// </summary>
 	internal class ZipDecryptingStream : ForwardOnlyStream
 	{
@@ -91,11 +92,11 @@ namespace Briderix.CalriTo.Zip
 		private byte check;
 		private int headerLeft = ZipConstants.TraditionalEncryptionHeaderSize;
 
-		public ZipDecryptingStream(Stream inner, string password, long crc)
+		public ZipDecryptingStream(Stream inner, string password, byte check)
 		{
 			this.inner = inner;
 			keys = new ZipCryptoKeys(password);
-			check = (byte)(crc >> 24);
+			this.check = check;
 		}
 
 		// Takes the header bytes at the start of buffer; returns how many it took.
