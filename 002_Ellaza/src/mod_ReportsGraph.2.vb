@@ -500,8 +500,8 @@ SkipMovementLine:
         Headerlabel.Text = GetReportHeadlineLabel()
         TypeReportLabel.Text = ActiveReportTitle
 
-        ' The tab page is left as it is when the report is floating.
-        If CurrentReportLocation <> 2 Then ThisTabPage.ToolTipText = GetReportHeadlineLabel() & CRLF(1) & ActiveReportTitle
+        ' The tab page is left as it is when the report is floating or in the storm summary.
+        If CurrentReportLocation < ReportLocation.Floating Then ThisTabPage.ToolTipText = GetReportHeadlineLabel() & CRLF(1) & ActiveReportTitle
 
     End Sub
 

@@ -40,12 +40,13 @@ Public Class PrintTests
                  End Sub)
     End Sub
 
-    ''' <summary>Opens the storm summary from the toolbar, creates its PDF under the name given and closes it; the map,
-    ''' which the summary zooms to the storm, is given its extent back.</summary>
-    Private Shared Sub CreateSummary(ByVal f As Global.Ellaza.Ellaza, ByVal pdf As String)
+    ''' <summary>Opens the storm summary from the toolbar, makes the choices given on it, creates its PDF under the name
+    ''' given and closes it; the map, which the summary zooms to the storm, is given its extent back.</summary>
+    Private Shared Sub CreateSummary(ByVal f As Global.Ellaza.Ellaza, ByVal pdf As String, Optional ByVal choose As Action(Of StormSummaryCreatorForm) = Nothing)
         Dim extent As ThinkGeo.MapSuite.Core.RectangleShape = f.StormMap.CurrentExtent
         Try
             WhenOpen("StormSummaryCreatorForm", Sub(d)
+                If choose IsNot Nothing Then choose(CType(d, StormSummaryCreatorForm))
                 SaveAs(pdf)
                 PressNamed(d, "btnCreatePDF")
                 PressNamed(d, "btnCancel")
@@ -230,15 +231,33 @@ Public Class PrintTests
     Public Sub SummaryPdfHoldsTheAdvisory()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim pdf As String = Path.Combine(_host.DataRoot, "talon.pdf")
+        ' Wind Timing for Bravo and Evacuation Timing for BRVB, included from the summary, leave the selected graph tab as it was.
+        Dim tab As TabPageAdv = RunReport(f, "Storm Statistics Graph")
+        Dim shown As Func(Of String) = Function() tab.Tag & "|" & tab.Text & "|" & tab.ToolTipText
+        Dim before As String = shown()
         EO.Pdf.Runtime.Licensed = True
         Try
-            CreateSummary(f, pdf)
+            CreateSummary(f, pdf, Sub(d)
+                                      ChooseCounty("Bravo")
+                                      Mouse(d.txtTimingReportLocation, "OnClick")
+                                      d.chkWindTiming.Checked = True
+                                      WhenOpen("EvacScenarioSelectForm", Sub(e)
+                                          Dim g As DataGridView = CType(e, EvacScenarioSelectForm).EvacSelectGrid
+                                          g.ClearSelection()
+                                          g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "BRVB").Selected = True
+                                          CType(e, EvacScenarioSelectForm).ContinueButton.PerformClick()
+                                      End Sub)
+                                      d.chkEvacTiming.Checked = True
+                                  End Sub)
         Finally
             EO.Pdf.Runtime.Licensed = False
         End Try
+        Assert.Equal(before, shown())
         Dim text As String = ToolOutput("pdftotext", """" & pdf & """ -")
         Assert.Contains("HURRICANE TALON Advisory Number 3", text)
         Assert.Contains("A Hurricane Warning is in effect from Cape Alpha to Bravo Inlet.", text)
+        Assert.Contains("Wind Analysis for Bravo, FL", text)
+        Assert.Contains("Evacuation Timing for Bravo, FL BRVB Scenario", text)
     End Sub
 
     <Fact>
