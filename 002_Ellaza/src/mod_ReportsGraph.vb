@@ -293,8 +293,8 @@ Partial Module mod_ReportsGraph
 
                         DoSingleEvacLocation = True
                         ReportEvacTimingSingleLocList(rptTabPage)
-                        ' The chosen location number is kept on the tab page.
-                        rptTabPage.AccessibleDescription = ChosenEvacLocation
+                        ' The chosen location number is kept on the tab page, or on the floating form when the report is floating.
+                        If CurrentReportLocation < ReportLocation.Floating Then rptTabPage.AccessibleDescription = ChosenEvacLocation Else FloatingReportForm.AccessibleDescription = ChosenEvacLocation
 
                     Case "Evacuation Timing Single Location-Summary"
                         MsgBoxResponse = System.Windows.Forms.DialogResult.Cancel

@@ -155,6 +155,32 @@ Public Class EvacuationTests
     End Sub
 
     <Fact>
+    Public Sub SingleLocationRefreshKeepsTheScenarioOfItsTabAndOfTheFloatingWindow()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim timingOf As Func(Of String, String, Control) = Function(abbrev, location)
+            WhenOpen("EvacScenarioSelectForm", Sub(x)
+                Dim d As EvacScenarioSelectForm = CType(x, EvacScenarioSelectForm)
+                d.EvacSelectGrid.ClearSelection()
+                d.EvacSelectGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = abbrev).Selected = True
+                d.ContinueButton.PerformClick()
+            End Sub)
+            Return RunReport(f, "Evacuation Timing Single Location", location)
+        End Function
+        ' BRVB on a tab, then ALPA floating: each Refresh keeps its own scenario.
+        Dim brvb As Control = timingOf("BRVB", "ReportLocation1")
+        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
+        Try
+            timingOf("ALPA", "ReportLocation3")
+            PressNamed(floating, "bottombuttonrefresh")
+            Assert.EndsWith("ALPA", floating.Controls("typeofreportlabel").Text)
+        Finally
+            floating.Close()
+        End Try
+        CType(brvb.Controls("bottombuttonrefresh"), Button).PerformClick()
+        Assert.EndsWith("BRVB", brvb.Controls("typeofreportlabel").Text)
+    End Sub
+
+    <Fact>
     Public Sub RiskProfileResourceOpensTheClearanceTimeBrowser()
         Talon(_host)
         RiskProfile.LoadRiskProfile("FL")
