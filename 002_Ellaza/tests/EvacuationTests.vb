@@ -157,20 +157,13 @@ Public Class EvacuationTests
     <Fact>
     Public Sub SingleLocationRefreshKeepsTheScenarioOfItsTabAndOfTheFloatingWindow()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim timingOf As Func(Of String, String, Control) = Function(abbrev, location)
-            WhenOpen("EvacScenarioSelectForm", Sub(x)
-                Dim d As EvacScenarioSelectForm = CType(x, EvacScenarioSelectForm)
-                d.EvacSelectGrid.ClearSelection()
-                d.EvacSelectGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = abbrev).Selected = True
-                d.ContinueButton.PerformClick()
-            End Sub)
-            Return RunReport(f, "Evacuation Timing Single Location", location)
-        End Function
         ' BRVB on a tab, then ALPA floating: each Refresh keeps its own scenario.
-        Dim brvb As Control = timingOf("BRVB", "ReportLocation1")
+        ChooseScenario("BRVB")
+        Dim brvb As Control = RunReport(f, "Evacuation Timing Single Location", "ReportLocation1")
         Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
         Try
-            timingOf("ALPA", "ReportLocation3")
+            ChooseScenario("ALPA")
+            RunReport(f, "Evacuation Timing Single Location", "ReportLocation3")
             PressNamed(floating, "bottombuttonrefresh")
             Assert.EndsWith("ALPA", floating.Controls("typeofreportlabel").Text)
         Finally

@@ -241,12 +241,7 @@ Public Class PrintTests
                                       ChooseCounty("Bravo")
                                       Mouse(d.txtTimingReportLocation, "OnClick")
                                       d.chkWindTiming.Checked = True
-                                      WhenOpen("EvacScenarioSelectForm", Sub(e)
-                                          Dim g As DataGridView = CType(e, EvacScenarioSelectForm).EvacSelectGrid
-                                          g.ClearSelection()
-                                          g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "BRVB").Selected = True
-                                          CType(e, EvacScenarioSelectForm).ContinueButton.PerformClick()
-                                      End Sub)
+                                      ChooseScenario("BRVB")
                                       d.chkEvacTiming.Checked = True
                                   End Sub)
         Finally

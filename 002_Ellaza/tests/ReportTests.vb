@@ -97,6 +97,16 @@ Friend Module ReportTestTools
         End Sub)
     End Sub
 
+    ''' <summary>Answers the next evacuation scenario dialog with the scenario of that abbreviation.</summary>
+    Sub ChooseScenario(ByVal abbrev As String)
+        WhenOpen("EvacScenarioSelectForm", Sub(x)
+            Dim d As Global.Ellaza.EvacScenarioSelectForm = CType(x, Global.Ellaza.EvacScenarioSelectForm)
+            d.EvacSelectGrid.ClearSelection()
+            d.EvacSelectGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = abbrev).Selected = True
+            d.ContinueButton.PerformClick()
+        End Sub)
+    End Sub
+
     ''' <summary>Ticks or unticks a node's check box as a mouse click does.</summary>
     Sub Click(ByVal tree As TreeViewAdv, ByVal n As TreeNodeAdv)
         GetType(TreeViewAdv).GetMethod("Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {n, TreeViewAdvAction.ByMouse})
