@@ -147,6 +147,10 @@ Public Class PrintForm
                 FiletoPrint.Dispose()
                 Me.Close()
             Case TypeOfPrint.PrintTropOutlookText
+                If TropOutlookFile = "" Then
+                    MsgBox("Tropical Outlook File not found", MsgBoxStyle.OkOnly, "File Not Found")
+                    Exit Sub
+                End If
                 Dim pd As New PrintDocument()
                 PrintFont = New Font("Arial", 10)
                 FiletoPrint = New StreamReader(TropOutlookFile)

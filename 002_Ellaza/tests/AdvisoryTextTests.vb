@@ -102,6 +102,16 @@ Public Class AdvisoryTextTests
         f.TropOutlookTextBox.Clear()
         f.LoadTropicalOutlookText()
         Assert.Contains("The Tropical Outlook file was not downloaded", f.TropOutlookTextBox.Text)
+        ' As at a start without it (no file was recorded), Save and then To Printer say it is not found.
+        TropOutlookFile = Nothing
+        PrintTests.SaveFromTab(f, f.TropicalOutlookTab, Path.Combine(_host.DataRoot, "outlook.txt"), Function(d) d.PrintWhatOption1)
+        _host.Messages.Clear()
+        PrintTests.Print(f, Sub(d)
+                                d.PrintOutput1.Checked = True
+                                d.OKButton.PerformClick()
+                                d.Close()
+                            End Sub)
+        Assert.Contains("Tropical Outlook File not found", _host.Messages)
     End Sub
 
     <Theory>
