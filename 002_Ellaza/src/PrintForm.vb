@@ -395,7 +395,7 @@ Public Class PrintForm
 
                     Case TypeOfPrint.PrintRiskProfile
                         Dim riskPictureBox As PictureBox = Nothing
-                        For Each Ctrl As Control In My.Forms.Ellaza.TextAndMapTab.SelectedTab.Controls
+                        For Each Ctrl As Control In If(PrintCalledFromFloatingReport, FloatingReportForm.Controls, My.Forms.Ellaza.TextAndMapTab.SelectedTab.Controls)
                             ' There is no Exit For, so the last control named riskprofilegraph is
                             ' the one used.
                             If Ctrl.Name = "riskprofilegraph" Then riskPictureBox = Ctrl

@@ -347,7 +347,7 @@ Partial Module mod_ReportsGraph
 
                 Dim rpProf As String = ""
                 If InStr(CurrentReportName, "Risk Profile") > 0 Then
-                    rptTabPage.Tag = "risk profile"
+                    If CurrentReportLocation < ReportLocation.Floating Then rptTabPage.Tag = "risk profile"
                     ' The last two characters of the report name, upper-cased, select the profile;
                     ' a name ending in "Risk Profile nc" gives "NC".
                     rpProf = UCase(Right(Trim(CurrentReportName), 2))

@@ -284,6 +284,28 @@ Public Class EvacuationTests
         Assert.True(drawn())
         CType(tab.Controls("riskprofilebottombuttonadvyplus"), Button).PerformClick()
         Assert.Equal(P.CurrentStormTotalRecords, P.CurrentStormThisRecord)
+        ' Made floating with the map tab selected, the profile leaves that tab's Tag alone (Remove ALL keeps the tab),
+        ' and the floating window's Print, To Graphics File, saves the floating graph.
+        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm, saved As String = Path.Combine(_host.DataRoot, "risk.bmp")
+        Try
+            f.TextAndMapTab.SelectedTab = f.StormMapTab
+            Dim mapTag As Object = f.StormMapTab.Tag
+            RunReport(f, "Risk Profile for FL", "ReportLocation3")
+            Assert.Equal(mapTag, f.StormMapTab.Tag)
+            WhenOpen("PrintForm", Sub(d)
+                CType(d, PrintForm).PrintOutput2.Checked = True
+                SaveAs(saved)
+                CType(d, PrintForm).OKButton.PerformClick()
+                d.Close()
+            End Sub)
+            PressNamed(floating, "printbutton")
+            Rethrow()
+            Using img As Image = Image.FromFile(saved)
+                Assert.Equal(floating.Controls("riskprofilegraph").Size, img.Size)
+            End Using
+        Finally
+            floating.Close()
+        End Try
     End Sub
 
     <Fact>
