@@ -292,14 +292,7 @@ Public Class EvacuationTests
             Dim mapTag As Object = f.StormMapTab.Tag
             RunReport(f, "Risk Profile for FL", "ReportLocation3")
             Assert.Equal(mapTag, f.StormMapTab.Tag)
-            WhenOpen("PrintForm", Sub(d)
-                CType(d, PrintForm).PrintOutput2.Checked = True
-                SaveAs(saved)
-                CType(d, PrintForm).OKButton.PerformClick()
-                d.Close()
-            End Sub)
-            PressNamed(floating, "printbutton")
-            Rethrow()
+            PrintTests.SaveFromFloating(saved, False)
             Using img As Image = Image.FromFile(saved)
                 Assert.Equal(floating.Controls("riskprofilegraph").Size, img.Size)
             End Using

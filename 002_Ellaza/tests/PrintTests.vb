@@ -40,6 +40,19 @@ Public Class PrintTests
                  End Sub)
     End Sub
 
+    ''' <summary>Saves to the file, as comma-separated text or not, what the floating window's own Print offers.</summary>
+    Friend Shared Sub SaveFromFloating(ByVal target As String, ByVal asCsv As Boolean)
+        WhenOpen("PrintForm", Sub(d)
+            CType(d, PrintForm).PrintOutput2.Checked = True
+            CType(d, PrintForm).optCSV.Checked = asCsv
+            SaveAs(target)
+            CType(d, PrintForm).OKButton.PerformClick()
+            d.Close()
+        End Sub)
+        PressNamed(Global.Ellaza.My.MyProject.Forms.FloatingReportForm, "printbutton")
+        Rethrow()
+    End Sub
+
     ''' <summary>Opens the storm summary from the toolbar, makes the choices given on it, creates its PDF under the name
     ''' given and closes it; the map, which the summary zooms to the storm, is given its extent back.</summary>
     Private Shared Sub CreateSummary(ByVal f As Global.Ellaza.Ellaza, ByVal pdf As String, Optional ByVal choose As Action(Of StormSummaryCreatorForm) = Nothing)
@@ -88,24 +101,13 @@ Public Class PrintTests
     Public Sub FloatingWindowPrintSavesItsReportAndChart()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm
-        Dim save As Action(Of String, Boolean) = Sub(target, asCsv)
-                WhenOpen("PrintForm", Sub(d)
-                    CType(d, PrintForm).PrintOutput2.Checked = True
-                    CType(d, PrintForm).optCSV.Checked = asCsv
-                    SaveAs(target)
-                    CType(d, PrintForm).OKButton.PerformClick()
-                    d.Close()
-                End Sub)
-                PressNamed(floating, "printbutton")
-                Rethrow()
-            End Sub
         Dim csv As String = Path.Combine(_host.DataRoot, "floating.csv"), bmp As String = Path.Combine(_host.DataRoot, "floating.bmp")
         Try
             ' With the main window on the map tab (entered as SaveFromTab does), the floating window's Print saves the
             ' floating report; the main window's Print still offers its map.
             GetType(Control).GetMethod("OnEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.StormMapTab, {EventArgs.Empty})
             RunReport(f, "Rainfall For All Affected Areas", "ReportLocation3")
-            save(csv, True)
+            SaveFromFloating(csv, True)
             Assert.Equal({"AL Charlie", "FL Alpha", "FL Bravo", "Location"}, File.ReadAllLines(csv).Select(Function(l) l.Split(","c)(0)).OrderBy(Function(l) l))
             Print(f, Sub(d)
                          Assert.True(d.PrintWhatOption2.Checked)
@@ -120,7 +122,7 @@ Public Class PrintTests
             ReportTests.RunWithWindProbabilities(f, "Wind Probabilities Single Location Graph", "ReportLocation3")
             Assert.Equal(before, shown())
             Assert.False(Grid(floating).Visible)
-            save(bmp, False)
+            SaveFromFloating(bmp, False)
             Using img As Image = Image.FromFile(bmp)
                 Assert.Equal(floating.Controls("reportchart").Size, img.Size)
             End Using
