@@ -226,6 +226,20 @@ Partial Public Class Ellaza
     End Sub
 
     ''' <summary>
+    ''' This drops any alternate track, also on the map, and goes back to the normal track, as a
+    ''' new advisory or storm needs.
+    ''' </summary>
+    Private Sub DropAlternateTrack()
+        If AlternateTrackOn Then
+            AlternateTrackOn = False
+            RestoreOriginalTrack()
+            _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
+            SetNormalTrack()
+            SetMenuValues()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' This Boolean parameter hides the activeStorms field inside this method. True picks the
     ''' active-map extent history; False picks the archive history.
     ''' </summary>

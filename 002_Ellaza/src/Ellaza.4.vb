@@ -186,13 +186,7 @@ Partial Public Class Ellaza
             Case e.KeyChar = ControlChars.Cr
                 ' A new advisory drops any alternate track and goes back to the normal track
                 ' before the record moves, as the next and previous buttons do.
-                If A_PublicSubs.AlternateTrackOn Then
-                    A_PublicSubs.AlternateTrackOn = False
-                    mod_Miscellaneous.RestoreOriginalTrack()
-                    _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
-                    SetNormalTrack()
-                    mod_Miscellaneous.SetMenuValues()
-                End If
+                DropAlternateTrack()
                 savedRecord = A_PublicSubs.CurrentStormThisRecord
                 found = False
                 advNumber = txtAdvisoryNumber.Text.Trim.ToLower

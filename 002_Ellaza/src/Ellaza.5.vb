@@ -570,13 +570,7 @@ Partial Public Class Ellaza
     Private Sub NextAdvisoryButton_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NextAdvisoryButton.MouseDown
         'Next Advisory Action
         'Clear the alternate advisory if new advisory wanted
-        If A_PublicSubs.AlternateTrackOn Then
-            A_PublicSubs.AlternateTrackOn = False
-            RestoreOriginalTrack()
-            _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
-            SetNormalTrack()
-            SetMenuValues()
-        End If
+        DropAlternateTrack()
 
         'Restore the forecast hour to 0 if switching advisory
         A_PublicSubs.FcstHour = 0

@@ -28,13 +28,7 @@ Partial Public Class Ellaza
     End Sub
     Private Sub PreviousAdvisoryButton_MouseDown(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles PreviousAdvisoryButton.MouseDown
         ' Any alternate track is dropped first so that stepping back works on the original track.
-        If AlternateTrackOn Then
-            AlternateTrackOn = False
-            RestoreOriginalTrack()
-            _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
-            SetNormalTrack()
-            SetMenuValues()
-        End If
+        DropAlternateTrack()
         FcstHour = 0
 
         ' Stop the animation so the timer cannot move the display while the advisory changes.

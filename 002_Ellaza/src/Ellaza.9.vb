@@ -166,13 +166,7 @@ Partial Public Class Ellaza
                 End If
 
                 ' Any alternate track is dropped first, also on the map, as the advisory buttons do.
-                If AlternateTrackOn Then
-                    AlternateTrackOn = False
-                    RestoreOriginalTrack()
-                    _mapMaster.MapDisplaySettings.DisplayAlternateTrack = False
-                    SetNormalTrack()
-                    SetMenuValues()
-                End If
+                DropAlternateTrack()
                 activeStorms.Display = True
                 archiveStorms.Display = False
                 GetAdvisoryData(Filename, _mapMaster, activeStorms)
