@@ -44,7 +44,7 @@ Public Class FloatingReportForm
             End If
         Next
 
-        If sender.name = "bottombuttonnewlocation" Then   'created after a user clicks on a feature, will call up a new screen
+        If sender.name = "bottombuttonnewlocation" Or sender.name = "bottombuttonnewscenario" Then   'New Location (created after a user clicks on a feature) or New Scenario, will call up a new screen
             PreviousTextAndMapTabIndex = Ellaza.TextAndMapTab.SelectedIndex  'Store the main form report type
             DoAnalysisReport(0)
             Return

@@ -166,6 +166,10 @@ Public Class EvacuationTests
             RunReport(f, "Evacuation Timing Single Location", "ReportLocation3")
             PressNamed(floating, "bottombuttonrefresh")
             Assert.EndsWith("ALPA", floating.Controls("typeofreportlabel").Text)
+            ' Its New Scenario asks for the report and scenario again.
+            ChooseScenario("BRVA")
+            RunReport(f, "Evacuation Timing Single Location", "ReportLocation3", CType(floating.Controls("bottombuttonnewscenario"), Button))
+            Assert.EndsWith("BRVA", floating.Controls("typeofreportlabel").Text)
         Finally
             floating.Close()
         End Try

@@ -72,15 +72,16 @@ Friend Module ReportTestTools
     End Sub
 
     ''' <summary>Runs a report as the toolbar's report button does, choosing it and its location (the dialog's button
-    ''' ReportLocation1 a new tab, ReportLocation3 the floating window) in the selection dialog; returns the selected tab.</summary>
-    Function RunReport(ByVal f As Global.Ellaza.Ellaza, ByVal name As String, Optional ByVal location As String = "ReportLocation1") As TabPageAdv
+    ''' ReportLocation1 a new tab, ReportLocation3 the floating window) in the selection dialog; returns the selected tab.
+    ''' A button given is pressed in place of the toolbar's (e.g. the floating window's New Scenario).</summary>
+    Function RunReport(ByVal f As Global.Ellaza.Ellaza, ByVal name As String, Optional ByVal location As String = "ReportLocation1", Optional ByVal press As Button = Nothing) As TabPageAdv
         WhenOpen("ReportsSelectionForm", Sub(d)
             Dim l As ListBox = CType(d.Controls.Find("ReportsList", True)(0), ListBox)
             l.SelectedItem = l.Items.Cast(Of Object).First(Function(i) CStr(i).StartsWith(name))
             CType(d.Controls.Find(location, True)(0), RadioButton).Checked = True
             PressNamed(d, "OKButton")
         End Sub)
-        f.AnalysisButton.PerformClick()
+        If press Is Nothing Then f.AnalysisButton.PerformClick() Else press.PerformClick()
         Application.DoEvents()
         Rethrow()
         Return f.TextAndMapTab.SelectedTab
