@@ -1045,10 +1045,11 @@ Module mod_Miscellaneous
         Dim reportLabel As New Windows.Forms.Label
         reportLabel.Name = "typeofreportlabel"
         reportLabel.Text = CurrentReportName
-        ReportTab.ToolTipText = CurrentReportName
         If NewTabDeleted Then
+            My.Forms.Ellaza.TextAndMapTab.SelectedTab.ToolTipText = CurrentReportName
             My.Forms.Ellaza.TextAndMapTab.SelectedTab.Controls.Add(reportLabel)
         Else
+            ReportTab.ToolTipText = CurrentReportName
             ReportTab.Controls.Add(reportLabel)
         End If
         reportLabel.Top = 61

@@ -263,7 +263,9 @@ Public Class EvacuationTests
     <Fact>
     Public Sub RiskProfileReportDrawsTheStateProfile()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim tab As Control = RunReport(f, "Risk Profile for FL")
+        ' Run on the Current Tab over another report.
+        RunReport(f, "Storm Statistics")
+        Dim tab As Control = RunReport(f, "Risk Profile for FL", "ReportLocation2")
         Assert.Equal("risk profile", CStr(tab.Tag))
         Assert.Equal({"Florida", "1", "2", "2"}, {P.RiskStateFullName, CStr(P.NumberStateGroups), CStr(P.RPCCounties), CStr(P.NumberOfStateReferencesLoaded)})
         Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
@@ -288,6 +290,12 @@ Public Class EvacuationTests
         Assert.True(drawn())
         CType(tab.Controls("riskprofilebottombuttonadvyplus"), Button).PerformClick()
         Assert.Equal(P.CurrentStormTotalRecords, P.CurrentStormThisRecord)
+        ' The main toolbar's Print, To Graphics File, saves the graph.
+        Dim shown As String = Path.Combine(_host.DataRoot, "riskshown.bmp")
+        PrintTests.SaveFromTab(f, tab, shown, Function(d) d.PrintWhatOption1)
+        Using img As Image = Image.FromFile(shown)
+            Assert.Equal(pic.Size, img.Size)
+        End Using
         ' Made floating with the map tab selected, the profile leaves that tab's Tag alone (Remove ALL keeps the tab),
         ' and the floating window's Print, To Graphics File, saves the floating graph.
         Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm, saved As String = Path.Combine(_host.DataRoot, "risk.bmp")
