@@ -27,6 +27,18 @@ Public Class AdvisoryTextTests
         Return f
     End Function
 
+    ''' <summary>Prints To Printer from the print form: the program gives the message and the dialog stays open.</summary>
+    Private Sub PrinterSays(ByVal f As Global.Ellaza.Ellaza, ByVal message As String)
+        _host.Messages.Clear()
+        PrintTests.Print(f, Sub(d)
+                                d.PrintOutput1.Checked = True
+                                d.OKButton.PerformClick()
+                                Assert.True(d.Visible)
+                                d.Close()
+                            End Sub)
+        Assert.Contains(message, _host.Messages)
+    End Sub
+
     <Fact>
     Public Sub AdvisoryTabShowsTheSelectedStormsPublicAndForecastText()
         _host.MainForm()
@@ -66,15 +78,8 @@ Public Class AdvisoryTextTests
             f.rdoPubAdv.PerformClick()
             Assert.Contains("was not found", f.AdvisoryTextBox.Text)
             PrintTests.SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
-            ' To Printer says so as well, before any printing (there is no printer here), and the dialog stays open.
-            _host.Messages.Clear()
-            PrintTests.Print(f, Sub(d)
-                                    d.PrintOutput1.Checked = True
-                                    d.OKButton.PerformClick()
-                                    Assert.True(d.Visible)
-                                    d.Close()
-                                End Sub)
-            Assert.Contains("Advisory Text File not found", _host.Messages)
+            ' To Printer says so as well, before any printing (there is no printer here).
+            PrinterSays(f, "Advisory Text File not found")
         Finally
             BackToCurrentStorm(f)
         End Try
@@ -105,13 +110,7 @@ Public Class AdvisoryTextTests
         ' As at a start without it (no file was recorded), Save and then To Printer say it is not found.
         TropOutlookFile = Nothing
         PrintTests.SaveFromTab(f, f.TropicalOutlookTab, Path.Combine(_host.DataRoot, "outlook.txt"), Function(d) d.PrintWhatOption1)
-        _host.Messages.Clear()
-        PrintTests.Print(f, Sub(d)
-                                d.PrintOutput1.Checked = True
-                                d.OKButton.PerformClick()
-                                d.Close()
-                            End Sub)
-        Assert.Contains("Tropical Outlook File not found", _host.Messages)
+        PrinterSays(f, "Tropical Outlook File not found")
     End Sub
 
     <Theory>
