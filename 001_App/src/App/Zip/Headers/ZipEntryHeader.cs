@@ -1010,6 +1010,12 @@ namespace App.Zip.Headers
 									}
 									break;
 
+								case 0x9901: // Get the AES data if present.
+									if (AesData == null)
+										AesData = new AesParameters();
+									ReadAESExtraDataField(ExtraInfo, ExtraInfo.Length);
+									break;
+
 								default:
 									break;
 							}

@@ -18,6 +18,7 @@ namespace Briderix.CalriTo.Zip
         private long cProgressBlocks = 0L;
         internal string itemName;
         private bool isAsyncOperation = false;
+        private bool preservePathValue = false;
         private long mOffset = 0L;
         private object myTag;
         private string name;
@@ -618,7 +619,7 @@ namespace Briderix.CalriTo.Zip
                             m_sourceCompressionMethod = CompressionMethod.Store;
                             break;
                         case 99:
-                            m_sourceCompressionMethod = ParentArchive.DefaultCompressionMethod;
+                            m_sourceCompressionMethod = (CompressionMethod)zHeader.AESInfo.KeyLength;
                             break;
                         default:
                             ReportException(ErrorCode.CompressionMethodNotSupported);
@@ -627,6 +628,7 @@ namespace Briderix.CalriTo.Zip
                 }
                 
                 //assign OutputStream
+                this.preservePathValue = ParentArchive.PreservePath;
                 cInputStream = OpenDestinationStream(null, ref this.cOutputStream, ref this.cStream, ParentArchive.Overwrite);
                 // Only the part of this chunk that Load actually consumed is skipped. Bytes after
                 // the header stay in buffer as compressed data. This assumes Load leaves
@@ -669,7 +671,7 @@ namespace Briderix.CalriTo.Zip
                 // OpenDestinationStream, so no comparison is made.
                 if (cStream.Crc != this.CRC)
                 {
-                    if (this.Encryption == Encryption.None || this.Encryption == Encryption.Standard)
+                    if (m_sourceEncryption == Encryption.None || m_sourceEncryption == Encryption.Standard)
                         throw new ZipException(ErrorCode.CRCMismatch);
                 }
                 RaiseProgress( new ProgressEventArgs(Status.Unzipping, this, cStream.Position));
@@ -718,7 +720,7 @@ namespace Briderix.CalriTo.Zip
 
                 if (cStream.Crc != this.CRC)
                 {
-                    if (this.Encryption == Encryption.None || this.Encryption == Encryption.Standard)
+                    if (m_sourceEncryption == Encryption.None || m_sourceEncryption == Encryption.Standard)
                         throw new ZipException(ErrorCode.CRCMismatch);
                 }
 
@@ -859,13 +861,13 @@ namespace Briderix.CalriTo.Zip
                     case Format.Zip:
                         if (!(m_header is ZipEntryHeader))
                         {
-                            m_header = (ZipEntryHeader)m_header;
+                            m_header = createHeader(m_parentArchive);
                         }
                         break;
                     case Format.Gzip:
                         if (!(m_header is GzipHeader))
                         {
-                            m_header = (GzipHeader)m_header;
+                            m_header = createHeader(m_parentArchive);
                         }
                         break;
                 }
@@ -890,11 +892,9 @@ namespace Briderix.CalriTo.Zip
             mOffset = -1;
             this.m_format = Format.Zip;
             m_itemEncryption = (Encryption)(-1);
-            // CompressionMethod is read here while m_itemCompressionMethod still holds its
-            // previous value. The stored value is that value minus one, which is used as the
-            // "inherit" marker tested in the getter.
-            CompressionMethod currentCompress = CompressionMethod;         
-            m_sourceCompressionMethod = m_itemCompressionMethod = (CompressionMethod)(currentCompress-1);
+            // Both methods are reset to -1, which is used as the "inherit" marker tested in the
+            // getter.
+            m_sourceCompressionMethod = m_itemCompressionMethod = (CompressionMethod)(-1);
             this.myTag = null;
             this.directoryPath="";
             this.itemName ="";
@@ -1141,6 +1141,12 @@ namespace Briderix.CalriTo.Zip
                         oStream.Write(buffer, 0, cnt);
                         cnt = inStream.Read(buffer, 0, buffer.Length);
                     }
+                    if (inStream is FileStream)
+                    {
+                        string tempName = ((FileStream)inStream).Name;
+                        inStream.Close();
+                        File.Delete(tempName);
+                    }
                 }
             } 
             else
@@ -1179,6 +1185,7 @@ namespace Briderix.CalriTo.Zip
             try
             {
                 cancelAsync = false;
+                this.preservePathValue = preservePath;
                 if (destStream !=null && !destStream.CanWrite) throw new ZipException(ErrorCode.DestinationNotWritable);
                 if(this.m_srcCompressedDataStream == null) throw new ZipException(ErrorCode.SourceEmpty);
                 if(this.m_format ==Format.Zip) ((ZipEntryHeader)m_header).HeaderType = HeaderType.Local;
@@ -1199,7 +1206,14 @@ namespace Briderix.CalriTo.Zip
                     cnt = m_srcCompressedDataStream.Read(buffer, 0, (int)Math.Min(buffer.Length, comp));
                 }while (!cancelAsync && cnt > 0);
                 
-                if (cancelAsync) throw new ZipException(ErrorCode.Abort);
+                if (cancelAsync)
+                {
+                    if (cOutputStream != null) cOutputStream.Close();
+                    cInputStream = null;
+                    cOutputStream = null;
+                    cStream = null;
+                    throw new ZipException(ErrorCode.Abort);
+                }
             }
             finally
             {
@@ -1223,7 +1237,7 @@ namespace Briderix.CalriTo.Zip
                     destDir = destDir.Replace('\\','/');
                     string destPath = destDir;
                     if (!destPath.EndsWith(@"/")) destPath = destPath + '/';
-                    if (ParentArchive.PreservePath) destPath += Path;
+                    if (preservePathValue) destPath += Path;
                     // The entry path is checked against the destination root before any directory
                     // is created. This keeps a path containing ".." from making folders outside
                     // the root.
@@ -1262,8 +1276,8 @@ namespace Briderix.CalriTo.Zip
                 // bytes, the inflating stream receives decrypted bytes, and the UtilityStream sees
                 // the final plain bytes and computes the CRC over them. Reordering these breaks
                 // both decoding and the checksum.
-                outStream = cStream = new UtilityStream(outStream, Encryption == Encryption.None 
-                    || Encryption == Encryption.Standard, 0);
+                outStream = cStream = new UtilityStream(outStream, m_sourceEncryption == Encryption.None 
+                    || m_sourceEncryption == Encryption.Standard, 0);
                 //4: DeCompress it
                 if (m_sourceCompressionMethod == Briderix.CalriTo.Zip.CompressionMethod.Deflate)
                     outStream = new InflatingStream(outStream, false);
@@ -1271,7 +1285,7 @@ namespace Briderix.CalriTo.Zip
                 if (m_sourceEncryption == Encryption.Standard)
                     outStream = new ZipDecryptingStream(outStream, this.Password, PasswordCheck);
                 else if (m_sourceEncryption != Encryption.None)
-                    outStream = new AesDecryptingStream(outStream, this.Encryption, this.Password);
+                    outStream = new AesDecryptingStream(outStream, m_sourceEncryption, this.Password);
                 
                 return outStream;                
             }
