@@ -164,6 +164,11 @@ namespace App.Tests
 
 			archive.QuickUnzip(P("enc.zip"), P("good"));
 			Assert.Equal(text, File.ReadAllBytes(P("good", "a.txt")));
+			// Streamed in, each entry inflates by its own method, not by the reader's default.
+			var reader = new Archive { Password = "s3cret", DefaultEncryption = encryption, DefaultCompressionMethod = CompressionMethod.Store, DestinationDirectory = P("streamed") };
+			byte[] zip = File.ReadAllBytes(P("enc.zip"));
+			reader.Write(zip, 0, zip.Length);
+			Assert.Equal(text, File.ReadAllBytes(P("streamed", "a.txt")));
 
 			var warnings = new List<ErrorCode>();
 			archive.Exception += (s, e) => warnings.Add(((ZipException)e.Exception).ErrorCode);
