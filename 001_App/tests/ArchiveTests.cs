@@ -122,6 +122,12 @@ namespace App.Tests
 			archive.Overwrite = Overwrite.Always;
 			archive.QuickUnzip(P("out.zip"), P("flat"));
 			Assert.Equal(text, File.ReadAllBytes(P("flat", "a.txt")));
+
+			// An item's own Unzip takes its preservePath argument, not the archive's PreservePath.
+			archive.Open(MadeByZip);
+			archive.Items.Cast<ArchiveItem>().First(i => i.Name == "b.bin").Unzip(P("tree"), true, Overwrite.Never);
+			Assert.Equal(binary, File.ReadAllBytes(P("tree", "made", "sub", "b.bin")));
+			archive.Clear();
 		}
 
 		[Fact]
