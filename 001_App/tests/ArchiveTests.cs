@@ -188,6 +188,13 @@ namespace App.Tests
 			warnings.Clear();
 			archive.QuickUnzip(S3cret(encryption), P("bad2"));
 			Assert.Equal(new[] { ErrorCode.InvalidPassword, ErrorCode.InvalidPassword }, warnings.ToArray());
+			// An item set to another encryption for its next Zip still unzips by the one it is stored with.
+			archive.Password = "s3cret";
+			archive.Open(S3cret(encryption));
+			foreach (ArchiveItem item in archive.Items) item.Encryption = Encryption.Aes192Bit;
+			archive.Unzip(P("changed"));
+			Assert.Equal(binary, File.ReadAllBytes(P("changed", "b.bin")));
+			archive.Clear();
 			if (encryption != Encryption.Standard) return;
 			// a.txt and sub/b.bin zipped by `zip -P s3cret`: bit 3 set, so the header ends with the time's high byte, not the CRC's.
 			string byZip = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "made-by-zip-s3cret.zip");
