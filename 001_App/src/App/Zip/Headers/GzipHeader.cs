@@ -70,7 +70,7 @@ namespace App.Zip.Headers
 			DateTime unix = new DateTime(1970, 1, 1, 0, 0, 0);
 			long unixDate = (LastModified.Ticks - unix.Ticks) / 10000000;  // get the seconds time.
 
-			PathUtil.nj(time2, ref pos, unixDate);
+			PathUtil.WriteUInt32(time2, ref pos, unixDate);
 			stream.Write(time2, 0, 4);  //MTIME  LITTLE  ENDIAN 
 
 			//
@@ -129,7 +129,7 @@ namespace App.Zip.Headers
 				byte[] buffer = new byte[4];
 				int i = 0;
 				stream.Read(buffer, 0, 4);
-				Int64 MTime = PathUtil.zd(buffer, ref i);
+				Int64 MTime = PathUtil.ReadUInt32(buffer, ref i);
 				DateTime unix = new DateTime(1970, 1, 1, 0, 0, 0);
 				LastModified = new DateTime(unix.Ticks + (MTime * 10000000));  // get the seconds time.
 				stream.Position = stream.Position + 2;//XFL & OS
@@ -138,7 +138,7 @@ namespace App.Zip.Headers
 					buffer = new byte[2];
 					i = 0;
 					stream.Read(buffer, 0, 2);
-					int extraLength = PathUtil.nj(buffer, ref i);
+					int extraLength = PathUtil.ReadUInt16(buffer, ref i);
 					stream.Position = stream.Position + extraLength;//Skip the extra field
 				}
 				if (hasFileName)
@@ -152,7 +152,7 @@ namespace App.Zip.Headers
 					}
 					while (c > 0);
 					filename = filename.TrimEnd(new char[] { (char)0 });
-					PathUtil.nj(filename, ref jk, ref jl);
+					PathUtil.SplitPath(filename, ref jk, ref jl);
 				}
 				else if (stream.GetType() == typeof(System.IO.FileStream))
 				{
@@ -176,7 +176,7 @@ namespace App.Zip.Headers
 					buffer = new byte[2];
 					i = 0;
 					stream.Read(buffer, 0, 2);
-					HeaderCrcValue = PathUtil.nj(buffer, ref i);
+					HeaderCrcValue = PathUtil.ReadUInt16(buffer, ref i);
 				}
 
 
@@ -199,8 +199,8 @@ namespace App.Zip.Headers
 				Byte[] buffer = new Byte[8];
 				int i = 0;
 				stream.Read(buffer, 0, 8);
-				jq = PathUtil.zd(buffer, ref i);//Crc32
-				Size = PathUtil.zd(buffer, ref i);//UncompressedSize
+				jq = PathUtil.ReadUInt32(buffer, ref i);//Crc32
+				Size = PathUtil.ReadUInt32(buffer, ref i);//UncompressedSize
 				return true;
 			}
 			catch

@@ -14,7 +14,7 @@ namespace App.Zip.Headers
 		private static readonly Encoding NameEncoding = Encoding.GetEncoding(28591);
 
 		// Writes the low 4 bytes of value.
-		internal static void nj(byte[] buffer, ref int pos, long value)
+		internal static void WriteUInt32(byte[] buffer, ref int pos, long value)
 		{
 			buffer[pos++] = (byte)value;
 			buffer[pos++] = (byte)(value >> 8);
@@ -23,33 +23,33 @@ namespace App.Zip.Headers
 		}
 
 		// Writes the low 2 bytes of value.
-		internal static void nj(byte[] buffer, ref int pos, int value)
+		internal static void WriteUInt16(byte[] buffer, ref int pos, int value)
 		{
 			buffer[pos++] = (byte)value;
 			buffer[pos++] = (byte)(value >> 8);
 		}
 
 		// Writes 8 bytes.
-		internal static void nl(byte[] buffer, ref int pos, long value)
+		internal static void WriteInt64(byte[] buffer, ref int pos, long value)
 		{
-			nj(buffer, ref pos, value);
-			nj(buffer, ref pos, value >> 32);
+			WriteUInt32(buffer, ref pos, value);
+			WriteUInt32(buffer, ref pos, value >> 32);
 		}
 
 		// Writes length characters of text, one byte each.
-		internal static void nj(byte[] buffer, ref int pos, string text, int length)
+		internal static void WriteString(byte[] buffer, ref int pos, string text, int length)
 		{
 			pos += NameEncoding.GetBytes(text, 0, length, buffer, pos);
 		}
 
 		// Writes length characters of text as UTF-16LE.
-		internal static void nl(byte[] buffer, ref int pos, string text, int length)
+		internal static void WriteUnicodeString(byte[] buffer, ref int pos, string text, int length)
 		{
 			pos += Encoding.Unicode.GetBytes(text, 0, length, buffer, pos);
 		}
 
 		// Reads 2 bytes.
-		internal static int nj(byte[] buffer, ref int pos)
+		internal static int ReadUInt16(byte[] buffer, ref int pos)
 		{
 			int value = buffer[pos] | (buffer[pos + 1] << 8);
 			pos += 2;
@@ -57,7 +57,7 @@ namespace App.Zip.Headers
 		}
 
 		// Reads 4 bytes as a signed int.
-		internal static int nl(byte[] buffer, ref int pos)
+		internal static int ReadInt32Unchecked(byte[] buffer, ref int pos)
 		{
 			int value = buffer[pos] | (buffer[pos + 1] << 8) | (buffer[pos + 2] << 16) | (buffer[pos + 3] << 24);
 			pos += 4;
@@ -65,21 +65,21 @@ namespace App.Zip.Headers
 		}
 
 		// Reads 4 bytes as an unsigned value.
-		internal static long zd(byte[] buffer, ref int pos)
+		internal static long ReadUInt32(byte[] buffer, ref int pos)
 		{
-			return (long)(uint)nl(buffer, ref pos);
+			return (long)(uint)ReadInt32Unchecked(buffer, ref pos);
 		}
 
 		// Reads 8 bytes.
-		internal static long ze(byte[] buffer, ref int pos)
+		internal static long ReadInt64(byte[] buffer, ref int pos)
 		{
-			long low = zd(buffer, ref pos);
-			long high = zd(buffer, ref pos);
+			long low = ReadUInt32(buffer, ref pos);
+			long high = ReadUInt32(buffer, ref pos);
 			return low | (high << 32);
 		}
 
 		// Reads length bytes as text, one character each.
-		internal static string nl(byte[] buffer, ref int pos, int length)
+		internal static string ReadString(byte[] buffer, ref int pos, int length)
 		{
 			string text = NameEncoding.GetString(buffer, pos, length);
 			pos += length;
@@ -87,7 +87,7 @@ namespace App.Zip.Headers
 		}
 
 		// Reads length UTF-16LE characters.
-		internal static string zf(byte[] buffer, ref int pos, int length)
+		internal static string ReadUnicodeString(byte[] buffer, ref int pos, int length)
 		{
 			string text = Encoding.Unicode.GetString(buffer, pos, length * 2);
 			pos += length * 2;
@@ -98,11 +98,11 @@ namespace App.Zip.Headers
 		{
 			// Fewer than 4 bytes left reads as 0, which matches no signature.
 			if (pos < 0 || pos + 4 > buffer.Length) return 0;
-			return nl(buffer, ref pos);
+			return ReadInt32Unchecked(buffer, ref pos);
 		}
 
 		// DOS date and time of a DateTime.
-		internal static void nj(DateTime value, ref int dosDate, ref int dosTime)
+		internal static void ToDosDateTime(DateTime value, ref int dosDate, ref int dosTime)
 		{
 			if (value.Year < 1980) value = new DateTime(1980, 1, 1);
 			dosDate = ((value.Year - 1980) << 9) | (value.Month << 5) | value.Day;
@@ -110,7 +110,7 @@ namespace App.Zip.Headers
 		}
 
 		// The DateTime of a DOS date and time; an invalid pair gives 1 January 1980.
-		internal static DateTime nj(int dosDate, int dosTime)
+		internal static DateTime FromDosDateTime(int dosDate, int dosTime)
 		{
 			try
 			{
@@ -121,12 +121,6 @@ namespace App.Zip.Headers
 			{
 				return new DateTime(1980, 1, 1);
 			}
-		}
-
-		// Splits an item's full name into its file name and its path (ending in '/').
-		internal static void nj(string fullName, ref string fileName, ref string path)
-		{
-			SplitPath(fullName, ref fileName, ref path);
 		}
 
 		internal static void GetFileNameAndPath(string fullName, ref string fileName, ref string path)

@@ -205,76 +205,76 @@ namespace App.Zip.Headers
 						iHeadersUsed = true;
 
 						// Write the Zip64 End Of Central Directory Record Signature.
-						PathUtil.nj(record, ref i, 0x06064b50L);
+						PathUtil.WriteUInt32(record, ref i, 0x06064b50L);
 
 						// Write the size of the Zip64 End Of Central Directory Record.
-						PathUtil.nl(record, ref i, 44L);
+						PathUtil.WriteInt64(record, ref i, 44L);
 
 						// Write Version made by and Version needed to extract.
-						PathUtil.nj(record, ref i, 10);
-						PathUtil.nj(record, ref i, 10);
+						PathUtil.WriteUInt16(record, ref i, 10);
+						PathUtil.WriteUInt16(record, ref i, 10);
 
 						// Write Number of this disk.
-						PathUtil.nj(record, ref i, (long)EndRecord.DiskNumber);
+						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.DiskNumber);
 
 						// Write Number of the disk with the start of the central directory.
-						PathUtil.nj(record, ref i, (long)EndRecord.VersionNeeded);
+						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.VersionNeeded);
 
 						// Write Total number of entries in the central directory on this disk.
-						PathUtil.nl(record, ref i, EndRecord.EntryCount);
+						PathUtil.WriteInt64(record, ref i, EndRecord.EntryCount);
 
 						// Write Total number of entries in the central directory.
-						PathUtil.nl(record, ref i, EndRecord.CentralDirectorySize);
+						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirectorySize);
 
 						// Write Size of the central directory.
-						PathUtil.nl(record, ref i, EndRecord.CentralDirectoryOffset);
+						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirectoryOffset);
 
 						// Write Offset of the start of the central directory.
-						PathUtil.nl(record, ref i, EndRecord.ExtensibleDataSize);
+						PathUtil.WriteInt64(record, ref i, EndRecord.ExtensibleDataSize);
 
 						// Write the Zip64 End Of Central Directory Locator Signature.
-						PathUtil.nj(record, ref i, 0x07064b50L);
+						PathUtil.WriteUInt32(record, ref i, 0x07064b50L);
 
 						// Write Number of the disk with the start of the Zip64 end record.
-						PathUtil.nj(record, ref i, (long)EndRecord.VersionNeeded);
+						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.VersionNeeded);
 
 						// Write Offset of the Zip64 End Of Central Directory Record, 8 bytes.
-						PathUtil.nl(record, ref i, EndRecord.ExtensibleDataSize + EndRecord.CentralDirectoryOffset);
+						PathUtil.WriteInt64(record, ref i, EndRecord.ExtensibleDataSize + EndRecord.CentralDirectoryOffset);
 
 						// Write Total number of disks.
-						PathUtil.nj(record, ref i, (long)EndRecord.DiskNumber);
+						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.DiskNumber);
 					}
 
 					// Write End Of Central Directory Record Signature.
-					PathUtil.nj(record, ref i, 0x06054b50L);
+					PathUtil.WriteUInt32(record, ref i, 0x06054b50L);
 
 					// Write Disk Number: This is the number of this disk.
-					PathUtil.nj(record, ref i, EndRecord.DiskNumber);
+					PathUtil.WriteUInt16(record, ref i, EndRecord.DiskNumber);
 
 					// Write Central Dir Disk Num.
-					PathUtil.nj(record, ref i, EndRecord.VersionNeeded);
+					PathUtil.WriteUInt16(record, ref i, EndRecord.VersionNeeded);
 
 					// Write Number of entries this disk.
-					PathUtil.nj(record, ref i, (int)EndRecord.EntryCount);
+					PathUtil.WriteUInt16(record, ref i, (int)EndRecord.EntryCount);
 
 					// Write total number Central Dir entries.
-					PathUtil.nj(record, ref i, (int)EndRecord.CentralDirectorySize);
+					PathUtil.WriteUInt16(record, ref i, (int)EndRecord.CentralDirectorySize);
 
 					// Write Central dir size.
-					PathUtil.nj(record, ref i, EndRecord.CentralDirectoryOffset);
+					PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirectoryOffset);
 
 					// Write offset to start of Central Dir.
 					if (iHeadersUsed)
-						PathUtil.nj(record, ref i, 0xffffffffL); // If Zip64 records are used write -1.
+						PathUtil.WriteUInt32(record, ref i, 0xffffffffL); // If Zip64 records are used write -1.
 					else
-						PathUtil.nj(record, ref i, EndRecord.ExtensibleDataSize);
+						PathUtil.WriteUInt32(record, ref i, EndRecord.ExtensibleDataSize);
 
 					int commentLen = ArchiveCommentText.Length;
 
-					PathUtil.nj(record, ref i, commentLen);
+					PathUtil.WriteUInt16(record, ref i, commentLen);
 
 					if (commentLen > 0)
-						PathUtil.nj(record, ref i, ArchiveCommentText, commentLen);
+						PathUtil.WriteString(record, ref i, ArchiveCommentText, commentLen);
 					headerStream.Write(record, 0, hSize);
 					break;
 				}
@@ -297,13 +297,13 @@ namespace App.Zip.Headers
 					int j = 0;
 
 					// Write the Central Dir entry signature.
-					PathUtil.nj(cda, ref j, 0x02014b50L);
+					PathUtil.WriteUInt32(cda, ref j, 0x02014b50L);
 
 					// Write this program version.
-					PathUtil.nj(cda, ref j, programVersion);
+					PathUtil.WriteUInt16(cda, ref j, programVersion);
 
 					// Write the software version needed.
-					PathUtil.nj(cda, ref j, softwareVersion);
+					PathUtil.WriteUInt16(cda, ref j, softwareVersion);
 
 					// Write the general purpose bit flag.
 					// if filesize is zero then there is no point in compressing it.
@@ -312,7 +312,7 @@ namespace App.Zip.Headers
 						BitFlag = 0;
 					if ((int)EncryptionMode != 0)
 						BitFlag += 1;
-					PathUtil.nj(cda, ref j, BitFlag);
+					PathUtil.WriteUInt16(cda, ref j, BitFlag);
 
 					// Write the CompressedDataMethod
 					int CompressionMethod = CentralEntry.LastModTime;
@@ -323,7 +323,7 @@ namespace App.Zip.Headers
 						AesData.KeyLength = CompressionMethod;
 						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
-					PathUtil.nj(cda, ref j, CompressionMethod);
+					PathUtil.WriteUInt16(cda, ref j, CompressionMethod);
 
 					int iModifiedTime = 0;
 					int iModifiedDate = 0;
@@ -335,39 +335,39 @@ namespace App.Zip.Headers
 					}
 					else
 					{
-						PathUtil.nj(LastModified, ref iModifiedDate, ref iModifiedTime);
+						PathUtil.ToDosDateTime(LastModified, ref iModifiedDate, ref iModifiedTime);
 					}
 
 					//Write date and time.
-					PathUtil.nj(cda, ref j, iModifiedTime);
-					PathUtil.nj(cda, ref j, iModifiedDate);
+					PathUtil.WriteUInt16(cda, ref j, iModifiedTime);
+					PathUtil.WriteUInt16(cda, ref j, iModifiedDate);
 					long crc32 = CentralEntry.CompressedSize;
 					if (encryptionActive)
 						crc32 = 0;
 					// Write Checksum.
-					PathUtil.nj(cda, ref j, crc32);
+					PathUtil.WriteUInt32(cda, ref j, crc32);
 
 					// Write Compressed Size.
 					if (CentralEntry.UncompressedSize > 4294967295 || jj)
 					{
-						PathUtil.nj(cda, ref j, 0xffffffffL);
+						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
 						iHeadersUsed = true;
 					}
 					else
-						PathUtil.nj(cda, ref j, CentralEntry.UncompressedSize);
+						PathUtil.WriteUInt32(cda, ref j, CentralEntry.UncompressedSize);
 
 					// Write Actual Size.
 					if (CentralEntry.RelativeOffset > 4294967295 || jj)
 					{
-						PathUtil.nj(cda, ref j, 0xffffffffL);
+						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
 						iHeadersUsed = true;
 					}
 					else
-						PathUtil.nj(cda, ref j, CentralEntry.RelativeOffset);
+						PathUtil.WriteUInt32(cda, ref j, CentralEntry.RelativeOffset);
 
 					// Write Name length.
 					int filenameLength = Name.Length + Path.Length;
-					PathUtil.nj(cda, ref j, filenameLength);
+					PathUtil.WriteUInt16(cda, ref j, filenameLength);
 
 					// Write Extra Field Length.
 					int ExtraFieldLength = 0;
@@ -390,16 +390,16 @@ namespace App.Zip.Headers
 						zip64HeaderLength += 8;
 					if (zip64HeaderLength != 0)
 						ExtraFieldLength += zip64HeaderLength + 4;
-					PathUtil.nj(cda, ref j, ExtraFieldLength);
+					PathUtil.WriteUInt16(cda, ref j, ExtraFieldLength);
 
 					// Write Comment Length.
-					PathUtil.nj(cda, ref j, ItemCommentText.Length);
+					PathUtil.WriteUInt16(cda, ref j, ItemCommentText.Length);
 
 					//Write the starting Disk Number : Disk Where the File Resides in a multi-part zip file
-					PathUtil.nj(cda, ref j, CentralEntry.DiskNumber);
+					PathUtil.WriteUInt16(cda, ref j, CentralEntry.DiskNumber);
 
 					// Write Internal File Attributes.
-					PathUtil.nj(cda, ref j, 0x00);
+					PathUtil.WriteUInt16(cda, ref j, 0x00);
 
 					// Write External File Attributes.
 					int externalAttributFiles = 0;
@@ -433,21 +433,21 @@ namespace App.Zip.Headers
 						externalAttributFiles = 0x28;
 						externalMSAttributFiles = 0x00;  // reset it.
 					}
-					PathUtil.nj(cda, ref j, externalAttributFiles);
-					PathUtil.nj(cda, ref j, externalMSAttributFiles);
+					PathUtil.WriteUInt16(cda, ref j, externalAttributFiles);
+					PathUtil.WriteUInt16(cda, ref j, externalMSAttributFiles);
 
 					// Write Local Header Relative Offset as 4 bytes.
 					if (CentralEntry.HeaderOffset > 4294967295 || jj)
 					{
-						PathUtil.nj(cda, ref j, 0xffffffffL);
+						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
 						iHeadersUsed = true;
 					}
 					else
-						PathUtil.nj(cda, ref j, CentralEntry.HeaderOffset);
+						PathUtil.WriteUInt32(cda, ref j, CentralEntry.HeaderOffset);
 
 					// Write File Name.
 
-					PathUtil.nj(cda, ref j, Path + jk, filenameLength);
+					PathUtil.WriteString(cda, ref j, Path + jk, filenameLength);
 
 					if (encryptionActive)
 					{
@@ -456,27 +456,27 @@ namespace App.Zip.Headers
 
 					if (ji)
 					{
-						PathUtil.nj(cda, ref j, 0x554E);   // 2 bytes header id
-						PathUtil.nj(cda, ref j, 8 + filenameLength * 2);  // 2 bytes data size following
+						PathUtil.WriteUInt16(cda, ref j, 0x554E);   // 2 bytes header id
+						PathUtil.WriteUInt16(cda, ref j, 8 + filenameLength * 2);  // 2 bytes data size following
 
-						PathUtil.nj(cda, ref j, 0x5843554EL);  // 4 bytes signature
+						PathUtil.WriteUInt32(cda, ref j, 0x5843554EL);  // 4 bytes signature
 
-						PathUtil.nj(cda, ref j, (long)filenameLength);  // Name unicode chars length
-						PathUtil.nl(cda, ref j, Path + jk, filenameLength);
+						PathUtil.WriteUInt32(cda, ref j, (long)filenameLength);  // Name unicode chars length
+						PathUtil.WriteUnicodeString(cda, ref j, Path + jk, filenameLength);
 					}
 					if (iHeadersUsed)
 					{
-						PathUtil.nj(cda, ref j, 0x0001);
-						PathUtil.nj(cda, ref j, zip64HeaderLength);
+						PathUtil.WriteUInt16(cda, ref j, 0x0001);
+						PathUtil.WriteUInt16(cda, ref j, zip64HeaderLength);
 						if (CentralEntry.RelativeOffset > 4294967295 || jj)
-							PathUtil.nl(cda, ref j, CentralEntry.RelativeOffset);
+							PathUtil.WriteInt64(cda, ref j, CentralEntry.RelativeOffset);
 						if (CentralEntry.UncompressedSize > 4294967295 || jj)
-							PathUtil.nl(cda, ref j, CentralEntry.UncompressedSize);
+							PathUtil.WriteInt64(cda, ref j, CentralEntry.UncompressedSize);
 						if (CentralEntry.HeaderOffset > 4294967295 || jj)
-							PathUtil.nl(cda, ref j, CentralEntry.HeaderOffset);
+							PathUtil.WriteInt64(cda, ref j, CentralEntry.HeaderOffset);
 					}
 					if (ItemComment != null && ItemComment.Length > 0)
-						PathUtil.nj(cda, ref j, ItemComment, ItemComment.Length);
+						PathUtil.WriteString(cda, ref j, ItemComment, ItemComment.Length);
 
 					headerStream.Write(cda, 0, I);// write the byte[] to the physical file.
 
@@ -496,8 +496,8 @@ namespace App.Zip.Headers
 					int programVersionNeeded = 10;
 					int ptr = 0;
 
-					PathUtil.nj(hc, ref ptr, 0x04034b50L);
-					PathUtil.nj(hc, ref ptr, programVersionNeeded);
+					PathUtil.WriteUInt32(hc, ref ptr, 0x04034b50L);
+					PathUtil.WriteUInt16(hc, ref ptr, programVersionNeeded);
 
 					int BitFlag = 4;
 					if (Size == 0)  // this is an uncompressed file, don't give it the streaming flag.
@@ -505,7 +505,7 @@ namespace App.Zip.Headers
 
 					if ((int)EncryptionMode != 0)
 						BitFlag += 1;
-					PathUtil.nj(hc, ref ptr, BitFlag);
+					PathUtil.WriteUInt16(hc, ref ptr, BitFlag);
 
 					int CompressionMethod = LocalHeader.Flags;
 					if (Size == 0)
@@ -516,41 +516,41 @@ namespace App.Zip.Headers
 						AesData.KeyLength = CompressionMethod;
 						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
-					PathUtil.nj(hc, ref ptr, CompressionMethod);
+					PathUtil.WriteUInt16(hc, ref ptr, CompressionMethod);
 
 					int iModifiedDate = 0;
 					int iModifiedTime = 0;
 
-					PathUtil.nj(LastModified, ref iModifiedTime, ref iModifiedDate);
+					PathUtil.ToDosDateTime(LastModified, ref iModifiedTime, ref iModifiedDate);
 
 					//Write date and time.
-					PathUtil.nj(hc, ref ptr, iModifiedDate);
-					PathUtil.nj(hc, ref ptr, iModifiedTime);
+					PathUtil.WriteUInt16(hc, ref ptr, iModifiedDate);
+					PathUtil.WriteUInt16(hc, ref ptr, iModifiedTime);
 
 					long crc32 = jq;
 					if (encryptionActive2)
 						crc32 = 0;
-					PathUtil.nj(hc, ref ptr, crc32);
+					PathUtil.WriteUInt32(hc, ref ptr, crc32);
 
 					if (CompressedSize > 4294967295 || jj)
 					{
-						PathUtil.nj(hc, ref ptr, 0xffffffffL);
+						PathUtil.WriteUInt32(hc, ref ptr, 0xffffffffL);
 						iHeadersUsed = true;
 					}
 					else
-						PathUtil.nj(hc, ref ptr, CompressedSize);// Write compressed size as 4 bytes.
+						PathUtil.WriteUInt32(hc, ref ptr, CompressedSize);// Write compressed size as 4 bytes.
 
 					if (Size > 4294967295 || jj)
 					{
-						PathUtil.nj(hc, ref ptr, 0xffffffffL);
+						PathUtil.WriteUInt32(hc, ref ptr, 0xffffffffL);
 						iHeadersUsed = true;
 					}
 					else
-						PathUtil.nj(hc, ref ptr, Size); // Write actual size as 4 bytes.
+						PathUtil.WriteUInt32(hc, ref ptr, Size); // Write actual size as 4 bytes.
 
 					int filenameLength = Name.Length + Path.Length;
 
-					PathUtil.nj(hc, ref ptr, filenameLength); // Write file name length as 2 bytes.
+					PathUtil.WriteUInt16(hc, ref ptr, filenameLength); // Write file name length as 2 bytes.
 
 					// Write Extra Field Length.
 					int ExtraFieldLength = 0;
@@ -568,31 +568,31 @@ namespace App.Zip.Headers
 					{
 						ExtraFieldLength += 20;
 					}
-					PathUtil.nj(hc, ref ptr, ExtraFieldLength); // Write extra field length 2 bytes.
+					PathUtil.WriteUInt16(hc, ref ptr, ExtraFieldLength); // Write extra field length 2 bytes.
 
-					PathUtil.nj(hc, ref ptr, Path + jk, filenameLength); // Write file name.
+					PathUtil.WriteString(hc, ref ptr, Path + jk, filenameLength); // Write file name.
 
 					if (encryptionActive2)
 						WriteAESExtraDataField(hc, ref ptr);
 
 					if (ji)
 					{
-						PathUtil.nj(hc, ref ptr, 0x554E);   // 2 bytes header id
+						PathUtil.WriteUInt16(hc, ref ptr, 0x554E);   // 2 bytes header id
 
-						PathUtil.nj(hc, ref ptr, 6 + filenameLength * 2);  // 2 bytes data size following
+						PathUtil.WriteUInt16(hc, ref ptr, 6 + filenameLength * 2);  // 2 bytes data size following
 
-						PathUtil.nj(hc, ref ptr, 0x5843554EL);  // 4 bytes signature
+						PathUtil.WriteUInt32(hc, ref ptr, 0x5843554EL);  // 4 bytes signature
 
-						PathUtil.nj(hc, ref ptr, filenameLength);  // Name unicode chars length
-						PathUtil.nl(hc, ref ptr, Path + jk, filenameLength);
+						PathUtil.WriteUInt16(hc, ref ptr, filenameLength);  // Name unicode chars length
+						PathUtil.WriteUnicodeString(hc, ref ptr, Path + jk, filenameLength);
 					}
 
 					if (iHeadersUsed)
 					{
-						PathUtil.nj(hc, ref ptr, 0x0001);
-						PathUtil.nj(hc, ref ptr, 16);
-						PathUtil.nl(hc, ref ptr, Size);
-						PathUtil.nl(hc, ref ptr, CompressedSize);
+						PathUtil.WriteUInt16(hc, ref ptr, 0x0001);
+						PathUtil.WriteUInt16(hc, ref ptr, 16);
+						PathUtil.WriteInt64(hc, ref ptr, Size);
+						PathUtil.WriteInt64(hc, ref ptr, CompressedSize);
 					}
 					headerStream.Write(hc, 0, hcSize);
 					break;
@@ -610,13 +610,13 @@ namespace App.Zip.Headers
 			AesData.AesStrength = 2;   // Vendor version AE-2.
 			System.Array.Copy(ZipConstants.AesVendorId, 0, AesData.VendorId, 0, 2);  // "AE" vendor ID
 
-			PathUtil.nj(buffer, ref position, AesData.AesHeaderId);	// Heading ID
-			PathUtil.nj(buffer, ref position, AesData.AesVersion);		//  "0x0007" the WinZip documentation specifies 7 bytes as data size here, even though there are 11 bytes for the AES extra data field.
-			PathUtil.nj(buffer, ref position, AesData.AesStrength);		// Vendor Version [1, 2 ] --> [ "AE-1", "AE-2" ]
+			PathUtil.WriteUInt16(buffer, ref position, AesData.AesHeaderId);	// Heading ID
+			PathUtil.WriteUInt16(buffer, ref position, AesData.AesVersion);		//  "0x0007" the WinZip documentation specifies 7 bytes as data size here, even though there are 11 bytes for the AES extra data field.
+			PathUtil.WriteUInt16(buffer, ref position, AesData.AesStrength);		// Vendor Version [1, 2 ] --> [ "AE-1", "AE-2" ]
 			System.Array.Copy(AesData.VendorId, 0, buffer, position, 2);		// "AE" Vendor ID
 			position = position + 2;
 			buffer[position++] = (byte)AesData.SaltLength; 	// Encryption Strength [1,2,3] --> [128, 192, 256]
-			PathUtil.nj(buffer, ref position, AesData.KeyLength);		// Actual compression method
+			PathUtil.WriteUInt16(buffer, ref position, AesData.KeyLength);		// Actual compression method
 		}
 
 		public override bool Load(Stream srcStream)
@@ -652,51 +652,51 @@ namespace App.Zip.Headers
 						ptr += 4;
 
 						// Read Number of this disk.
-						EndRecord.DiskNumber = PathUtil.nj(buffer, ref ptr);
+						EndRecord.DiskNumber = PathUtil.ReadUInt16(buffer, ref ptr);
 
 
 						// Read Number of the disk with the start of the central directory.
-						EndRecord.VersionNeeded = PathUtil.nj(buffer, ref ptr);
+						EndRecord.VersionNeeded = PathUtil.ReadUInt16(buffer, ref ptr);
 
 
 						// Read Total number of entries in the central directory this disk.
-						EndRecord.EntryCount = PathUtil.nj(buffer, ref ptr);
+						EndRecord.EntryCount = PathUtil.ReadUInt16(buffer, ref ptr);
 
 
 						// Read Total number of entries in the central directory.
-						EndRecord.CentralDirectorySize = PathUtil.nj(buffer, ref ptr);
+						EndRecord.CentralDirectorySize = PathUtil.ReadUInt16(buffer, ref ptr);
 
 
 						// Read Size of the central directory.
-						EndRecord.CentralDirectoryOffset = PathUtil.zd(buffer, ref ptr);
+						EndRecord.CentralDirectoryOffset = PathUtil.ReadUInt32(buffer, ref ptr);
 
 
 						// Read Offset from the start of the first disk number to the start of the Central Dir.
-						EndRecord.ExtensibleDataSize = PathUtil.zd(buffer, ref ptr);
+						EndRecord.ExtensibleDataSize = PathUtil.ReadUInt32(buffer, ref ptr);
 
 
 						// Read ZipFile comment
-						int iCommentLen = PathUtil.nj(buffer, ref ptr);
+						int iCommentLen = PathUtil.ReadUInt16(buffer, ref ptr);
 						if (iCommentLen > 0)
-							ArchiveCommentText = PathUtil.nl(buffer, ref ptr, iCommentLen);
+							ArchiveCommentText = PathUtil.ReadString(buffer, ref ptr, iCommentLen);
 
 						// This is a zip64 archive we need to figure out it's [Central Dir] record
 						if (EndRecord.ExtensibleDataSize == 0xffffffff)
 						{
 							// Read Locator signature.
 							ptr = offset - 20;
-							int TestCentralDirSig64Pos = PathUtil.nl(buffer, ref ptr);
+							int TestCentralDirSig64Pos = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 							if (TestCentralDirSig64Pos != 0x07064b50)
 								throw new System.Exception("Proper Zip64 Central Directory Locator signature not found where it was expected.");
 
 							// Read the number of the disk with the start of the Zip64 end record.
-							int iZip64EndofCentralDirectoryLocatorNumberOfDisk = PathUtil.nl(buffer, ref ptr);
+							int iZip64EndofCentralDirectoryLocatorNumberOfDisk = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 							// Read Relative offset of the zip64 end-of-central-directory record:
-							long Zip64EndOfCentralDirectoryRecordRelativeOffset = PathUtil.ze(buffer, ref ptr);
+							long Zip64EndOfCentralDirectoryRecordRelativeOffset = PathUtil.ReadInt64(buffer, ref ptr);
 
 							// Read the total number of disks.
-							int TotalZipDisks = PathUtil.nl(buffer, ref ptr);
+							int TotalZipDisks = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 							// set the file pointer to the Zip64 End Of Central Directory Record
 							srcStream.Position = Zip64EndOfCentralDirectoryRecordRelativeOffset;
@@ -708,12 +708,12 @@ namespace App.Zip.Headers
 
 
 							// Read Archive signature.
-							TestCentralDirSig64Pos = PathUtil.nl(buffer, ref ptr);
+							TestCentralDirSig64Pos = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 							if (TestCentralDirSig64Pos != 0x06064b50)
 								throw new System.Exception("Proper Zip64 Central Directory End signature not found where it was expected.");
 
 							// Read the size of the remaining record.
-							Zip64EndOfCentralDirectoryRecordRelativeOffset = PathUtil.ze(buffer, ref ptr);
+							Zip64EndOfCentralDirectoryRecordRelativeOffset = PathUtil.ReadInt64(buffer, ref ptr);
 							if (Zip64EndOfCentralDirectoryRecordRelativeOffset < 44 || Zip64EndOfCentralDirectoryRecordRelativeOffset > srcStream.Length - srcStream.Position)
 								throw new System.Exception("Zip64 Central Directory End record size is not valid.");
 
@@ -724,28 +724,28 @@ namespace App.Zip.Headers
 
 							// Read Version made by.
 							ptr = 0;
-							int us = PathUtil.nj(buffer, ref ptr);
+							int us = PathUtil.ReadUInt16(buffer, ref ptr);
 
 							// Read Version needed to extract.
-							us = PathUtil.nj(buffer, ref ptr);
+							us = PathUtil.ReadUInt16(buffer, ref ptr);
 
 							// Read Number of this disk.
-							EndRecord.DiskNumber = PathUtil.nl(buffer, ref ptr);
+							EndRecord.DiskNumber = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 							// Read Number of the disk with the start of the central directory.
-							EndRecord.VersionNeeded = PathUtil.nl(buffer, ref ptr);
+							EndRecord.VersionNeeded = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 							// Read Total entries for this disk.
-							EndRecord.EntryCount = PathUtil.ze(buffer, ref ptr);
+							EndRecord.EntryCount = PathUtil.ReadInt64(buffer, ref ptr);
 
 							// Read Total entries for central directory..
-							EndRecord.CentralDirectorySize = PathUtil.ze(buffer, ref ptr);
+							EndRecord.CentralDirectorySize = PathUtil.ReadInt64(buffer, ref ptr);
 
 							// Read the size of the Central Directory.
-							EndRecord.CentralDirectoryOffset = PathUtil.ze(buffer, ref ptr);
+							EndRecord.CentralDirectoryOffset = PathUtil.ReadInt64(buffer, ref ptr);
 
 							// Read Offset of the start of the Central Directory.
-							EndRecord.ExtensibleDataSize = PathUtil.ze(buffer, ref ptr);
+							EndRecord.ExtensibleDataSize = PathUtil.ReadInt64(buffer, ref ptr);
 						}
 					}
 					break;
@@ -759,25 +759,25 @@ namespace App.Zip.Headers
 					int ptr = 0;
 
 					// Read the CentralDir Signature.
-					if (PathUtil.nl(buffer, ref ptr) == 0x02014b50)
+					if (PathUtil.ReadInt32Unchecked(buffer, ref ptr) == 0x02014b50)
 					{
 						// fill the CEntry buffer entry here.
 						blWasReadSuccessful = true;
-						CentralEntry.VersionNeeded = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.Flags = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.CompressionMethod = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.LastModTime = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.LastModDate = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.Crc32 = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.CompressedSize = PathUtil.zd(buffer, ref ptr);
-						CentralEntry.UncompressedSize = PathUtil.zd(buffer, ref ptr);
-						CentralEntry.RelativeOffset = PathUtil.zd(buffer, ref ptr);
-						CentralEntry.FileNameLength = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.ExtraFieldLength = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.CommentLength = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.DiskNumber = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.InternalAttributes = PathUtil.nj(buffer, ref ptr);
-						CentralEntry.ExternalAttributes = (int)PathUtil.nl(buffer, ref ptr);
+						CentralEntry.VersionNeeded = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.Flags = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.CompressionMethod = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.LastModTime = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.LastModDate = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.Crc32 = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.CompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
+						CentralEntry.UncompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
+						CentralEntry.RelativeOffset = PathUtil.ReadUInt32(buffer, ref ptr);
+						CentralEntry.FileNameLength = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.ExtraFieldLength = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.CommentLength = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.DiskNumber = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.InternalAttributes = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.ExternalAttributes = (int)PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 						int extAttributes = CentralEntry.ExternalAttributes;
 
@@ -793,7 +793,7 @@ namespace App.Zip.Headers
 							FileAttribute = FileAttribute | FileAttributes.System;
 
 						// Read lHeaderRelativeOffset.
-						CentralEntry.HeaderOffset = PathUtil.zd(buffer, ref ptr);
+						CentralEntry.HeaderOffset = PathUtil.ReadUInt32(buffer, ref ptr);
 
 						// Read the Variable data.
 						// This will buffer the Filename, Extra Field, and File Comment.
@@ -804,13 +804,13 @@ namespace App.Zip.Headers
 						ptr = 0;
 
 						// Read [Filename] buffer.
-						CentralEntry.FileName = PathUtil.nl(buffer, ref ptr, CentralEntry.FileNameLength);
+						CentralEntry.FileName = PathUtil.ReadString(buffer, ref ptr, CentralEntry.FileNameLength);
 						// Read [Extra Field] buffer.
 						CentralEntry.ExtraField = new byte[CentralEntry.ExtraFieldLength];
 						System.Array.Copy(buffer, ptr, CentralEntry.ExtraField, 0, CentralEntry.ExtraFieldLength);
 						ptr = ptr + CentralEntry.ExtraFieldLength;
 						// Read [Comment Buffer] buffer.
-						CentralEntry.Comment = PathUtil.nl(buffer, ref ptr, CentralEntry.CommentLength);
+						CentralEntry.Comment = PathUtil.ReadString(buffer, ref ptr, CentralEntry.CommentLength);
 
 						if ((extAttributes & 0x28) != 0 & CentralEntry.LastModDate == 0 & CentralEntry.Crc32 == 0)
 						{
@@ -818,7 +818,7 @@ namespace App.Zip.Headers
 						}
 						else
 						{
-							PathUtil.nj(CentralEntry.FileName, ref jk, ref jl);// Assign [jk = PureFilename] , [jl = Path]
+							PathUtil.SplitPath(CentralEntry.FileName, ref jk, ref jl);// Assign [jk = PureFilename] , [jl = Path]
 
 							// Check for encryption and for the headers in [Extra Data Fields]
 							if ((int)(CentralEntry.CompressionMethod & 1) > 0)
@@ -830,8 +830,8 @@ namespace App.Zip.Headers
 							for (int ll = 0; ll < CentralEntry.ExtraFieldLength; ll += iTotalDataSize)
 							{
 								// Read the header.
-								int iHeader = PathUtil.nj(CentralEntry.ExtraField, ref ll);
-								iTotalDataSize = PathUtil.nj(CentralEntry.ExtraField, ref ll);
+								int iHeader = PathUtil.ReadUInt16(CentralEntry.ExtraField, ref ll);
+								iTotalDataSize = PathUtil.ReadUInt16(CentralEntry.ExtraField, ref ll);
 								if (ll + iTotalDataSize > CentralEntry.ExtraFieldLength)
 									break;
 
@@ -846,9 +846,9 @@ namespace App.Zip.Headers
 									case 0x554E:
 										// Unicode filename header.
 										InnerPtr = InnerPtr + 4;
-										int size = PathUtil.nl(ExtraInfo, ref InnerPtr);
-										CentralEntry.FileName = PathUtil.zf(ExtraInfo, ref InnerPtr, size);
-										PathUtil.nj(CentralEntry.FileName, ref jk, ref jl);
+										int size = PathUtil.ReadInt32Unchecked(ExtraInfo, ref InnerPtr);
+										CentralEntry.FileName = PathUtil.ReadUnicodeString(ExtraInfo, ref InnerPtr, size);
+										PathUtil.SplitPath(CentralEntry.FileName, ref jk, ref jl);
 										break;
 									case 0x9901: // Get the AES data if present.
 										if (AesData == null)
@@ -869,7 +869,7 @@ namespace App.Zip.Headers
 												ExtraInfo = new byte[8];
 												srcStream.Read(ExtraInfo, 0, 8);
 											}
-											CentralEntry.RelativeOffset = PathUtil.ze(ExtraInfo, ref InnerPtr);
+											CentralEntry.RelativeOffset = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 										}
 										if (CentralEntry.UncompressedSize == 0xffffffff)
 										{
@@ -879,15 +879,15 @@ namespace App.Zip.Headers
 												srcStream.Read(ExtraInfo, 0, 8);
 												InnerPtr = 0;
 											}
-											CentralEntry.UncompressedSize = PathUtil.ze(ExtraInfo, ref InnerPtr);
+											CentralEntry.UncompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 										}
 										if (CentralEntry.HeaderOffset == 0xffffffff)
 										{
-											CentralEntry.HeaderOffset = PathUtil.ze(ExtraInfo, ref InnerPtr);
+											CentralEntry.HeaderOffset = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 										}
 										if (CentralEntry.DiskNumber == 0xffff)
 										{
-											CentralEntry.DiskNumber = PathUtil.nl(ExtraInfo, ref InnerPtr);
+											CentralEntry.DiskNumber = PathUtil.ReadInt32Unchecked(ExtraInfo, ref InnerPtr);
 										}
 										break;
 									default:
@@ -906,7 +906,7 @@ namespace App.Zip.Headers
 							VolumeIndex = CentralEntry.DiskNumber;
 
 							// Get Last Modified Date and Time.
-							LastModified = PathUtil.nj((int)CentralEntry.Crc32, (int)CentralEntry.LastModDate);
+							LastModified = PathUtil.FromDosDateTime((int)CentralEntry.Crc32, (int)CentralEntry.LastModDate);
 
 							if (Name.Length == 0 & Size == 0 && jq == 0)
 							{
@@ -930,21 +930,21 @@ namespace App.Zip.Headers
 					{
 						return false;
 					}
-					if (PathUtil.nl(buffer, ref ptr) == 0x04034b50)
+					if (PathUtil.ReadInt32Unchecked(buffer, ref ptr) == 0x04034b50)
 					{
 						blWasReadSuccessful = true;
 
 						// Start reading the description and assigning it to the local header file.
-						LocalHeader.VersionMadeBy = PathUtil.nj(buffer, ref ptr);
-						LocalHeader.VersionNeeded = PathUtil.nj(buffer, ref ptr);
-						LocalHeader.Flags = PathUtil.nj(buffer, ref ptr);
-						LocalHeader.CompressionMethod = PathUtil.nj(buffer, ref ptr);
-						LocalHeader.LastModDate = PathUtil.nj(buffer, ref ptr);
-						LocalHeader.CompressedSize = PathUtil.zd(buffer, ref ptr);
-						LocalHeader.UncompressedSize = PathUtil.zd(buffer, ref ptr);
-						LocalHeader.LocalHeaderOffset = PathUtil.zd(buffer, ref ptr);
-						LocalHeader.FileNameLength = PathUtil.nj(buffer, ref ptr);
-						LocalHeader.ExtraFieldLength = PathUtil.nj(buffer, ref ptr);
+						LocalHeader.VersionMadeBy = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.VersionNeeded = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.Flags = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.CompressionMethod = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.LastModDate = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.CompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
+						LocalHeader.UncompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
+						LocalHeader.LocalHeaderOffset = PathUtil.ReadUInt32(buffer, ref ptr);
+						LocalHeader.FileNameLength = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.ExtraFieldLength = PathUtil.ReadUInt16(buffer, ref ptr);
 
 						//
 						// read the remainder of the local header.
@@ -964,19 +964,19 @@ namespace App.Zip.Headers
 						// Assign filename and extra field.
 						//
 
-						LocalHeader.FileName = PathUtil.nl(b, ref ptr, LocalHeader.FileNameLength);
+						LocalHeader.FileName = PathUtil.ReadString(b, ref ptr, LocalHeader.FileNameLength);
 						LocalHeader.ExtraField = new byte[LocalHeader.ExtraFieldLength];
 						Array.Copy(b, ptr, LocalHeader.ExtraField, 0, LocalHeader.ExtraFieldLength);
 						ptr = ptr + LocalHeader.ExtraFieldLength;
 
-						PathUtil.nj(LocalHeader.FileName, ref jk, ref jl);// Assign [jk = PureFilename    ,   jl=Path]
+						PathUtil.SplitPath(LocalHeader.FileName, ref jk, ref jl);// Assign [jk = PureFilename    ,   jl=Path]
 
 						int OffsetPtr = 0;
 						while (OffsetPtr < LocalHeader.ExtraFieldLength)
 						{
 							// Read a Value and data block length.
-							int Header = PathUtil.nj(LocalHeader.ExtraField, ref OffsetPtr);
-							int HeaderLength = PathUtil.nj(LocalHeader.ExtraField, ref OffsetPtr);
+							int Header = PathUtil.ReadUInt16(LocalHeader.ExtraField, ref OffsetPtr);
+							int HeaderLength = PathUtil.ReadUInt16(LocalHeader.ExtraField, ref OffsetPtr);
 							if (OffsetPtr + HeaderLength > LocalHeader.ExtraFieldLength)
 								break;
 							// buffer [Extra Info Field header]
@@ -989,20 +989,20 @@ namespace App.Zip.Headers
 								case 0x554E:
 									// Unicode filename header.
 									InnerPtr = InnerPtr + 4;
-									int size = PathUtil.nj(ExtraInfo, ref InnerPtr);
-									LocalHeader.FileName = PathUtil.zf(ExtraInfo, ref InnerPtr, size);
-									PathUtil.nj(LocalHeader.FileName, ref jk, ref jl);
+									int size = PathUtil.ReadUInt16(ExtraInfo, ref InnerPtr);
+									LocalHeader.FileName = PathUtil.ReadUnicodeString(ExtraInfo, ref InnerPtr, size);
+									PathUtil.SplitPath(LocalHeader.FileName, ref jk, ref jl);
 									break;
 
 								case 1:
 									// Zip64 sizes.
 									if (LocalHeader.LocalHeaderOffset == 0xffffffff)
-										LocalHeader.LocalHeaderOffset = PathUtil.ze(ExtraInfo, ref InnerPtr);
+										LocalHeader.LocalHeaderOffset = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 									if (LocalHeader.UncompressedSize == 0xffffffff || LocalHeader.UncompressedSize == 0x7fffffff)
 									{
 										try
 										{
-											LocalHeader.UncompressedSize = PathUtil.ze(ExtraInfo, ref InnerPtr);
+											LocalHeader.UncompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 										}
 										catch
 										{
@@ -1026,7 +1026,7 @@ namespace App.Zip.Headers
 						CompressedSize = LocalHeader.UncompressedSize; // Compressed size assigned here.
 						jq = LocalHeader.CompressedSize; // 4 bytes Crc32 verification checksum.
 
-						LastModified = PathUtil.nj(LocalHeader.LastModDate, LocalHeader.CompressionMethod); // this takes the Datetime shorts and returns the date/time of the last modification in Datetime format.
+						LastModified = PathUtil.FromDosDateTime(LocalHeader.LastModDate, LocalHeader.CompressionMethod); // this takes the Datetime shorts and returns the date/time of the last modification in Datetime format.
 
 						if ((Name.Length == 0) & (Size == 0) & (jq == 0))
 						{
@@ -1051,7 +1051,7 @@ namespace App.Zip.Headers
 			{
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 			}
-			AesData.AesStrength = PathUtil.nj(data, ref ptr);
+			AesData.AesStrength = PathUtil.ReadUInt16(data, ref ptr);
 			if (AesData.AesStrength != 1 && AesData.AesStrength != 2)
 			{
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
@@ -1065,7 +1065,7 @@ namespace App.Zip.Headers
 			if (AesData.SaltLength < 0x01 || AesData.SaltLength > 0x03)
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 
-			AesData.KeyLength = PathUtil.nj(data, ref ptr);  // Return the Compression ID
+			AesData.KeyLength = PathUtil.ReadUInt16(data, ref ptr);  // Return the Compression ID
 		}
 
 		internal void WriteHeaderFields(Stream stream, int diskNumber, int entryCount, int startDisk, long centralDirOffset)
@@ -1074,17 +1074,17 @@ namespace App.Zip.Headers
 			byte[] b = new byte[4];
 			int ptr = 0;
 			stream.Position = stream.Position + 4;
-			PathUtil.nj(b, ref ptr, diskNumber);	//  DiskNumber
+			PathUtil.WriteUInt16(b, ref ptr, diskNumber);	//  DiskNumber
 			stream.Write(b, 0, 2);
 			ptr = 0;
-			PathUtil.nj(b, ref ptr, startDisk);	//  CentralDirectoryDiskNumberStart
+			PathUtil.WriteUInt16(b, ref ptr, startDisk);	//  CentralDirectoryDiskNumberStart
 			stream.Write(b, 0, 2);
 			ptr = 0;
-			PathUtil.nj(b, ref ptr, entryCount);	//  NumberOfEntriesThisDisk
+			PathUtil.WriteUInt16(b, ref ptr, entryCount);	//  NumberOfEntriesThisDisk
 			stream.Write(b, 0, 2);
 			ptr = 0;
 			stream.Position = stream.Position + 6;
-			PathUtil.nj(b, ref ptr, centralDirOffset);	//  StartOffsetOfTheCentDir32
+			PathUtil.WriteUInt32(b, ref ptr, centralDirOffset);	//  StartOffsetOfTheCentDir32
 			stream.Write(b, 0, 4);
 		}
 
@@ -1107,13 +1107,13 @@ namespace App.Zip.Headers
 			stream.Position = EndRecord.ExtensibleDataSize + 42;
 			stream.Read(_misc, 0, 4);
 			int p = 0;
-			stream.Position = PathUtil.zd(_misc, ref p);
+			stream.Position = PathUtil.ReadUInt32(_misc, ref p);
 			if (stream.Position >= 4)
 			{
 				stream.Position = stream.Position - 4;
 				stream.Read(_misc, 0, 4);
 				p = 0;
-				int sig = PathUtil.nl(_misc, ref p);
+				int sig = PathUtil.ReadInt32Unchecked(_misc, ref p);
 				if ((sig == 0x08074B50) || (sig == 0x30304B50))
 					isVol = true;
 			}
@@ -1128,7 +1128,7 @@ namespace App.Zip.Headers
 			for (int i = startIndex; i >= 0; i--)
 			{
 				ptr = i;
-				if (PathUtil.nl(buffer, ref ptr) == signature)
+				if (PathUtil.ReadInt32Unchecked(buffer, ref ptr) == signature)
 				{
 					ptr = i;
 					return ptr;
