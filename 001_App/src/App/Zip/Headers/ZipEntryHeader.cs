@@ -66,7 +66,7 @@ namespace App.Zip.Headers
 					case Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord:
 						if (ArchiveCommentText != null)
 							h = ArchiveCommentText.Length;
-						if (EndRecord.ExtensibleDataSize > 4294967295 || EndRecord.CentralDirectorySize >= 65536 || jj)
+						if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || jj)
 							h += 76;
 						return 22 + h;
 
@@ -200,7 +200,7 @@ namespace App.Zip.Headers
 					int hSize = HeaderSize;
 					byte[] record = new byte[hSize];
 					int i = 0;
-					if (EndRecord.ExtensibleDataSize > 4294967295 || EndRecord.CentralDirectorySize >= 65536 || jj)
+					if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || jj)
 					{
 						iHeadersUsed = true;
 
@@ -218,28 +218,28 @@ namespace App.Zip.Headers
 						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.DiskNumber);
 
 						// Write Number of the disk with the start of the central directory.
-						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.VersionNeeded);
+						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.CentralDirDisk);
 
 						// Write Total number of entries in the central directory on this disk.
-						PathUtil.WriteInt64(record, ref i, EndRecord.EntryCount);
+						PathUtil.WriteInt64(record, ref i, EndRecord.EntriesOnDisk);
 
 						// Write Total number of entries in the central directory.
-						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirectorySize);
+						PathUtil.WriteInt64(record, ref i, EndRecord.TotalEntries);
 
 						// Write Size of the central directory.
-						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirectoryOffset);
+						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirSize);
 
 						// Write Offset of the start of the central directory.
-						PathUtil.WriteInt64(record, ref i, EndRecord.ExtensibleDataSize);
+						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirOffset);
 
 						// Write the Zip64 End Of Central Directory Locator Signature.
 						PathUtil.WriteUInt32(record, ref i, 0x07064b50L);
 
 						// Write Number of the disk with the start of the Zip64 end record.
-						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.VersionNeeded);
+						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.CentralDirDisk);
 
 						// Write Offset of the Zip64 End Of Central Directory Record, 8 bytes.
-						PathUtil.WriteInt64(record, ref i, EndRecord.ExtensibleDataSize + EndRecord.CentralDirectoryOffset);
+						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirOffset + EndRecord.CentralDirSize);
 
 						// Write Total number of disks.
 						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.DiskNumber);
@@ -252,22 +252,22 @@ namespace App.Zip.Headers
 					PathUtil.WriteUInt16(record, ref i, EndRecord.DiskNumber);
 
 					// Write Central Dir Disk Num.
-					PathUtil.WriteUInt16(record, ref i, EndRecord.VersionNeeded);
+					PathUtil.WriteUInt16(record, ref i, EndRecord.CentralDirDisk);
 
 					// Write Number of entries this disk.
-					PathUtil.WriteUInt16(record, ref i, (int)EndRecord.EntryCount);
+					PathUtil.WriteUInt16(record, ref i, (int)EndRecord.EntriesOnDisk);
 
 					// Write total number Central Dir entries.
-					PathUtil.WriteUInt16(record, ref i, (int)EndRecord.CentralDirectorySize);
+					PathUtil.WriteUInt16(record, ref i, (int)EndRecord.TotalEntries);
 
 					// Write Central dir size.
-					PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirectoryOffset);
+					PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirSize);
 
 					// Write offset to start of Central Dir.
 					if (iHeadersUsed)
 						PathUtil.WriteUInt32(record, ref i, 0xffffffffL); // If Zip64 records are used write -1.
 					else
-						PathUtil.WriteUInt32(record, ref i, EndRecord.ExtensibleDataSize);
+						PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirOffset);
 
 					int commentLen = ArchiveCommentText.Length;
 
@@ -656,23 +656,23 @@ namespace App.Zip.Headers
 
 
 						// Read Number of the disk with the start of the central directory.
-						EndRecord.VersionNeeded = PathUtil.ReadUInt16(buffer, ref ptr);
+						EndRecord.CentralDirDisk = PathUtil.ReadUInt16(buffer, ref ptr);
 
 
 						// Read Total number of entries in the central directory this disk.
-						EndRecord.EntryCount = PathUtil.ReadUInt16(buffer, ref ptr);
+						EndRecord.EntriesOnDisk = PathUtil.ReadUInt16(buffer, ref ptr);
 
 
 						// Read Total number of entries in the central directory.
-						EndRecord.CentralDirectorySize = PathUtil.ReadUInt16(buffer, ref ptr);
+						EndRecord.TotalEntries = PathUtil.ReadUInt16(buffer, ref ptr);
 
 
 						// Read Size of the central directory.
-						EndRecord.CentralDirectoryOffset = PathUtil.ReadUInt32(buffer, ref ptr);
+						EndRecord.CentralDirSize = PathUtil.ReadUInt32(buffer, ref ptr);
 
 
 						// Read Offset from the start of the first disk number to the start of the Central Dir.
-						EndRecord.ExtensibleDataSize = PathUtil.ReadUInt32(buffer, ref ptr);
+						EndRecord.CentralDirOffset = PathUtil.ReadUInt32(buffer, ref ptr);
 
 
 						// Read ZipFile comment
@@ -681,7 +681,7 @@ namespace App.Zip.Headers
 							ArchiveCommentText = PathUtil.ReadString(buffer, ref ptr, iCommentLen);
 
 						// This is a zip64 archive we need to figure out it's [Central Dir] record
-						if (EndRecord.ExtensibleDataSize == 0xffffffff)
+						if (EndRecord.CentralDirOffset == 0xffffffff)
 						{
 							// Read Locator signature.
 							ptr = offset - 20;
@@ -733,19 +733,19 @@ namespace App.Zip.Headers
 							EndRecord.DiskNumber = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 							// Read Number of the disk with the start of the central directory.
-							EndRecord.VersionNeeded = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
+							EndRecord.CentralDirDisk = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 							// Read Total entries for this disk.
-							EndRecord.EntryCount = PathUtil.ReadInt64(buffer, ref ptr);
+							EndRecord.EntriesOnDisk = PathUtil.ReadInt64(buffer, ref ptr);
 
 							// Read Total entries for central directory..
-							EndRecord.CentralDirectorySize = PathUtil.ReadInt64(buffer, ref ptr);
+							EndRecord.TotalEntries = PathUtil.ReadInt64(buffer, ref ptr);
 
 							// Read the size of the Central Directory.
-							EndRecord.CentralDirectoryOffset = PathUtil.ReadInt64(buffer, ref ptr);
+							EndRecord.CentralDirSize = PathUtil.ReadInt64(buffer, ref ptr);
 
 							// Read Offset of the start of the Central Directory.
-							EndRecord.ExtensibleDataSize = PathUtil.ReadInt64(buffer, ref ptr);
+							EndRecord.CentralDirOffset = PathUtil.ReadInt64(buffer, ref ptr);
 						}
 					}
 					break;
@@ -1104,7 +1104,7 @@ namespace App.Zip.Headers
 				return true;
 
 			byte[] _misc = new byte[4];
-			stream.Position = EndRecord.ExtensibleDataSize + 42;
+			stream.Position = EndRecord.CentralDirOffset + 42;
 			stream.Read(_misc, 0, 4);
 			int p = 0;
 			stream.Position = PathUtil.ReadUInt32(_misc, ref p);

@@ -212,18 +212,18 @@ namespace Briderix.CalriTo.Zip
 					readBuffer = new MemoryStream();
 					ZipEntryHeader endCentralFileRec = new ZipEntryHeader();
 					endCentralFileRec.HeaderType = HeaderType.CentralDirEndRecord;
-					endCentralFileRec.CDEndRecord.ExtensibleDataSize = -1;
+					endCentralFileRec.CDEndRecord.CentralDirOffset = -1;
 					endCentralFileRec.ArchiveComment = comment;
 					foreach (ZipEntryHeader scfr in readCentralEntries)
 					{
 						// The central directory offset is captured at the first entry written,
 						// which equals readPosition at that moment; with no items the loop body
 						// never runs and the offset stays -1.
-						if (endCentralFileRec.CDEndRecord.ExtensibleDataSize == -1) endCentralFileRec.CDEndRecord.ExtensibleDataSize = readPosition;
+						if (endCentralFileRec.CDEndRecord.CentralDirOffset == -1) endCentralFileRec.CDEndRecord.CentralDirOffset = readPosition;
 						scfr.Build(readBuffer);
-						endCentralFileRec.CDEndRecord.CentralDirectoryOffset += scfr.HeaderSize;
-						endCentralFileRec.CDEndRecord.EntryCount += 1;
-						endCentralFileRec.CDEndRecord.CentralDirectorySize += 1;
+						endCentralFileRec.CDEndRecord.CentralDirSize += scfr.HeaderSize;
+						endCentralFileRec.CDEndRecord.EntriesOnDisk += 1;
+						endCentralFileRec.CDEndRecord.TotalEntries += 1;
 					}
 					endCentralFileRec.Build(readBuffer);
 					readBuffer.Position = 0;
@@ -1533,8 +1533,8 @@ namespace Briderix.CalriTo.Zip
 				endRecord.HeaderType = HeaderType.CentralDirEndRecord;
 				// An archive with no written entries gets a central directory offset of 0.
 				// Otherwise -1 marks the offset as not yet known until the first entry is written.
-				if (centralEntries.Count == 0) endRecord.CDEndRecord.ExtensibleDataSize = 0;
-				else endRecord.CDEndRecord.ExtensibleDataSize = -1;
+				if (centralEntries.Count == 0) endRecord.CDEndRecord.CentralDirOffset = 0;
+				else endRecord.CDEndRecord.CentralDirOffset = -1;
 				endRecord.ArchiveComment = comment;
 				foreach (ZipEntryHeader entry in centralEntries)
 				{
@@ -1546,16 +1546,16 @@ namespace Briderix.CalriTo.Zip
 						// count restarts.
 						if (entry.HeaderSize > volumeStream.BytesLeftOnCurrentVolume)
 						{
-							endRecord.CDEndRecord.EntryCount = 0;
+							endRecord.CDEndRecord.EntriesOnDisk = 0;
 							volumeStream.StartNextVolume();
 						}
-						if (endRecord.CDEndRecord.ExtensibleDataSize == -1) endRecord.CDEndRecord.VersionNeeded = volumeStream.CurrentVolume;
+						if (endRecord.CDEndRecord.CentralDirOffset == -1) endRecord.CDEndRecord.CentralDirDisk = volumeStream.CurrentVolume;
 					}
-					if (endRecord.CDEndRecord.ExtensibleDataSize == -1) endRecord.CDEndRecord.ExtensibleDataSize = output.Position;
+					if (endRecord.CDEndRecord.CentralDirOffset == -1) endRecord.CDEndRecord.CentralDirOffset = output.Position;
 					entry.Build(output);
-					endRecord.CDEndRecord.CentralDirectoryOffset += entry.HeaderSize;
-					endRecord.CDEndRecord.EntryCount++;
-					endRecord.CDEndRecord.CentralDirectorySize++;
+					endRecord.CDEndRecord.CentralDirSize += entry.HeaderSize;
+					endRecord.CDEndRecord.EntriesOnDisk++;
+					endRecord.CDEndRecord.TotalEntries++;
 				}
 
 				ArchiveVolumeStream lastVolume = output as ArchiveVolumeStream;

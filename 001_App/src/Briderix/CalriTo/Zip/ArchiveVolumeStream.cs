@@ -78,8 +78,8 @@ namespace Briderix.CalriTo.Zip
 
 			if (end.CDEndRecord.DiskNumber > 0) JoinVolumes(end.CDEndRecord.DiskNumber);
 
-			Position = VolumeStart(end.CDEndRecord.VersionNeeded) + end.CDEndRecord.ExtensibleDataSize;
-			for (long i = 0; i < end.CDEndRecord.CentralDirectorySize; i++)
+			Position = VolumeStart(end.CDEndRecord.CentralDirDisk) + end.CDEndRecord.CentralDirOffset;
+			for (long i = 0; i < end.CDEndRecord.TotalEntries; i++)
 			{
 				ZipEntryHeader entry = new ZipEntryHeader();
 				entry.HeaderType = HeaderType.CentralDirEntry;
