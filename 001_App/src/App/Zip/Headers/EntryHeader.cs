@@ -9,11 +9,11 @@ namespace App.Zip.Headers
 	/// </summary>
 	internal class EntryHeader
 	{
-		protected long jq;  // CRC-32 of the uncompressed data
-		protected string jk;  // the item's file name without its path
-		protected string jl;  // the item's path, ending in '/', or ""
-		protected bool ji;  // the name needs the Unicode name extra field
-		protected bool jj;  // always write the Zip64 fields
+		protected long crc;  // CRC-32 of the uncompressed data
+		protected string name;  // the item's file name without its path
+		protected string path;  // the item's path, ending in '/', or ""
+		protected bool needsUnicodeName;  // the name needs the Unicode name extra field
+		protected bool forceZip64;  // always write the Zip64 fields
 		private long size;
 		private long compressedSize;
 		private DateTime lastModified;
@@ -21,35 +21,35 @@ namespace App.Zip.Headers
 
 		internal EntryHeader()
 		{
-			jk = "";
-			jl = "";
+			name = "";
+			path = "";
 			lastModified = DateTime.Now;
 		}
 
 		public string Name
 		{
-			get { return jk; }
+			get { return name; }
 			set
 			{
-				jk = (value != null) ? value : "";
-				ji = PathUtil.NeedsUnicode(jl + jk);
+				name = (value != null) ? value : "";
+				needsUnicodeName = PathUtil.NeedsUnicode(path + name);
 			}
 		}
 
 		public string Path
 		{
-			get { return jl; }
+			get { return path; }
 			set
 			{
-				jl = (value != null) ? value : "";
-				ji = PathUtil.NeedsUnicode(jl + jk);
+				path = (value != null) ? value : "";
+				needsUnicodeName = PathUtil.NeedsUnicode(path + name);
 			}
 		}
 
 		public long CRC
 		{
-			get { return jq; }
-			set { jq = value; }
+			get { return crc; }
+			set { crc = value; }
 		}
 
 		public long Size

@@ -37,7 +37,7 @@ namespace App.Zip.Headers
 		{
 			CommentText = "";
 			HeaderCrcValue = 0;
-			jq = 0;
+			crc = 0;
 		}
 
 		public override void Build(Stream headerStream)
@@ -80,9 +80,9 @@ namespace App.Zip.Headers
 
 			if (Name != "")
 			{
-				time2 = new Byte[jl.Length + jk.Length];
-				time2 = Encoding.GetEncoding(28591).GetBytes(jl + jk);
-				stream.Write(time2, 0, jl.Length + jk.Length);
+				time2 = new Byte[path.Length + name.Length];
+				time2 = Encoding.GetEncoding(28591).GetBytes(path + name);
+				stream.Write(time2, 0, path.Length + name.Length);
 				stream.WriteByte(0);//terminator
 			}
 			if (CommentText != "")
@@ -152,13 +152,13 @@ namespace App.Zip.Headers
 					}
 					while (c > 0);
 					filename = filename.TrimEnd(new char[] { (char)0 });
-					PathUtil.SplitPath(filename, ref jk, ref jl);
+					PathUtil.SplitPath(filename, ref name, ref path);
 				}
 				else if (stream.GetType() == typeof(System.IO.FileStream))
 				{
 					int nameStart = ((System.IO.FileStream)stream).Name.LastIndexOf("\\") + 1;
 					int nameLength = ((System.IO.FileStream)stream).Name.LastIndexOf('.') - nameStart;
-					jk = ((System.IO.FileStream)stream).Name.Substring(nameStart, nameLength);
+					name = ((System.IO.FileStream)stream).Name.Substring(nameStart, nameLength);
 				}
 				if (hasComment)
 				{
@@ -199,7 +199,7 @@ namespace App.Zip.Headers
 				Byte[] buffer = new Byte[8];
 				int i = 0;
 				stream.Read(buffer, 0, 8);
-				jq = PathUtil.ReadUInt32(buffer, ref i);//Crc32
+				crc = PathUtil.ReadUInt32(buffer, ref i);//Crc32
 				Size = PathUtil.ReadUInt32(buffer, ref i);//UncompressedSize
 				return true;
 			}

@@ -66,7 +66,7 @@ namespace App.Zip.Headers
 					case Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord:
 						if (ArchiveCommentText != null)
 							h = ArchiveCommentText.Length;
-						if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || jj)
+						if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || forceZip64)
 							h += 76;
 						return 22 + h;
 
@@ -79,7 +79,7 @@ namespace App.Zip.Headers
 							h += ItemCommentText.Length;
 						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
 							h += 11;
-						if (ji)
+						if (needsUnicodeName)
 							h += 12 + Name.Length * 2 + Path.Length * 2;
 						int z = 0;
 						if (CentralEntry.RelativeOffset > 4294967295)
@@ -88,7 +88,7 @@ namespace App.Zip.Headers
 							z += 8;
 						if (CentralEntry.HeaderOffset > 4294967295)
 							z += 8;
-						if (jj)
+						if (forceZip64)
 							z = 24;
 						if (z > 0)
 							h += z + 4;
@@ -101,9 +101,9 @@ namespace App.Zip.Headers
 							h += Path.Length;
 						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
 							h += 11;
-						if (ji)
+						if (needsUnicodeName)
 							h += 10 + Name.Length * 2 + Path.Length * 2;
-						if (Size > 4294967295 || CompressedSize > 4294967295 || jj)
+						if (Size > 4294967295 || CompressedSize > 4294967295 || forceZip64)
 							h += 20;
 						return h + 30;
 
@@ -182,7 +182,7 @@ namespace App.Zip.Headers
 			EndRecord = null;
 			ItemCommentText = "";
 			ArchiveCommentText = "";
-			jq = 0;
+			crc = 0;
 			VolumeIndex = -1;
 			EncryptionMode = Briderix.CalriTo.Zip.Encryption.None;
 			volumeLabel = "";
@@ -200,7 +200,7 @@ namespace App.Zip.Headers
 					int hSize = HeaderSize;
 					byte[] record = new byte[hSize];
 					int i = 0;
-					if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || jj)
+					if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || forceZip64)
 					{
 						iHeadersUsed = true;
 
@@ -348,7 +348,7 @@ namespace App.Zip.Headers
 					PathUtil.WriteUInt32(cda, ref j, crc32);
 
 					// Write Compressed Size.
-					if (CentralEntry.UncompressedSize > 4294967295 || jj)
+					if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
 					{
 						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
 						iHeadersUsed = true;
@@ -357,7 +357,7 @@ namespace App.Zip.Headers
 						PathUtil.WriteUInt32(cda, ref j, CentralEntry.UncompressedSize);
 
 					// Write Actual Size.
-					if (CentralEntry.RelativeOffset > 4294967295 || jj)
+					if (CentralEntry.RelativeOffset > 4294967295 || forceZip64)
 					{
 						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
 						iHeadersUsed = true;
@@ -375,18 +375,18 @@ namespace App.Zip.Headers
 					{
 						ExtraFieldLength = 11;
 					}
-					if (ji)
+					if (needsUnicodeName)
 					{
 						ExtraFieldLength += 12 + filenameLength * 2;
 
 					}
 
 					int zip64HeaderLength = 0;
-					if (CentralEntry.HeaderOffset > 4294967295 || jj)
+					if (CentralEntry.HeaderOffset > 4294967295 || forceZip64)
 						zip64HeaderLength += 8;
-					if (CentralEntry.UncompressedSize > 4294967295 || jj)
+					if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
 						zip64HeaderLength += 8;
-					if (CentralEntry.RelativeOffset > 4294967295 || jj)
+					if (CentralEntry.RelativeOffset > 4294967295 || forceZip64)
 						zip64HeaderLength += 8;
 					if (zip64HeaderLength != 0)
 						ExtraFieldLength += zip64HeaderLength + 4;
@@ -437,7 +437,7 @@ namespace App.Zip.Headers
 					PathUtil.WriteUInt16(cda, ref j, externalMSAttributFiles);
 
 					// Write Local Header Relative Offset as 4 bytes.
-					if (CentralEntry.HeaderOffset > 4294967295 || jj)
+					if (CentralEntry.HeaderOffset > 4294967295 || forceZip64)
 					{
 						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
 						iHeadersUsed = true;
@@ -447,14 +447,14 @@ namespace App.Zip.Headers
 
 					// Write File Name.
 
-					PathUtil.WriteString(cda, ref j, Path + jk, filenameLength);
+					PathUtil.WriteString(cda, ref j, Path + name, filenameLength);
 
 					if (encryptionActive)
 					{
 						WriteAESExtraDataField(cda, ref j);
 					}
 
-					if (ji)
+					if (needsUnicodeName)
 					{
 						PathUtil.WriteUInt16(cda, ref j, 0x554E);   // 2 bytes header id
 						PathUtil.WriteUInt16(cda, ref j, 8 + filenameLength * 2);  // 2 bytes data size following
@@ -462,17 +462,17 @@ namespace App.Zip.Headers
 						PathUtil.WriteUInt32(cda, ref j, 0x5843554EL);  // 4 bytes signature
 
 						PathUtil.WriteUInt32(cda, ref j, (long)filenameLength);  // Name unicode chars length
-						PathUtil.WriteUnicodeString(cda, ref j, Path + jk, filenameLength);
+						PathUtil.WriteUnicodeString(cda, ref j, Path + name, filenameLength);
 					}
 					if (iHeadersUsed)
 					{
 						PathUtil.WriteUInt16(cda, ref j, 0x0001);
 						PathUtil.WriteUInt16(cda, ref j, zip64HeaderLength);
-						if (CentralEntry.RelativeOffset > 4294967295 || jj)
+						if (CentralEntry.RelativeOffset > 4294967295 || forceZip64)
 							PathUtil.WriteInt64(cda, ref j, CentralEntry.RelativeOffset);
-						if (CentralEntry.UncompressedSize > 4294967295 || jj)
+						if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
 							PathUtil.WriteInt64(cda, ref j, CentralEntry.UncompressedSize);
-						if (CentralEntry.HeaderOffset > 4294967295 || jj)
+						if (CentralEntry.HeaderOffset > 4294967295 || forceZip64)
 							PathUtil.WriteInt64(cda, ref j, CentralEntry.HeaderOffset);
 					}
 					if (ItemComment != null && ItemComment.Length > 0)
@@ -527,12 +527,12 @@ namespace App.Zip.Headers
 					PathUtil.WriteUInt16(hc, ref ptr, iModifiedDate);
 					PathUtil.WriteUInt16(hc, ref ptr, iModifiedTime);
 
-					long crc32 = jq;
+					long crc32 = crc;
 					if (encryptionActive2)
 						crc32 = 0;
 					PathUtil.WriteUInt32(hc, ref ptr, crc32);
 
-					if (CompressedSize > 4294967295 || jj)
+					if (CompressedSize > 4294967295 || forceZip64)
 					{
 						PathUtil.WriteUInt32(hc, ref ptr, 0xffffffffL);
 						iHeadersUsed = true;
@@ -540,7 +540,7 @@ namespace App.Zip.Headers
 					else
 						PathUtil.WriteUInt32(hc, ref ptr, CompressedSize);// Write compressed size as 4 bytes.
 
-					if (Size > 4294967295 || jj)
+					if (Size > 4294967295 || forceZip64)
 					{
 						PathUtil.WriteUInt32(hc, ref ptr, 0xffffffffL);
 						iHeadersUsed = true;
@@ -559,7 +559,7 @@ namespace App.Zip.Headers
 					{
 						ExtraFieldLength = 11;
 					}
-					if (ji)
+					if (needsUnicodeName)
 					{
 						ExtraFieldLength += 10 + Name.Length * 2 + Path.Length * 2;
 
@@ -570,12 +570,12 @@ namespace App.Zip.Headers
 					}
 					PathUtil.WriteUInt16(hc, ref ptr, ExtraFieldLength); // Write extra field length 2 bytes.
 
-					PathUtil.WriteString(hc, ref ptr, Path + jk, filenameLength); // Write file name.
+					PathUtil.WriteString(hc, ref ptr, Path + name, filenameLength); // Write file name.
 
 					if (encryptionActive2)
 						WriteAESExtraDataField(hc, ref ptr);
 
-					if (ji)
+					if (needsUnicodeName)
 					{
 						PathUtil.WriteUInt16(hc, ref ptr, 0x554E);   // 2 bytes header id
 
@@ -584,7 +584,7 @@ namespace App.Zip.Headers
 						PathUtil.WriteUInt32(hc, ref ptr, 0x5843554EL);  // 4 bytes signature
 
 						PathUtil.WriteUInt16(hc, ref ptr, filenameLength);  // Name unicode chars length
-						PathUtil.WriteUnicodeString(hc, ref ptr, Path + jk, filenameLength);
+						PathUtil.WriteUnicodeString(hc, ref ptr, Path + name, filenameLength);
 					}
 
 					if (iHeadersUsed)
@@ -818,7 +818,7 @@ namespace App.Zip.Headers
 						}
 						else
 						{
-							PathUtil.SplitPath(CentralEntry.FileName, ref jk, ref jl);// Assign [jk = PureFilename] , [jl = Path]
+							PathUtil.SplitPath(CentralEntry.FileName, ref name, ref path);// Assign [name = PureFilename] , [path = Path]
 
 							// Check for encryption and for the headers in [Extra Data Fields]
 							if ((int)(CentralEntry.CompressionMethod & 1) > 0)
@@ -848,7 +848,7 @@ namespace App.Zip.Headers
 										InnerPtr = InnerPtr + 4;
 										int size = PathUtil.ReadInt32Unchecked(ExtraInfo, ref InnerPtr);
 										CentralEntry.FileName = PathUtil.ReadUnicodeString(ExtraInfo, ref InnerPtr, size);
-										PathUtil.SplitPath(CentralEntry.FileName, ref jk, ref jl);
+										PathUtil.SplitPath(CentralEntry.FileName, ref name, ref path);
 										break;
 									case 0x9901: // Get the AES data if present.
 										if (AesData == null)
@@ -901,14 +901,14 @@ namespace App.Zip.Headers
 							CompressedSize = CentralEntry.UncompressedSize;
 
 							// Get the Crc32.
-							jq = CentralEntry.CompressedSize;
+							crc = CentralEntry.CompressedSize;
 							// Get The Disk#
 							VolumeIndex = CentralEntry.DiskNumber;
 
 							// Get Last Modified Date and Time.
 							LastModified = PathUtil.FromDosDateTime((int)CentralEntry.Crc32, (int)CentralEntry.LastModDate);
 
-							if (Name.Length == 0 & Size == 0 && jq == 0)
+							if (Name.Length == 0 & Size == 0 && crc == 0)
 							{
 								FileAttribute = FileAttribute | FileAttributes.Directory;
 							}
@@ -969,7 +969,7 @@ namespace App.Zip.Headers
 						Array.Copy(b, ptr, LocalHeader.ExtraField, 0, LocalHeader.ExtraFieldLength);
 						ptr = ptr + LocalHeader.ExtraFieldLength;
 
-						PathUtil.SplitPath(LocalHeader.FileName, ref jk, ref jl);// Assign [jk = PureFilename    ,   jl=Path]
+						PathUtil.SplitPath(LocalHeader.FileName, ref name, ref path);// Assign [name = PureFilename    ,   path=Path]
 
 						int OffsetPtr = 0;
 						while (OffsetPtr < LocalHeader.ExtraFieldLength)
@@ -991,7 +991,7 @@ namespace App.Zip.Headers
 									InnerPtr = InnerPtr + 4;
 									int size = PathUtil.ReadUInt16(ExtraInfo, ref InnerPtr);
 									LocalHeader.FileName = PathUtil.ReadUnicodeString(ExtraInfo, ref InnerPtr, size);
-									PathUtil.SplitPath(LocalHeader.FileName, ref jk, ref jl);
+									PathUtil.SplitPath(LocalHeader.FileName, ref name, ref path);
 									break;
 
 								case 1:
@@ -1024,11 +1024,11 @@ namespace App.Zip.Headers
 
 						Size = LocalHeader.LocalHeaderOffset; // Actual size is assigned here.
 						CompressedSize = LocalHeader.UncompressedSize; // Compressed size assigned here.
-						jq = LocalHeader.CompressedSize; // 4 bytes Crc32 verification checksum.
+						crc = LocalHeader.CompressedSize; // 4 bytes Crc32 verification checksum.
 
 						LastModified = PathUtil.FromDosDateTime(LocalHeader.LastModDate, LocalHeader.CompressionMethod); // this takes the Datetime shorts and returns the date/time of the last modification in Datetime format.
 
-						if ((Name.Length == 0) & (Size == 0) & (jq == 0))
+						if ((Name.Length == 0) & (Size == 0) & (crc == 0))
 						{
 							FileAttribute = FileAttribute | FileAttributes.Directory;
 						}
