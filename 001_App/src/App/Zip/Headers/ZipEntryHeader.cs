@@ -215,10 +215,10 @@ namespace App.Zip.Headers
 						PathUtil.WriteUInt16(record, ref i, 10);
 
 						// Write Number of this disk.
-						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.DiskNumber);
+						PathUtil.WriteUInt32(record, ref i, EndRecord.DiskNumber);
 
 						// Write Number of the disk with the start of the central directory.
-						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.CentralDirDisk);
+						PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirDisk);
 
 						// Write Total number of entries in the central directory on this disk.
 						PathUtil.WriteInt64(record, ref i, EndRecord.EntriesOnDisk);
@@ -236,13 +236,13 @@ namespace App.Zip.Headers
 						PathUtil.WriteUInt32(record, ref i, 0x07064b50L);
 
 						// Write Number of the disk with the start of the Zip64 end record.
-						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.CentralDirDisk);
+						PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirDisk);
 
 						// Write Offset of the Zip64 End Of Central Directory Record, 8 bytes.
 						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirOffset + EndRecord.CentralDirSize);
 
 						// Write Total number of disks.
-						PathUtil.WriteUInt32(record, ref i, (long)EndRecord.DiskNumber);
+						PathUtil.WriteUInt32(record, ref i, EndRecord.DiskNumber);
 					}
 
 					// Write End Of Central Directory Record Signature.
@@ -461,7 +461,7 @@ namespace App.Zip.Headers
 
 						PathUtil.WriteUInt32(cda, ref j, 0x5843554EL);  // 4 bytes signature
 
-						PathUtil.WriteUInt32(cda, ref j, (long)filenameLength);  // Name unicode chars length
+						PathUtil.WriteUInt32(cda, ref j, filenameLength);  // Name unicode chars length
 						PathUtil.WriteUnicodeString(cda, ref j, Path + name, filenameLength);
 					}
 					if (iHeadersUsed)
@@ -777,7 +777,7 @@ namespace App.Zip.Headers
 						CentralEntry.CommentLength = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.DiskNumber = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.InternalAttributes = PathUtil.ReadUInt16(buffer, ref ptr);
-						CentralEntry.ExternalAttributes = (int)PathUtil.ReadInt32Unchecked(buffer, ref ptr);
+						CentralEntry.ExternalAttributes = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 
 						int extAttributes = CentralEntry.ExternalAttributes;
 
@@ -906,7 +906,7 @@ namespace App.Zip.Headers
 							VolumeIndex = CentralEntry.DiskNumber;
 
 							// Get Last Modified Date and Time.
-							LastModified = PathUtil.FromDosDateTime((int)CentralEntry.Crc32, (int)CentralEntry.LastModDate);
+							LastModified = PathUtil.FromDosDateTime(CentralEntry.Crc32, CentralEntry.LastModDate);
 
 							if (Name.Length == 0 & Size == 0 && crc == 0)
 							{
