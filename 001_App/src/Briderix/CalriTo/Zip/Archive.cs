@@ -1068,22 +1068,22 @@ namespace Briderix.CalriTo.Zip
 			ThreadSafe.InvokeAndWait(new OpenArchiveDelegate(this.OpenArchive), new object[] { "", zipArchive });
 		}
 
-		private void OpenArchive(string a, Stream b) // other load.
+		private void OpenArchive(string zipArchiveName, Stream zipArchiveStream) // other load.
 		{
 			totalSize = 0;
-			a = (a != null) ? a.Trim() : "";
+			zipArchiveName = (zipArchiveName != null) ? zipArchiveName.Trim() : "";
 			// Any previously loaded archive and its stream are cleared first, so an archive stays
 			// open only until the next Open call.
 			Clear();
-			if (a.Length > 0)
+			if (zipArchiveName.Length > 0)
 			{
 				// The file is opened read-only with FileShare.Read, so other readers can open it
 				// but writers are locked out while the archive is open.
-				spanStream = new ArchiveVolumeStream(new FileStream(a, FileMode.Open, FileAccess.Read, FileShare.Read), a, this);
+				spanStream = new ArchiveVolumeStream(new FileStream(zipArchiveName, FileMode.Open, FileAccess.Read, FileShare.Read), zipArchiveName, this);
 			}
 			else
 			{
-				spanStream = new ArchiveVolumeStream(b, "stream", this);
+				spanStream = new ArchiveVolumeStream(zipArchiveStream, "stream", this);
 			}
 		}
 
