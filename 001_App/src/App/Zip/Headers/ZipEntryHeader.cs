@@ -205,7 +205,7 @@ namespace App.Zip.Headers
 						iHeadersUsed = true;
 
 						// Write the Zip64 End Of Central Directory Record Signature.
-						PathUtil.WriteUInt32(record, ref i, 0x06064b50L);
+						PathUtil.WriteUInt32(record, ref i, ZipConstants.Zip64EndOfCentralDirectorySignature);
 
 						// Write the size of the Zip64 End Of Central Directory Record.
 						PathUtil.WriteInt64(record, ref i, 44L);
@@ -233,7 +233,7 @@ namespace App.Zip.Headers
 						PathUtil.WriteInt64(record, ref i, EndRecord.CentralDirOffset);
 
 						// Write the Zip64 End Of Central Directory Locator Signature.
-						PathUtil.WriteUInt32(record, ref i, 0x07064b50L);
+						PathUtil.WriteUInt32(record, ref i, ZipConstants.Zip64EndLocatorSignature);
 
 						// Write Number of the disk with the start of the Zip64 end record.
 						PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirDisk);
@@ -246,7 +246,7 @@ namespace App.Zip.Headers
 					}
 
 					// Write End Of Central Directory Record Signature.
-					PathUtil.WriteUInt32(record, ref i, 0x06054b50L);
+					PathUtil.WriteUInt32(record, ref i, ZipConstants.EndOfCentralDirectorySignature);
 
 					// Write Disk Number: This is the number of this disk.
 					PathUtil.WriteUInt16(record, ref i, EndRecord.DiskNumber);
@@ -297,7 +297,7 @@ namespace App.Zip.Headers
 					int j = 0;
 
 					// Write the Central Dir entry signature.
-					PathUtil.WriteUInt32(cda, ref j, 0x02014b50L);
+					PathUtil.WriteUInt32(cda, ref j, ZipConstants.CentralDirectoryHeaderSignature);
 
 					// Write this program version.
 					PathUtil.WriteUInt16(cda, ref j, programVersion);
@@ -496,7 +496,7 @@ namespace App.Zip.Headers
 					int programVersionNeeded = 10;
 					int ptr = 0;
 
-					PathUtil.WriteUInt32(hc, ref ptr, 0x04034b50L);
+					PathUtil.WriteUInt32(hc, ref ptr, ZipConstants.LocalFileHeaderSignature);
 					PathUtil.WriteUInt16(hc, ref ptr, programVersionNeeded);
 
 					int BitFlag = 4;
@@ -641,7 +641,7 @@ namespace App.Zip.Headers
 					byte[] buffer = new byte[rlen];
 					srcStream.Read(buffer, 0, (int)rlen);
 					/* now to find where the Central Dir end record starts we need to find its signature.  */
-					int ptr = FindSignatureOffset(buffer, (int)(rlen - (22 - 4)), 0x06054b50);
+					int ptr = FindSignatureOffset(buffer, (int)(rlen - (22 - 4)), ZipConstants.EndOfCentralDirectorySignature);
 
 					if (ptr != -1)
 					{
@@ -686,7 +686,7 @@ namespace App.Zip.Headers
 							// Read Locator signature.
 							ptr = offset - 20;
 							int TestCentralDirSig64Pos = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
-							if (TestCentralDirSig64Pos != 0x07064b50)
+							if (TestCentralDirSig64Pos != ZipConstants.Zip64EndLocatorSignature)
 								throw new System.Exception("Proper Zip64 Central Directory Locator signature not found where it was expected.");
 
 							// Read the number of the disk with the start of the Zip64 end record.
@@ -709,7 +709,7 @@ namespace App.Zip.Headers
 
 							// Read Archive signature.
 							TestCentralDirSig64Pos = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
-							if (TestCentralDirSig64Pos != 0x06064b50)
+							if (TestCentralDirSig64Pos != ZipConstants.Zip64EndOfCentralDirectorySignature)
 								throw new System.Exception("Proper Zip64 Central Directory End signature not found where it was expected.");
 
 							// Read the size of the remaining record.
@@ -759,7 +759,7 @@ namespace App.Zip.Headers
 					int ptr = 0;
 
 					// Read the CentralDir Signature.
-					if (PathUtil.ReadInt32Unchecked(buffer, ref ptr) == 0x02014b50)
+					if (PathUtil.ReadInt32Unchecked(buffer, ref ptr) == ZipConstants.CentralDirectoryHeaderSignature)
 					{
 						// fill the CEntry buffer entry here.
 						blWasReadSuccessful = true;
@@ -930,7 +930,7 @@ namespace App.Zip.Headers
 					{
 						return false;
 					}
-					if (PathUtil.ReadInt32Unchecked(buffer, ref ptr) == 0x04034b50)
+					if (PathUtil.ReadInt32Unchecked(buffer, ref ptr) == ZipConstants.LocalFileHeaderSignature)
 					{
 						blWasReadSuccessful = true;
 
@@ -1114,7 +1114,7 @@ namespace App.Zip.Headers
 				stream.Read(_misc, 0, 4);
 				p = 0;
 				int sig = PathUtil.ReadInt32Unchecked(_misc, ref p);
-				if ((sig == 0x08074B50) || (sig == 0x30304B50))
+				if ((sig == ZipConstants.SplitDataDescriptorSignature) || (sig == ZipConstants.SpanMarkerSignature))
 					isVol = true;
 			}
 			stream.Position = savedPos;
