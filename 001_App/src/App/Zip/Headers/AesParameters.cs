@@ -3,11 +3,11 @@ namespace  App.Zip.Headers
 	internal class  AesParameters
 	{
 		internal int AesHeaderId;
-		internal int AesVersion;
-		internal int AesStrength;
+		internal int AesDataSize;
+		internal int VendorVersion;
 		internal byte[] VendorId;
-		internal int SaltLength;
-		internal int KeyLength;
+		internal int AesStrength;
+		internal int ActualCompressionMethod;
 		internal byte[] KeyBuffer;
 		internal byte[] PasswordVerifier;
 		internal byte[] AuthenticationCode;
@@ -34,8 +34,8 @@ namespace  App.Zip.Headers
 		private void SetDefaults()
 		{
 			this.AesHeaderId = 39169;
-			this.AesVersion = 7;
-			this.AesStrength = 2;
+			this.AesDataSize = 7;
+			this.VendorVersion = 2;
 			this.VendorId = ZipConstants.AesVendorId;
 		}
 	}

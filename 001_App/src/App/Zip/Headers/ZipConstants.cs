@@ -30,7 +30,7 @@ namespace  App.Zip.Headers
 		internal const int MinVersionNeeded = 10;
 		internal const int VersionNeededForZip64 = 20;
 		internal const int UnixSymlinkAttributes = 40960;
-		internal const int AesVersion = 7;
+		internal const int AesDataSize = 7;
 		internal const int AesExtraHeaderId = 39169;
 		internal const int SupportedVersionOne = 1;
 		internal const int SupportedVersionTwo = 2;

@@ -287,7 +287,7 @@ namespace App.Zip.Headers
 					else
 						encryptionActive = false;
 					if (encryptionActive)
-						AesData.SaltLength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
+						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
 
 					int I = HeaderSize;
 					byte[] cda = new byte[I];
@@ -320,7 +320,7 @@ namespace App.Zip.Headers
 						CompressionMethod = 0;  // No method
 					if (encryptionActive)
 					{
-						AesData.KeyLength = CompressionMethod;
+						AesData.ActualCompressionMethod = CompressionMethod;
 						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
 					PathUtil.WriteUInt16(cda, ref j, CompressionMethod);
@@ -490,7 +490,7 @@ namespace App.Zip.Headers
 					else
 						encryptionActive2 = false;
 					if (encryptionActive2)
-						AesData.SaltLength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
+						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
 					int hcSize = HeaderSize;
 					byte[] hc = new byte[hcSize];
 					int programVersionNeeded = 10;
@@ -513,7 +513,7 @@ namespace App.Zip.Headers
 
 					if (encryptionActive2)
 					{
-						AesData.KeyLength = CompressionMethod;
+						AesData.ActualCompressionMethod = CompressionMethod;
 						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
 					PathUtil.WriteUInt16(hc, ref ptr, CompressionMethod);
@@ -606,17 +606,17 @@ namespace App.Zip.Headers
 		private void WriteAESExtraDataField(byte[] buffer, ref int position)
 		{
 			AesData.AesHeaderId = 0x9901;
-			AesData.AesVersion = 7;
-			AesData.AesStrength = 2;   // Vendor version AE-2.
+			AesData.AesDataSize = 7;
+			AesData.VendorVersion = 2;   // Vendor version AE-2.
 			System.Array.Copy(ZipConstants.AesVendorId, 0, AesData.VendorId, 0, 2);  // "AE" vendor ID
 
 			PathUtil.WriteUInt16(buffer, ref position, AesData.AesHeaderId);	// Heading ID
-			PathUtil.WriteUInt16(buffer, ref position, AesData.AesVersion);		//  "0x0007" the WinZip documentation specifies 7 bytes as data size here, even though there are 11 bytes for the AES extra data field.
-			PathUtil.WriteUInt16(buffer, ref position, AesData.AesStrength);		// Vendor Version [1, 2 ] --> [ "AE-1", "AE-2" ]
+			PathUtil.WriteUInt16(buffer, ref position, AesData.AesDataSize);		//  "0x0007" the WinZip documentation specifies 7 bytes as data size here, even though there are 11 bytes for the AES extra data field.
+			PathUtil.WriteUInt16(buffer, ref position, AesData.VendorVersion);		// Vendor Version [1, 2 ] --> [ "AE-1", "AE-2" ]
 			System.Array.Copy(AesData.VendorId, 0, buffer, position, 2);		// "AE" Vendor ID
 			position = position + 2;
-			buffer[position++] = (byte)AesData.SaltLength; 	// Encryption Strength [1,2,3] --> [128, 192, 256]
-			PathUtil.WriteUInt16(buffer, ref position, AesData.KeyLength);		// Actual compression method
+			buffer[position++] = (byte)AesData.AesStrength; 	// Encryption Strength [1,2,3] --> [128, 192, 256]
+			PathUtil.WriteUInt16(buffer, ref position, AesData.ActualCompressionMethod);		// Actual compression method
 		}
 
 		public override bool Load(Stream srcStream)
@@ -855,7 +855,7 @@ namespace App.Zip.Headers
 											AesData = new AesParameters();
 										ReadAESExtraDataField(ExtraInfo, ExtraInfo.Length);
 
-										EncryptionMode = (Briderix.CalriTo.Zip.Encryption)((AesData.SaltLength == 0x01) ? 2 : (AesData.SaltLength == 0x02) ? 3 : 4);
+										EncryptionMode = (Briderix.CalriTo.Zip.Encryption)((AesData.AesStrength == 0x01) ? 2 : (AesData.AesStrength == 0x02) ? 3 : 4);
 
 										break;
 									case 0x0001: // Zip64
@@ -1046,13 +1046,13 @@ namespace App.Zip.Headers
 			// WinZip AES Extra Data Field
 			int ptr = 0;
 			AesData.AesHeaderId = 0x9901;
-			AesData.AesVersion = length;  // Byte count for the next portion of the extra field  7 bytes.
-			if (AesData.AesVersion != 7)
+			AesData.AesDataSize = length;  // Byte count for the next portion of the extra field  7 bytes.
+			if (AesData.AesDataSize != 7)
 			{
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 			}
-			AesData.AesStrength = PathUtil.ReadUInt16(data, ref ptr);
-			if (AesData.AesStrength != 1 && AesData.AesStrength != 2)
+			AesData.VendorVersion = PathUtil.ReadUInt16(data, ref ptr);
+			if (AesData.VendorVersion != 1 && AesData.VendorVersion != 2)
 			{
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 			}
@@ -1061,11 +1061,11 @@ namespace App.Zip.Headers
 			if (AesData.VendorId[0] != ZipConstants.AesVendorId[0] || AesData.VendorId[1] != ZipConstants.AesVendorId[1])
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 
-			AesData.SaltLength = data[ptr++];
-			if (AesData.SaltLength < 0x01 || AesData.SaltLength > 0x03)
+			AesData.AesStrength = data[ptr++];
+			if (AesData.AesStrength < 0x01 || AesData.AesStrength > 0x03)
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 
-			AesData.KeyLength = PathUtil.ReadUInt16(data, ref ptr);  // Return the Compression ID
+			AesData.ActualCompressionMethod = PathUtil.ReadUInt16(data, ref ptr);  // Return the Compression ID
 		}
 
 		internal void WriteHeaderFields(Stream stream, int diskNumber, int entryCount, int startDisk, long centralDirOffset)

@@ -545,7 +545,7 @@ namespace Briderix.CalriTo.Zip
                     m_sourceCompressionMethod = CompressionMethod.Store;
                     break;
                 case 99:
-                    m_sourceCompressionMethod = (CompressionMethod)zh.AESInfo.KeyLength;
+                    m_sourceCompressionMethod = (CompressionMethod)zh.AESInfo.ActualCompressionMethod;
                     break;
                 default:
                     ReportException(ErrorCode.CompressionMethodNotSupported);
@@ -619,7 +619,7 @@ namespace Briderix.CalriTo.Zip
                             m_sourceCompressionMethod = CompressionMethod.Store;
                             break;
                         case 99:
-                            m_sourceCompressionMethod = (CompressionMethod)zHeader.AESInfo.KeyLength;
+                            m_sourceCompressionMethod = (CompressionMethod)zHeader.AESInfo.ActualCompressionMethod;
                             break;
                         default:
                             ReportException(ErrorCode.CompressionMethodNotSupported);
