@@ -4,14 +4,14 @@ namespace  App.Zip.Headers
 {
 	internal class  CentralDirectoryHeader
 	{
-		internal int VersionMadeBy;
 		internal int VersionNeeded;
 		internal int Flags;
 		internal int CompressionMethod;
+		internal int LastModTime;
 		internal int LastModDate;
+		internal long Crc32;
 		internal long CompressedSize;
 		internal long UncompressedSize;
-		internal long LocalHeaderOffset;
 		internal int FileNameLength;
 		internal int ExtraFieldLength;
 		internal string FileName;

@@ -4,15 +4,15 @@ namespace  App.Zip.Headers
 {
 	internal class  LocalFileHeader
 	{
+		internal int VersionMadeBy;
 		internal int VersionNeeded;
 		internal int Flags;
 		internal int CompressionMethod;
 		internal int LastModTime;
 		internal int LastModDate;
-		internal int Crc32;
+		internal long Crc32;
 		internal long CompressedSize;
 		internal long UncompressedSize;
-		internal long RelativeOffset;
 		internal int FileNameLength;
 		internal int ExtraFieldLength;
 		internal int CommentLength;

@@ -82,9 +82,9 @@ namespace App.Zip.Headers
 						if (needsUnicodeName)
 							h += 12 + Name.Length * 2 + Path.Length * 2;
 						int z = 0;
-						if (CentralEntry.RelativeOffset > 4294967295)
-							z += 8;
 						if (CentralEntry.UncompressedSize > 4294967295)
+							z += 8;
+						if (CentralEntry.CompressedSize > 4294967295)
 							z += 8;
 						if (CentralEntry.HeaderOffset > 4294967295)
 							z += 8;
@@ -308,15 +308,15 @@ namespace App.Zip.Headers
 					// Write the general purpose bit flag.
 					// if filesize is zero then there is no point in compressing it.
 					int BitFlag = 4;
-					if (CentralEntry.RelativeOffset == 0)  // this is an uncompressed file, don't give it the streaming flag.
+					if (CentralEntry.UncompressedSize == 0)  // this is an uncompressed file, don't give it the streaming flag.
 						BitFlag = 0;
 					if ((int)EncryptionMode != 0)
 						BitFlag += 1;
 					PathUtil.WriteUInt16(cda, ref j, BitFlag);
 
 					// Write the CompressedDataMethod
-					int CompressionMethod = CentralEntry.LastModTime;
-					if (CentralEntry.RelativeOffset == 0)
+					int CompressionMethod = CentralEntry.CompressionMethod;
+					if (CentralEntry.UncompressedSize == 0)
 						CompressionMethod = 0;  // No method
 					if (encryptionActive)
 					{
@@ -341,13 +341,22 @@ namespace App.Zip.Headers
 					//Write date and time.
 					PathUtil.WriteUInt16(cda, ref j, iModifiedTime);
 					PathUtil.WriteUInt16(cda, ref j, iModifiedDate);
-					long crc32 = CentralEntry.CompressedSize;
+					long crc32 = CentralEntry.Crc32;
 					if (encryptionActive)
 						crc32 = 0;
 					// Write Checksum.
 					PathUtil.WriteUInt32(cda, ref j, crc32);
 
 					// Write Compressed Size.
+					if (CentralEntry.CompressedSize > 4294967295 || forceZip64)
+					{
+						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
+						iHeadersUsed = true;
+					}
+					else
+						PathUtil.WriteUInt32(cda, ref j, CentralEntry.CompressedSize);
+
+					// Write Actual Size.
 					if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
 					{
 						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
@@ -355,15 +364,6 @@ namespace App.Zip.Headers
 					}
 					else
 						PathUtil.WriteUInt32(cda, ref j, CentralEntry.UncompressedSize);
-
-					// Write Actual Size.
-					if (CentralEntry.RelativeOffset > 4294967295 || forceZip64)
-					{
-						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
-						iHeadersUsed = true;
-					}
-					else
-						PathUtil.WriteUInt32(cda, ref j, CentralEntry.RelativeOffset);
 
 					// Write Name length.
 					int filenameLength = Name.Length + Path.Length;
@@ -384,9 +384,9 @@ namespace App.Zip.Headers
 					int zip64HeaderLength = 0;
 					if (CentralEntry.HeaderOffset > 4294967295 || forceZip64)
 						zip64HeaderLength += 8;
-					if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
+					if (CentralEntry.CompressedSize > 4294967295 || forceZip64)
 						zip64HeaderLength += 8;
-					if (CentralEntry.RelativeOffset > 4294967295 || forceZip64)
+					if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
 						zip64HeaderLength += 8;
 					if (zip64HeaderLength != 0)
 						ExtraFieldLength += zip64HeaderLength + 4;
@@ -468,10 +468,10 @@ namespace App.Zip.Headers
 					{
 						PathUtil.WriteUInt16(cda, ref j, 0x0001);
 						PathUtil.WriteUInt16(cda, ref j, zip64HeaderLength);
-						if (CentralEntry.RelativeOffset > 4294967295 || forceZip64)
-							PathUtil.WriteInt64(cda, ref j, CentralEntry.RelativeOffset);
 						if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
 							PathUtil.WriteInt64(cda, ref j, CentralEntry.UncompressedSize);
+						if (CentralEntry.CompressedSize > 4294967295 || forceZip64)
+							PathUtil.WriteInt64(cda, ref j, CentralEntry.CompressedSize);
 						if (CentralEntry.HeaderOffset > 4294967295 || forceZip64)
 							PathUtil.WriteInt64(cda, ref j, CentralEntry.HeaderOffset);
 					}
@@ -507,7 +507,7 @@ namespace App.Zip.Headers
 						BitFlag += 1;
 					PathUtil.WriteUInt16(hc, ref ptr, BitFlag);
 
-					int CompressionMethod = LocalHeader.Flags;
+					int CompressionMethod = LocalHeader.CompressionMethod;
 					if (Size == 0)
 						CompressionMethod = 0;
 
@@ -763,15 +763,15 @@ namespace App.Zip.Headers
 					{
 						// fill the CEntry buffer entry here.
 						blWasReadSuccessful = true;
+						CentralEntry.VersionMadeBy = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.VersionNeeded = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.Flags = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.CompressionMethod = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.LastModTime = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.LastModDate = PathUtil.ReadUInt16(buffer, ref ptr);
-						CentralEntry.Crc32 = PathUtil.ReadUInt16(buffer, ref ptr);
+						CentralEntry.Crc32 = PathUtil.ReadUInt32(buffer, ref ptr);
 						CentralEntry.CompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
 						CentralEntry.UncompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
-						CentralEntry.RelativeOffset = PathUtil.ReadUInt32(buffer, ref ptr);
 						CentralEntry.FileNameLength = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.ExtraFieldLength = PathUtil.ReadUInt16(buffer, ref ptr);
 						CentralEntry.CommentLength = PathUtil.ReadUInt16(buffer, ref ptr);
@@ -812,7 +812,7 @@ namespace App.Zip.Headers
 						// Read [Comment Buffer] buffer.
 						CentralEntry.Comment = PathUtil.ReadString(buffer, ref ptr, CentralEntry.CommentLength);
 
-						if ((extAttributes & 0x28) != 0 & CentralEntry.LastModDate == 0 & CentralEntry.Crc32 == 0)
+						if ((extAttributes & 0x28) != 0 & CentralEntry.LastModTime == 0 & CentralEntry.LastModDate == 0)
 						{
 							volumeLabel = CentralEntry.FileName; // volume labels dont follow the Zip FileName style for directories so don't preappend.
 						}
@@ -821,7 +821,7 @@ namespace App.Zip.Headers
 							PathUtil.SplitPath(CentralEntry.FileName, ref name, ref path);// Assign [name = PureFilename] , [path = Path]
 
 							// Check for encryption and for the headers in [Extra Data Fields]
-							if ((int)(CentralEntry.CompressionMethod & 1) > 0)
+							if ((int)(CentralEntry.Flags & 1) > 0)
 							{
 								EncryptionMode = Briderix.CalriTo.Zip.Encryption.Standard;
 							}
@@ -862,16 +862,16 @@ namespace App.Zip.Headers
 										// Only fields too large will be present in the order of
 										// 1. Original Size, 2. Compressed Size, 3. Local File Header Relative offset.
 
-										if (CentralEntry.RelativeOffset == 0xffffffff)
+										if (CentralEntry.UncompressedSize == 0xffffffff)
 										{
 											if (iTotalDataSize == 0)
 											{
 												ExtraInfo = new byte[8];
 												srcStream.Read(ExtraInfo, 0, 8);
 											}
-											CentralEntry.RelativeOffset = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
+											CentralEntry.UncompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 										}
-										if (CentralEntry.UncompressedSize == 0xffffffff)
+										if (CentralEntry.CompressedSize == 0xffffffff)
 										{
 											if (iTotalDataSize == 8)
 											{
@@ -879,7 +879,7 @@ namespace App.Zip.Headers
 												srcStream.Read(ExtraInfo, 0, 8);
 												InnerPtr = 0;
 											}
-											CentralEntry.UncompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
+											CentralEntry.CompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 										}
 										if (CentralEntry.HeaderOffset == 0xffffffff)
 										{
@@ -896,17 +896,17 @@ namespace App.Zip.Headers
 							}
 
 							// Get the Actual size
-							Size = CentralEntry.RelativeOffset;
+							Size = CentralEntry.UncompressedSize;
 							// Get the Actual Compression size.
-							CompressedSize = CentralEntry.UncompressedSize;
+							CompressedSize = CentralEntry.CompressedSize;
 
 							// Get the Crc32.
-							crc = CentralEntry.CompressedSize;
+							crc = CentralEntry.Crc32;
 							// Get The Disk#
 							VolumeIndex = CentralEntry.DiskNumber;
 
 							// Get Last Modified Date and Time.
-							LastModified = PathUtil.FromDosDateTime(CentralEntry.Crc32, CentralEntry.LastModDate);
+							LastModified = PathUtil.FromDosDateTime(CentralEntry.LastModDate, CentralEntry.LastModTime);
 
 							if (Name.Length == 0 & Size == 0 && crc == 0)
 							{
@@ -935,14 +935,14 @@ namespace App.Zip.Headers
 						blWasReadSuccessful = true;
 
 						// Start reading the description and assigning it to the local header file.
-						LocalHeader.VersionMadeBy = PathUtil.ReadUInt16(buffer, ref ptr);
 						LocalHeader.VersionNeeded = PathUtil.ReadUInt16(buffer, ref ptr);
 						LocalHeader.Flags = PathUtil.ReadUInt16(buffer, ref ptr);
 						LocalHeader.CompressionMethod = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.LastModTime = PathUtil.ReadUInt16(buffer, ref ptr);
 						LocalHeader.LastModDate = PathUtil.ReadUInt16(buffer, ref ptr);
+						LocalHeader.Crc32 = PathUtil.ReadUInt32(buffer, ref ptr);
 						LocalHeader.CompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
 						LocalHeader.UncompressedSize = PathUtil.ReadUInt32(buffer, ref ptr);
-						LocalHeader.LocalHeaderOffset = PathUtil.ReadUInt32(buffer, ref ptr);
 						LocalHeader.FileNameLength = PathUtil.ReadUInt16(buffer, ref ptr);
 						LocalHeader.ExtraFieldLength = PathUtil.ReadUInt16(buffer, ref ptr);
 
@@ -996,13 +996,13 @@ namespace App.Zip.Headers
 
 								case 1:
 									// Zip64 sizes.
-									if (LocalHeader.LocalHeaderOffset == 0xffffffff)
-										LocalHeader.LocalHeaderOffset = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
-									if (LocalHeader.UncompressedSize == 0xffffffff || LocalHeader.UncompressedSize == 0x7fffffff)
+									if (LocalHeader.UncompressedSize == 0xffffffff)
+										LocalHeader.UncompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
+									if (LocalHeader.CompressedSize == 0xffffffff || LocalHeader.CompressedSize == 0x7fffffff)
 									{
 										try
 										{
-											LocalHeader.UncompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
+											LocalHeader.CompressedSize = PathUtil.ReadInt64(ExtraInfo, ref InnerPtr);
 										}
 										catch
 										{
@@ -1022,11 +1022,11 @@ namespace App.Zip.Headers
 							OffsetPtr = OffsetPtr + HeaderLength;
 						}
 
-						Size = LocalHeader.LocalHeaderOffset; // Actual size is assigned here.
-						CompressedSize = LocalHeader.UncompressedSize; // Compressed size assigned here.
-						crc = LocalHeader.CompressedSize; // 4 bytes Crc32 verification checksum.
+						Size = LocalHeader.UncompressedSize; // Actual size is assigned here.
+						CompressedSize = LocalHeader.CompressedSize; // Compressed size assigned here.
+						crc = LocalHeader.Crc32; // 4 bytes Crc32 verification checksum.
 
-						LastModified = PathUtil.FromDosDateTime(LocalHeader.LastModDate, LocalHeader.CompressionMethod); // this takes the Datetime shorts and returns the date/time of the last modification in Datetime format.
+						LastModified = PathUtil.FromDosDateTime(LocalHeader.LastModDate, LocalHeader.LastModTime); // this takes the Datetime shorts and returns the date/time of the last modification in Datetime format.
 
 						if ((Name.Length == 0) & (Size == 0) & (crc == 0))
 						{

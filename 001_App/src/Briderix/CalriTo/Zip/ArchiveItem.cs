@@ -536,7 +536,7 @@ namespace Briderix.CalriTo.Zip
             this.itemName = ((EntryHeader)zh).Name;
             // The method code decides the source compression: 8 is Deflate, 0 is Store, and 99
             // means the real method is read from the AES extra info.
-            switch (zh.CurrCDEntry.LastModTime)
+            switch (zh.CurrCDEntry.CompressionMethod)
             {
                 case 8:
                     m_sourceCompressionMethod = CompressionMethod.Deflate;
@@ -610,7 +610,7 @@ namespace Briderix.CalriTo.Zip
                 {
                     ZipEntryHeader zHeader = (ZipEntryHeader)m_header;
                     //check compression method
-                    switch (zHeader.CurrLocalHeader.Flags)
+                    switch (zHeader.CurrLocalHeader.CompressionMethod)
                     {
                         case 8:
                             m_sourceCompressionMethod = CompressionMethod.Deflate;
@@ -906,14 +906,14 @@ namespace Briderix.CalriTo.Zip
         }
    
         
-        // The last byte of the standard encryption header, read from the local header that was just loaded (its
-        // VersionNeeded holds the flag, CompressionMethod the DOS time): with bit 3 set, the time's high byte.
+        // The last byte of the standard encryption header, read from the local header that was just loaded: with
+        // bit 3 of its flags set, the DOS time's high byte.
         private byte PasswordCheck
         {
             get
             {
                 CentralDirectoryHeader local = ((ZipEntryHeader)m_header).CurrLocalHeader;
-                return (byte)((local.VersionNeeded & 8) != 0 ? local.CompressionMethod >> 8 : m_header.CRC >> 24);
+                return (byte)((local.Flags & 8) != 0 ? local.LastModTime >> 8 : m_header.CRC >> 24);
             }
         }
 
@@ -1119,7 +1119,7 @@ namespace Briderix.CalriTo.Zip
             }
 
             zlh.Name = Name;
-            zlh.CurrLocalHeader.Flags = (int)CompressionMethod;
+            zlh.CurrLocalHeader.CompressionMethod = (int)CompressionMethod;
             if (oStream is ArchiveVolumeStream)
             {
                 ArchiveVolumeStream ts = (ArchiveVolumeStream)oStream;
@@ -1155,13 +1155,10 @@ namespace Briderix.CalriTo.Zip
                 zlh.Build(oStream);
                 oStream.Position +=CompressedSize;
             }
-            // The central directory fields are assigned from these specific properties as they
-            // stand. Readers such as the constructor above depend on the same pairing, so both
-            // sides must be changed together.
-            zh.CurrCDEntry.UncompressedSize = CompressedSize;
-            zh.CurrCDEntry.CompressedSize = CRC;
-            zh.CurrCDEntry.RelativeOffset = Size;
-            zh.CurrCDEntry.LastModTime = (int)CompressionMethod;
+            zh.CurrCDEntry.CompressedSize = CompressedSize;
+            zh.CurrCDEntry.Crc32 = CRC;
+            zh.CurrCDEntry.UncompressedSize = Size;
+            zh.CurrCDEntry.CompressionMethod = (int)CompressionMethod;
             zh.FileAttribute = m_header.FileAttribute;
             zh.LastModified = m_header.LastModified;
             zh.Name = Name;
