@@ -4,6 +4,7 @@ namespace  App.Zip.Headers
 {
 	internal class  CentralDirectoryHeader
 	{
+		internal int VersionMadeBy;
 		internal int VersionNeeded;
 		internal int Flags;
 		internal int CompressionMethod;
@@ -14,8 +15,14 @@ namespace  App.Zip.Headers
 		internal long UncompressedSize;
 		internal int FileNameLength;
 		internal int ExtraFieldLength;
+		internal int CommentLength;
+		internal int DiskNumber;
+		internal int InternalAttributes;
+		internal int ExternalAttributes;
+		internal long HeaderOffset;
 		internal string FileName;
 		internal byte[] ExtraField;
+		internal string Comment;
 
         public CentralDirectoryHeader()
         {

@@ -4,7 +4,6 @@ namespace  App.Zip.Headers
 {
 	internal class  LocalFileHeader
 	{
-		internal int VersionMadeBy;
 		internal int VersionNeeded;
 		internal int Flags;
 		internal int CompressionMethod;
@@ -15,14 +14,8 @@ namespace  App.Zip.Headers
 		internal long UncompressedSize;
 		internal int FileNameLength;
 		internal int ExtraFieldLength;
-		internal int CommentLength;
-		internal int DiskNumber;
-		internal int InternalAttributes;
-		internal int ExternalAttributes;
-		internal long HeaderOffset;
 		internal string FileName;
 		internal byte[] ExtraField;
-		internal string Comment;
 
         public LocalFileHeader()
         {

@@ -14,8 +14,8 @@ namespace App.Zip.Headers
 		protected Briderix.CalriTo.Zip.Encryption EncryptionMode;
 
 		protected Zip64EndRecord EndRecord;
-		protected LocalFileHeader CentralEntry;
-		protected CentralDirectoryHeader LocalHeader;
+		protected CentralDirectoryHeader CentralEntry;
+		protected LocalFileHeader LocalHeader;
 		protected AesParameters AesData;
 		private string volumeLabel;
 
@@ -38,14 +38,14 @@ namespace App.Zip.Headers
 					case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
 						if (CentralEntry == null)
 						{
-							CentralEntry = new LocalFileHeader();
+							CentralEntry = new CentralDirectoryHeader();
 						}
 						break;
 
 					case Briderix.CalriTo.Zip.HeaderType.Local:
 						if (LocalHeader == null)
 						{
-							LocalHeader = new CentralDirectoryHeader();
+							LocalHeader = new LocalFileHeader();
 						}
 						break;
 
@@ -150,13 +150,13 @@ namespace App.Zip.Headers
 			set { EndRecord = value; }
 		}
 
-		internal LocalFileHeader CurrCDEntry
+		internal CentralDirectoryHeader CurrCDEntry
 		{
 			get { return CentralEntry; }
 			set { CentralEntry = value; }
 		}
 
-		internal CentralDirectoryHeader CurrLocalHeader
+		internal LocalFileHeader CurrLocalHeader
 		{
 			get { return LocalHeader; }
 			set { LocalHeader = value; }

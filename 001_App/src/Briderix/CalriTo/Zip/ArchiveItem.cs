@@ -912,7 +912,7 @@ namespace Briderix.CalriTo.Zip
         {
             get
             {
-                CentralDirectoryHeader local = ((ZipEntryHeader)m_header).CurrLocalHeader;
+                LocalFileHeader local = ((ZipEntryHeader)m_header).CurrLocalHeader;
                 return (byte)((local.Flags & 8) != 0 ? local.LastModTime >> 8 : m_header.CRC >> 24);
             }
         }
