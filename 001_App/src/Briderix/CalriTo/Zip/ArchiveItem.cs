@@ -487,12 +487,12 @@ namespace Briderix.CalriTo.Zip
             lastModified = fi.LastWriteTime;
 
             //size
-            string d="";
-            string n="";
-            PathUtil.GetFileNameAndPath(fullpath, ref d, ref n);
-            // Size is taken from the file only when the split yields a non-empty first part.
+            string fileName="";
+            string filePath="";
+            PathUtil.GetFileNameAndPath(fullpath, ref fileName, ref filePath);
+            // Size is taken from the file only when the split yields a non-empty file name.
             // Otherwise it is 0.
-            if(d !="") Size = fi.Length;
+            if(fileName !="") Size = fi.Length;
             else Size=0;
         
         }
@@ -1306,7 +1306,7 @@ namespace Briderix.CalriTo.Zip
             return full.StartsWith(root, StringComparison.OrdinalIgnoreCase);
         }
 
-        private void OnUnzipCompleted(object sender, object ope, ZipException err) {ParentArchive.OnUnzipCompleted(sender, ope, err);}
+        private void OnUnzipCompleted(object sender, object state, ZipException currException) {ParentArchive.OnUnzipCompleted(sender, state, currException);}
       
         internal void RaiseProgress(ProgressEventArgs pe)
         {
