@@ -191,7 +191,7 @@ namespace App.Zip.Headers
 
 		public override void Build(System.IO.Stream headerStream)
 		{
-			bool iHeadersUsed = false;
+			bool zip64FieldsUsed = false;
 
 			switch (HeaderKind)
 			{
@@ -202,7 +202,7 @@ namespace App.Zip.Headers
 					int i = 0;
 					if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || forceZip64)
 					{
-						iHeadersUsed = true;
+						zip64FieldsUsed = true;
 
 						// Write the Zip64 End Of Central Directory Record Signature.
 						PathUtil.WriteUInt32(record, ref i, ZipConstants.Zip64EndOfCentralDirectorySignature);
@@ -264,7 +264,7 @@ namespace App.Zip.Headers
 					PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirSize);
 
 					// Write offset to start of Central Dir.
-					if (iHeadersUsed)
+					if (zip64FieldsUsed)
 						PathUtil.WriteUInt32(record, ref i, 0xffffffffL); // If Zip64 records are used write -1.
 					else
 						PathUtil.WriteUInt32(record, ref i, EndRecord.CentralDirOffset);
@@ -289,21 +289,21 @@ namespace App.Zip.Headers
 					if (encryptionActive)
 						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
 
-					int I = HeaderSize;
-					byte[] cda = new byte[I];
+					int hSize = HeaderSize;
+					byte[] record = new byte[hSize];
 
 					int programVersion = 10;
 					int softwareVersion = 10;
 					int j = 0;
 
 					// Write the Central Dir entry signature.
-					PathUtil.WriteUInt32(cda, ref j, ZipConstants.CentralDirectoryHeaderSignature);
+					PathUtil.WriteUInt32(record, ref j, ZipConstants.CentralDirectoryHeaderSignature);
 
 					// Write this program version.
-					PathUtil.WriteUInt16(cda, ref j, programVersion);
+					PathUtil.WriteUInt16(record, ref j, programVersion);
 
 					// Write the software version needed.
-					PathUtil.WriteUInt16(cda, ref j, softwareVersion);
+					PathUtil.WriteUInt16(record, ref j, softwareVersion);
 
 					// Write the general purpose bit flag.
 					// if filesize is zero then there is no point in compressing it.
@@ -312,7 +312,7 @@ namespace App.Zip.Headers
 						BitFlag = 0;
 					if ((int)EncryptionMode != 0)
 						BitFlag += 1;
-					PathUtil.WriteUInt16(cda, ref j, BitFlag);
+					PathUtil.WriteUInt16(record, ref j, BitFlag);
 
 					// Write the CompressedDataMethod
 					int CompressionMethod = CentralEntry.CompressionMethod;
@@ -323,7 +323,7 @@ namespace App.Zip.Headers
 						AesData.ActualCompressionMethod = CompressionMethod;
 						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
-					PathUtil.WriteUInt16(cda, ref j, CompressionMethod);
+					PathUtil.WriteUInt16(record, ref j, CompressionMethod);
 
 					int iModifiedTime = 0;
 					int iModifiedDate = 0;
@@ -339,35 +339,35 @@ namespace App.Zip.Headers
 					}
 
 					//Write date and time.
-					PathUtil.WriteUInt16(cda, ref j, iModifiedTime);
-					PathUtil.WriteUInt16(cda, ref j, iModifiedDate);
+					PathUtil.WriteUInt16(record, ref j, iModifiedTime);
+					PathUtil.WriteUInt16(record, ref j, iModifiedDate);
 					long crc32 = CentralEntry.Crc32;
 					if (encryptionActive)
 						crc32 = 0;
 					// Write Checksum.
-					PathUtil.WriteUInt32(cda, ref j, crc32);
+					PathUtil.WriteUInt32(record, ref j, crc32);
 
 					// Write Compressed Size.
 					if (CentralEntry.CompressedSize > 4294967295 || forceZip64)
 					{
-						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
-						iHeadersUsed = true;
+						PathUtil.WriteUInt32(record, ref j, 0xffffffffL);
+						zip64FieldsUsed = true;
 					}
 					else
-						PathUtil.WriteUInt32(cda, ref j, CentralEntry.CompressedSize);
+						PathUtil.WriteUInt32(record, ref j, CentralEntry.CompressedSize);
 
 					// Write Actual Size.
 					if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
 					{
-						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
-						iHeadersUsed = true;
+						PathUtil.WriteUInt32(record, ref j, 0xffffffffL);
+						zip64FieldsUsed = true;
 					}
 					else
-						PathUtil.WriteUInt32(cda, ref j, CentralEntry.UncompressedSize);
+						PathUtil.WriteUInt32(record, ref j, CentralEntry.UncompressedSize);
 
 					// Write Name length.
 					int filenameLength = Name.Length + Path.Length;
-					PathUtil.WriteUInt16(cda, ref j, filenameLength);
+					PathUtil.WriteUInt16(record, ref j, filenameLength);
 
 					// Write Extra Field Length.
 					int ExtraFieldLength = 0;
@@ -390,16 +390,16 @@ namespace App.Zip.Headers
 						zip64HeaderLength += 8;
 					if (zip64HeaderLength != 0)
 						ExtraFieldLength += zip64HeaderLength + 4;
-					PathUtil.WriteUInt16(cda, ref j, ExtraFieldLength);
+					PathUtil.WriteUInt16(record, ref j, ExtraFieldLength);
 
 					// Write Comment Length.
-					PathUtil.WriteUInt16(cda, ref j, ItemCommentText.Length);
+					PathUtil.WriteUInt16(record, ref j, ItemCommentText.Length);
 
 					//Write the starting Disk Number : Disk Where the File Resides in a multi-part zip file
-					PathUtil.WriteUInt16(cda, ref j, CentralEntry.DiskNumber);
+					PathUtil.WriteUInt16(record, ref j, CentralEntry.DiskNumber);
 
 					// Write Internal File Attributes.
-					PathUtil.WriteUInt16(cda, ref j, 0x00);
+					PathUtil.WriteUInt16(record, ref j, 0x00);
 
 					// Write External File Attributes.
 					int externalAttributFiles = 0;
@@ -433,52 +433,52 @@ namespace App.Zip.Headers
 						externalAttributFiles = 0x28;
 						externalMSAttributFiles = 0x00;  // reset it.
 					}
-					PathUtil.WriteUInt16(cda, ref j, externalAttributFiles);
-					PathUtil.WriteUInt16(cda, ref j, externalMSAttributFiles);
+					PathUtil.WriteUInt16(record, ref j, externalAttributFiles);
+					PathUtil.WriteUInt16(record, ref j, externalMSAttributFiles);
 
 					// Write Local Header Relative Offset as 4 bytes.
 					if (CentralEntry.HeaderOffset > 4294967295 || forceZip64)
 					{
-						PathUtil.WriteUInt32(cda, ref j, 0xffffffffL);
-						iHeadersUsed = true;
+						PathUtil.WriteUInt32(record, ref j, 0xffffffffL);
+						zip64FieldsUsed = true;
 					}
 					else
-						PathUtil.WriteUInt32(cda, ref j, CentralEntry.HeaderOffset);
+						PathUtil.WriteUInt32(record, ref j, CentralEntry.HeaderOffset);
 
 					// Write File Name.
 
-					PathUtil.WriteString(cda, ref j, Path + name, filenameLength);
+					PathUtil.WriteString(record, ref j, Path + name, filenameLength);
 
 					if (encryptionActive)
 					{
-						WriteAESExtraDataField(cda, ref j);
+						WriteAESExtraDataField(record, ref j);
 					}
 
 					if (needsUnicodeName)
 					{
-						PathUtil.WriteUInt16(cda, ref j, 0x554E);   // 2 bytes header id
-						PathUtil.WriteUInt16(cda, ref j, 8 + filenameLength * 2);  // 2 bytes data size following
+						PathUtil.WriteUInt16(record, ref j, 0x554E);   // 2 bytes header id
+						PathUtil.WriteUInt16(record, ref j, 8 + filenameLength * 2);  // 2 bytes data size following
 
-						PathUtil.WriteUInt32(cda, ref j, 0x5843554EL);  // 4 bytes signature
+						PathUtil.WriteUInt32(record, ref j, 0x5843554EL);  // 4 bytes signature
 
-						PathUtil.WriteUInt32(cda, ref j, filenameLength);  // Name unicode chars length
-						PathUtil.WriteUnicodeString(cda, ref j, Path + name, filenameLength);
+						PathUtil.WriteUInt32(record, ref j, filenameLength);  // Name unicode chars length
+						PathUtil.WriteUnicodeString(record, ref j, Path + name, filenameLength);
 					}
-					if (iHeadersUsed)
+					if (zip64FieldsUsed)
 					{
-						PathUtil.WriteUInt16(cda, ref j, 0x0001);
-						PathUtil.WriteUInt16(cda, ref j, zip64HeaderLength);
+						PathUtil.WriteUInt16(record, ref j, 0x0001);
+						PathUtil.WriteUInt16(record, ref j, zip64HeaderLength);
 						if (CentralEntry.UncompressedSize > 4294967295 || forceZip64)
-							PathUtil.WriteInt64(cda, ref j, CentralEntry.UncompressedSize);
+							PathUtil.WriteInt64(record, ref j, CentralEntry.UncompressedSize);
 						if (CentralEntry.CompressedSize > 4294967295 || forceZip64)
-							PathUtil.WriteInt64(cda, ref j, CentralEntry.CompressedSize);
+							PathUtil.WriteInt64(record, ref j, CentralEntry.CompressedSize);
 						if (CentralEntry.HeaderOffset > 4294967295 || forceZip64)
-							PathUtil.WriteInt64(cda, ref j, CentralEntry.HeaderOffset);
+							PathUtil.WriteInt64(record, ref j, CentralEntry.HeaderOffset);
 					}
 					if (ItemComment != null && ItemComment.Length > 0)
-						PathUtil.WriteString(cda, ref j, ItemComment, ItemComment.Length);
+						PathUtil.WriteString(record, ref j, ItemComment, ItemComment.Length);
 
-					headerStream.Write(cda, 0, I);// write the byte[] to the physical file.
+					headerStream.Write(record, 0, hSize);// write the byte[] to the physical file.
 
 					break;
 				}
@@ -491,13 +491,13 @@ namespace App.Zip.Headers
 						encryptionActive2 = false;
 					if (encryptionActive2)
 						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
-					int hcSize = HeaderSize;
-					byte[] hc = new byte[hcSize];
+					int hSize = HeaderSize;
+					byte[] record = new byte[hSize];
 					int programVersionNeeded = 10;
 					int ptr = 0;
 
-					PathUtil.WriteUInt32(hc, ref ptr, ZipConstants.LocalFileHeaderSignature);
-					PathUtil.WriteUInt16(hc, ref ptr, programVersionNeeded);
+					PathUtil.WriteUInt32(record, ref ptr, ZipConstants.LocalFileHeaderSignature);
+					PathUtil.WriteUInt16(record, ref ptr, programVersionNeeded);
 
 					int BitFlag = 4;
 					if (Size == 0)  // this is an uncompressed file, don't give it the streaming flag.
@@ -505,7 +505,7 @@ namespace App.Zip.Headers
 
 					if ((int)EncryptionMode != 0)
 						BitFlag += 1;
-					PathUtil.WriteUInt16(hc, ref ptr, BitFlag);
+					PathUtil.WriteUInt16(record, ref ptr, BitFlag);
 
 					int CompressionMethod = LocalHeader.CompressionMethod;
 					if (Size == 0)
@@ -516,41 +516,41 @@ namespace App.Zip.Headers
 						AesData.ActualCompressionMethod = CompressionMethod;
 						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
-					PathUtil.WriteUInt16(hc, ref ptr, CompressionMethod);
+					PathUtil.WriteUInt16(record, ref ptr, CompressionMethod);
 
-					int iModifiedDate = 0;
 					int iModifiedTime = 0;
+					int iModifiedDate = 0;
 
-					PathUtil.ToDosDateTime(LastModified, ref iModifiedTime, ref iModifiedDate);
+					PathUtil.ToDosDateTime(LastModified, ref iModifiedDate, ref iModifiedTime);
 
 					//Write date and time.
-					PathUtil.WriteUInt16(hc, ref ptr, iModifiedDate);
-					PathUtil.WriteUInt16(hc, ref ptr, iModifiedTime);
+					PathUtil.WriteUInt16(record, ref ptr, iModifiedTime);
+					PathUtil.WriteUInt16(record, ref ptr, iModifiedDate);
 
 					long crc32 = crc;
 					if (encryptionActive2)
 						crc32 = 0;
-					PathUtil.WriteUInt32(hc, ref ptr, crc32);
+					PathUtil.WriteUInt32(record, ref ptr, crc32);
 
 					if (CompressedSize > 4294967295 || forceZip64)
 					{
-						PathUtil.WriteUInt32(hc, ref ptr, 0xffffffffL);
-						iHeadersUsed = true;
+						PathUtil.WriteUInt32(record, ref ptr, 0xffffffffL);
+						zip64FieldsUsed = true;
 					}
 					else
-						PathUtil.WriteUInt32(hc, ref ptr, CompressedSize);// Write compressed size as 4 bytes.
+						PathUtil.WriteUInt32(record, ref ptr, CompressedSize);// Write compressed size as 4 bytes.
 
 					if (Size > 4294967295 || forceZip64)
 					{
-						PathUtil.WriteUInt32(hc, ref ptr, 0xffffffffL);
-						iHeadersUsed = true;
+						PathUtil.WriteUInt32(record, ref ptr, 0xffffffffL);
+						zip64FieldsUsed = true;
 					}
 					else
-						PathUtil.WriteUInt32(hc, ref ptr, Size); // Write actual size as 4 bytes.
+						PathUtil.WriteUInt32(record, ref ptr, Size); // Write actual size as 4 bytes.
 
 					int filenameLength = Name.Length + Path.Length;
 
-					PathUtil.WriteUInt16(hc, ref ptr, filenameLength); // Write file name length as 2 bytes.
+					PathUtil.WriteUInt16(record, ref ptr, filenameLength); // Write file name length as 2 bytes.
 
 					// Write Extra Field Length.
 					int ExtraFieldLength = 0;
@@ -564,37 +564,37 @@ namespace App.Zip.Headers
 						ExtraFieldLength += 10 + Name.Length * 2 + Path.Length * 2;
 
 					}
-					if (iHeadersUsed)
+					if (zip64FieldsUsed)
 					{
 						ExtraFieldLength += 20;
 					}
-					PathUtil.WriteUInt16(hc, ref ptr, ExtraFieldLength); // Write extra field length 2 bytes.
+					PathUtil.WriteUInt16(record, ref ptr, ExtraFieldLength); // Write extra field length 2 bytes.
 
-					PathUtil.WriteString(hc, ref ptr, Path + name, filenameLength); // Write file name.
+					PathUtil.WriteString(record, ref ptr, Path + name, filenameLength); // Write file name.
 
 					if (encryptionActive2)
-						WriteAESExtraDataField(hc, ref ptr);
+						WriteAESExtraDataField(record, ref ptr);
 
 					if (needsUnicodeName)
 					{
-						PathUtil.WriteUInt16(hc, ref ptr, 0x554E);   // 2 bytes header id
+						PathUtil.WriteUInt16(record, ref ptr, 0x554E);   // 2 bytes header id
 
-						PathUtil.WriteUInt16(hc, ref ptr, 6 + filenameLength * 2);  // 2 bytes data size following
+						PathUtil.WriteUInt16(record, ref ptr, 6 + filenameLength * 2);  // 2 bytes data size following
 
-						PathUtil.WriteUInt32(hc, ref ptr, 0x5843554EL);  // 4 bytes signature
+						PathUtil.WriteUInt32(record, ref ptr, 0x5843554EL);  // 4 bytes signature
 
-						PathUtil.WriteUInt16(hc, ref ptr, filenameLength);  // Name unicode chars length
-						PathUtil.WriteUnicodeString(hc, ref ptr, Path + name, filenameLength);
+						PathUtil.WriteUInt16(record, ref ptr, filenameLength);  // Name unicode chars length
+						PathUtil.WriteUnicodeString(record, ref ptr, Path + name, filenameLength);
 					}
 
-					if (iHeadersUsed)
+					if (zip64FieldsUsed)
 					{
-						PathUtil.WriteUInt16(hc, ref ptr, 0x0001);
-						PathUtil.WriteUInt16(hc, ref ptr, 16);
-						PathUtil.WriteInt64(hc, ref ptr, Size);
-						PathUtil.WriteInt64(hc, ref ptr, CompressedSize);
+						PathUtil.WriteUInt16(record, ref ptr, 0x0001);
+						PathUtil.WriteUInt16(record, ref ptr, 16);
+						PathUtil.WriteInt64(record, ref ptr, Size);
+						PathUtil.WriteInt64(record, ref ptr, CompressedSize);
 					}
-					headerStream.Write(hc, 0, hcSize);
+					headerStream.Write(record, 0, hSize);
 					break;
 				}
 
@@ -1103,17 +1103,17 @@ namespace App.Zip.Headers
 			if (CCount > 0)
 				return true;
 
-			byte[] _misc = new byte[4];
+			byte[] fourBytes = new byte[4];
 			stream.Position = EndRecord.CentralDirOffset + 42;
-			stream.Read(_misc, 0, 4);
+			stream.Read(fourBytes, 0, 4);
 			int p = 0;
-			stream.Position = PathUtil.ReadUInt32(_misc, ref p);
+			stream.Position = PathUtil.ReadUInt32(fourBytes, ref p);
 			if (stream.Position >= 4)
 			{
 				stream.Position = stream.Position - 4;
-				stream.Read(_misc, 0, 4);
+				stream.Read(fourBytes, 0, 4);
 				p = 0;
-				int sig = PathUtil.ReadInt32Unchecked(_misc, ref p);
+				int sig = PathUtil.ReadInt32Unchecked(fourBytes, ref p);
 				if ((sig == ZipConstants.SplitDataDescriptorSignature) || (sig == ZipConstants.SpanMarkerSignature))
 					isVol = true;
 			}
