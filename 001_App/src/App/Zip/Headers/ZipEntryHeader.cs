@@ -287,7 +287,7 @@ namespace App.Zip.Headers
 					else
 						encryptionActive = false;
 					if (encryptionActive)
-						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
+						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? 1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? 2 : 3;
 
 					int hSize = HeaderSize;
 					byte[] record = new byte[hSize];
@@ -490,7 +490,7 @@ namespace App.Zip.Headers
 					else
 						encryptionActive2 = false;
 					if (encryptionActive2)
-						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? (byte)1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? (byte)2 : (byte)3;
+						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? 1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? 2 : 3;
 					int hSize = HeaderSize;
 					byte[] record = new byte[hSize];
 					int programVersionNeeded = 10;

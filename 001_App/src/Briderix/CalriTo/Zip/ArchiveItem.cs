@@ -533,7 +533,7 @@ namespace Briderix.CalriTo.Zip
             this.m_srcCompressedDataStream = zipFileStr;
 
             this.m_sourceEncryption = zh.Encryption;
-            this.itemName = ((EntryHeader)zh).Name;
+            this.itemName = zh.Name;
             // The method code decides the source compression: 8 is Deflate, 0 is Store, and 99
             // means the real method is read from the AES extra info.
             switch (zh.CurrCDEntry.CompressionMethod)
@@ -570,7 +570,7 @@ namespace Briderix.CalriTo.Zip
             this.Comment= zh.Comment;
             // The CRC is written after the format is set to Gzip, because the setter dispatches on
             // m_format.
-            m_crc = ((EntryHeader)zh).CRC;
+            m_crc = zh.CRC;
             this.mOffset = 0;
         }
       
@@ -1129,8 +1129,8 @@ namespace Briderix.CalriTo.Zip
                 if (zlh.HeaderSize > ts.BytesLeftOnCurrentVolume)
                     ts.StartNextVolume();
 
-                zh.CurrCDEntry.HeaderOffset = ((ArchiveVolumeStream)oStream).CurrentOffset;
-                zh.CurrCDEntry.DiskNumber = ((ArchiveVolumeStream)oStream).CurrentVolume;
+                zh.CurrCDEntry.HeaderOffset = ts.CurrentOffset;
+                zh.CurrCDEntry.DiskNumber = ts.CurrentVolume;
                 zlh.Build(oStream);
                 if (inStream != null)
                 {
