@@ -289,9 +289,7 @@ namespace Briderix.CalriTo.Zip
         {
             get
             {
-                Format format;
-                format = m_format;
-                if(format == Format.Zip)
+                if(m_format == Format.Zip)
                 {
                     return ((ZipEntryHeader)m_header).VolumeNumber;
                 }
@@ -919,8 +917,7 @@ namespace Briderix.CalriTo.Zip
 
         internal ErrorCode WriteItem(Stream oStream, ZipEntryHeader zh)
         {
-            ErrorCode ret;
-            ret = ErrorCode.OK;
+            ErrorCode ret = ErrorCode.OK;
             this.cancelAsync = false;
             bool isFile;
             Stream inStream = null;
