@@ -33,8 +33,8 @@ namespace  App.Zip.Headers
 
 		private void SetDefaults()
 		{
-			this.AesHeaderId = 39169;
-			this.AesDataSize = 7;
+			this.AesHeaderId = ZipConstants.AesExtraHeaderId;
+			this.AesDataSize = ZipConstants.AesDataSize;
 			this.VendorVersion = 2;
 			this.VendorId = ZipConstants.AesVendorId;
 		}

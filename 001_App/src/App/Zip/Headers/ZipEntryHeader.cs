@@ -78,7 +78,7 @@ namespace App.Zip.Headers
 						if (ItemCommentText != null)
 							h += ItemCommentText.Length;
 						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
-							h += 11;
+							h += ZipConstants.AesExtraDataSize;
 						if (needsUnicodeName)
 							h += 12 + Name.Length * 2 + Path.Length * 2;
 						int z = 0;
@@ -100,7 +100,7 @@ namespace App.Zip.Headers
 						if (Path != null)
 							h += Path.Length;
 						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
-							h += 11;
+							h += ZipConstants.AesExtraDataSize;
 						if (needsUnicodeName)
 							h += 10 + Name.Length * 2 + Path.Length * 2;
 						if (Size > 4294967295 || CompressedSize > 4294967295 || forceZip64)
@@ -317,11 +317,11 @@ namespace App.Zip.Headers
 					// Write the CompressedDataMethod
 					int CompressionMethod = CentralEntry.CompressionMethod;
 					if (CentralEntry.UncompressedSize == 0)
-						CompressionMethod = 0;  // No method
+						CompressionMethod = ZipConstants.StoredMethod;  // No method
 					if (encryptionActive)
 					{
 						AesData.ActualCompressionMethod = CompressionMethod;
-						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
+						CompressionMethod = ZipConstants.AesMethodId;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
 					PathUtil.WriteUInt16(record, ref j, CompressionMethod);
 
@@ -373,7 +373,7 @@ namespace App.Zip.Headers
 					int ExtraFieldLength = 0;
 					if (encryptionActive)
 					{
-						ExtraFieldLength = 11;
+						ExtraFieldLength = ZipConstants.AesExtraDataSize;
 					}
 					if (needsUnicodeName)
 					{
@@ -509,12 +509,12 @@ namespace App.Zip.Headers
 
 					int CompressionMethod = LocalHeader.CompressionMethod;
 					if (Size == 0)
-						CompressionMethod = 0;
+						CompressionMethod = ZipConstants.StoredMethod;
 
 					if (encryptionActive2)
 					{
 						AesData.ActualCompressionMethod = CompressionMethod;
-						CompressionMethod = 99;  // Set the method to 99 (AES) per WinZip Technical Note.
+						CompressionMethod = ZipConstants.AesMethodId;  // Set the method to 99 (AES) per WinZip Technical Note.
 					}
 					PathUtil.WriteUInt16(record, ref ptr, CompressionMethod);
 
@@ -557,7 +557,7 @@ namespace App.Zip.Headers
 
 					if (encryptionActive2)
 					{
-						ExtraFieldLength = 11;
+						ExtraFieldLength = ZipConstants.AesExtraDataSize;
 					}
 					if (needsUnicodeName)
 					{
@@ -605,8 +605,8 @@ namespace App.Zip.Headers
 
 		private void WriteAESExtraDataField(byte[] buffer, ref int position)
 		{
-			AesData.AesHeaderId = 0x9901;
-			AesData.AesDataSize = 7;
+			AesData.AesHeaderId = ZipConstants.AesExtraHeaderId;
+			AesData.AesDataSize = ZipConstants.AesDataSize;
 			AesData.VendorVersion = 2;   // Vendor version AE-2.
 			System.Array.Copy(ZipConstants.AesVendorId, 0, AesData.VendorId, 0, 2);  // "AE" vendor ID
 
@@ -850,7 +850,7 @@ namespace App.Zip.Headers
 										CentralEntry.FileName = PathUtil.ReadUnicodeString(ExtraInfo, ref InnerPtr, size);
 										PathUtil.SplitPath(CentralEntry.FileName, ref name, ref path);
 										break;
-									case 0x9901: // Get the AES data if present.
+									case ZipConstants.AesExtraHeaderId: // Get the AES data if present.
 										if (AesData == null)
 											AesData = new AesParameters();
 										ReadAESExtraDataField(ExtraInfo, ExtraInfo.Length);
@@ -1010,7 +1010,7 @@ namespace App.Zip.Headers
 									}
 									break;
 
-								case 0x9901: // Get the AES data if present.
+								case ZipConstants.AesExtraHeaderId: // Get the AES data if present.
 									if (AesData == null)
 										AesData = new AesParameters();
 									ReadAESExtraDataField(ExtraInfo, ExtraInfo.Length);
@@ -1045,9 +1045,9 @@ namespace App.Zip.Headers
 		{
 			// WinZip AES Extra Data Field
 			int ptr = 0;
-			AesData.AesHeaderId = 0x9901;
+			AesData.AesHeaderId = ZipConstants.AesExtraHeaderId;
 			AesData.AesDataSize = length;  // Byte count for the next portion of the extra field  7 bytes.
-			if (AesData.AesDataSize != 7)
+			if (AesData.AesDataSize != ZipConstants.AesDataSize)
 			{
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 			}

@@ -536,13 +536,13 @@ namespace Briderix.CalriTo.Zip
             // means the real method is read from the AES extra info.
             switch (zh.CurrCDEntry.CompressionMethod)
             {
-                case 8:
+                case ZipConstants.DeflateMethod:
                     m_sourceCompressionMethod = CompressionMethod.Deflate;
                     break;
-                case 0:
+                case ZipConstants.StoredMethod:
                     m_sourceCompressionMethod = CompressionMethod.Store;
                     break;
-                case 99:
+                case ZipConstants.AesMethodId:
                     m_sourceCompressionMethod = (CompressionMethod)zh.AESInfo.ActualCompressionMethod;
                     break;
                 default:
@@ -610,13 +610,13 @@ namespace Briderix.CalriTo.Zip
                     //check compression method
                     switch (zHeader.CurrLocalHeader.CompressionMethod)
                     {
-                        case 8:
+                        case ZipConstants.DeflateMethod:
                             m_sourceCompressionMethod = CompressionMethod.Deflate;
                             break;
-                        case 0:
+                        case ZipConstants.StoredMethod:
                             m_sourceCompressionMethod = CompressionMethod.Store;
                             break;
-                        case 99:
+                        case ZipConstants.AesMethodId:
                             m_sourceCompressionMethod = (CompressionMethod)zHeader.AESInfo.ActualCompressionMethod;
                             break;
                         default:
