@@ -77,7 +77,7 @@ namespace App.Zip.Headers
 							h += Path.Length;
 						if (ItemCommentText != null)
 							h += ItemCommentText.Length;
-						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+						if (EncryptionMode > Briderix.CalriTo.Zip.Encryption.Standard && EncryptionMode <= Briderix.CalriTo.Zip.Encryption.Triple)
 							h += ZipConstants.AesExtraDataSize;
 						if (needsUnicodeName)
 							h += 12 + Name.Length * 2 + Path.Length * 2;
@@ -99,7 +99,7 @@ namespace App.Zip.Headers
 							h = Name.Length;
 						if (Path != null)
 							h += Path.Length;
-						if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+						if (EncryptionMode > Briderix.CalriTo.Zip.Encryption.Standard && EncryptionMode <= Briderix.CalriTo.Zip.Encryption.Triple)
 							h += ZipConstants.AesExtraDataSize;
 						if (needsUnicodeName)
 							h += 10 + Name.Length * 2 + Path.Length * 2;
@@ -137,7 +137,7 @@ namespace App.Zip.Headers
 			set
 			{
 				EncryptionMode = value;
-				if (AesData == null && (int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+				if (AesData == null && EncryptionMode > Briderix.CalriTo.Zip.Encryption.Standard && EncryptionMode <= Briderix.CalriTo.Zip.Encryption.Triple)
 				{
 					AesData = new AesParameters();
 				}
@@ -282,7 +282,7 @@ namespace App.Zip.Headers
 				case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
 				{
 					bool encryptionActive;
-					if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+					if (EncryptionMode > Briderix.CalriTo.Zip.Encryption.Standard && EncryptionMode <= Briderix.CalriTo.Zip.Encryption.Triple)
 						encryptionActive = true;
 					else
 						encryptionActive = false;
@@ -310,7 +310,7 @@ namespace App.Zip.Headers
 					int BitFlag = 4;
 					if (CentralEntry.UncompressedSize == 0)  // this is an uncompressed file, don't give it the streaming flag.
 						BitFlag = 0;
-					if ((int)EncryptionMode != 0)
+					if (EncryptionMode != Briderix.CalriTo.Zip.Encryption.None)
 						BitFlag += 1;
 					PathUtil.WriteUInt16(record, ref j, BitFlag);
 
@@ -485,7 +485,7 @@ namespace App.Zip.Headers
 				case Briderix.CalriTo.Zip.HeaderType.Local:
 				{
 					bool encryptionActive2;
-					if ((int)EncryptionMode > 1 && (int)EncryptionMode <= 4)
+					if (EncryptionMode > Briderix.CalriTo.Zip.Encryption.Standard && EncryptionMode <= Briderix.CalriTo.Zip.Encryption.Triple)
 						encryptionActive2 = true;
 					else
 						encryptionActive2 = false;
@@ -503,7 +503,7 @@ namespace App.Zip.Headers
 					if (Size == 0)  // this is an uncompressed file, don't give it the streaming flag.
 						BitFlag = 0;
 
-					if ((int)EncryptionMode != 0)
+					if (EncryptionMode != Briderix.CalriTo.Zip.Encryption.None)
 						BitFlag += 1;
 					PathUtil.WriteUInt16(record, ref ptr, BitFlag);
 
@@ -855,7 +855,7 @@ namespace App.Zip.Headers
 											AesData = new AesParameters();
 										ReadAESExtraDataField(ExtraInfo, ExtraInfo.Length);
 
-										EncryptionMode = (Briderix.CalriTo.Zip.Encryption)((AesData.AesStrength == 0x01) ? 2 : (AesData.AesStrength == 0x02) ? 3 : 4);
+										EncryptionMode = (AesData.AesStrength == 0x01) ? Briderix.CalriTo.Zip.Encryption.Aes128Bit : (AesData.AesStrength == 0x02) ? Briderix.CalriTo.Zip.Encryption.Aes192Bit : Briderix.CalriTo.Zip.Encryption.Triple;
 
 										break;
 									case 0x0001: // Zip64
