@@ -1272,7 +1272,7 @@ namespace Briderix.CalriTo.Zip
                 // both decoding and the checksum.
                 outStream = cStream = new UtilityStream(outStream, m_sourceEncryption == Encryption.None 
                     || m_sourceEncryption == Encryption.Standard, 0);
-                //4: DeCompress it
+                //DeCompress it
                 if (m_sourceCompressionMethod == Briderix.CalriTo.Zip.CompressionMethod.Deflate)
                     outStream = new InflatingStream(outStream, false);
 
