@@ -22,11 +22,11 @@ Public Class StartTests
         Assert.True(f.ActiveSettingsTreeView.Nodes.Count > 0)
     End Sub
 
-    ' Issue 27: the start leaves the plot on the active storm it shows, so the map menu's Select Advisory >
+    ' The start leaves the plot on the active storm it shows, so the map menu's Select Advisory >
     ' Nearest Advisory draws advisory 2's error cone; after a click on an archive year, Previous, Next and
     ' Specific Advisory on the Active tab draw the error ellipse at hour 0 of the advisory they show. A form
     ' already up is closed first, as a user restarts the program, so the storm is as the start leaves it.
-    ' Issue 31: so do Nearest Advisory, the alternate track ticked and unticked, and the animation's end (the
+    ' So do Nearest Advisory, the alternate track ticked and unticked, and the animation's end (the
     ' ellipse off, then on again); NESSA shown before Talon's name is clicked is what a plot for the
     ' archives would draw.
     <Fact>
