@@ -231,10 +231,10 @@ Partial Public Class Ellaza
         ' position used when moving labels.
         A_PublicSubs.SelectedLocation.Lat = _mapMaster.LastMovedPosition.Lat
         A_PublicSubs.SelectedLocation.Lon = _mapMaster.LastMovedPosition.Lon
-        A_PublicSubs.CurrentReportLocation = 0
+        A_PublicSubs.CurrentReportLocation = ReportLocation.NewTab
         A_PublicSubs.CurrentReportName = "Wind Timing for Single Location LatLon"
 
-        If A_PublicSubs.CurrentReportLocation = 0 Then
+        If A_PublicSubs.CurrentReportLocation = ReportLocation.NewTab Then
             If LoadAnalysisTab() Then ReportWindTimingSingleLocList(TextAndMapTab.SelectedTab)
         Else
             ReportWindTimingSingleLocList(TextAndMapTab.SelectedTab)

@@ -22,7 +22,7 @@ Partial Public Class Ellaza
         Dim HeadLineLabel As Label = Nothing, GridTop As Short = Nothing, GraphTop As Short = Nothing, ReportDescription As String = "", GridHeight As Short = Nothing, GraphHeight As Short = Nothing
         Dim LengthOfLabel As Short = Nothing, YOfLabel As Short = Nothing, ReportRadioButtonsVisible As Boolean
 
-        CurrentReportLocation = 1
+        CurrentReportLocation = ReportLocation.ExistingTab
         CurrentReportName = sender.parent.AccessibleName
         'See which tab we are on
         For Each TextAndMapTabPages As TabPageAdv In TextAndMapTab.TabPages

@@ -31,7 +31,7 @@ Public Class FloatingReportForm
         localstatebox = Nothing
         HeadlineLabel = Nothing
 
-        CurrentReportLocation = 2 '0-hidden, 1-In Ellaza report tab., 2=In floating Report form
+        CurrentReportLocation = ReportLocation.Floating '0-hidden, 1-In Ellaza report tab., 2=In floating Report form
         ' The form's AccessibleName holds the report it shows (LoadAnalysisForm).
         CurrentReportName = Me.AccessibleName
 

@@ -24,9 +24,9 @@ Public Class ReportsSelectionForm
         End If
 
         ' The values 0, 1 and 2 must match the mapping that Load uses to check the buttons.
-        If ReportLocation1.Checked = True Then CurrentReportLocation = 0
-        If ReportLocation2.Checked = True Then CurrentReportLocation = 1
-        If ReportLocation3.Checked = True Then CurrentReportLocation = 2
+        If ReportLocation1.Checked = True Then CurrentReportLocation = ReportLocation.NewTab
+        If ReportLocation2.Checked = True Then CurrentReportLocation = ReportLocation.ExistingTab
+        If ReportLocation3.Checked = True Then CurrentReportLocation = ReportLocation.Floating
 
         Dim TextBoxMessage As String = "You need to select a Report"
 
@@ -74,16 +74,16 @@ Public Class ReportsSelectionForm
                 ReportLocation2.Enabled = True
             Else
                 ReportLocation2.Enabled = False
-                CurrentReportLocation = 0
+                CurrentReportLocation = ReportLocation.NewTab
             End If
 
             ' With no analysis tabs, Current Tab cannot be the target, but a Floating choice is
             ' kept.
-            If AnalysisTabCount = 0 And CurrentReportLocation <> 2 Then CurrentReportLocation = 0
+            If AnalysisTabCount = 0 And CurrentReportLocation <> ReportLocation.Floating Then CurrentReportLocation = ReportLocation.NewTab
 
-            If CurrentReportLocation = 0 Then ReportLocation1.Checked = True
-            If CurrentReportLocation = 1 Then ReportLocation2.Checked = True
-            If CurrentReportLocation = 2 Then ReportLocation3.Checked = True
+            If CurrentReportLocation = ReportLocation.NewTab Then ReportLocation1.Checked = True
+            If CurrentReportLocation = ReportLocation.ExistingTab Then ReportLocation2.Checked = True
+            If CurrentReportLocation = ReportLocation.Floating Then ReportLocation3.Checked = True
 
 
             For i As Int16 = 0 To ReportsList.Items.Count - 1

@@ -29,7 +29,7 @@ Partial Module RiskProfile2
 
         ' Location 2 draws on the floating report form; otherwise on the given tab page. If no
         ' control is named "riskprofilegraph", RiskGraphic keeps its earlier value.
-        If CurrentReportLocation = 2 Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each ctl As System.Windows.Forms.Control In FloatingReportForm.Controls
                 If ctl.Name = "riskprofilegraph" Then
                     RiskGraphic = ctl

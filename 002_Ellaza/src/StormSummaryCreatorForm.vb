@@ -660,7 +660,7 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
     ''' </summary>
     Private Sub AddWindReport()
         CurrentReportName = "Wind Timing for Single Location-Summary"
-        CurrentReportLocation = 3
+        CurrentReportLocation = ReportLocation.Summary
         Clipboard.Clear()
 
         DoAnalysisReport(True)
@@ -774,7 +774,7 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
         paraText &= " " & EvacScenario(ChosenEvacLocation).ScenarioAbbrev.Trim & " Scenario"
 
         CurrentReportName = "Evacuation Timing Single Location-Summary"
-        CurrentReportLocation = 3
+        CurrentReportLocation = ReportLocation.Summary
         DoAnalysisReport(True)
 
         ' The wind section has already started a new page. Evacuation text then follows on that

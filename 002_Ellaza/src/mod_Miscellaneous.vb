@@ -967,7 +967,7 @@ Module mod_Miscellaneous
 
     ''' <summary>
     ''' Builds the controls for CurrentReportName: headline, report name, hidden explanation and
-    ''' caution texts, the list grid and the bottom buttons. With CurrentReportLocation = 1 and a
+    ''' caution texts, the list grid and the bottom buttons. With CurrentReportLocation = ExistingTab and a
     ''' "Report" tab selected, that tab is cleared and reused. Otherwise a new tab is inserted
     ''' before the last tab. Returns False after a message when the report needs a storm and none is
     ''' selected.
@@ -996,7 +996,7 @@ Module mod_Miscellaneous
         NewTabDeleted = False
         NewTabName = "Report (" & AnalysisTabCount & ")"
         NewTabText = NewTabName
-        If CurrentReportLocation = 1 Then
+        If CurrentReportLocation = ReportLocation.ExistingTab Then
             ' Only a selected tab whose Name contains "Report" is reused. Any other selected tab
             ' leads to a new report tab.
             If InStr(My.Forms.Ellaza.TextAndMapTab.SelectedTab.Name, "Report") > 0 Then
@@ -2302,7 +2302,7 @@ Module mod_Miscellaneous
         End If
 
         ' Only a new tab advances the counter used for the next "Report (n)" name.
-        If Not CurrentReportLocation = 1 Then
+        If Not CurrentReportLocation = ReportLocation.ExistingTab Then
             AnalysisTabCount = AnalysisTabCount + 1
             ' Selects the new tab, then its neighbour, then the new tab again. The last selection
             ' is therefore a real change even when the first line already chose that tab.

@@ -5,7 +5,7 @@ Partial Module mod_ReportsGraph
 
     ''' <summary>
     ''' Builds the closest-approach grid for every area. Controls are found by name on the floating
-    ''' report form when CurrentReportLocation is 2, and on the given tab page otherwise.
+    ''' report form when CurrentReportLocation is Floating, and on the given tab page otherwise.
     ''' </summary>
     Private Sub ReportClosestApproachAllAreasList(ByVal thisTabPage As Syncfusion.Windows.Forms.Tools.TabPageAdv)
         Dim thisGridView As New DataGridView
@@ -15,7 +15,7 @@ Partial Module mod_ReportsGraph
 
         '12/14/09 - Revised to use Grid above the text
         '  +++++++++++++++++++++++++++++++++++++++++++++++
-        If A_PublicSubs.CurrentReportLocation = 2 Then
+        If A_PublicSubs.CurrentReportLocation = ReportLocation.Floating Then
             ' The loop stops at the grid, so the two labels are found only if they come before
             ' "reportlist" in the Controls collection. If they are not found, the text set at the
             ' end goes to the unattached Label created above.
@@ -97,7 +97,7 @@ Partial Module mod_ReportsGraph
 
         '12/14/09 - Revised to use Grid above the text
         '  +++++++++++++++++++++++++++++++++++++++++++++++
-        If A_PublicSubs.CurrentReportLocation = 2 Then
+        If A_PublicSubs.CurrentReportLocation = ReportLocation.Floating Then
             For Each c As Control In My.Forms.FloatingReportForm.Controls
                 If c.Name = "reportlist" Then
                     thisGridView = c
@@ -156,7 +156,7 @@ Partial Module mod_ReportsGraph
         theHeadline.Text = GetReportHeadlineLabel()
         theLabel.Text = ActiveReportTitle
         ' The tab tooltip shows the headline and the title on separate lines.
-        If A_PublicSubs.CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = theHeadline.Text & CRLF(1) & theLabel.Text
+        If A_PublicSubs.CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = theHeadline.Text & CRLF(1) & theLabel.Text
     End Sub
 
     ''' <summary>
@@ -173,7 +173,7 @@ Partial Module mod_ReportsGraph
 
         '12/14/09 - Revised to use Grid above the text
         '  +++++++++++++++++++++++++++++++++++++++++++++++
-        If A_PublicSubs.CurrentReportLocation = 2 Then
+        If A_PublicSubs.CurrentReportLocation = ReportLocation.Floating Then
             For Each c As Control In My.Forms.FloatingReportForm.Controls
                 If c.Name = "reportlist" Then
                     thisGridView = c
@@ -242,12 +242,12 @@ Partial Module mod_ReportsGraph
         If A_PublicSubs.DisplayTideNote Then DoTidalNote()
         theHeadline.Text = GetReportHeadlineLabel()
         theLabel.Text = ActiveReportTitle
-        If A_PublicSubs.CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = theHeadline.Text & CRLF(1) & theLabel.Text
+        If A_PublicSubs.CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = theHeadline.Text & CRLF(1) & theLabel.Text
     End Sub
 
     ''' <summary>
     ''' Reloads the single-location evacuation timing and shows the evacuation settings line. It
-    ''' uses the floating form for CurrentReportLocation 2 or 3.
+    ''' uses the floating form for CurrentReportLocation Floating or Summary.
     ''' </summary>
     Private Sub ReportEvacTimingSingleLocList(ByVal thisTabPage As Syncfusion.Windows.Forms.Tools.TabPageAdv)
         Dim thisGridView As New DataGridView
@@ -267,7 +267,7 @@ Partial Module mod_ReportsGraph
         Try
             '  User reloads the grid with current storm and current evac settings
             '-------------------------------------------------------------------
-            If A_PublicSubs.CurrentReportLocation = 2 OrElse A_PublicSubs.CurrentReportLocation = 3 Then  ' tabular report (large form)
+            If A_PublicSubs.CurrentReportLocation = ReportLocation.Floating OrElse A_PublicSubs.CurrentReportLocation = ReportLocation.Summary Then  ' tabular report (large form)
                 ' ContainsKey searches only direct children by name, so here the order of controls
                 ' does not matter. Each control that is not found keeps the unattached instance
                 ' created above.
@@ -373,7 +373,7 @@ Partial Module mod_ReportsGraph
 
         '12/17/09 New report to duplicate EM report
         '  ++++++++++++++++++++++++++++++++++++++++++++
-        If A_PublicSubs.CurrentReportLocation = 2 Then
+        If A_PublicSubs.CurrentReportLocation = ReportLocation.Floating Then
             For Each c As Control In My.Forms.FloatingReportForm.Controls
                 If c.Name = "reportlist" Then
                     thisGridView = c
@@ -439,7 +439,7 @@ Partial Module mod_ReportsGraph
         LoadFacEvacEffectsIntoGrid(thisGridView)
         theHeadline.Text = GetReportHeadlineLabel()
         theLabel.Text = ActiveReportTitle
-        If A_PublicSubs.CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = theHeadline.Text & CRLF(1) & theLabel.Text
+        If A_PublicSubs.CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = theHeadline.Text & CRLF(1) & theLabel.Text
         ' Resizing runs after the rows are loaded so the columns fit the loaded content.
         thisGridView.AutoResizeColumns()
     End Sub

@@ -14,9 +14,9 @@ Partial Module mod_ReportsGraph
         Dim TypeLabel As New Label
         Dim HeadlineLabel As New Label
 
-        ' When CurrentReportLocation is 2, the controls are taken from FloatingReportForm instead
+        ' When CurrentReportLocation is Floating, the controls are taken from FloatingReportForm instead
         ' of this tab page.
-        If CurrentReportLocation = 2 Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each thisControl As Control In FloatingReportForm.Controls
                 ' The search stops at the grid, so the labels are found only if they come before
                 ' it in the collection. Otherwise the text goes to the new labels, which are on no
@@ -120,7 +120,7 @@ Partial Module mod_ReportsGraph
             ' no county is listed. Str adds a leading space, for example "( 4 Items)".
             TypeLabel.Text = "NWS Flood Outlook (" & Str(If(.Rows(0).Cells(0).Value Is Nothing, 0, .RowCount)) & " Items)"
 
-            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
         End With
     End Sub
     ''' <summary>
@@ -132,7 +132,7 @@ Partial Module mod_ReportsGraph
         Dim TypeLabel As New Label
         Dim HeadlineLabel As New Label
 
-        If CurrentReportLocation = 2 Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each thisControl As Control In FloatingReportForm.Controls
                 If thisControl.Name = "reportlist" Then
                     ReportList = thisControl
@@ -301,7 +301,7 @@ Partial Module mod_ReportsGraph
             TypeLabel.Text = "Rainfall Report (" & If(.Rows(0).Cells(0).Value Is Nothing, 0, .RowCount).ToString("###,##0") & " Items)"
 
             ' The tab page is left as it is when the report is floating.
-            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
         End With
     End Sub
     ''' <summary>
@@ -313,7 +313,7 @@ Partial Module mod_ReportsGraph
         Dim TypeLabel As New Label
         Dim HeadlineLabel As New Label
 
-        If CurrentReportLocation = 2 Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each thisControl As Control In FloatingReportForm.Controls
                 If thisControl.Name = "reportgraph" Then
                     ReportGraph = thisControl
@@ -344,8 +344,8 @@ Partial Module mod_ReportsGraph
         TypeLabel.Text = ActiveReportTitle
 
         ' The tab page is left as it is when the report is floating.
-        If CurrentReportLocation <> 2 Then ThisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
-        If CurrentReportLocation <> 2 Then ThisTabPage.Tag = "graph" 'Note it's a graph
+        If CurrentReportLocation <> ReportLocation.Floating Then ThisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+        If CurrentReportLocation <> ReportLocation.Floating Then ThisTabPage.Tag = "graph" 'Note it's a graph
     End Sub
 
     ''' <summary>
@@ -357,7 +357,7 @@ Partial Module mod_ReportsGraph
         Dim TypeLabel As New Label
         Dim HeadlineLabel As New Label
 
-        If CurrentReportLocation = 2 Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each thisControl As Control In FloatingReportForm.Controls
                 If thisControl.Name = "reportlist" Then
                     ReportList = thisControl
@@ -425,7 +425,7 @@ Partial Module mod_ReportsGraph
             ' Shows whatever ActiveReportTitle holds after the grid load.
             TypeLabel.Text = ActiveReportTitle
 
-            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = HeadlineLabel.Text & CRLF(1) & TypeLabel.Text
             AutoSizeColumns(ReportList, Nothing)
         End With
 

@@ -225,10 +225,10 @@ Partial Module mod_ReportsGraph
                                     endDateTime.ToLocalTime.ToShortDateString
 
             ' The tab page is left as it is when the report is floating.
-            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = headLineLabel.Text + CrLf(1) + TypeLabel.Text
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = headLineLabel.Text + CrLf(1) + TypeLabel.Text
             ' This relies on the control at index 1 of the tab page. The order in which the page's
             ' controls were added decides which control is relabelled.
-            If CurrentReportLocation <> 2 Then thisTabPage.Controls(1).Text = _
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.Controls(1).Text = _
                             "Percent Probabilities for Local Areas - Individual and (Cumulative) Time Periods"
 
         Catch ex As Exception
@@ -374,10 +374,10 @@ Partial Module mod_ReportsGraph
             ' abbreviation is appended.
             TypeLabel.Text = "Percent Probabilities Report for " + RTrim(EdgeCoordsArray(SelectedCounty).CountyName) + ", " + State(EdgeCoordsArray(SelectedCounty).StateNumber).Abbrev
 
-            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = headLineLabel.Text + CrLf(1) + TypeLabel.Text
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = headLineLabel.Text + CrLf(1) + TypeLabel.Text
             ' Removes every "Report " from the label text. Running it again on the same text
             ' changes nothing further.
-            If CurrentReportLocation <> 2 Then thisTabPage.Controls(1).Text = _
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.Controls(1).Text = _
                             thisTabPage.Controls(1).Text.Replace("Report ", String.Empty)
             oDataGridView.AutoResizeColumns()
         Catch ex As Exception

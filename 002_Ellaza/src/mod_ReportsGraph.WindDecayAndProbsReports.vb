@@ -23,7 +23,7 @@ Partial Module mod_ReportsGraph
         Dim controlHeadline As New Label
 
         ' get controls
-        If CurrentReportLocation = 2 Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each c As Control In FloatingReportForm.Controls
                 If c.Name = "reportlist" Then
                     newGrid = c
@@ -84,7 +84,7 @@ Partial Module mod_ReportsGraph
         controlTypeOf.Text = ActiveReportTitle
 
         ' The tooltip shows the headline and the report type on two lines.
-        If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
+        If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
 
     End Sub
 
@@ -120,7 +120,7 @@ Partial Module mod_ReportsGraph
             tellEm.Refresh()
 
             ' get controls
-            If CurrentReportLocation = 2 OrElse CurrentReportLocation = 3 Then
+            If CurrentReportLocation = ReportLocation.Floating OrElse CurrentReportLocation = ReportLocation.Summary Then
                 ' comes here if floating
                 If FloatingReportForm.Controls.ContainsKey("reportlist") Then newGrid = FloatingReportForm.Controls.Item("reportlist")
                 ' Report locations 2 and 3 are both hosted on the floating form. Every other value
@@ -328,10 +328,10 @@ Partial Module mod_ReportsGraph
             controlHeadline.Text &= dateEnd.ToLocalTime.ToShortDateString
 
 
-            If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = controlHeadline.Text & CRLF(1) & controlTypeOf.Text
             ' Controls(1) is taken by position, so this relies on the second control of the tab
             ' page being the report type label.
-            If CurrentReportLocation <> 2 Then thisTabPage.Controls(1).Text = "Percent Probabilities for All Affected Areas - Individual and (Cumulative) Time Periods"
+            If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.Controls(1).Text = "Percent Probabilities for All Affected Areas - Individual and (Cumulative) Time Periods"
 
 
         Catch ex As Exception

@@ -44,7 +44,7 @@ Partial Module mod_ReportsGraph
         Dim myFloatingForm As Integer
         ' Any value other than 2 or 3 uses the tab page's labels and puts the chart on it. myFloatingForm
         ' is an Integer used as a Boolean, so any nonzero value takes the floating branch.
-        If CurrentReportLocation = 2 OrElse CurrentReportLocation = 3 Then myFloatingForm = 1
+        If CurrentReportLocation = ReportLocation.Floating OrElse CurrentReportLocation = ReportLocation.Summary Then myFloatingForm = 1
         Dim myChartParent As Control = thisTabPage
 
         'set the labels for the floating or the docked report
@@ -126,7 +126,7 @@ Partial Module mod_ReportsGraph
         Dim ReportHeadlineLabel As New Label
         Dim gWidth As Short
 
-        If CurrentReportLocation = 2 Then
+        If CurrentReportLocation = ReportLocation.Floating Then
             For Each ctl As Control In FloatingReportForm.Controls
                 ' The loop stops at the grid, so a label is found only if it comes before the grid
                 ' in the Controls collection.
@@ -188,7 +188,7 @@ Partial Module mod_ReportsGraph
         ReportHeadlineLabel.Text = GetReportHeadlineLabel()
         ReportTitleLabel.Text = ActiveReportTitle
 
-        If CurrentReportLocation <> 2 Then thisTabPage.ToolTipText = ReportHeadlineLabel.Text & CRLF(1) & ReportTitleLabel.Text
+        If CurrentReportLocation <> ReportLocation.Floating Then thisTabPage.ToolTipText = ReportHeadlineLabel.Text & CRLF(1) & ReportTitleLabel.Text
 
 
     End Sub
