@@ -249,7 +249,7 @@ Public Class ExerciseForm5
             Else
                 AdvisoryTemp(AdvNum).StatusOfStorm = 3
             End If
-            If DefaultBasin = 4 Then
+            If DefaultBasin = StormBasin.WestPac Then
                 If AdvisoryTemp(AdvNum).InitMaxWind < 34 Then
                     AdvisoryTemp(AdvNum).StatusOfStorm = 4
                 End If
@@ -263,7 +263,7 @@ Public Class ExerciseForm5
                 End If
             End If
 
-            If DefaultBasin = 5 Then
+            If DefaultBasin = StormBasin.SouthPac Then
                 If AdvisoryTemp(AdvNum).InitMaxWind < 34 Then
                     AdvisoryTemp(AdvNum).StatusOfStorm = 7
                 End If
@@ -539,7 +539,7 @@ Public Class ExerciseForm5
 
         ' Only the initial longitude decides the conversion, and all eight points then follow it.
         ' For example, 190 becomes 170, with every EastOrWestLon flag set.
-        If DefaultBasin = 4 Or DefaultBasin = 5 Or DefaultBasin = 3 Then
+        If DefaultBasin = StormBasin.WestPac Or DefaultBasin = StormBasin.SouthPac Or DefaultBasin = StormBasin.CentPac Then
             For AdvNum = 1 To lastadv
                 With AdvisoryTemp(AdvNum)
                     If .InitLon > 180 Then

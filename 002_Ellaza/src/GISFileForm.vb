@@ -993,15 +993,15 @@ SkipOneQPFPolygon:
                         End If
                         FileClose()
                         Select Case DefaultBasin
-                            Case 0, 1
+                            Case 0, StormBasin.Atlantic
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\NHC.prj"
-                            Case 2
+                            Case StormBasin.EastPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\NHC.prj"
-                            Case 3
+                            Case StormBasin.CentPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\CPHC.prj"
-                            Case 4
+                            Case StormBasin.WestPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\JTWC.prj"
-                            Case 5
+                            Case StormBasin.SouthPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\JTWC.prj"
                         End Select
                         ' The projection file is copied on every call, overwriting the copy made
@@ -1327,15 +1327,15 @@ SkipOneQPFPolygon:
                         End If
                         FileClose()
                         Select Case DefaultBasin
-                            Case 0, 1
+                            Case 0, StormBasin.Atlantic
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\NHC.prj"
-                            Case 2
+                            Case StormBasin.EastPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\NHC.prj"
-                            Case 3
+                            Case StormBasin.CentPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\CPHC.prj"
-                            Case 4
+                            Case StormBasin.WestPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\JTWC.prj"
-                            Case 5
+                            Case StormBasin.SouthPac
                                 ExportFilename = Folders.HurrevacAppDataDirectory & "\JTWC.prj"
                         End Select
                         FileCopy(ExportFilename, Shape)

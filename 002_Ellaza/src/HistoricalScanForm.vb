@@ -58,7 +58,7 @@ Public Class HistoricalScanForm
         LoadingForm = True
 
         'Default Basin = 1 for Atlantic Basin and Default Basin = 2 for East Pacific Basin
-        DefaultBasin = 1
+        DefaultBasin = StormBasin.Atlantic
         ' Checking this fires AtlanticBasinButton_CheckedChanged, which fills the year lists. That
         ' must happen before the year SelectedIndex is set below, or the lists are empty.
         AtlanticBasinButton.Checked = True
@@ -175,7 +175,7 @@ Public Class HistoricalScanForm
 
         SettingHistoricalScanLocation = True
 
-        If DefaultBasin = 1 Then
+        If DefaultBasin = StormBasin.Atlantic Then
             ' Upper-left corner (-105, 45) to lower-right (-30, 10).
             Dim atlanticExtent As New RectangleShape(-105, 45, -30, 10)
             Ellaza.StormMap.CurrentExtent = atlanticExtent
@@ -429,7 +429,7 @@ Public Class HistoricalScanForm
             ' Reloading the year lists resets their selection. The flag makes DisplayTracks ignore
             ' calls until the switch is done.
             _changingBasins = True
-            DefaultBasin = 1
+            DefaultBasin = StormBasin.Atlantic
             GetYearsListThisBasin()
 
             'Set the extent of the map for the change in the basins
@@ -442,7 +442,7 @@ Public Class HistoricalScanForm
     Private Sub EastPacBasinButton_CheckedChanged(sender As Object, e As EventArgs) Handles EastPacBasinButton.CheckedChanged
         If EastPacBasinButton.Checked Then
             _changingBasins = True
-            DefaultBasin = 2
+            DefaultBasin = StormBasin.EastPac
             GetYearsListThisBasin()
 
             'setting default extent to east pacific extent
@@ -529,14 +529,14 @@ Public Class HistoricalScanForm
         tmpY = Year(Now())
 
         Select Case DefaultBasin
-            Case 1 'Atlantic basin
+            Case StormBasin.Atlantic 'Atlantic basin
                 'Set historic scan range years to the period of data available for the chosen basin
                 HistoricScanBasinFirstYear = 1851
                 HistoricScanBasinLastYear = 2008
                 tmpHeader = "Historical Track Scan Setup - Atlantic Basin"
 
 
-            Case 2 'East Pac basin
+            Case StormBasin.EastPac 'East Pac basin
                 'Set historic scan range years to the period of data available for the chosen basin
                 HistoricScanBasinFirstYear = 1949
                 HistoricScanBasinLastYear = 1998
@@ -643,10 +643,10 @@ Public Class HistoricalScanForm
             Next i
 
             Select Case DefaultBasin
-                Case 1
+                Case StormBasin.Atlantic
                     scanDirectory = Folders.STMFileDirectoryATL
                     tmpFileName = "atl.trk"
-                Case 2
+                Case StormBasin.EastPac
                     scanDirectory = Folders.STMFileDirectoryEPC
                     tmpFileName = "epc.trk"
                 Case Else
@@ -813,10 +813,10 @@ Public Class HistoricalScanForm
             localLatSouthWest = HistoricScanLwrRightPoint.Lat
 
             Select Case DefaultBasin
-                Case 1
+                Case StormBasin.Atlantic
                     curScanFile = Folders.STMFileDirectoryATL
                     filespec = "atl.trk"
-                Case 2
+                Case StormBasin.EastPac
                     curScanFile = Folders.STMFileDirectoryEPC
                     filespec = "epc.trk"
                 Case Else
@@ -990,7 +990,7 @@ Public Class HistoricalScanForm
 
                     filespec = "*" & LTrim(Str(yearNum)) & ".stm"
 
-                    If DefaultBasin = 4 Then filespec = "T??_" & LTrim(Str(yearNum)) & ".stm"
+                    If DefaultBasin = StormBasin.WestPac Then filespec = "T??_" & LTrim(Str(yearNum)) & ".stm"
 
                     filePath = curScanFile & "\" & filespec
 

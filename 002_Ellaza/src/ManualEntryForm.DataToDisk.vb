@@ -69,12 +69,12 @@ Partial Public Class ManualEntryForm
                 ' The tests run in order and each later one overwrites the one before. For
                 ' example, 70 becomes 5 and then 6. Basins other than 4 and 5 keep the status that
                 ' was entered.
-                If DefaultBasin = 4 Then
+                If DefaultBasin = StormBasin.WestPac Then
                     If AdvisoryTemp(i).InitMaxWind < 34 Then AdvisoryTemp(i).StatusOfStorm = 4
                     If AdvisoryTemp(i).InitMaxWind >= 34 Then AdvisoryTemp(i).StatusOfStorm = 5
                     If AdvisoryTemp(i).InitMaxWind >= 64 Then AdvisoryTemp(i).StatusOfStorm = 6
                 End If
-                If DefaultBasin = 5 Then
+                If DefaultBasin = StormBasin.SouthPac Then
                     If AdvisoryTemp(i).InitMaxWind < 34 Then AdvisoryTemp(i).StatusOfStorm = 7
                     If AdvisoryTemp(i).InitMaxWind >= 34 Then AdvisoryTemp(i).StatusOfStorm = 8
                     If AdvisoryTemp(i).InitMaxWind >= 64 Then AdvisoryTemp(i).StatusOfStorm = 9
@@ -82,7 +82,7 @@ Partial Public Class ManualEntryForm
 
                 With AdvisoryTemp(i)
 
-                    If (DefaultBasin = 4) Or (DefaultBasin = 5) Then
+                    If (DefaultBasin = StormBasin.WestPac) Or (DefaultBasin = StormBasin.SouthPac) Then
 
                         ' For basins 4 and 5, a point whose flag is False is stored as 360 minus
                         ' its longitude, so 80 is written as 280. The record itself is changed.
@@ -98,7 +98,7 @@ Partial Public Class ManualEntryForm
                     End If
 
                     ' Basin 3 uses the opposite test: points flagged True are converted.
-                    If DefaultBasin = 3 Then
+                    If DefaultBasin = StormBasin.CentPac Then
                         ' No need to make West longitudes East for Central Pac
                         ' since the read routine does not convert all East longitudes to West
                         If AdvisoryTemp(i).EastOrWestLon(0) = True Then .InitLon = 360 - .InitLon

@@ -107,7 +107,7 @@ Partial Public Class ManualEntryForm
         For placer = 1 To FcstNumbers + 1
             TestLat(placer) = Val(LatBox(placer - 1))
             TestLon(placer) = Val(LonBox(placer - 1))
-            If DefaultBasin = 4 Or DefaultBasin = 5 Or DefaultBasin = 3 Then
+            If DefaultBasin = StormBasin.WestPac Or DefaultBasin = StormBasin.SouthPac Or DefaultBasin = StormBasin.CentPac Then
                 ' East longitudes become 360 minus the value, so tracks across the dateline stay
                 ' continuous. For example, 179E becomes 181 and 179W stays 179, a difference of 2
                 ' degrees.
@@ -435,7 +435,7 @@ Partial Public Class ManualEntryForm
             lonDist = Math.Abs(TestLon(placer) - TestLon(placer - 1)) * 60.0! / speed
 
             ' Outside basin 5, a drop of more than one degree of latitude in one leg is flagged.
-            If DefaultBasin <> 5 Then
+            If DefaultBasin <> StormBasin.SouthPac Then
 
                 If TestLat(placer) - TestLat(placer - 1) < -1 Then
                     CanYouGoFasterMessage = "In Row " + Str(placer) + " Movement has an unusual southerly component"

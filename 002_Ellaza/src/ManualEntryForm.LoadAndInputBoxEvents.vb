@@ -47,7 +47,7 @@ Partial Public Class ManualEntryForm
             ReDim AdvisoryTemp(i).FcstPoint(7)
             AdvisoryTemp(i) = Advisory1(i)
             'Deal with east or west longitudes in temp file
-            If (DefaultBasin = 4) Or (DefaultBasin = 5) Or (DefaultBasin = 3) Then
+            If (DefaultBasin = StormBasin.WestPac) Or (DefaultBasin = StormBasin.SouthPac) Or (DefaultBasin = StormBasin.CentPac) Then
                 EWInitBtn.Enabled = True
                 EW12Btn.Enabled = True
                 EW24Btn.Enabled = True
@@ -127,7 +127,7 @@ Partial Public Class ManualEntryForm
         CurrentSTMFileWithoutPath = FileStringFromPath(CurrentFilePath, "\")
         FilenameLabel.Text = CurrentSTMFileWithoutPath
 
-        If DefaultBasin = 5 Then
+        If DefaultBasin = StormBasin.SouthPac Then
             WestPacLabel.Visible = True
         Else : WestPacLabel.Visible = False
         End If

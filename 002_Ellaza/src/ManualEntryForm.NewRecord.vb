@@ -32,35 +32,35 @@ Partial Public Class ManualEntryForm
             ' typed latitudes are positive; when DefaultBasin is 5 the stored value is negated, so
             ' 15.3 is stored as -15.3. This must come after the Val line above, because it flips
             ' what was just stored.
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).InitLat = -A_PublicSubs.AdvisoryTemp(NewRecord).InitLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).InitLat = -A_PublicSubs.AdvisoryTemp(NewRecord).InitLat
             A_PublicSubs.AdvisoryTemp(NewRecord).InitLon = Val(LonBox(0))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).F12HrLat = Val(LatBox(1))
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).F12HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F12HrLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).F12HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F12HrLat
             A_PublicSubs.AdvisoryTemp(NewRecord).F12HrLon = Val(LonBox(1))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).F24HrLat = Val(LatBox(2))
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).F24HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F24HrLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).F24HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F24HrLat
             A_PublicSubs.AdvisoryTemp(NewRecord).F24HrLon = Val(LonBox(2))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).F36HrLat = Val(LatBox(3))
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).F36HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F36HrLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).F36HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F36HrLat
             A_PublicSubs.AdvisoryTemp(NewRecord).F36HrLon = Val(LonBox(3))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).F48HrLat = Val(LatBox(4))
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).F48HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F48HrLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).F48HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F48HrLat
             A_PublicSubs.AdvisoryTemp(NewRecord).F48HrLon = Val(LonBox(4))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).F72HrLat = Val(LatBox(5))
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).F72HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F72HrLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).F72HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F72HrLat
             A_PublicSubs.AdvisoryTemp(NewRecord).F72HrLon = Val(LonBox(5))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).F96HrLat = Val(LatBox(6))
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).F96HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F96HrLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).F96HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F96HrLat
             A_PublicSubs.AdvisoryTemp(NewRecord).F96HrLon = Val(LonBox(6))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).F120HrLat = Val(LatBox(7))
-            If A_PublicSubs.DefaultBasin = 5 Then A_PublicSubs.AdvisoryTemp(NewRecord).F120HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F120HrLat
+            If A_PublicSubs.DefaultBasin = StormBasin.SouthPac Then A_PublicSubs.AdvisoryTemp(NewRecord).F120HrLat = -A_PublicSubs.AdvisoryTemp(NewRecord).F120HrLat
             A_PublicSubs.AdvisoryTemp(NewRecord).F120HrLon = Val(LonBox(7))
 
             A_PublicSubs.AdvisoryTemp(NewRecord).InitMaxWind = Val(MaxWindBox(0))

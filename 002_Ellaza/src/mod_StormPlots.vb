@@ -242,7 +242,7 @@ Module mod_StormPlots
         DefaultBasin = Basn
         Select Case DefaultBasin
 
-            Case 1 'Atlantic
+            Case StormBasin.Atlantic 'Atlantic
                 If LoadedFileFromExerciseFolder Then
                     CurrentDataDir = Folders.ExerciseSTMFileDirectoryATL
                 Else
@@ -260,7 +260,7 @@ Module mod_StormPlots
                 BasinErrorMiles120 = AtlanticFcstError.errTime120
                 BasinErrorMiles120Plus3 = AtlanticFcstError.errTime120plus3
 
-            Case 2 'Eastern Pacific
+            Case StormBasin.EastPac 'Eastern Pacific
                 If LoadedFileFromExerciseFolder Then
                     CurrentDataDir = Folders.ExerciseSTMFileDirectoryEPC
                 Else
@@ -278,7 +278,7 @@ Module mod_StormPlots
                 BasinErrorMiles120 = EastPacFcstError.errTime120
                 BasinErrorMiles120Plus3 = EastPacFcstError.errTime120plus3
 
-            Case 3 'Central Pacific
+            Case StormBasin.CentPac 'Central Pacific
                 If LoadedFileFromExerciseFolder Then
                     CurrentDataDir = Folders.ExerciseSTMFileDirectoryCPC
                 Else
@@ -296,7 +296,7 @@ Module mod_StormPlots
                 BasinErrorMiles120 = CentPacFcstError.errTime120
                 BasinErrorMiles120Plus3 = CentPacFcstError.errTime120plus3
 
-            Case 4 'Western Pacific
+            Case StormBasin.WestPac 'Western Pacific
                 If LoadedFileFromExerciseFolder Then
                     CurrentDataDir = Folders.ExerciseSTMFileDirectoryWPC
                 Else
@@ -314,7 +314,7 @@ Module mod_StormPlots
                 BasinErrorMiles120 = WestPacFcstError.errTime120
                 BasinErrorMiles120Plus3 = WestPacFcstError.errTime120plus3
 
-            Case 5 'Southern Pacific
+            Case StormBasin.SouthPac 'Southern Pacific
                 If LoadedFileFromExerciseFolder Then
                     CurrentDataDir = Folders.ExerciseSTMFileDirectorySPC
                 Else

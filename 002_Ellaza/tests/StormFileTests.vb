@@ -87,7 +87,7 @@ NNNN
         Global.Ellaza.mod_MapRoutines.GetAdvisoryData(source)
         For i As Integer = 0 To CurrentStormTotalRecords : AdvisoryTemp(i) = Advisory1(i) : Next
         Dim basin As Short = DefaultBasin
-        DefaultBasin = 1
+        DefaultBasin = StormBasin.Atlantic
         Dim written As String = Path.Combine(_host.DataRoot, "TALON_COPY_2026.stm")
         Try
             Call New Global.Ellaza.ManualEntryForm().WriteCurrentDataToDisk(written)
