@@ -119,27 +119,27 @@ Partial Public Class Ellaza
 
     Private Sub DockAtBottomToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
         ' Picking the current side again does nothing, so the toolbar is not laid out again.
-        If HurrevacToolbarDockStyle = 5 Then Exit Sub
-        HurrevacToolbarDockStyle = 5
+        If HurrevacToolbarDockStyle = ToolBarLocation.DockBottom Then Exit Sub
+        HurrevacToolbarDockStyle = ToolBarLocation.DockBottom
         SetToolbarLocation()
 
     End Sub
 
     Private Sub DockAtLeftToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
-        If HurrevacToolbarDockStyle = 2 Then Exit Sub
-        HurrevacToolbarDockStyle = 2
+        If HurrevacToolbarDockStyle = ToolBarLocation.DockLeft Then Exit Sub
+        HurrevacToolbarDockStyle = ToolBarLocation.DockLeft
         SetToolbarLocation()
     End Sub
 
     Private Sub DockAtRightToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
-        If HurrevacToolbarDockStyle = 4 Then Exit Sub
-        HurrevacToolbarDockStyle = 4
+        If HurrevacToolbarDockStyle = ToolBarLocation.DockRight Then Exit Sub
+        HurrevacToolbarDockStyle = ToolBarLocation.DockRight
         SetToolbarLocation()
     End Sub
 
     Private Sub DockAtTopToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
-        If HurrevacToolbarDockStyle = 3 Then Exit Sub
-        HurrevacToolbarDockStyle = 3
+        If HurrevacToolbarDockStyle = ToolBarLocation.DockTop Then Exit Sub
+        HurrevacToolbarDockStyle = ToolBarLocation.DockTop
         SetToolbarLocation()
 
     End Sub
@@ -221,7 +221,7 @@ Partial Public Class Ellaza
         ' Dock codes: 2 left, 3 top, 4 right, 5 bottom. In every case the map is sized to fill the
         ' tab minus the toolbar strip and Col-pixel margins.
         Select Case HurrevacToolbarDockStyle
-            Case 2 ' left
+            Case ToolBarLocation.DockLeft ' left
                 For J = 1 To 25
                     If SeparatorIsLadying(J) Then
                         SeparatorCount = SeparatorCount + 1
@@ -247,7 +247,7 @@ Partial Public Class Ellaza
                 Me.MapToolbarPanel.Width = ButtonHt
                 Me.MapToolbarPanel.AutoSizeMode = Windows.Forms.AutoSizeMode.GrowAndShrink
 
-            Case 3 ' top
+            Case ToolBarLocation.DockTop ' top
 
                 For J = 1 To 25 ' change where separators appear
                     If SeparatorIsLadying(J) Then
@@ -271,7 +271,7 @@ Partial Public Class Ellaza
                 Me.StormMap.Height = Me.StormMapTab.Height - Me.StormMap.Top - Col
                 Me.StormMap.Width = Me.StormMapTab.Width - Col * 2
 
-            Case 4 ' right
+            Case ToolBarLocation.DockRight ' right
                 For J = 1 To 25
                     If SeparatorIsLadying(J) Then
                         SeparatorCount = SeparatorCount + 1
@@ -293,7 +293,7 @@ Partial Public Class Ellaza
                 Me.StormMap.Width = Me.StormMapTab.Width - Col - ButtonHt - Col * 2
                 Me.StormMap.Height = Me.StormMapTab.Height - Col * 2
 
-            Case 5 ' bottom
+            Case ToolBarLocation.DockBottom ' bottom
                 SeparatorCount = 0
                 FullToolBarHt = 0
                 For J = 1 To 25
@@ -380,7 +380,7 @@ Partial Public Class Ellaza
         Dim shortPanel As Short = 1
         ' Top and bottom docking lay buttons out in a row, so the separators are 1-pixel-wide
         ' vertical strips. Left and right docking use 19-by-1 horizontal strips.
-        If HurrevacToolbarDockStyle = 5 Or HurrevacToolbarDockStyle = 3 Then
+        If HurrevacToolbarDockStyle = ToolBarLocation.DockBottom Or HurrevacToolbarDockStyle = ToolBarLocation.DockTop Then
             Me.SeparatorPanel1.Width = shortPanel
             Me.SeparatorPanel1.Height = longPanel
 
