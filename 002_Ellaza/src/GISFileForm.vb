@@ -40,11 +40,11 @@ Public Class GISFileForm
                 WindMPH = CurrentMEOWWindSpeed * 1.1508
                 FwdMPH = CurrentMEOWFwdSpeed * 1.1508
                 Select Case CurrentMEOWArea
-                    Case 1
+                    Case AreaOfMEOW.Northeast
                         Storm_WindType = "NorthEast"
-                    Case 2
+                    Case AreaOfMEOW.Southeast
                         Storm_WindType = "SouthEast"
-                    Case 3
+                    Case AreaOfMEOW.Gulf
                         Storm_WindType = "Gulf"
                 End Select
 
@@ -495,7 +495,7 @@ SkipOneQPFPolygon:
 
             Case 7
                 Select Case CurrentMEOWArea
-                    Case 1
+                    Case AreaOfMEOW.Northeast
                         ' Every MEOW point matching the current wind, forward speed and category
                         ' is gathered into MEOWGIS before it is written.
                         ReDim MEOWGIS(MaxNEMEOWGroupItems)
@@ -548,7 +548,7 @@ SkipOneQPFPolygon:
                             End If
                         Next MEOWHour
 
-                    Case 2
+                    Case AreaOfMEOW.Southeast
                         ReDim MEOWGIS(MaxSEMEOWGroupItems)
                         For MEOWHour = 1 To 6
                             tmpDir = 0
@@ -595,7 +595,7 @@ SkipOneQPFPolygon:
                                 Call WriteGISToFile(tmpMEOW, tmpDir, GISMEOWWriteTag, AppendedContent, GISMEOWWriteLines)
                             End If
                         Next MEOWHour
-                    Case 3
+                    Case AreaOfMEOW.Gulf
                         ReDim MEOWGIS(MaxGulfMEOWGroupItems)
                         For MEOWHour = 1 To 6
                             tmpDir = 0

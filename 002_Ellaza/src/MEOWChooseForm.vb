@@ -109,11 +109,11 @@ Public Class MEOWChooseForm
         A_PublicSubs.CurrentMEOWFwdSpeed = CShort(Val(Mid(ThisMEOWKey, 8, 2)))
         Select Case Strings.Left(ThisMEOWKey, 4)
             Case "GULF"
-                A_PublicSubs.CurrentMEOWArea = 3
+                A_PublicSubs.CurrentMEOWArea = AreaOfMEOW.Gulf
             Case "SEUS"
-                A_PublicSubs.CurrentMEOWArea = 2
+                A_PublicSubs.CurrentMEOWArea = AreaOfMEOW.Southeast
             Case "NEUS"
-                A_PublicSubs.CurrentMEOWArea = 1
+                A_PublicSubs.CurrentMEOWArea = AreaOfMEOW.Northeast
             ' An unknown prefix leaves CurrentMEOWArea unchanged.
             Case Else
         End Select
@@ -138,11 +138,11 @@ Public Class MEOWChooseForm
                 A_PublicSubs.CurrentMEOWFwdSpeed = CShort(Val(Mid(ThisMEOWKey, 8, 2)))
                 Select Case Strings.Left(ThisMEOWKey, 4)
                     Case "GULF"
-                        A_PublicSubs.CurrentMEOWArea = 3
+                        A_PublicSubs.CurrentMEOWArea = AreaOfMEOW.Gulf
                     Case "SEUS"
-                        A_PublicSubs.CurrentMEOWArea = 2
+                        A_PublicSubs.CurrentMEOWArea = AreaOfMEOW.Southeast
                     Case "NEUS"
-                        A_PublicSubs.CurrentMEOWArea = 1
+                        A_PublicSubs.CurrentMEOWArea = AreaOfMEOW.Northeast
                     Case Else
                 End Select
 

@@ -251,21 +251,21 @@ CountyFound:
 
                 Case "FL"
                     MEOWAdj = 1
-                    CurrentMEOWArea = 2
+                    CurrentMEOWArea = AreaOfMEOW.Southeast
                     ' A forecast longitude of 81 or more switches Florida from area 2 to area
                     ' 3 and from adjustment 1 to 0.
                     If FcstLon(0) >= 81 Then
                         MEOWAdj = 0
-                        CurrentMEOWArea = 3
+                        CurrentMEOWArea = AreaOfMEOW.Gulf
                     End If
 
                 Case "VA"
                     MEOWAdj = 2
-                    CurrentMEOWArea = 1
+                    CurrentMEOWArea = AreaOfMEOW.Northeast
 
                 Case "NC"
                     MEOWAdj = 1
-                    CurrentMEOWArea = 2
+                    CurrentMEOWArea = AreaOfMEOW.Southeast
 
                 Case Else
                     MEOWAdj = RPMEOWArea

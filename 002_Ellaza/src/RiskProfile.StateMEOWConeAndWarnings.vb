@@ -25,7 +25,7 @@ Partial Module RiskProfile
             ' Any other area value leaves every MaxMEOWCat untouched.
             Select Case CurrentMEOWArea
 
-                Case 1
+                Case AreaOfMEOW.Northeast
 
                     tempstring = "Northeast US Approach"
 
@@ -87,7 +87,7 @@ Partial Module RiskProfile
 
                     Next
 
-                Case 2
+                Case AreaOfMEOW.Southeast
 
                     tempstring = "Southeast US Approach"
                     Dim myLatLonArray(MaxSEMEOWGroupItems) As A_PublicSubs.LatLon
@@ -134,7 +134,7 @@ Partial Module RiskProfile
 
                     Next
 
-                Case 3
+                Case AreaOfMEOW.Gulf
 
                     tempstring = "Gulf Coast Approach"
                     Dim myLatLonArray(MaxGulfMEOWGroupItems) As A_PublicSubs.LatLon

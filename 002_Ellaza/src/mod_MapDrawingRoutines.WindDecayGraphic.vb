@@ -118,7 +118,7 @@ Partial Module mod_MapDrawingRoutines
             ' Any area other than 1, 2 or 3 draws nothing, so the count stays zero and no legend
             ' appears.
             Select Case A_PublicSubs.CurrentMEOWArea
-                Case 1 'Northeast US Approach
+                Case AreaOfMEOW.Northeast 'Northeast US Approach
                     A_PublicSubs.CurrentMEOWAreaText = "Northeast US Approach"
                     For MEOWCode = 1 To 6 '6/24/2014: 5-bar (T-Storm) Was removed here; Added 6-bar gulfstream
                         CntMEOWPoints = 0
@@ -198,7 +198,7 @@ Partial Module mod_MapDrawingRoutines
                     Next MEOWCode
 
 
-                Case 2 'Southeast US Approach
+                Case AreaOfMEOW.Southeast 'Southeast US Approach
                     A_PublicSubs.CurrentMEOWAreaText = "Southeast US Approach"
                     For MEOWCode = 1 To 6 '6/24/2014: 5-bar (T-Storm) Was removed here; Added 6-bar gulfstream
                         CntMEOWPoints = 0
@@ -260,7 +260,7 @@ Partial Module mod_MapDrawingRoutines
                     Next MEOWCode
 
 
-                Case 3 'Gulf Coast Approach
+                Case AreaOfMEOW.Gulf 'Gulf Coast Approach
                     A_PublicSubs.CurrentMEOWAreaText = "Gulf Coast Approach"
                     For MEOWCode = 1 To 6 '6/24/2014: 5-bar (T-Storm) Was removed here; Added 6-bar gulfstream
                         CntMEOWPoints = 0

@@ -22,7 +22,7 @@ Partial Module mod_ReportsGraph
 
             ' Only areas 1 to 3 are handled. Any other value leaves every MaxMEOWCat at 0.
             Select Case CurrentMEOWArea
-                Case 1 'NE
+                Case AreaOfMEOW.Northeast 'NE
                     ReDim MEOWGIS(TotalNEMEOWItems - 1)
                     ' Categories run in ascending order, 1 to 6. Each category's points that match
                     ' the current wind speed and forward speed make one polygon.
@@ -68,7 +68,7 @@ Partial Module mod_ReportsGraph
                             GetMaxMEOWInCounties(HereRegion, i)
                         End If
                     Next
-                Case 2 'SE
+                Case AreaOfMEOW.Southeast 'SE
                     ReDim MEOWGIS(TotalSEMEOWItems - 1)
                     For i = 1 To 6
                         j = 0
@@ -102,7 +102,7 @@ Partial Module mod_ReportsGraph
                             GetMaxMEOWInCounties(HereRegion, i)
                         End If
                     Next
-                Case 3 'Gulf
+                Case AreaOfMEOW.Gulf 'Gulf
                     ReDim MEOWGIS(TotalGulfMEOWItems - 1)
                     For i = 1 To 6
                         j = 0

@@ -197,11 +197,11 @@ Skip2End:
         TypeDesc = ""
         ' Area codes other than 1 to 3 leave the area name blank.
         Select Case CurrentMEOWArea
-            Case 3
+            Case AreaOfMEOW.Gulf
                 TypeDesc = "GULF"
-            Case 2
+            Case AreaOfMEOW.Southeast
                 TypeDesc = "SE US"
-            Case 1
+            Case AreaOfMEOW.Northeast
                 TypeDesc = "NE US"
         End Select
         sLine = " " & TypeDesc
