@@ -469,7 +469,7 @@ Partial Public Class Ellaza
                 ' The previous wind display type is saved before WindDisplayType is zeroed,
                 ' otherwise it is lost.
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
-                A_PublicSubs.WindDisplayType = 0
+                A_PublicSubs.WindDisplayType = WindDisplay.NoWindRings
                 A_PublicSubs.EllipseHr = If(shown.HasSelectedStorm, shown.SelectedStorm.SelectedAdvisory.CurrentHour, A_PublicSubs.FcstHour)
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             Else
@@ -483,7 +483,7 @@ Partial Public Class Ellaza
                 A_PublicSubs.AnalyzedStorm_WantedItems.WindRingEllipse = False
                 A_PublicSubs.AnalyzedStorm_WantedItems.WindDonutEllipse = False
                 A_PublicSubs.LastWindDisplayType = A_PublicSubs.WindDisplayType
-                A_PublicSubs.WindDisplayType = 0
+                A_PublicSubs.WindDisplayType = WindDisplay.NoWindRings
                 A_PublicSubs.EllipseHr = If(shown.HasSelectedStorm, shown.SelectedStorm.SelectedAdvisory.CurrentHour, A_PublicSubs.FcstHour)
                 If Not A_PublicSubs.DontRemindMeHowErrorEllipseWorks Then InfoForm1.ShowDialog()
             End If

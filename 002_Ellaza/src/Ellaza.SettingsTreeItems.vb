@@ -33,14 +33,14 @@ Partial Public Class Ellaza
                     _mapMaster.MapDisplaySettings.DisplayWindRings = True
                 Else
                     ' WindDisplayType is 0 with wind ranges off, 1 for colors and 2 for rings.
-                    WindDisplayType = 0
+                    WindDisplayType = WindDisplay.NoWindRings
                     _mapMaster.MapDisplaySettings.DisplayWindRings = False
                 End If
             Case "colors"
                 ' Only the newly selected radio option acts. The deselection event for the other
                 ' option is ignored.
                 If clickedNode.Optioned Then
-                    WindDisplayType = 1
+                    WindDisplayType = WindDisplay.WindDonutsOnly
                     ' This remembers the style so that turning hourly error ellipses off can
                     ' restore it.
                     LastWindDisplayType = WindDisplayType
@@ -50,7 +50,7 @@ Partial Public Class Ellaza
                 End If
             Case "rings"
                 If clickedNode.Optioned Then
-                    WindDisplayType = 2
+                    WindDisplayType = WindDisplay.WindRingsOnly
                     LastWindDisplayType = WindDisplayType
                     If ParentNode.Checked Then Call DoWindRingDisplay()
                 End If
@@ -136,7 +136,7 @@ Partial Public Class Ellaza
                     ' The active wind style is saved before being forced to 0, so that unchecking
                     ' the ellipses can restore it and re-enable the donut ellipse.
                     LastWindDisplayType = WindDisplayType
-                    WindDisplayType = 0
+                    WindDisplayType = WindDisplay.NoWindRings
                     ' The first optioned child decides ErrorEllipsePlus34. If neither child is
                     ' optioned, it stays False from the assignment above.
                     For Each clickednodechild As Syncfusion.Windows.Forms.Tools.TreeNodeAdv In clickedNode.Nodes
@@ -160,7 +160,7 @@ Partial Public Class Ellaza
                     WindDisplayType = LastWindDisplayType
                     ' The donut ellipse comes back only if a wind style (1 colors, 2 rings) was
                     ' active before the ellipses were turned on.
-                    If WindDisplayType > 0 Then AnalyzedStorm_WantedItems.WindDonutEllipse = True
+                    If WindDisplayType > WindDisplay.NoWindRings Then AnalyzedStorm_WantedItems.WindDonutEllipse = True
                     FcstHour = 0
                 End If
                 ' SetMenuValues runs before the shared redraw at the end.

@@ -239,7 +239,7 @@ Module mod_DefaultSettings
         WarnLineOn = True
         WarnFlagsOn = False
         OtherWantedItems.RainDay1 = True
-        WindDisplayType = 1
+        WindDisplayType = WindDisplay.WindDonutsOnly
         AnalyzedStorm_WantedItems.ErrorSwath = True
         AnalyzedStorm_WantedItems.ErrorSwathEXT = True
         AnalyzedStorm_WantedItems.FutureTrackAhead = True
@@ -688,7 +688,7 @@ Module mod_DefaultSettings
     End Sub
 
     Private Sub DefaultSetup_MapDefaults()
-        WindDisplayType = 1
+        WindDisplayType = WindDisplay.WindDonutsOnly
         AnalyzedStorm_WantedItems.WindRingEllipse = False
         AnalyzedStorm_WantedItems.WindDonutEllipse = True
         AnalyzedStorm_WantedItems.ErrorSwath = True

@@ -5,16 +5,16 @@ Module mod_MapRoutines
         ' The value is treated as two switches. 1 shows the donut, 2 the ring and 3 both. Anything
         ' other than 0 to 3 behaves like 1.
         Select Case WindDisplayType
-            Case 0
+            Case WindDisplay.NoWindRings
                 AnalyzedStorm_WantedItems.WindRingEllipse = False
                 AnalyzedStorm_WantedItems.WindDonutEllipse = False
-            Case 1
+            Case WindDisplay.WindDonutsOnly
                 AnalyzedStorm_WantedItems.WindRingEllipse = False
                 AnalyzedStorm_WantedItems.WindDonutEllipse = True
-            Case 2
+            Case WindDisplay.WindRingsOnly
                 AnalyzedStorm_WantedItems.WindRingEllipse = True
                 AnalyzedStorm_WantedItems.WindDonutEllipse = False
-            Case 3
+            Case WindDisplay.WindRingsAndDonuts
                 AnalyzedStorm_WantedItems.WindRingEllipse = True
                 AnalyzedStorm_WantedItems.WindDonutEllipse = True
             Case Else
