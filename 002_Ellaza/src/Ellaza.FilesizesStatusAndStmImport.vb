@@ -122,7 +122,7 @@ Partial Public Class Ellaza
             If LastStormRoutineHasBeenCalled = True Then
                 ' Auto-restore happens only after the last-storm routine has run, while no current
                 ' storm is loaded, and when at least one storm was kept.
-                If ACurrentStormHasBeenLoaded = False Then AdvisoryFileSizeComparison = CBool(ThisStorm > 0)
+                If ACurrentStormHasBeenLoaded = False Then AdvisoryFileSizeComparison = ThisStorm > 0
             End If
 
 

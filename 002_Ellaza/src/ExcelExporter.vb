@@ -75,7 +75,7 @@ Public Class ExcelExporter
         Dim R_StartRow As Integer = ExcelRow
         ' The cell reference is one-based while ExcelRow is zero-based, so "A4" is zero-based row
         ' 3 and the column headers land on row ExcelRow - 1.
-        reportFile.Worksheets("Report").InsertDataTable(DirectCast(ds.Tables(0), System.Data.DataTable), New InsertDataTableOptions("A" + ExcelRow.ToString()) With {.ColumnHeaders = True})
+        reportFile.Worksheets("Report").InsertDataTable(ds.Tables(0), New InsertDataTableOptions("A" + ExcelRow.ToString()) With {.ColumnHeaders = True})
 
         boldStyle.HorizontalAlignment = HorizontalAlignmentStyle.Center
         boldStyle.Font.UnderlineStyle = UnderlineStyle.Single

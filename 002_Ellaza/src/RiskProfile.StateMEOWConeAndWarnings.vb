@@ -78,7 +78,7 @@ Partial Module RiskProfile
                                         CurrentLat = EdgeCoordsArray(CurrentCoord).Lat(k)
                                         CurrentLong = -EdgeCoordsArray(CurrentCoord).Lon(k)
                                         'Check isVisible here
-                                        If CBool(myRegion.IsVisible(CurrentLong, CurrentLat)) Then EdgeCoordsArray(CurrentCoord).MaxMEOWCat = tempLevel1
+                                        If myRegion.IsVisible(CurrentLong, CurrentLat) Then EdgeCoordsArray(CurrentCoord).MaxMEOWCat = tempLevel1
                                     Next
                                 End If
                             Next
@@ -125,7 +125,7 @@ Partial Module RiskProfile
                                         CurrentLat = EdgeCoordsArray(CurrentCoord).Lat(k)
                                         CurrentLong = -EdgeCoordsArray(CurrentCoord).Lon(k)
                                         'Check isVisible here
-                                        If CBool(myRegion.IsVisible(CurrentLong, CurrentLat)) Then EdgeCoordsArray(CurrentCoord).MaxMEOWCat = tempLevel1
+                                        If myRegion.IsVisible(CurrentLong, CurrentLat) Then EdgeCoordsArray(CurrentCoord).MaxMEOWCat = tempLevel1
                                     Next
                                 End If
                             Next
@@ -172,7 +172,7 @@ Partial Module RiskProfile
                                         CurrentLat = EdgeCoordsArray(CurrentCoord).Lat(k)
                                         CurrentLong = -EdgeCoordsArray(CurrentCoord).Lon(k)
                                         'Check isVisible here
-                                        If CBool(myRegion.IsVisible(CurrentLong, CurrentLat)) Then EdgeCoordsArray(CurrentCoord).MaxMEOWCat = tempLevel1
+                                        If myRegion.IsVisible(CurrentLong, CurrentLat) Then EdgeCoordsArray(CurrentCoord).MaxMEOWCat = tempLevel1
                                     Next
                                 End If
                             Next

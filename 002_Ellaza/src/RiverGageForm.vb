@@ -308,7 +308,7 @@ Public Class RiverGageForm
                 ' The first five characters of the DTG are read as month/day and the last two as
                 ' the hour. The year always comes from the current clock.
                 TempDateTime = CDate(Strings.Left(DTGField, 5) + "/" + LTrim(Str(Year(Now))))
-                Dim DTGHours As Short = CShort(Val(CStr(Strings.Right(DTGField, 2))))
+                Dim DTGHours As Short = CShort(Val(Strings.Right(DTGField, 2)))
                 Dim LatestOBS_DTG_AsLocalDateTime As DateTime = DateAdd("h", DTGHours, TempDateTime)
 
 

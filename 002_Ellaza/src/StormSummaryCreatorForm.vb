@@ -832,7 +832,7 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
                     Case Is = 0 : paraText &= "12 AM"
                     Case Is < 12 : paraText &= dtDecisionTime.Hour.ToString & " AM"
                     Case Is = 12 : paraText &= "12 PM"
-                    Case Is > 12 : paraText &= CStr(dtDecisionTime.Hour - 12).ToString & " PM"
+                    Case Is > 12 : paraText &= CStr(dtDecisionTime.Hour - 12) & " PM"
                 End Select
             End If
             paraText &= ".  This is based on a "

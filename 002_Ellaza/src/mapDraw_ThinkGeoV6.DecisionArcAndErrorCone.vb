@@ -144,7 +144,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             ClrTimeInGroup = EvacScenario(CircleAreaColor).UserSSCat - 1
             If ClrTimeInGroup < 0 Then ClrTimeInGroup = 0
 
-            ClrTimeNotMinPreDecArc = CBool(EvacScenario(CircleAreaColor).Facility)
+            ClrTimeNotMinPreDecArc = EvacScenario(CircleAreaColor).Facility
             If ClrTimeNotMinPreDecArc = True Then
                 CEFnum = EvacScenario(CircleAreaColor).FacilityNumber
                 ' The +0.01 stops CShort's round-half-to-even from pulling x.5 down. Example: 2.5

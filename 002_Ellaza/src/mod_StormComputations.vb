@@ -1422,7 +1422,7 @@ NextState:
                     StartDTG = StartDTG & Str(Advisory1(ProgramAdvisoryCounter).AdvyDate) & "/"
                     ' As a side effect, this overwrites the global ActiveStormYear.
                     ActiveStormYear = Trim(Str(Advisory1(ProgramAdvisoryCounter).AdvyYear))
-                    StartDTG = CType(StartDTG & ActiveStormYear, String)
+                    StartDTG = StartDTG & ActiveStormYear
                     ' The m/d/yyyy string is parsed with the current culture, so month/day order
                     ' is assumed.
                     CurrentHourTemp = CType(StartDTG, Date)
@@ -1551,7 +1551,7 @@ NextState:
             ActiveStormYear = LTrim(Str(Advisory1(1).AdvyYear))
             ' The year comes from the storm's first record, while the month and day come from the
             ' selected record.
-            StartDTG = CType(StartDTG & Right(ActiveStormYear, 4), String)
+            StartDTG = StartDTG & Right(ActiveStormYear, 4)
 
             ' The string is parsed with the current culture, so month/day order is assumed.
             NewTime = CType(StartDTG, Date)
@@ -2298,7 +2298,7 @@ NextState:
                     ' The phase is in degrees: hours times speed in degrees per hour, plus the
                     ' yearly epoch, minus the station epoch. Mod keeps a negative sign, which the
                     ' cosine does not mind.
-                    TideArgument = CType(TideArgument Mod 360, Single)
+                    TideArgument = TideArgument Mod 360
                     TideArgument = TideArgument * 3.1416F / 180
                     TideValue(I) = TideAmplitude(I) * Math.Cos(TideArgument)
                     TotalTideValue(ForecastedHoursItemLoop) = TotalTideValue(ForecastedHoursItemLoop) + TideValue(I)
@@ -2334,7 +2334,7 @@ NextState:
                         If Trim(TidalInundationLocation(ForecastedHoursItemLoop).Location) = Location Or EvacLoc > 0 Then
                             HarmonicsFileNum = CShort(TidalInundationLocation(ForecastedHoursItemLoop).HarmonicFileNum)
                             HourOffset = CShort(TidalInundationLocation(ForecastedHoursItemLoop).HighTideTimeOffset)
-                            TideWaterLevel = CType(TidalInundationLocation(ForecastedHoursItemLoop).HighTideHeightFactor, Single)
+                            TideWaterLevel = TidalInundationLocation(ForecastedHoursItemLoop).HighTideHeightFactor
                             ComputeTides(HarmonicsFileNum, HourOffset, TideWaterLevel)
                             If EvacLoc > -1 Then 'ADDED 11/11/2009
                                 For HourLoop = 0 To 72
@@ -2426,7 +2426,7 @@ NextState:
             & Str(Advisory1(CurrentAdvisoryToCompute).AdvyDate) & "/" & ActiveStormYear
             'set the difference between Time zoneZ and local time
             Dim AdvyZ As Short
-            AdvyZ = CType(Advisory1(CurrentAdvisoryToCompute).AdvyTimeZ, Short)
+            AdvyZ = Advisory1(CurrentAdvisoryToCompute).AdvyTimeZ
 
             NewTime = CType(StartDTG, Date)
             TotalfcstZhours = 0
@@ -2465,7 +2465,7 @@ NextState:
 
                 ActiveStormYear = Trim(Str(Advisory1(ii).AdvyYear))
                 StartDTG = Str(Advisory1(ii).AdvyMonth) & "/" & Str(Advisory1(ii).AdvyDate) & "/" & ActiveStormYear
-                DSTZLineNumber = CType(Advisory1(ii).AdvyTimeZ, Short)
+                DSTZLineNumber = Advisory1(ii).AdvyTimeZ
                 'NewTime holds the advisory datetime shifted to the Z time
                 NewTime = DateAdd("h", DSTZLineNumber, StartDTG)
                 ' The date string is converted with the current culture, so month/day order is
