@@ -117,15 +117,15 @@ Public Class CountyCoordinates
 
 End Class
 
-Public Class CountyCoordinatesinatesCollection
+Public Class CountyCoordinatesCollection
     Inherits System.Collections.CollectionBase
 
     Public Sub New()
-        LoadCountyCoordinatesinates()
+        LoadCountyCoordinates()
     End Sub
 
     Public Sub New(ByVal empty As Boolean)
-        If Not empty Then LoadCountyCoordinatesinates()
+        If Not empty Then LoadCountyCoordinates()
     End Sub
 
     Default Public Property Item(ByVal index As Integer) As CountyCoordinates
@@ -161,7 +161,7 @@ Public Class CountyCoordinatesinatesCollection
         List.Clear()
     End Sub
 
-    Public Sub LoadCountyCoordinatesinates()
+    Public Sub LoadCountyCoordinates()
         If File.Exists(Folders.HurrevacAppDataDirectory + "\CountyCoords.cfg") Then
             Try
                 Using sr As New StreamReader(Folders.HurrevacAppDataDirectory + "\CountyCoords.cfg")
@@ -231,9 +231,9 @@ Public Class CountyCoordinatesinatesCollection
         Return Nothing
     End Function
 
-    Public ReadOnly Property DefaultCounties() As CountyCoordinatesinatesCollection
+    Public ReadOnly Property DefaultCounties() As CountyCoordinatesCollection
         Get
-            Dim defaults As New CountyCoordinatesinatesCollection(True)
+            Dim defaults As New CountyCoordinatesCollection(True)
             For Each cc As CountyCoordinates In Me.List
                 If cc.DefaultCounty Then defaults.Add(cc)
             Next

@@ -755,7 +755,7 @@ Public Class Storm
     ''' counties.DefaultCounties. Returns 20 dictionaries, one per value column. When the file does
     ''' not exist the result is an empty array, so callers must check Length before indexing.
     ''' </summary>
-    Public Shared Function LoadWindProjections(ByVal probFile As String, ByVal windSpeed As NHCProduct.WindStrenghKts, ByVal allProbabilities As Boolean, ByVal specificHour As Integer, ByVal counties As CountyCoordinatesinatesCollection) As Dictionary(Of PointShape, Double)()
+    Public Shared Function LoadWindProjections(ByVal probFile As String, ByVal windSpeed As NHCProduct.WindStrenghKts, ByVal allProbabilities As Boolean, ByVal specificHour As Integer, ByVal counties As CountyCoordinatesCollection) As Dictionary(Of PointShape, Double)()
         If Not (File.Exists(probFile)) Then
             Return New Dictionary(Of PointShape, Double)() {}
         Else

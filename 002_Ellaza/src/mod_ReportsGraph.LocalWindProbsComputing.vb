@@ -13,7 +13,7 @@ Partial Module mod_ReportsGraph
 
     Private Sub ComputeWindProbabilitiesLocals(ByVal theGrid As DataGridView)
 
-        Dim tempLocalCCCPointsList As New CountyCoordinatesinatesCollection
+        Dim tempLocalCCCPointsList As New CountyCoordinatesCollection
 
         Dim tempLocalCCCPointsDictList() As Dictionary(Of String, Double)
         Dim tempLocalCCCPointsDictList34 As Dictionary(Of PointShape, Double)()
@@ -132,7 +132,7 @@ Partial Module mod_ReportsGraph
         Dim temp34TS_WindProbsDictAt24_A(19) As Dictionary(Of PointShape, Double)
         Dim temp50TS_WindProbsDictAt24_A(19) As Dictionary(Of PointShape, Double)
         Dim temp64TS_WindProbsDictAt24_A(19) As Dictionary(Of PointShape, Double)
-        Dim tempLocalCCCPointsList As New CountyCoordinatesinatesCollection
+        Dim tempLocalCCCPointsList As New CountyCoordinatesCollection
 
         ' With no county points the grid is left without new rows.
         Dim ccPoint As CountyCoordinates = tempLocalCCCPointsList.GetCountyPoints(A_PublicSubs.EdgeCoordsArray(county).CountyFIPS)

@@ -18,7 +18,7 @@ Partial Module mod_ReportsGraph
         Dim adv50Points As New Collection(Of KeyValuePair(Of PointShape, Double))
         Dim adv64Points As New Collection(Of KeyValuePair(Of PointShape, Double))
         Dim cdt As DateTime
-        Dim ccData As New CountyCoordinatesinatesCollection
+        Dim ccData As New CountyCoordinatesCollection
         Dim interpVals As Dictionary(Of String, Double)
         Dim rqstCnty = ccData.GetCountyPoints(EdgeCoordsArray(county).CountyFIPS)
 
@@ -369,7 +369,7 @@ Partial Module mod_ReportsGraph
     ''' Results are keyed "ID, Name" and hold the highest probability over the county's matching
     ''' points. A county with no match does not appear.
     ''' </summary>
-    Private Function FindAllCountiesInWindProbsForecast(ByVal ccData As CountyCoordinatesinatesCollection, ByVal probPoints As Dictionary(Of String, Double), ByVal windSpeed As NHCProduct.WindStrenghKts) As Dictionary(Of String, Double)
+    Private Function FindAllCountiesInWindProbsForecast(ByVal ccData As CountyCoordinatesCollection, ByVal probPoints As Dictionary(Of String, Double), ByVal windSpeed As NHCProduct.WindStrenghKts) As Dictionary(Of String, Double)
         Dim cnties As New Dictionary(Of String, Double)
         For Each coordSet As CountyCoordinates In ccData
             For Each coord In coordSet.Coordinates
@@ -386,7 +386,7 @@ Partial Module mod_ReportsGraph
         Return cnties
     End Function
 
-    Private Function FindAllDefaultCountiesInWindProbsForecast(ByVal ccData As CountyCoordinatesinatesCollection, ByVal probPoints As Dictionary(Of String, Double), ByVal windSpeed As NHCProduct.WindStrenghKts) As Dictionary(Of String, Double)
+    Private Function FindAllDefaultCountiesInWindProbsForecast(ByVal ccData As CountyCoordinatesCollection, ByVal probPoints As Dictionary(Of String, Double), ByVal windSpeed As NHCProduct.WindStrenghKts) As Dictionary(Of String, Double)
         Dim cnties As New Dictionary(Of String, Double)
         For Each coordSet As CountyCoordinates In ccData.DefaultCounties
             For Each coord In coordSet.Coordinates

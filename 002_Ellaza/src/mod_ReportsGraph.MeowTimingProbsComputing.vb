@@ -360,7 +360,7 @@ Partial Module mod_ReportsGraph
         Dim tropicalstormWindProjections() As Dictionary(Of ThinkGeo.MapSuite.Core.PointShape, Double)
         Dim stormWindProjections() As Dictionary(Of ThinkGeo.MapSuite.Core.PointShape, Double)
         Dim hurricaneWindProjections() As Dictionary(Of ThinkGeo.MapSuite.Core.PointShape, Double)
-        Dim countyCoords As CountyCoordinatesinatesCollection
+        Dim countyCoords As CountyCoordinatesCollection
         ' An empty directory, or one containing "\latest\" in any letter case, loads the default
         ' projections. Any other directory reads Latest_34k, Latest_50k and Latest_64k csv files
         ' from that folder.
@@ -384,7 +384,7 @@ Partial Module mod_ReportsGraph
             anyAffectedCountiesHC(hr) = New Dictionary(Of String, Double)()
         Next
         ' One county collection serves all three wind passes.
-        countyCoords = New CountyCoordinatesinatesCollection()
+        countyCoords = New CountyCoordinatesCollection()
         ' Each hour is handled on its own, so the descending order does not change the result.
         For hr As Integer = 19 To 1 Step -2
             Select Case hr
