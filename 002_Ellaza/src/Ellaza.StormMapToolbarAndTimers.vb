@@ -193,7 +193,7 @@ Partial Public Class Ellaza
         Dim SeparatorTop(25), SeparatorLeft(25) As Short
 
         Dim J, SeparatorCount, ButtonCount, Sep, PosDirection As Short
-        Dim SeparatorIsLadying(25), howMuchSeparation As Boolean
+        Dim SeparatorBeforeButton(25), howMuchSeparation As Boolean
         Dim ZoomedToolBarWidth, SeparatorDirectionVertical, FullToolBarHt, SeparatorDirectionHorizontal As Short
         SeparatorDirectionVertical = 4
         SeparatorDirectionHorizontal = 8
@@ -201,11 +201,11 @@ Partial Public Class Ellaza
         ' are only five separator panels, and the Select at the end of this method places no more
         ' than five, so another flag needs another panel. Arrays run 0 to 25, so a flag at J needs
         ' J-1 to exist; a flag at 1 would read ButtonTop(0), which is 0.
-        SeparatorIsLadying(6) = True
-        SeparatorIsLadying(9) = True
-        SeparatorIsLadying(11) = True
-        SeparatorIsLadying(14) = True
-        SeparatorIsLadying(17) = True
+        SeparatorBeforeButton(6) = True
+        SeparatorBeforeButton(9) = True
+        SeparatorBeforeButton(11) = True
+        SeparatorBeforeButton(14) = True
+        SeparatorBeforeButton(17) = True
 
         ' Each button is placed Col (2) pixels below the one before it, so with a button height of
         ' 30, ButtonTop(1) = 2 and ButtonTop(2) = 34. The dock cases below then recompute these to
@@ -223,7 +223,7 @@ Partial Public Class Ellaza
         Select Case HurrevacToolbarDockStyle
             Case ToolBarLocation.DockLeft ' left
                 For J = 1 To 25
-                    If SeparatorIsLadying(J) Then
+                    If SeparatorBeforeButton(J) Then
                         SeparatorCount = SeparatorCount + 1
 
                         ' FullToolBarHt is 0 until the first flagged index, so buttons before it
@@ -250,7 +250,7 @@ Partial Public Class Ellaza
             Case ToolBarLocation.DockTop ' top
 
                 For J = 1 To 25 ' change where separators appear
-                    If SeparatorIsLadying(J) Then
+                    If SeparatorBeforeButton(J) Then
                         SeparatorCount = SeparatorCount + 1
 
                         ' Horizontal docking leaves 16 pixels per separator, twice the vertical
@@ -273,7 +273,7 @@ Partial Public Class Ellaza
 
             Case ToolBarLocation.DockRight ' right
                 For J = 1 To 25
-                    If SeparatorIsLadying(J) Then
+                    If SeparatorBeforeButton(J) Then
                         SeparatorCount = SeparatorCount + 1
 
                         FullToolBarHt = CShort(SeparatorDirectionHorizontal * Col * SeparatorCount)
@@ -297,7 +297,7 @@ Partial Public Class Ellaza
                 SeparatorCount = 0
                 FullToolBarHt = 0
                 For J = 1 To 25
-                    If SeparatorIsLadying(J) Then
+                    If SeparatorBeforeButton(J) Then
                         SeparatorCount = SeparatorCount + 1
                         FullToolBarHt = CShort(SeparatorDirectionHorizontal * Col * SeparatorCount)
                         SeparatorLeft(J) = CShort(ButtonLeft(J - 1) + FullExtentButton.Height + ((Col * SeparatorDirectionHorizontal) \ 2))
@@ -415,7 +415,7 @@ Partial Public Class Ellaza
         End If
 
         For J = 1 To 25
-            If SeparatorIsLadying(J) Then
+            If SeparatorBeforeButton(J) Then
                 SeparatorCount = SeparatorCount + 1
                 Select Case SeparatorCount
                     Case 1
