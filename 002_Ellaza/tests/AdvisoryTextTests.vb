@@ -19,9 +19,9 @@ Public Class AdvisoryTextTests
     ''' <summary>Selects the active storm's node as the user clicks it (the basin node first, so the click is new).</summary>
     Private Function SelectTalon() As Global.Ellaza.Ellaza
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.UpdateNow(f, True)
+        TestTools.UpdateNow(f, True)
         f.ActiveAndArchiveTab.SelectedIndex = 0
-        Dim storm = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        Dim storm = TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON")
         f.ActiveTreeView.SelectedNode = storm.Parent
         f.ActiveTreeView.SelectedNode = storm
         Return f
@@ -93,7 +93,7 @@ Public Class AdvisoryTextTests
             File.Delete(AppFile(name))
         Next
         f.TropOutlookTextBox.Clear()
-        TestsA.UpdateNow(f, True)
+        TestTools.UpdateNow(f, True)
         Assert.StartsWith("TROPICAL WEATHER OUTLOOK", f.TropOutlookTextBox.Text)
         Assert.Contains("QUANTITATIVE PRECIPITATION FORECAST DISCUSSION", f.TropOutlookTextBox.Text)
     End Sub

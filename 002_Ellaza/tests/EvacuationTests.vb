@@ -93,7 +93,7 @@ Public Class EvacuationTests
         ' An older plugins.cfg in the last listing: Update Now fetches it, then the newer FL evacuation zip.
         Dim listing As String = Path.Combine(_host.AppData, "filesizes.txt")
         File.WriteAllText(listing, File.ReadAllText(listing).Replace("""plugins.cfg"",""Dec 01 2026""", """plugins.cfg"",""Nov 01 2026"""))
-        TestsA.UpdateNow(f)
+        TestTools.UpdateNow(f)
         Assert.Contains(P.EvacScenario, Function(s) s.ScenarioName = "Bravo Zone A")
     End Sub
 
@@ -214,7 +214,7 @@ Public Class EvacuationTests
         Assert.EndsWith("""Facility Name"",""Owner Usage"",""Hazard Type""", lines(0))
         Assert.EndsWith("""Alpha Shores Care Home (made up)"",""Nursing home"",""FLOOD""", lines(1))
         ' Floating, it opens and refreshes with no error.
-        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm, logged As Integer = TestsA.LogLines().Count
+        Dim floating As Form = Global.Ellaza.My.MyProject.Forms.FloatingReportForm, logged As Integer = TestTools.LogLines().Count
         Try
             RunReport(f, "Facility Timing Details", "ReportLocation3")
             PressNamed(floating, "bottombuttonrefresh")
@@ -222,7 +222,7 @@ Public Class EvacuationTests
         Finally
             floating.Close()
         End Try
-        Assert.Empty(TestsA.LogLines().Skip(logged))
+        Assert.Empty(TestTools.LogLines().Skip(logged))
     End Sub
 
     <Fact>

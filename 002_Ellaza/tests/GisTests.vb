@@ -101,19 +101,19 @@ Public Class GisTests
     <Fact>
     Public Sub ShownRainDayExportsItsPolygons()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim days As TreeNodeAdvCollection = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes
+        Dim days As TreeNodeAdvCollection = TestTools.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes
         SetChecked(f.ActiveTreeView, "Rain", True)
         Try
             Dim target As String = ExportItem(f, "HPC rainfall forecast - Day 1", Path.Combine(_host.DataRoot, "gisrain", "rain.gen"))
             Assert.Contains("-87.00,29.30", File.ReadAllText(target))
             SetChecked(f.ActiveTreeView, "Rain", False)
-            Click(f.ActiveTreeView, TestsA.NodeWith(days, "Day 2"))
+            Click(f.ActiveTreeView, TestTools.NodeWith(days, "Day 2"))
             SetChecked(f.ActiveTreeView, "Rain", True)
             Assert.Contains("-88.00,30.00", File.ReadAllText(ExportItem(f, "HPC rainfall forecast - Day 2", Path.Combine(_host.DataRoot, "gisrain", "rain2.gen"))))
-            Click(f.ActiveTreeView, TestsA.NodeWith(days, "Day 3"))
+            Click(f.ActiveTreeView, TestTools.NodeWith(days, "Day 3"))
         Finally
             SetChecked(f.ActiveTreeView, "Rain", False)
-            Click(f.ActiveTreeView, TestsA.NodeWith(days, "Day 1"))
+            Click(f.ActiveTreeView, TestTools.NodeWith(days, "Day 1"))
         End Try
         Dim saved As String = Path.Combine(_host.DataRoot, "121312z_2026.qpf")
         File.Copy(Path.Combine(_host.AppData, "rain", "LATEST.qpf"), saved, True)
@@ -153,7 +153,7 @@ Public Class GisTests
     <Fact>
     Public Sub RasterViewerShowsACountyMap()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Using TestsA.WhenShown(Of Global.Ellaza.SetupForm)(Sub(d)
+        Using TestTools.WhenShown(Of Global.Ellaza.SetupForm)(Sub(d)
                                                                If d.txtInterval.Text = "" Then Return
                                                                d.InundationMapListBox.SelectedItem = "Florida"
                                                                d.InundationMapCountiesListBox.SelectedIndex = 0
@@ -177,7 +177,7 @@ Public Class GisTests
     <Fact>
     Public Sub BrowserLinkOpensAWebTab()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveSettingsTreeView.Nodes, "Historical Hurricane Tracks")
+        Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveSettingsTreeView.Nodes, "Historical Hurricane Tracks")
         f.ActiveSettingsTreeView.SelectedNode = n
         Dim tab As TabPageAdv = f.TextAndMapTab.SelectedTab
         Try

@@ -30,13 +30,13 @@ Friend Module MapTestTools
     End Sub
 
     Sub SetChecked(ByVal tree As TreeViewAdv, ByVal text As String, ByVal wanted As Boolean)
-        Dim n As TreeNodeAdv = TestsA.NodeWith(tree.Nodes, text)
+        Dim n As TreeNodeAdv = TestTools.NodeWith(tree.Nodes, text)
         If n.Checked <> wanted Then Click(tree, n)
     End Sub
 
     ''' <summary>Shows archived OSWIN 2024 and opens the saved rain file under "Other Archived Data"; returns its node.</summary>
     Function ShowArchivedRain(ByVal f As Global.Ellaza.Ellaza, ByVal saved As String) As TreeNodeAdv
-        Dim node As TreeNodeAdv = TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
+        Dim node As TreeNodeAdv = TestTools.NodeWith(TestTools.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Rain")
         f.ActiveAndArchiveTab.SelectedIndex = 1
         SetChecked(f.ArchiveTreeView, "2024", True)
         SetChecked(f.ArchiveTreeView, "OSWIN", True)
@@ -52,7 +52,7 @@ Friend Module MapTestTools
         SetChecked(f.ArchiveTreeView, "2024", False)
         f.ArchiveTreeView.SelectedNode = Nothing
         f.ActiveAndArchiveTab.SelectedIndex = 0
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON")
         f.ActiveTreeView.SelectedNode = n.Parent
         f.ActiveTreeView.SelectedNode = n
         ' The archive tree opens a ticked storm only a second after the last one it opened.
@@ -107,7 +107,7 @@ Public Class MapStormTests
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim stm As String = Path.Combine(_host.AppData, "STMFiles", "Atlantic", "TALON_2026.stm")
         File.Delete(stm)
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON")
         f.ActiveTreeView.SelectedNode = n.Parent
         f.ActiveTreeView.SelectedNode = n
         Assert.True(File.Exists(stm))
@@ -135,7 +135,7 @@ Public Class MapStormTests
             Assert.True(HasVertexNear(Features(f.StormMap, "NESSA"), 14.0, -92.7))
             ' The error ellipse button with no storm shown turns the ellipse on and off.
             SetChecked(f.ArchiveTreeView, "NESSA", False)
-            Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
+            Using TestTools.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
                 PressButton(f.ErrorEllipseButton)
             End Using
             PressButton(f.ErrorEllipseButton)
@@ -148,7 +148,7 @@ Public Class MapStormTests
     <Fact>
     Public Sub ClickingAStormInViewKeepsTheView()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON")
         f.ActiveTreeView.SelectedNode = n.Parent
         f.StormMap.CurrentExtent = New RectangleShape(-95, 35, -80, 20)
         Dim wanted As RectangleShape = f.StormMap.CurrentExtent
@@ -166,7 +166,7 @@ Public Class MapStormTests
         Assert.True(HasVertexNear(Features(f.StormMap, "TALON_2_"), 26.2, -86.6, 0.06))
         Assert.Empty(Features(f.StormMap, "TALON_3_"))
         ' Clicking the storm's name shows its last advisory.
-        TestsA.Choose(f.ActiveTreeView, "TALON")
+        TestTools.Choose(f.ActiveTreeView, "TALON")
         Assert.Empty(Features(f.StormMap, "TALON_2_"))
         PressButton(f.PreviousAdvisoryButton)
         PressButton(f.NextAdvisoryButton)
@@ -223,7 +223,7 @@ Public Class MapStormTests
         PressButton(f.TimeForwardButton, MouseButtons.Right)
         SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", False)
         SetChecked(f.ActiveSettingsTreeView, "Hourly Wind Ranges", True)
-        Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
+        Using TestTools.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
             PressButton(f.ErrorEllipseButton)
         End Using
         Try
@@ -232,7 +232,7 @@ Public Class MapStormTests
                 PressButton(f.TimeForwardButton, MouseButtons.Right)
             Next
             centredOn(18)
-            TestsA.Choose(f.ActiveTreeView, "TALON")
+            TestTools.Choose(f.ActiveTreeView, "TALON")
             centredOn(0)
         Finally
             PressButton(f.ErrorEllipseButton)
@@ -255,17 +255,17 @@ Public Class MapStormTests
         Dim t As TreeViewAdv = f.ActiveSettingsTreeView
         Dim at12h = Function() Features(f.StormMap, "ForecastTrackAlternate").SelectMany(Function(x) Vertices(x.GetShape())).First(Function(p) Math.Abs(p.Y - 28.2) < 0.25)
         Try
-            Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Left"))
+            Click(t, TestTools.NodeWith(t.Nodes, "Avg Error Left"))
             SetChecked(t, "Alternate Track", True)
             Assert.True(at12h().X < -86.35)
-            Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Right"))
+            Click(t, TestTools.NodeWith(t.Nodes, "Avg Error Right"))
             Assert.True(at12h().X > -86.15)
             Dim boxes As List(Of PointShape) = Features(f.StormMap, "ForecastTrackAlternate").Select(Function(x) x.GetShape()).OfType(Of RectangleShape).Where(Function(r) r.Width > 0.15).Select(Function(r) Vertices(r)(0)).ToList()
             Dim leg = Function(i As Integer) Math.Sqrt((boxes(i).X - boxes(i - 1).X) ^ 2 + (boxes(i).Y - boxes(i - 1).Y) ^ 2)
             Assert.InRange(leg(4), 1.2, 1.6)
             Assert.InRange(leg(7), 3.4, 4.4)
             SetChecked(t, "Alternate Track", False)
-            Assert.False(TestsA.NodeWith(t.Nodes, "Alternate Track").Checked)
+            Assert.False(TestTools.NodeWith(t.Nodes, "Alternate Track").Checked)
             For Each b As Object In {f.NextAdvisoryButton, f.PreviousAdvisoryButton}
                 SetChecked(t, "Alternate Track", True)
                 PressButton(b)
@@ -281,15 +281,15 @@ Public Class MapStormTests
                 Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
             Next
             SetChecked(t, "Alternate Track", True)
-            TestsA.Choose(f.ActiveTreeView, "TALON")
+            TestTools.Choose(f.ActiveTreeView, "TALON")
             Assert.Empty(Features(f.StormMap, "Alternate").Concat(Features(f.StormMap, "_ErrorCone_")))
             SetChecked(t, "Hourly Forecast Positions", False)
             Assert.True(HasVertexNear(Features(f.StormMap, "TALON_3_ForecastTrackOfficial"), 28.2, -86.25))
         Finally
             SetChecked(t, "Hourly Forecast Positions", True)
             SetChecked(t, "Alternate Track", False)
-            Using TestsA.WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(d) d.CancelBtn.PerformClick())
-                Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
+            Using TestTools.WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(d) d.CancelBtn.PerformClick())
+                Click(t, TestTools.NodeWith(t.Nodes, "Direct Hit"))
             End Using
         End Try
         Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
@@ -304,7 +304,7 @@ Public Class MapStormTests
     Public Sub ArchivedStormAlternateTracks()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim t As TreeViewAdv = f.ArchiveSettingsTreeView
-        Dim county = Function(state As String, name As String) TestsA.WhenShown(Of Global.Ellaza.SelectCountyForm)(
+        Dim county = Function(state As String, name As String) TestTools.WhenShown(Of Global.Ellaza.SelectCountyForm)(
             Sub(d)
                 If name Is Nothing Then d.CancelBtn.PerformClick() : Return
                 d.StateList.SelectedIndex = d.StateList.FindString(state)
@@ -316,12 +316,12 @@ Public Class MapStormTests
         Try
             SetChecked(f.ArchiveTreeView, "2024", True)
             SetChecked(f.ArchiveTreeView, "NESSA", True)
-            TestsA.Choose(f.ArchiveTreeView, "NESSA")
-            Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Right"))
+            TestTools.Choose(f.ArchiveTreeView, "NESSA")
+            Click(t, TestTools.NodeWith(t.Nodes, "Avg Error Right"))
             SetChecked(t, "Alternate Track", True)
             Assert.True(HasVertexNear(Features(f.StormMap, "ForecastTrackAlternate"), 14.85, -92.81))
             Using county(Nothing, Nothing)
-                Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
+                Click(t, TestTools.NodeWith(t.Nodes, "Direct Hit"))
             End Using
             Assert.Empty(Features(f.StormMap, "ForecastTrackAlternate"))
             For Each c As String() In {New String() {"Florida", "Alpha"}, New String() {"Alabama", "Charlie"}}
@@ -384,7 +384,7 @@ Public Class MapStormTests
     <Fact>
     Public Sub DecisionArcIsDrawnForTheChosenScenario()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d)
+        Using TestTools.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d)
                                                                            d.EvacSelectGrid.Rows(0).Selected = True
                                                                            d.ContinueButton.PerformClick()
                                                                        End Sub)
@@ -405,7 +405,7 @@ Public Class MapStormTests
         Dim chosen As Short = P.ChosenEvacLocation
         P.ChosenEvacLocation = 0
         Try
-            Using TestsA.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d) d.CancelItButton.PerformClick())
+            Using TestTools.WhenShown(Of Global.Ellaza.EvacScenarioSelectForm)(Sub(d) d.CancelItButton.PerformClick())
                 SetChecked(f.ActiveSettingsTreeView, "Toggle Arc", True)
             End Using
             SetChecked(f.ActiveSettingsTreeView, "City Names", False)
@@ -427,7 +427,7 @@ Public Class MapStormTests
         Global.Ellaza.RiskProfile.LoadRiskProfile("FL")
         Dim meow As Short = CShort(Array.FindIndex(P.RiskProfileStateReferences, Function(r) r.ActionString IsNot Nothing AndAlso r.ActionString.Trim.ToLower = "meow"))
         Dim cases As New List(Of String)
-        Using TestsA.WhenShown(Of Global.Ellaza.MEOWChooseForm)(Sub(d)
+        Using TestTools.WhenShown(Of Global.Ellaza.MEOWChooseForm)(Sub(d)
                                                                     cases.AddRange(d.MEOWSelectList.Items.Cast(Of Object).Select(Function(x) x.ToString()))
                                                                     d.OKButton.PerformClick()
                                                                 End Sub)

@@ -24,11 +24,11 @@ Public Class OverlayTests
         SetChecked(f.ActiveTreeView, "Rain", True)
         Try
             Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_1"), 29.3, -87.0))
-            Click(f.ActiveTreeView, TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes, "Day 2"))
+            Click(f.ActiveTreeView, TestTools.NodeWith(TestTools.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes, "Day 2"))
             Assert.True(HasVertexNear(Features(f.StormMap, "_Rain_Day_Day_2"), 30.0, -88.0))
             Assert.Empty(Features(f.StormMap, "_Rain_Day_Day_1"))
         Finally
-            Click(f.ActiveTreeView, TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes, "Day 1"))
+            Click(f.ActiveTreeView, TestTools.NodeWith(TestTools.NodeWith(f.ActiveTreeView.Nodes, "Rain").Nodes, "Day 1"))
             SetChecked(f.ActiveTreeView, "Rain", False)
         End Try
     End Sub
@@ -165,11 +165,11 @@ Public Class OverlayTests
             Assert.True(HasVertexNear(Features(f.StormMap, "_WindProbabilities34"), 29.5, -86.0, 0.01))
             ClickMap(f.StormMap, 29.5, -86.0)
             Assert.Equal("35.5", f.lblWindProb.Text)
-            Click(f.ActiveTreeView, TestsA.NodeWith(f.ActiveTreeView.Nodes, "64 kt"))
+            Click(f.ActiveTreeView, TestTools.NodeWith(f.ActiveTreeView.Nodes, "64 kt"))
             ClickMap(f.StormMap, 29.5, -86.0)
             Assert.Equal("10", f.lblWindProb.Text)
         Finally
-            Click(f.ActiveTreeView, TestsA.NodeWith(f.ActiveTreeView.Nodes, "34 kt"))
+            Click(f.ActiveTreeView, TestTools.NodeWith(f.ActiveTreeView.Nodes, "34 kt"))
             SetChecked(f.ActiveTreeView, "Wind Probabilities", False)
             For Each older As String In Directory.GetFiles(probs, "tpcprblty.*")
                 File.Delete(older)
@@ -185,7 +185,7 @@ Public Class OverlayTests
         Dim dated As String = Path.Combine(rain, Now.ToString("MMddHH") & "z_" & Now.Year & ".qpf")
         _host.Answer = "Yes"
         Try
-            f.ActiveTreeView.SelectedNode = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Save Rain")
+            f.ActiveTreeView.SelectedNode = TestTools.NodeWith(f.ActiveTreeView.Nodes, "Save Rain")
         Finally
             _host.Answer = Nothing
         End Try

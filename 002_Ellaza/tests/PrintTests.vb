@@ -131,9 +131,9 @@ Public Class PrintTests
             RunReport(f, "Rainfall For All Affected Areas", "ReportLocation3")
             Assert.Equal(before, shown())
             ' So do the other reports made floating (their dialogs answered with the first choice).
-            Using county As IDisposable = TestsA.WhenShown(Of SelectCountyForm)(Sub(d) d.OKButton.PerformClick()),
-                  decay As IDisposable = TestsA.WhenShown(Of MEOWChooseForm)(Sub(d) d.OKButton.PerformClick()),
-                  evac As IDisposable = TestsA.WhenShown(Of EvacScenarioSelectForm)(Sub(d)
+            Using county As IDisposable = TestTools.WhenShown(Of SelectCountyForm)(Sub(d) d.OKButton.PerformClick()),
+                  decay As IDisposable = TestTools.WhenShown(Of MEOWChooseForm)(Sub(d) d.OKButton.PerformClick()),
+                  evac As IDisposable = TestTools.WhenShown(Of EvacScenarioSelectForm)(Sub(d)
                                                                                        d.EvacSelectGrid.Rows(0).Selected = True
                                                                                        d.ContinueButton.PerformClick()
                                                                                    End Sub)
@@ -166,7 +166,7 @@ Public Class PrintTests
     <Fact>
     Public Sub AdvisoryTextIsSavedFromThePrintForm()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        TestsA.Choose(f.ActiveTreeView, "TALON")
+        TestTools.Choose(f.ActiveTreeView, "TALON")
         Dim txt As String = Path.Combine(_host.DataRoot, "advisory.txt")
         SaveFromTab(f, f.AdvisoryTextTab, txt, Function(d) d.PrintWhatOption1)
         Assert.Equal(File.ReadAllText(P.AdvisoryTextFile), File.ReadAllText(txt))

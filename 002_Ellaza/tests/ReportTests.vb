@@ -40,7 +40,7 @@ Friend Module ReportTestTools
 
     ''' <summary>Answers the next file dialog with the path, as the user types it and presses Save.</summary>
     Sub SaveAs(ByVal path As String)
-        WhenOpen("DialogForm", Sub(f) TestsA.TypeIntoFileDialog(f, path))
+        WhenOpen("DialogForm", Sub(f) TestTools.TypeIntoFileDialog(f, path))
     End Sub
 
     ''' <summary>Clicks the named button of a form.</summary>
@@ -53,7 +53,7 @@ Friend Module ReportTestTools
     Function Talon(ByVal host As ProgramHost) As Global.Ellaza.Ellaza
         Dim f As Global.Ellaza.Ellaza = host.MainForm()
         If P.TotalEvacScenarios = 0 Then ReadSetup()
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+        Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON")
         If Not n.Checked OrElse Trim(P.Advisory1(1).StormName) <> "TALON" OrElse P.CurrentStormThisRecord <> P.CurrentStormTotalRecords Then
             If n.Checked Then Click(f.ActiveTreeView, n)
             Click(f.ActiveTreeView, n)
@@ -170,7 +170,7 @@ Public Class ReportTests
 
     ''' <summary>Runs a report with the Wind Probabilities overlay shown, as it must be, and hides it again.</summary>
     Friend Shared Function RunWithWindProbabilities(ByVal f As Global.Ellaza.Ellaza, ByVal name As String, Optional ByVal location As String = "ReportLocation1") As TabPageAdv
-        Dim n As TreeNodeAdv = TestsA.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
+        Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveTreeView.Nodes, "Wind Probabilities")
         If Not n.Checked Then Click(f.ActiveTreeView, n)
         Try
             Return RunReport(f, name, location)
@@ -220,7 +220,7 @@ Public Class ReportTests
         Assert.Equal(5, Cells(Grid(tab)).Count)
         ' With Alpha the only local county, the local report lists its one scenario.
         Dim alpha As Integer = Array.FindIndex(P.EdgeCoordsArray, Function(c) Trim(c.CountyName) = "Alpha")
-        Dim logged As Integer = TestsA.LogLines().Count
+        Dim logged As Integer = TestTools.LogLines().Count
         P.EdgeCoordsArray(alpha).DefaultCounty = True
         Try
             tab = RunReport(Talon(_host), "Evacuation Timing Local Areas")
@@ -228,7 +228,7 @@ Public Class ReportTests
             P.EdgeCoordsArray(alpha).DefaultCounty = False
         End Try
         Assert.Equal({"ALPA"}, Cells(Grid(tab)).Select(Function(r) r(1)))
-        Assert.Empty(TestsA.LogLines().Skip(logged))
+        Assert.Empty(TestTools.LogLines().Skip(logged))
         ' Refreshed with no local county left, it says so, with no times of the scenario listed before.
         CType(tab.Controls("bottombuttonrefresh"), Button).PerformClick()
         Assert.Equal({"No Local", "Evac Times", "", "", "", "", "", "", "", ""}, Cells(Grid(tab)).Single())

@@ -29,7 +29,7 @@ Public Class SettingsTests
     ''' <summary>Opens Setup from the toolbar and, once the form has finished loading (its Idle step fills the
     ''' range-mark box), does what the test asks and closes it.</summary>
     Private Sub InSetup(ByVal f As Global.Ellaza.Ellaza, ByVal work As Action(Of Global.Ellaza.SetupForm))
-        Using TestsA.WhenShown(Of Global.Ellaza.SetupForm)(Sub(d)
+        Using TestTools.WhenShown(Of Global.Ellaza.SetupForm)(Sub(d)
                                                                If d.txtInterval.Text = "" Then Return
                                                                work(d)
                                                                If d.Visible Then d.Close()
@@ -40,11 +40,11 @@ Public Class SettingsTests
 
     ''' <summary>Exports the settings from Setup's Export form to the file, with every group ticked or none.</summary>
     Private Sub ExportSettings(ByVal f As Global.Ellaza.Ellaza, ByVal file As String, ByVal tickAll As Boolean)
-        Using TestsA.WhenShown(Of Global.Ellaza.frmExport)(Sub(d)
+        Using TestTools.WhenShown(Of Global.Ellaza.frmExport)(Sub(d)
                                                                If tickAll Then d.btnSelectAll.PerformClick()
                                                                d.btnExport.PerformClick()
                                                            End Sub)
-            Using TestsA.AnswerFileDialog(file)
+            Using TestTools.AnswerFileDialog(file)
                 InSetup(f, Sub(d) d.btnExport.PerformClick())
             End Using
         End Using
@@ -78,7 +78,7 @@ Public Class SettingsTests
                        d.rdoMPH.Checked = Not exported
                        d.btnClose.PerformClick()
                    End Sub)
-        Using TestsA.AnswerFileDialog(xml)
+        Using TestTools.AnswerFileDialog(xml)
             InSetup(f, Sub(d)
                            d.btnImport.PerformClick()
                            d.btnClose.PerformClick()
@@ -95,7 +95,7 @@ Public Class SettingsTests
         ExportSettings(f, xml, False)
         Assert.DoesNotContain("<TimeLines>", File.ReadAllText(xml))
         Assert.Contains("<UseAutoStatusCheck>false</UseAutoStatusCheck>", File.ReadAllText(xml))
-        Using TestsA.AnswerFileDialog(xml)
+        Using TestTools.AnswerFileDialog(xml)
             InSetup(f, Sub(d) d.btnImport.PerformClick())
         End Using
         Assert.Contains(_host.Messages, Function(m) m.StartsWith("Settings have been successfully imported"))
@@ -107,7 +107,7 @@ Public Class SettingsTests
         Dim xml As String = Path.Combine(_host.DataRoot, "not-settings.xml")
         File.WriteAllText(xml, "<Links />")
         Dim mph As Boolean = CurrentSetupSettings.WindSpeedMPH, schedule As Integer = CurrentSetupSettings.DownLoadScheduleTime
-        Using TestsA.AnswerFileDialog(xml)
+        Using TestTools.AnswerFileDialog(xml)
             InSetup(f, Sub(d) d.btnImport.PerformClick())
         End Using
         Assert.Equal(mph, CurrentSetupSettings.WindSpeedMPH)
@@ -120,12 +120,12 @@ Public Class SettingsTests
         Dim full As Object = MapStandardExtent, view As Object = f.StormMap.CurrentExtent
         Try
             f.StormMap.CurrentExtent = New ThinkGeo.MapSuite.Core.RectangleShape(-97.5, 33.5, -77.5, 21.5)
-            Using TestsA.WhenShown(Of Global.Ellaza.SetDefaultMapsForm)(Sub(d)
+            Using TestTools.WhenShown(Of Global.Ellaza.SetDefaultMapsForm)(Sub(d)
                                                                             d.FullSizeMapButton.PerformClick()
                                                                             d.ExitButton.PerformClick()
                                                                         End Sub)
-                TestsA.Choose(f.ActiveSettingsTreeView, "Set Default Maps...")
-                TestsA.WaitFor(Function() MapStandardExtent IsNot full, 3)
+                TestTools.Choose(f.ActiveSettingsTreeView, "Set Default Maps...")
+                TestTools.WaitFor(Function() MapStandardExtent IsNot full, 3)
             End Using
             Assert.Equal({-97.5, 21.5}, {MapStandardExtent.UpperLeftPoint.X, MapStandardExtent.LowerRightPoint.Y})
         Finally

@@ -39,7 +39,7 @@ Public Class StartTests
         ClickMap(f.StormMap, 26.2, -86.55, MouseButtons.Right)
         f.tsNearestAdv.PerformClick()
         Dim ellipseOn As Action = Sub()
-                                      Using TestsA.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
+                                      Using TestTools.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
                                           PressButton(f.ErrorEllipseButton)
                                       End Using
                                   End Sub
@@ -64,12 +64,12 @@ Public Class StartTests
             SetChecked(f.ArchiveTreeView, "2024", True)
             SetChecked(f.ArchiveTreeView, "NESSA", True)
             f.ActiveAndArchiveTab.SelectedIndex = 0
-            TestsA.Choose(f.ActiveTreeView, "TALON")
-            Click(t, TestsA.NodeWith(t.Nodes, "Avg Error Left"))
+            TestTools.Choose(f.ActiveTreeView, "TALON")
+            Click(t, TestTools.NodeWith(t.Nodes, "Avg Error Left"))
             For Each stepTo As Action In {Sub() PressButton(f.PreviousAdvisoryButton), Sub() PressButton(f.NextAdvisoryButton), specific3, nearest2,
                                           Sub() SetChecked(t, "Alternate Track", True), Sub() SetChecked(t, "Alternate Track", False), animated}
                 f.ActiveAndArchiveTab.SelectedIndex = 1
-                TestsA.Choose(f.ArchiveTreeView, "2024")
+                TestTools.Choose(f.ArchiveTreeView, "2024")
                 f.ActiveAndArchiveTab.SelectedIndex = 0
                 stepTo()
                 Dim ring = Vertices(Features(f.StormMap, "_ErrorEllipse").Single().GetShape())

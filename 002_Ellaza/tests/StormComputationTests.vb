@@ -50,14 +50,14 @@ Public Class StormComputationTests
     Public Sub DirectHitTrackHeadsForTheCounty()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         Dim t = f.ActiveSettingsTreeView
-        Dim answer As IDisposable = TestsA.WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(d)
+        Dim answer As IDisposable = TestTools.WhenShown(Of Global.Ellaza.SelectCountyForm)(Sub(d)
                                                                                 d.StateList.SelectedIndex = d.StateList.Items.Cast(Of Object).ToList().FindIndex(Function(x) x.ToString().StartsWith("Alabama"))
                                                                                 GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d.StateList, {EventArgs.Empty})
                                                                                 d.CountyList.SelectedIndex = d.CountyList.Items.Cast(Of Object).ToList().FindIndex(Function(x) x.ToString().Trim = "Charlie")
                                                                                 d.OKButton.PerformClick()
                                                                             End Sub)
         Try
-            Click(t, TestsA.NodeWith(t.Nodes, "Direct Hit"))
+            Click(t, TestTools.NodeWith(t.Nodes, "Direct Hit"))
             SetChecked(t, "Alternate Track", True)
             Dim track As List(Of PointShape) = Features(f.StormMap, "ForecastTrackAlternate").SelectMany(Function(x) Vertices(x.GetShape())).ToList()
             Dim at12 As PointShape = track.Where(Function(p) p.Y > 27.5).OrderBy(Function(p) p.Y).First()

@@ -41,9 +41,9 @@ NNNN
     ''' <summary>Shows the active storm as the user clicks it in the Current tree.</summary>
     Private Function ShowTalon() As Global.Ellaza.Ellaza
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.UpdateNow(f, True)
+        TestTools.UpdateNow(f, True)
         f.ActiveAndArchiveTab.SelectedIndex = 0
-        TestsA.Choose(f.ActiveTreeView, "TALON")
+        TestTools.Choose(f.ActiveTreeView, "TALON")
         Return f
     End Function
 
@@ -114,11 +114,11 @@ NNNN
 
     ''' <summary>Opens a form from the settings tree item, acts on it and closes it if it is still open, as the user does.</summary>
     Private Shared Sub UseFromTree(Of T As Windows.Forms.Form)(ByVal f As Global.Ellaza.Ellaza, ByVal item As String, ByVal act As Action(Of T))
-        Using TestsA.WhenShown(Of T)(Sub(d)
+        Using TestTools.WhenShown(Of T)(Sub(d)
                                          act(d)
                                          If d.Visible Then d.Close()
                                      End Sub)
-            TestsA.Choose(f.ActiveSettingsTreeView, item)
+            TestTools.Choose(f.ActiveSettingsTreeView, item)
         End Using
     End Sub
 
@@ -179,7 +179,7 @@ NNNN
                                         End Sub)
             ' The same session shows the saved advisory: in the tree, in the storm and on the map.
             Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-            Assert.NotNull(TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON #4"))
+            Assert.NotNull(TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON #4"))
             Assert.Equal(4, activeStorms.SelectedStorm.SelectedAdvisory.AdvisoryNumber)
             Assert.NotEmpty(Features(f.StormMap, "TALON_4_"))
             Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
@@ -220,7 +220,7 @@ NNNN
     Public Sub ProgrammerToolsRefuseAWrongPassPhrase()
         Dim f As Global.Ellaza.Ellaza = ShowTalon()
         Dim asked As Integer
-        Using TestsA.WhenShown(Of Global.Ellaza.PermitForm)(Sub(p)
+        Using TestTools.WhenShown(Of Global.Ellaza.PermitForm)(Sub(p)
                                                                 asked += 1
                                                                 If asked = 1 Then
                                                                     p.PasswordTextBox.Text = "not the pass phrase"
@@ -229,11 +229,11 @@ NNNN
                                                                     p.CancelBtn.PerformClick()
                                                                 End If
                                                             End Sub)
-            Using TestsA.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
+            Using TestTools.WhenShown(Of Global.Ellaza.ManualEntryForm)(Sub(d)
                                                                          d.SpecialOptionsButton.PerformClick()
                                                                          d.Close()
                                                                      End Sub)
-                TestsA.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
+                TestTools.Choose(f.ActiveSettingsTreeView, "Manual Edit...")
             End Using
         End Using
         ' The wrong phrase is asked again, and cancelling then keeps the tools closed.
@@ -247,7 +247,7 @@ NNNN
         Dim shown As Boolean = activeStorms.SelectedStorm.Display
         Dim stm As String = AppFile("ExerciseSTMFiles/Atlantic/XW_2026.stm")
         File.Delete(stm)
-        TestsA.Choose(f.ActiveSettingsTreeView, "Exercise Wizard")
+        TestTools.Choose(f.ActiveSettingsTreeView, "Exercise Wizard")
         ' Start 20 Aug 2026 at 25N 70W, end two days later at 30N 80W.
         With Global.Ellaza.My.MyProject.Forms.ExerciseForm1
             .MonthList.SelectedIndex = 7 : .DateList.SelectedIndex = 19 : .YearList.SelectedIndex = 26 : .TimeList.SelectedIndex = 0
@@ -294,8 +294,8 @@ NNNN
         Dim f As Global.Ellaza.Ellaza = ShowTalon()
         Dim target As String = Path.Combine(_host.DataRoot, "talon-export")
         File.Delete(target & ".stm")
-        Using TestsA.AnswerFileDialog(target)
-            TestsA.Choose(f.ActiveSettingsTreeView, "Export Plot (.stm)...")
+        Using TestTools.AnswerFileDialog(target)
+            TestTools.Choose(f.ActiveSettingsTreeView, "Export Plot (.stm)...")
         End Using
         Assert.Equal(File.ReadAllText(AppFile("STMFiles/Atlantic/TALON_2026.stm")), File.ReadAllText(target & ".stm"))
     End Sub
@@ -306,8 +306,8 @@ NNNN
         Dim source As String = Path.Combine(_host.DataRoot, "IMPORTED_2026.stm")
         File.Copy(Path.Combine(_host.RepoRoot, "stubs/datahost/site/STMFiles/Atlantic/TALON_2026.stm"), source, True)
         File.Delete(AppFile("ExerciseSTMFiles/Atlantic/IMPORTED_2026.stm"))
-        Using TestsA.AnswerFileDialog(source)
-            TestsA.Choose(f.ActiveSettingsTreeView, "Import Plot (.stm)...")
+        Using TestTools.AnswerFileDialog(source)
+            TestTools.Choose(f.ActiveSettingsTreeView, "Import Plot (.stm)...")
         End Using
         Assert.Equal(File.ReadAllText(source), File.ReadAllText(AppFile("ExerciseSTMFiles/Atlantic/IMPORTED_2026.stm")))
         Assert.Contains(_host.Messages, Function(m) m.Contains("IMPORTED_2026.stm") AndAlso m.Contains("imported"))
@@ -316,16 +316,16 @@ NNNN
     <Fact>
     Public Sub AddToFavoritesCopiesTheArchivedStorm()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.UpdateNow(f, True)
+        TestTools.UpdateNow(f, True)
         f.ActiveAndArchiveTab.SelectedIndex = 1
         ' The tree's pop-up items are enabled for a ticked storm only.
         SetChecked(f.ArchiveTreeView, "2024", True)
         SetChecked(f.ArchiveTreeView, "OSWIN", True)
-        TestsA.Choose(f.ArchiveTreeView, "Oswin")
+        TestTools.Choose(f.ArchiveTreeView, "Oswin")
         Try
             f.CopyArchiveToAssortedFolder.PerformClick()
             Assert.Contains("OSWIN", File.ReadAllText(AppFile("archive9999.txt")).ToUpper())
-            Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ArchiveTreeView.Nodes, "Favorites").Nodes, "Oswin"))
+            Assert.NotNull(TestTools.NodeWith(TestTools.NodeWith(f.ArchiveTreeView.Nodes, "Favorites").Nodes, "Oswin"))
         Finally
             File.Delete(AppFile("archive9999.txt"))
             f.InitializeArchiveTreeView()

@@ -7,7 +7,7 @@ Imports Ellaza.A_PublicSubs
 
 ''' <summary>What the update, text, storm-file and settings tests share: pressing a tool button, answering the
 ''' program's own dialogs as they open, and reading the session log and the timed announcements.</summary>
-Friend NotInheritable Class TestsA
+Friend NotInheritable Class TestTools
     ''' <summary>Presses a tool button with the given mouse button, as the user does.</summary>
     Shared Sub ClickTool(ByVal item As ToolStripItem, Optional ByVal button As MouseButtons = MouseButtons.Left)
         Assert.True(item.Enabled, item.Text & " is disabled: " & item.Owner.Enabled & item.Owner.FindForm().Enabled & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.Name & x.Visible & x.Modal)))
@@ -114,7 +114,7 @@ Public Class UpdateTests
         Assert.True(File.Exists(AppFile("countyedges.cfg")), String.Join(" | ", _host.Messages))
         Assert.True(Directory.Exists(AppFile("ExerciseSTMFiles/Atlantic")))
         Assert.Equal(Path.Combine(_host.AppData, "STMFiles\Atlantic").Replace("/", "\"), Folders.STMFileDirectoryATL.Replace("/", "\"))
-        Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
+        Assert.NotNull(TestTools.NodeWith(TestTools.NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
         Assert.DoesNotContain(_host.Messages, Function(m) m.Contains("start up"))
     End Sub
 
@@ -124,30 +124,30 @@ Public Class UpdateTests
         For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "flood/LATEST.rfo", "tides/latest.tid", "archive2026.txt"}
             File.Delete(AppFile(name))
         Next
-        TestsA.UpdateNow(f, True)
+        TestTools.UpdateNow(f, True)
         For Each name As String In {"GISStatus.txt", "STMFiles/Atlantic/TALON_2026.stm", "flood/LATEST.rfo", "tides/latest.tid", "AdvyText/Atlantic/2026/TALON03.pub", "archive2026.txt"}
-            Assert.True(File.Exists(AppFile(name)), name & ": " & String.Join(" | ", TestsA.LogLines()))
+            Assert.True(File.Exists(AppFile(name)), name & ": " & String.Join(" | ", TestTools.LogLines()))
         Next
-        Assert.NotNull(TestsA.NodeWith(TestsA.NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
+        Assert.NotNull(TestTools.NodeWith(TestTools.NodeWith(f.ActiveTreeView.Nodes, "Atlantic").Nodes, "TALON"))
         ' Forced again: the listed sizes of the outlook, rain discussion, flood, river, tide and the storm's three files.
-        TestsA.UpdateNow(f, True)
-        Assert.EndsWith("6,318 bytes in  8 files", TestsA.LogLines().Last(Function(l) l.Contains(" bytes in ")))
+        TestTools.UpdateNow(f, True)
+        Assert.EndsWith("6,318 bytes in  8 files", TestTools.LogLines().Last(Function(l) l.Contains(" bytes in ")))
     End Sub
 
     <Fact>
     Public Sub ListedDateDecidesWhetherAStormFileIsFetchedAgain()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.UpdateNow(f, True)
+        TestTools.UpdateNow(f, True)
         Dim stm As String = AppFile("STMFiles/Atlantic/TALON_2026.stm")
         Dim listing As String = AppFile("filesizes.txt")
         ' Same dates as the host's listing: the local copy stays as it is.
         Dim old As New Date(2001, 1, 1)
         File.SetLastWriteTime(stm, old)
-        TestsA.UpdateNow(f)
+        TestTools.UpdateNow(f)
         Assert.Equal(old, File.GetLastWriteTime(stm))
         ' An older date in the last listing: the file is fetched again.
         File.WriteAllText(listing, Text.RegularExpressions.Regex.Replace(File.ReadAllText(listing), "(""TALON_2026.stm"",\d+,)""[^""]*""", "$1""Jan 01 2000 00:00"""))
-        TestsA.UpdateNow(f)
+        TestTools.UpdateNow(f)
         Assert.True(File.GetLastWriteTime(stm) > old)
     End Sub
 
@@ -156,24 +156,24 @@ Public Class UpdateTests
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim links As String = AppFile("ExternalLinks.xml")
         File.WriteAllText(links, "<Links />")
-        TestsA.UpdateNow(f)
+        TestTools.UpdateNow(f)
         Assert.Equal("<Links />", File.ReadAllText(links))
         File.SetLastWriteTime(links, New Date(2001, 1, 1))
-        TestsA.UpdateNow(f)
+        TestTools.UpdateNow(f)
         Assert.NotEqual("<Links />", File.ReadAllText(links))
     End Sub
 
     <Fact>
     Public Sub PollingTimerChecksForUpdatesWhenTheIntervalRunsOut()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        Dim checks As Func(Of Integer) = Function() TestsA.LogLines().Where(Function(l) l.Contains("Downloaded filesizes.txt")).Count()
+        Dim checks As Func(Of Integer) = Function() TestTools.LogLines().Where(Function(l) l.Contains("Downloaded filesizes.txt")).Count()
         Dim before As Integer = checks()
         CurrentSetupSettings.AutoStatusCheck = True
         PollTimerStats.PollIntervalInSeconds = 2
         PollTimerStats.ElapsedTimeInSeconds = 0
         f.MainTimer.Enabled = True
         Try
-            Assert.True(TestsA.WaitFor(Function() checks() > before, 8), f.lblStatusBar.Text)
+            Assert.True(TestTools.WaitFor(Function() checks() > before, 8), f.lblStatusBar.Text)
         Finally
             f.MainTimer.Enabled = False
             CurrentSetupSettings.AutoStatusCheck = False
@@ -193,8 +193,8 @@ Public Class UpdateTests
             Assert.Equal("127.0.0.1", AlertMessage.EmailHost)
             ' No storm known yet: the listed storm's advisory counts as new.
             NumberActiveStorms = 0
-            TestsA.UpdateNow(f, True)
-            Assert.True(TestsA.WaitFor(Function() received.ToArray().Any(Function(l) l.Contains("TALON"))), String.Join(" | ", TestsA.LogLines()))
+            TestTools.UpdateNow(f, True)
+            Assert.True(TestTools.WaitFor(Function() received.ToArray().Any(Function(l) l.Contains("TALON"))), String.Join(" | ", TestTools.LogLines()))
         Finally
             sink.Stop()
         End Try
@@ -202,7 +202,7 @@ Public Class UpdateTests
         Assert.Contains("RCPT TO:<duty@example.invalid>", mail)
         Assert.Contains("Subject: New Data", mail)
         Assert.Contains("Atlantic Storm TALON Advisory 3 available", mail)
-        Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("New Data Alert sent"))
+        Assert.Contains(TestTools.LogLines(), Function(l) l.Contains("New Data Alert sent"))
     End Sub
 
     ''' <summary>A minimal SMTP server: answers every command and keeps what it receives.</summary>
@@ -236,7 +236,7 @@ Public Class UpdateTests
     <Fact>
     Public Sub ChangedPluginListFetchesTheStateEvacuationData()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
-        TestsA.UpdateNow(f, True)
+        TestTools.UpdateNow(f, True)
         ' The program starts without the FL risk profile, which is then fetched in the state's zip.
         Assert.Equal("risk profile", CStr(RunReport(f, "Risk Profile for FL").Tag))
         File.Delete(AppFile("evacdata/flrisk.rsk"))
@@ -249,9 +249,9 @@ Public Class UpdateTests
         Assert.Throws(Of Exception)(Sub() RunReport(f, "Facility Timing Details"))
         Dim listing As String = AppFile("filesizes.txt")
         File.WriteAllText(listing, Text.RegularExpressions.Regex.Replace(File.ReadAllText(listing), "(""plugins.cfg"",)""[^""]*""", "$1""Jan 01 2000"""))
-        TestsA.UpdateNow(f)
-        Assert.True(File.Exists(ctt), String.Join(" | ", TestsA.LogLines()))
-        Assert.Contains(TestsA.LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
+        TestTools.UpdateNow(f)
+        Assert.True(File.Exists(ctt), String.Join(" | ", TestTools.LogLines()))
+        Assert.Contains(TestTools.LogLines(), Function(l) l.Contains("Unzipped") AndAlso l.Contains("FLevac.zip"))
         Assert.Equal("risk profile", CStr(RunReport(f, "Risk Profile for FL").Tag))
         ' The facility fetched is listed again, in its place.
         Dim reports As ListBox.ObjectCollection = Global.Ellaza.My.MyProject.Forms.ReportsSelectionForm.ReportsList.Items
@@ -262,9 +262,9 @@ Public Class UpdateTests
     <Fact>
     Public Sub VersionButtonShowsTheListedVersion()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.UpdateNow(f)
+        TestTools.UpdateNow(f)
         Dim latest As String = Nothing, running As String = Nothing
-        Using TestsA.WhenShown(Of Global.Ellaza.InfoForm2)(Sub(d)
+        Using TestTools.WhenShown(Of Global.Ellaza.InfoForm2)(Sub(d)
                                                         latest = d.LatestVersionLabel.Text
                                                         running = d.ThisVersionLabel.Text
                                                         d.Button1.PerformClick()
@@ -280,9 +280,9 @@ Public Class UpdateTests
     <Fact>
     Public Sub LogLinkShowsTheSessionLog()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
-        TestsA.UpdateNow(f)
+        TestTools.UpdateNow(f)
         Dim shown As List(Of String) = Nothing
-        Using TestsA.WhenShown(Of Global.Ellaza.LogForm)(Sub(d)
+        Using TestTools.WhenShown(Of Global.Ellaza.LogForm)(Sub(d)
                                                       shown = d.LogListBox.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
                                                       d.CloseButton.PerformClick()
                                                   End Sub)
@@ -298,12 +298,12 @@ Public Class UpdateTests
         Dim site As String = PrimaryWebSiteURL
         PrimaryWebSiteURL = "http://127.0.0.1:1"
         Try
-            TestsA.UpdateNow(f)
+            TestTools.UpdateNow(f)
         Finally
             PrimaryWebSiteURL = site
         End Try
-        Assert.Contains("There was an error connecting to the website", TestsA.Announcement())
-        Assert.Contains("Will recheck in 1 minute", TestsA.Announcement())
+        Assert.Contains("There was an error connecting to the website", TestTools.Announcement())
+        Assert.Contains("Will recheck in 1 minute", TestTools.Announcement())
         Assert.Equal(PollTimerStats.PollIntervalInSeconds - 60, PollTimerStats.ElapsedTimeInSeconds)
         Assert.Contains("Error connecting", f.lblStatusBar.Text)
     End Sub
@@ -315,17 +315,17 @@ Public Class UpdateTests
         Dim shown As String = Nothing
         PrimaryWebSiteURL = site & "/nothing-here"
         Try
-            Using TestsA.WhenShown(Of Global.Ellaza.DownloadErrorForm)(Sub(d)
+            Using TestTools.WhenShown(Of Global.Ellaza.DownloadErrorForm)(Sub(d)
                                                                     If shown Is Nothing Then shown = d.Label2.Text
                                                                     d.Close()
                                                                 End Sub)
-                TestsA.ClickTool(f.btnUpdateNow)
+                TestTools.ClickTool(f.btnUpdateNow)
             End Using
         Finally
             PrimaryWebSiteURL = site
         End Try
         Assert.NotNull(shown)
         Assert.EndsWith("filesizes.txt", shown)
-        Assert.NotNull(TestsA.NodeWith(f.ActiveTreeView.Nodes, "TALON"))
+        Assert.NotNull(TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON"))
     End Sub
 End Class
