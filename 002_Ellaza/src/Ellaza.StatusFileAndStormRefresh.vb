@@ -158,8 +158,7 @@ Retry:
 
         Catch ex As Exception
             If Not InRetryLoops Then
-                Dim messag = " An error has occurred in loading " & ErrFileName & vbCrLf & "will try to restore with backup file"
-                TimedAlert(messag)
+                TimedAlert(" An error has occurred in loading " & ErrFileName & vbCrLf & "will try to restore with backup file")
 
                 ErrFileName = A_PublicSubs.Folders.HurrevacAppDataDirectory & "\GISStatus.bak"
                 InRetryLoops = True

@@ -473,8 +473,7 @@ LowerYears:
         Catch ex As Exception
             ' The error is shown and the method then carries on to restore the timer and end the
             ' update.
-            Dim errMsg As String = "There was an error in the InitializeArchiveTreeView routine: " + Err.Description
-            TimedAlert(errMsg)
+            TimedAlert("There was an error in the InitializeArchiveTreeView routine: " + Err.Description)
 
         End Try
 

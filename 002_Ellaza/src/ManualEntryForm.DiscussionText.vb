@@ -333,8 +333,7 @@ NextAdvy:
         Catch Ex As Exception
             ' Any failure (missing template, bad date, too many lines) lands here, and lines
             ' already printed stay in the output.
-            Dim MessageString As String = "Error in the WriteDiscuss routine"
-            MsgBox(MessageString)
+            MsgBox("Error in the WriteDiscuss routine")
         End Try
     End Sub
     ''' <summary>

@@ -180,8 +180,7 @@ Jump:
             CountyDTPHoursToDecisionDone = True
 
         Catch ex As Exception
-            Dim xxx As String = "error in risk profile routine CountyDirectHitHoursToDecision"
-            MsgBox(xxx)
+            MsgBox("error in risk profile routine CountyDirectHitHoursToDecision")
         End Try
 
     End Sub
@@ -331,8 +330,7 @@ Badexit:
             CountyDTPDecisionTimeOfDayDone = True
 
         Catch ex As Exception
-            Dim ss As String = "error in risk profile routine CountyDTPDecisionTimeOfDay"
-            MsgBox(ss)
+            MsgBox("error in risk profile routine CountyDTPDecisionTimeOfDay")
         End Try
 
     End Sub
@@ -437,8 +435,7 @@ Badexit:
 
 
         Catch ex As Exception
-            Dim xxx As String = "error in risk profile routine StormFwdSpeedChange"
-            MsgBox(xxx)
+            MsgBox("error in risk profile routine StormFwdSpeedChange")
         End Try
 
     End Sub

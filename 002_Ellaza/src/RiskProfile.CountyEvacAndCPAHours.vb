@@ -123,8 +123,7 @@ Partial Module RiskProfile
         Catch ex As Exception
             ' Each routine here catches all errors, shows a message and returns without setting
             ' its Done flag, so a later caller will run it again.
-            Dim strError As String = "error in risk profile routine EvacZoneUpOneCat"
-            MsgBox(strError)
+            MsgBox("error in risk profile routine EvacZoneUpOneCat")
         End Try
     End Sub
 
@@ -166,8 +165,7 @@ Partial Module RiskProfile
             CountyGetTouristOccupancyDone = True
 
         Catch ex As Exception
-            Dim strError As String = "error in risk profile routine GetTouristOccupancy"
-            MsgBox(strError)
+            MsgBox("error in risk profile routine GetTouristOccupancy")
         End Try
     End Sub
 
@@ -336,8 +334,7 @@ Partial Module RiskProfile
             CountyCPATropStormWindHoursDone = True
 
         Catch ex As Exception
-            Dim strError As String = "error in risk profile routine CountyCPATropStormWindHours"
-            MsgBox(strError)
+            MsgBox("error in risk profile routine CountyCPATropStormWindHours")
         End Try
     End Sub
 
@@ -447,8 +444,7 @@ Partial Module RiskProfile
             CountyGetClearanceTimeDone = True
 
         Catch ex As Exception
-            Dim strError As String = "error in risk profile routine GetCountyClearanceTime"
-            MsgBox(strError)
+            MsgBox("error in risk profile routine GetCountyClearanceTime")
         End Try
     End Sub
 
@@ -557,8 +553,7 @@ Partial Module RiskProfile
             CountyCPAHoursToDecisionDone = True
 
         Catch ex As Exception
-            Dim strError As String = "error in risk profile routine CountyCPAHoursToDecision"
-            MsgBox(strError)
+            MsgBox("error in risk profile routine CountyCPAHoursToDecision")
         End Try
     End Sub
 
@@ -573,8 +568,7 @@ Partial Module RiskProfile
             LookUp = Offset
             NewDate = (DateAdd("h", LookUp, InitialDate))
         Catch ex As Exception
-            Dim strError As String = "error in risk profile routine GetNewDateFromHrsOffset"
-            MsgBox(strError)
+            MsgBox("error in risk profile routine GetNewDateFromHrsOffset")
         End Try
     End Sub
 End Module

@@ -185,8 +185,7 @@ Partial Module RiskProfile
 
 
         Catch ex As Exception
-            Dim tempstring2 As String = "error in risk profile routine ComputeRPMEOWEffects"
-            MsgBox(tempstring2)
+            MsgBox("error in risk profile routine ComputeRPMEOWEffects")
         End Try
     End Sub
 
@@ -336,8 +335,7 @@ World_NextRegion:
             StateRegionsInErrorConeDone = True
 
         Catch ex As Exception
-            Dim tempstring2 As String = "error in risk profile routine StateRegionsInErrorCone"
-            MsgBox(tempstring2)
+            MsgBox("error in risk profile routine StateRegionsInErrorCone")
         End Try
     End Sub
 
@@ -453,8 +451,7 @@ World_NextRegion:
             StateInWatchOrWarnDone = True
 
         Catch ex As Exception
-            Dim tempstring2 As String = "error in risk profile routine StateInWatchWarn"
-            MsgBox(tempstring2)
+            MsgBox("error in risk profile routine StateInWatchWarn")
         End Try
     End Sub
 
@@ -553,8 +550,7 @@ World_NextRegion:
             StateStrikeProbAbsoluteDone = True
 
         Catch ex As Exception
-            Dim tempstring2 As String = "error in risk profile routine StateStrikeProbAbsolute"
-            MsgBox(tempstring2)
+            MsgBox("error in risk profile routine StateStrikeProbAbsolute")
         End Try
     End Sub
 

@@ -127,8 +127,7 @@ NextArea:   If TempBoolean Then
             StateRegionsInWindSwathDone = True
 
         Catch ex As Exception
-            Dim mess As String = "error in risk profile routine StateRegionsInWindSwath"
-            MsgBox(mess)
+            MsgBox("error in risk profile routine StateRegionsInWindSwath")
         End Try
     End Sub
 
@@ -245,8 +244,7 @@ Next_CountyIndex:
             CountiesInWatchOrWarnDone = True
 
         Catch ex As Exception
-            Dim mess As String = "error in risk profile routine CountiesInWatchOrWarn"
-            MsgBox(mess)
+            MsgBox("error in risk profile routine CountiesInWatchOrWarn")
         End Try
     End Sub
 

@@ -405,8 +405,7 @@ SubDone:
             Ellaza.WaitCursorOff()
 
         Catch ex As Exception
-            Dim stuff As String = "error in risk profile routine DoRiskProfile"
-            MsgBox(stuff)
+            MsgBox("error in risk profile routine DoRiskProfile")
 
         End Try
 

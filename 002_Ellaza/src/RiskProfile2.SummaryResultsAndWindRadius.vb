@@ -432,8 +432,7 @@ xxx:
             End If
 
         Catch ex As Exception
-            Dim Mess As String = "error in RadiusOfMaxTropStormWindIncrease"
-            MsgBox(Mess)
+            MsgBox("error in RadiusOfMaxTropStormWindIncrease")
         End Try
     End Sub
 

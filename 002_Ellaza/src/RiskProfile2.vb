@@ -222,8 +222,7 @@ Partial Module RiskProfile2
             StateCloseToOneWaySetupDone = True
 
         Catch ex As Exception
-            Dim ResultString = "error in risk profile routine StateCloseToOneWaySetup"
-            MsgBox(ResultString)
+            MsgBox("error in risk profile routine StateCloseToOneWaySetup")
         End Try
 
     End Sub
@@ -335,8 +334,7 @@ Partial Module RiskProfile2
             StateHrsDaylightAfterOneWaySetupDone = True
 
         Catch ex As Exception
-            Dim ResultString = "error in risk profile routine StateHrsDaylightAfterOneWaySetup"
-            MsgBox(ResultString)
+            MsgBox("error in risk profile routine StateHrsDaylightAfterOneWaySetup")
         End Try
 
     End Sub
@@ -447,8 +445,7 @@ Partial Module RiskProfile2
             StateHrsLeftForOneWayOptionDone = True
 
         Catch ex As Exception
-            Dim ResultString = "error in risk profile routine StateHoursLeftForOneWayOption"
-            MsgBox(ResultString)
+            MsgBox("error in risk profile routine StateHoursLeftForOneWayOption")
         End Try
 
     End Sub
@@ -502,8 +499,7 @@ Partial Module RiskProfile2
             StateGetTouristOccupancyDone = True
 
         Catch ex As Exception
-            Dim ResultString = "error in risk profile routine StateGetTouristOccupancy"
-            MsgBox(ResultString)
+            MsgBox("error in risk profile routine StateGetTouristOccupancy")
         End Try
 
     End Sub
@@ -576,8 +572,7 @@ Partial Module RiskProfile2
             End If
 
         Catch ex As Exception
-            Dim ResultString = "Error found in risk profile routine FigureIfLiveOrOld"
-            MsgBox(ResultString)
+            MsgBox("Error found in risk profile routine FigureIfLiveOrOld")
         End Try
 
     End Sub
@@ -742,8 +737,7 @@ Partial Module RiskProfile2
             AngleToCoastlineDone = True
 
         Catch ex As Exception
-            Dim ResultString = "error in risk profile routine AngleToCoastline"
-            MsgBox(ResultString)
+            MsgBox("error in risk profile routine AngleToCoastline")
         End Try
 
     End Sub

@@ -1994,8 +1994,7 @@ Module mod_MapRoutines
             ' ErrorFoundInStormComputation stays False on this path.
             If CurrentStormTotalRecords = 0 Then
                 Kill(AdvyFil)
-                Dim MsgBoxString As String = AdvyFil & " is a corrupted .stm file" & vbCr & "select again to download a fresh file"
-                MsgBox(MsgBoxString)
+                MsgBox(AdvyFil & " is a corrupted .stm file" & vbCr & "select again to download a fresh file")
                 Exit Sub
             End If
 
