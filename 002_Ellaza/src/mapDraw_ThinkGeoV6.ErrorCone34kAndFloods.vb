@@ -53,8 +53,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' A refresh removes the stored overlay so the code below rebuilds it instead of
         ' reusing it.
         If refresh Then
-            Dim tlayer As String = LayerName
-            If Map.Overlays.Contains(tlayer) Then Map.Overlays.Remove(tlayer)
+            If Map.Overlays.Contains(LayerName) Then Map.Overlays.Remove(LayerName)
         End If
 
         If Map.Overlays.Contains(LayerName) Then

@@ -256,11 +256,9 @@ Partial Module mod_ReportsGraph
             ' The key is "lat lon", so the second token becomes X (longitude) and the first
             ' becomes Y (latitude).
             Dim point = New PointShape(coordinates(1), coordinates(0))
-            Dim result = New KeyValuePair(Of PointShape, Double)(point, closest.Value)
-            Return result
+            Return New KeyValuePair(Of PointShape, Double)(point, closest.Value)
         Else
-            Dim emptyResult As New KeyValuePair(Of PointShape, Double)
-            Return emptyResult
+            Return New KeyValuePair(Of PointShape, Double)
         End If
     End Function
 
