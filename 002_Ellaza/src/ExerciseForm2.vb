@@ -191,7 +191,7 @@ Public Class ExerciseForm2
 
         Result = MsgBox(TestStr, MsgBoxStyle.YesNo)
 
-        If Result = 7 Then      '  function returns 7 (msgno) if user presses the NO button,  returns 6 (msgyes) if YES button is pressed
+        If Result = MsgBoxResult.No Then
             Exit Sub
         End If
 
