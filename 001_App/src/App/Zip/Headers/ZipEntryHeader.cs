@@ -68,7 +68,7 @@ namespace App.Zip.Headers
 							h = ArchiveCommentText.Length;
 						if (EndRecord.CentralDirOffset > 4294967295 || EndRecord.TotalEntries >= 65536 || forceZip64)
 							h += 76;
-						return 22 + h;
+						return ZipConstants.EndRecordFixedLength + h;
 
 					case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
 						if (Name != null)
@@ -93,7 +93,7 @@ namespace App.Zip.Headers
 						if (z > 0)
 							h += z + 4;
 
-						return 46 + h;
+						return ZipConstants.CentralHeaderFixedLength + h;
 					case Briderix.CalriTo.Zip.HeaderType.Local:
 						if (Name != null)
 							h = Name.Length;
@@ -105,7 +105,7 @@ namespace App.Zip.Headers
 							h += 10 + Name.Length * 2 + Path.Length * 2;
 						if (Size > 4294967295 || CompressedSize > 4294967295 || forceZip64)
 							h += 20;
-						return h + 30;
+						return h + ZipConstants.LocalHeaderFixedLength;
 
 					default:
 						return 0;
@@ -628,7 +628,7 @@ namespace App.Zip.Headers
 				case Briderix.CalriTo.Zip.HeaderType.CentralDirEndRecord:
 				{
 					long len = srcStream.Length;//Current Stream length
-					long rlen = 65536 + 22;
+					long rlen = 65536 + ZipConstants.EndRecordFixedLength;
 					if (len < 65536)
 					{
 						srcStream.Position = 0;
@@ -641,7 +641,7 @@ namespace App.Zip.Headers
 					byte[] buffer = new byte[rlen];
 					srcStream.Read(buffer, 0, (int)rlen);
 					/* now to find where the Central Dir end record starts we need to find its signature.  */
-					int ptr = FindSignatureOffset(buffer, (int)(rlen - (22 - 4)), ZipConstants.EndOfCentralDirectorySignature);
+					int ptr = FindSignatureOffset(buffer, (int)(rlen - (ZipConstants.EndRecordFixedLength - 4)), ZipConstants.EndOfCentralDirectorySignature);
 
 					if (ptr != -1)
 					{
@@ -684,7 +684,7 @@ namespace App.Zip.Headers
 						if (EndRecord.CentralDirOffset == 0xffffffff)
 						{
 							// Read Locator signature.
-							ptr = offset - 20;
+							ptr = offset - ZipConstants.Zip64LocatorLength;
 							int TestCentralDirSig64Pos = PathUtil.ReadInt32Unchecked(buffer, ref ptr);
 							if (TestCentralDirSig64Pos != ZipConstants.Zip64EndLocatorSignature)
 								throw new System.Exception("Proper Zip64 Central Directory Locator signature not found where it was expected.");
@@ -754,8 +754,8 @@ namespace App.Zip.Headers
 				case Briderix.CalriTo.Zip.HeaderType.CentralDirEntry:
 				{
 					// First buffer of the CEntry until the end of the Central Dir filename etc comes into play.
-					byte[] buffer = new byte[46];
-					srcStream.Read(buffer, 0, 46);
+					byte[] buffer = new byte[ZipConstants.CentralHeaderFixedLength];
+					srcStream.Read(buffer, 0, ZipConstants.CentralHeaderFixedLength);
 					int ptr = 0;
 
 					// Read the CentralDir Signature.
@@ -922,7 +922,7 @@ namespace App.Zip.Headers
 				{
 					int ptr = 0;
 					byte[] b = null;
-					int HeaderSize = 30;//HeaderSize is now the BufferSize
+					int HeaderSize = ZipConstants.LocalHeaderFixedLength;//HeaderSize is now the BufferSize
 					byte[] buffer = null;
 					buffer = new byte[HeaderSize];
 					int r1 = srcStream.Read(buffer, 0, HeaderSize);
