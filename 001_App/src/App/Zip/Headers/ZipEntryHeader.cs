@@ -212,7 +212,7 @@ namespace App.Zip.Headers
 
 						// Write Version made by and Version needed to extract.
 						PathUtil.WriteUInt16(record, ref i, 10);
-						PathUtil.WriteUInt16(record, ref i, 10);
+						PathUtil.WriteUInt16(record, ref i, ZipConstants.MinVersionNeeded);
 
 						// Write Number of this disk.
 						PathUtil.WriteUInt32(record, ref i, EndRecord.DiskNumber);
@@ -293,7 +293,7 @@ namespace App.Zip.Headers
 					byte[] record = new byte[hSize];
 
 					int programVersion = 10;
-					int softwareVersion = 10;
+					int softwareVersion = ZipConstants.MinVersionNeeded;
 					int j = 0;
 
 					// Write the Central Dir entry signature.
@@ -493,7 +493,7 @@ namespace App.Zip.Headers
 						AesData.AesStrength = (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes128Bit) ? 1 : (EncryptionMode == Briderix.CalriTo.Zip.Encryption.Aes192Bit) ? 2 : 3;
 					int hSize = HeaderSize;
 					byte[] record = new byte[hSize];
-					int programVersionNeeded = 10;
+					int programVersionNeeded = ZipConstants.MinVersionNeeded;
 					int ptr = 0;
 
 					PathUtil.WriteUInt32(record, ref ptr, ZipConstants.LocalFileHeaderSignature);
