@@ -35,7 +35,7 @@ namespace  App.Zip.Headers
 		{
 			this.AesHeaderId = ZipConstants.AesExtraHeaderId;
 			this.AesDataSize = ZipConstants.AesDataSize;
-			this.VendorVersion = 2;
+			this.VendorVersion = ZipConstants.SupportedVersionTwo;
 			this.VendorId = ZipConstants.AesVendorId;
 		}
 	}

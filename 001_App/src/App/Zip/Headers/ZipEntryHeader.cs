@@ -607,7 +607,7 @@ namespace App.Zip.Headers
 		{
 			AesData.AesHeaderId = ZipConstants.AesExtraHeaderId;
 			AesData.AesDataSize = ZipConstants.AesDataSize;
-			AesData.VendorVersion = 2;   // Vendor version AE-2.
+			AesData.VendorVersion = ZipConstants.SupportedVersionTwo;   // Vendor version AE-2.
 			System.Array.Copy(ZipConstants.AesVendorId, 0, AesData.VendorId, 0, 2);  // "AE" vendor ID
 
 			PathUtil.WriteUInt16(buffer, ref position, AesData.AesHeaderId);	// Heading ID
@@ -1052,7 +1052,7 @@ namespace App.Zip.Headers
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 			}
 			AesData.VendorVersion = PathUtil.ReadUInt16(data, ref ptr);
-			if (AesData.VendorVersion != 1 && AesData.VendorVersion != 2)
+			if (AesData.VendorVersion != ZipConstants.SupportedVersionOne && AesData.VendorVersion != ZipConstants.SupportedVersionTwo)
 			{
 				throw new Briderix.CalriTo.Zip.ZipException(Briderix.CalriTo.Zip.ErrorCode.InvalidWzAESEncryptionFormat);
 			}
