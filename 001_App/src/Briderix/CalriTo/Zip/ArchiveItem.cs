@@ -312,8 +312,8 @@ namespace Briderix.CalriTo.Zip
             }
             set
             {
-                // The accepted range is -1 to 4, where -1 means inherit.
-                if ((int)value < -1 ||(int) value > 4)
+                // The accepted range is -1 to Triple, where -1 means inherit.
+                if ((int)value < -1 || value > Encryption.Triple)
                 {
                     ReportException( ErrorCode.PropertyValueOutOfRange);
                     return;
@@ -848,7 +848,7 @@ namespace Briderix.CalriTo.Zip
             }
             set
             {
-                if ((int)value < 0 || (int)value > 1)
+                if (value < Format.Zip || value > Format.Gzip)
                 {
                     ReportException(ErrorCode.PropertyValueOutOfRange);
                     return;
@@ -1033,7 +1033,7 @@ namespace Briderix.CalriTo.Zip
                     }
                     Stream cmpStream =inStream;
                     long beginPos = cmpStream.Position;
-                    if (!sameEncyptMethod &&(int)Encryption != (int)Encryption.None)
+                    if (!sameEncyptMethod && Encryption != Encryption.None)
                     {
                         if (Encryption == Encryption.Standard)
                         {
