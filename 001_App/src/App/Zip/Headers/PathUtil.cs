@@ -191,7 +191,7 @@ namespace App.Zip.Headers
 			switch (encryption)
 			{
 				case Briderix.CalriTo.Zip.Encryption.Standard: return ZipConstants.TraditionalEncryptionHeaderSize;
-				case Briderix.CalriTo.Zip.Encryption.Aes128Bit: return 8 + 2;
+				case Briderix.CalriTo.Zip.Encryption.Aes128Bit: return ZipConstants.SaltSize8 + 2;
 				case Briderix.CalriTo.Zip.Encryption.Aes192Bit: return 12 + 2;
 				case Briderix.CalriTo.Zip.Encryption.Triple: return 16 + 2;
 				default: return 0;

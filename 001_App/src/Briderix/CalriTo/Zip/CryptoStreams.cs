@@ -191,7 +191,7 @@ namespace Briderix.CalriTo.Zip
 
 		public static int KeyLength(Encryption encryption)
 		{
-			return encryption == Encryption.Aes128Bit ? 16 : (encryption == Encryption.Aes192Bit ? 24 : 32);
+			return encryption == Encryption.Aes128Bit ? ZipConstants.AesKeyLength128 : (encryption == Encryption.Aes192Bit ? 24 : 32);
 		}
 
 		public byte[] Verifier { get { return verifier; } }
