@@ -27,7 +27,7 @@ namespace  App.Zip.Headers
 		private void InitializeBuffers()
 		{
 			this.PasswordVerifier = new byte[2];
-			this.AuthenticationCode = new byte[10];
+			this.AuthenticationCode = new byte[Briderix.CalriTo.Zip.AesCtrTransform.MacLength];
 			this.VendorId = new byte[2];
 		}
 

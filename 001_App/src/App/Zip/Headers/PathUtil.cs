@@ -201,7 +201,7 @@ namespace App.Zip.Headers
 		// The AES authentication code after the data.
 		internal static int GetAuthenticationCodeSize(Briderix.CalriTo.Zip.Encryption encryption)
 		{
-			return (encryption > Briderix.CalriTo.Zip.Encryption.Standard && encryption <= Briderix.CalriTo.Zip.Encryption.Triple) ? 10 : 0;
+			return (encryption > Briderix.CalriTo.Zip.Encryption.Standard && encryption <= Briderix.CalriTo.Zip.Encryption.Triple) ? Briderix.CalriTo.Zip.AesCtrTransform.MacLength : 0;
 		}
 	}
 }
