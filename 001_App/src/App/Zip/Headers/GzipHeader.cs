@@ -52,7 +52,7 @@ namespace App.Zip.Headers
 			//We write it to the stream
 			stream.WriteByte(31);//ID1
 			stream.WriteByte(139);//ID2
-			stream.WriteByte(8);// CM deflate   
+			stream.WriteByte(ZipConstants.DeflateMethod);// CM deflate   
 			int flags = 0;
 
 			if (Name != "")
@@ -118,7 +118,7 @@ namespace App.Zip.Headers
 				int flagByte;
 				if (stream.ReadByte() != 0x1f) return false;//ID1
 				if (stream.ReadByte() != 0x8b) return false;//ID2
-				if (stream.ReadByte() != 0x08) return false;//CM   8 compression deflate
+				if (stream.ReadByte() != ZipConstants.DeflateMethod) return false;//CM compression deflate
 				Method = Briderix.CalriTo.Zip.CompressionMethod.Deflate;
 				flagByte = stream.ReadByte();//FLG
 				isText = Convert.ToBoolean(0x01 & flagByte);//Text
