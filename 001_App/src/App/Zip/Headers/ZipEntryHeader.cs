@@ -821,7 +821,7 @@ namespace App.Zip.Headers
 							PathUtil.SplitPath(CentralEntry.FileName, ref name, ref path);// Assign [name = PureFilename] , [path = Path]
 
 							// Check for encryption and for the headers in [Extra Data Fields]
-							if ((int)(CentralEntry.Flags & 1) > 0)
+							if ((CentralEntry.Flags & 1) > 0)
 							{
 								EncryptionMode = Briderix.CalriTo.Zip.Encryption.Standard;
 							}
