@@ -54,9 +54,9 @@ namespace Briderix.CalriTo.Zip
             {
                 // Attribute bits that are not supported are refused with an exception. Only plain
                 // file bits such as ReadOnly, Hidden, System, Directory and Archive are accepted.
-                if (((int)value & 2048) == 2048 || ((int)value & 64) == 64 || ((int)value & 16384) == 16384
-                    || ((int)value & 8192) == 8192 || ((int)value & 4096) == 4096 || ((int)value & 1024) == 1024
-                    || ((int)value & 512) == 512 || ((int)value & 256) == 256)
+                if ((value & FileAttributes.Compressed) == FileAttributes.Compressed || (value & FileAttributes.Device) == FileAttributes.Device || (value & FileAttributes.Encrypted) == FileAttributes.Encrypted
+                    || (value & FileAttributes.NotContentIndexed) == FileAttributes.NotContentIndexed || (value & FileAttributes.Offline) == FileAttributes.Offline || (value & FileAttributes.ReparsePoint) == FileAttributes.ReparsePoint
+                    || (value & FileAttributes.SparseFile) == FileAttributes.SparseFile || (value & FileAttributes.Temporary) == FileAttributes.Temporary)
                 {
                     ReportException(ErrorCode.NotSupported);
                     return;
