@@ -10,7 +10,7 @@ Partial Module RiskProfile
         Dim hrstoldist As Single
         Dim tdist, segmin As Single
         Dim fcstcomp As Single
-        Dim murls As Single
+        Dim mintrackdist As Single
         Dim fcstdiff As Single
         Dim fcsthr As Short
         Dim azimuth As Short
@@ -22,7 +22,7 @@ Partial Module RiskProfile
         Dim p As Short
         Dim minhours As Single
         Dim shcity As String = ""
-        Dim shmurls As Single
+        Dim cpatswindhrs As Single
         Dim shbin As Single
         Dim errStr As String
 
@@ -50,7 +50,7 @@ Partial Module RiskProfile
                     GoTo NextCounty
                 End If
 
-                shmurls = 73
+                cpatswindhrs = 73
                 For fcsthr = 0 To 72
 
                     'find closest edge point
@@ -58,7 +58,7 @@ Partial Module RiskProfile
                     ge = 0
                     r1bin = 999
                     fcstcomp = 10000
-                    murls = 10000
+                    mintrackdist = 10000
 
                     For mm = 0 To 4
                         wlat = EdgeCoordsArray(p).Lat(mm)
@@ -116,7 +116,7 @@ Partial Module RiskProfile
                         If Math.Abs(r1bin - r2bin) >= 15 And Math.Abs(r1bin - r2bin) <= 21 Then
                             noio = -1
                             ge = -1
-                            murls = 0
+                            mintrackdist = 0
                             shbin = movebin
                         End If
 
@@ -129,8 +129,8 @@ Partial Module RiskProfile
                         tdist = System.Math.Atan(shlat / shlon)
                         segmin = System.Math.Cos(tdist)
                         hrstoldist = shlon / segmin
-                        If hrstoldist < murls Then
-                            murls = hrstoldist
+                        If hrstoldist < mintrackdist Then
+                            mintrackdist = hrstoldist
                             shbin = movebin
                         End If
 
@@ -148,14 +148,14 @@ Partial Module RiskProfile
                         If hrstoldist < fcstdiff Then
                             noio = -1
                             ge = -1
-                            shmurls = fcsthr
+                            cpatswindhrs = fcsthr
                             CountyCPAWindHours(ii) = fcsthr
                         End If
 
                     Next mm
 'finished with angles and edge points
-                    If shmurls < minhours Then
-                        minhours = shmurls
+                    If cpatswindhrs < minhours Then
+                        minhours = cpatswindhrs
                         shcity = RPCCountyName(ii)
                     End If
 
@@ -168,20 +168,20 @@ NextCounty:
             Next ii
             ' If no county qualifies, minhours stays 10000. StateCPATSWindHrs gets that value
             ' before the clamp and before the real-time shift.
-            shmurls = minhours
-            StateCPATSWindHrs = shmurls
-            If shmurls > 72 Then
-                shmurls = 73
+            cpatswindhrs = minhours
+            StateCPATSWindHrs = cpatswindhrs
+            If cpatswindhrs > 72 Then
+                cpatswindhrs = 73
             End If
-            If shmurls < 73 Then
+            If cpatswindhrs < 73 Then
                 ' The real-time offset applies only to a real arrival, not to the 73 marker.
-                shmurls = shmurls - RPRealTimeDiff
+                cpatswindhrs = cpatswindhrs - RPRealTimeDiff
             End If
-            Call GetAmountCategoryState(shmurls)
+            Call GetAmountCategoryState(cpatswindhrs)
             ' Reached only without an error. After a caught error the flag stays False, so a later
             ' call runs again.
             StateCPATropStormWindHoursDone = True
-            If shmurls < 73 Then
+            If cpatswindhrs < 73 Then
                 StateResultAmount(RPGroup, RPCriteria) = " " + StateResultAmount(RPGroup, RPCriteria) + " hrs in " + shcity
             Else
                 StateResultAmount(RPGroup, RPCriteria) = " No tropical storm winds in 72 hrs"
