@@ -16,8 +16,8 @@ Partial Module RiskProfile
         Dim azimuth As Short
         Dim r1bin, r2bin As Short
         Dim mm As Short
-        Dim noio As Short
-        Dim ge As Short
+        Dim zerohrs As Short
+        Dim insideflag As Short
         Dim ii As Short
         Dim p As Short
         Dim minhours As Single
@@ -54,8 +54,8 @@ Partial Module RiskProfile
                 For fcsthr = 0 To 72
 
                     'find closest edge point
-                    noio = 0
-                    ge = 0
+                    zerohrs = 0
+                    insideflag = 0
                     r1bin = 999
                     fcstcomp = 10000
                     mintrackdist = 10000
@@ -114,8 +114,8 @@ Partial Module RiskProfile
                         ' taken as inside the wind field, and the hour search ends after this
                         ' hour.
                         If Math.Abs(r1bin - r2bin) >= 15 And Math.Abs(r1bin - r2bin) <= 21 Then
-                            noio = -1
-                            ge = -1
+                            zerohrs = -1
+                            insideflag = -1
                             mintrackdist = 0
                             shbin = movebin
                         End If
@@ -146,8 +146,8 @@ Partial Module RiskProfile
                         ' An edge point closer to the center than the 34 kt radius is inside
                         ' tropical storm winds at this hour.
                         If hrstoldist < fcstdiff Then
-                            noio = -1
-                            ge = -1
+                            zerohrs = -1
+                            insideflag = -1
                             cpatswindhrs = fcsthr
                             CountyCPAWindHours(ii) = fcsthr
                         End If
@@ -159,7 +159,7 @@ Partial Module RiskProfile
                         shcity = RPCCountyName(ii)
                     End If
 
-                    If ge = -1 Then
+                    If insideflag = -1 Then
                         Exit For
                     End If
                 Next fcsthr
