@@ -262,7 +262,7 @@ DoneSavingFile:
         Dim tmpDir As Short
         Dim tmpMEOW() As LatLon
         Dim CurrentStmDate As String = ""
-        Dim Tsug2() As GISAttributeArray
+        Dim PointAttributes() As GISAttributeArray
         Dim pnts2() As LatLon
         Dim NumPoints As Short
 
@@ -648,7 +648,7 @@ SkipOneQPFPolygon:
                 'Track
                 If GISExportFieldType = 2 Then
                     ReDim pnts2(CurrentStormThisRecord)
-                    ReDim Tsug2(CurrentStormThisRecord)
+                    ReDim PointAttributes(CurrentStormThisRecord)
                     Call ComputePastPositHours()
                     For I = 0 To CurrentStormThisRecord - 1
                         pnts2(I).Lat = Advisory1(I + 1).InitLat
@@ -661,17 +661,17 @@ SkipOneQPFPolygon:
                         ' The label keeps the date and hour up to the first colon plus AM/PM,
                         ' right-aligned in 22 characters. For example, "8/25/2005 2:00:00 PM"
                         ' becomes "8/25/2005 2 PM".
-                        Tsug2(I).Text = RSet(Microsoft.VisualBasic.Left(CurrentStmDate, InStr(CurrentStmDate, ":") - 1) & " " & TimeAMPM, 22)
+                        PointAttributes(I).Text = RSet(Microsoft.VisualBasic.Left(CurrentStmDate, InStr(CurrentStmDate, ":") - 1) & " " & TimeAMPM, 22)
                         ' The maximum wind is converted from knots to mph. For example, 100 gives
                         ' 115.
-                        Tsug2(I).Num = Advisory1(I + 1).InitMaxWind * 1.15
+                        PointAttributes(I).Num = Advisory1(I + 1).InitMaxWind * 1.15
                     Next I
                     NumPoints = CurrentStormThisRecord
                     If GISExportFieldType = 2 Then
-                        Call WriteGISPointsToFile(pnts2, NumPoints, Tsug2, False, True)
+                        Call WriteGISPointsToFile(pnts2, NumPoints, PointAttributes, False, True)
                         Call WriteGISLinesToFile(pnts2, NumPoints, "0", False, True)
                     Else
-                        Call WriteGISPointsToFile(pnts2, NumPoints, Tsug2, False, False)
+                        Call WriteGISPointsToFile(pnts2, NumPoints, PointAttributes, False, False)
                         Call WriteGISLinesToFile(pnts2, NumPoints, "0", False, False)
                     End If
 
@@ -692,7 +692,7 @@ SkipOneQPFPolygon:
                     End If
                 Next Hr
                 ReDim pnts2(NumPoints - 1)
-                ReDim Tsug2(NumPoints - 1)
+                ReDim PointAttributes(NumPoints - 1)
                 For Hr = 0 To NumPoints - 1
 
                     pnts2(Hr).Lat = FcstLat(ForecastedHours(Hr + 1))
@@ -701,11 +701,11 @@ SkipOneQPFPolygon:
                     CurrentStmDate = Trim(FcstHourDateTime(ForecastedHours(Hr + 1)))
                     If InStr(CurrentStmDate, ":") = 0 Then CurrentStmDate = CurrentStmDate & " 12:00:00 AM"
                     TimeAMPM = Microsoft.VisualBasic.Right(CurrentStmDate, 2)
-                    Tsug2(Hr).Text = RSet(Microsoft.VisualBasic.Left(CurrentStmDate, InStr(CurrentStmDate, ":") - 1) & " " & TimeAMPM, 22)
-                    Tsug2(Hr).Num = MaxWind(ForecastedHours(Hr + 1)) * 1.15
+                    PointAttributes(Hr).Text = RSet(Microsoft.VisualBasic.Left(CurrentStmDate, InStr(CurrentStmDate, ":") - 1) & " " & TimeAMPM, 22)
+                    PointAttributes(Hr).Num = MaxWind(ForecastedHours(Hr + 1)) * 1.15
                 Next Hr
 
-                Call WriteGISPointsToFile(pnts2, NumPoints, Tsug2, False, True)
+                Call WriteGISPointsToFile(pnts2, NumPoints, PointAttributes, False, True)
 
                 Call WriteGISLinesToFile(pnts2, NumPoints, "120", False, True)
 
