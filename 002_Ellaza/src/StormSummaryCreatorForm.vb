@@ -1069,9 +1069,9 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
     ''' stays 1000 only when no location qualified.
     ''' </summary>
     Private Function ClosestWindProbabilityLocationToCounty() As String
-        Dim pajeW34 As Integer
-        Dim pajeW50 As Integer
-        Dim pajeW64 As Integer
+        Dim windProb34 As Integer
+        Dim windProb50 As Integer
+        Dim windProb64 As Integer
 
         Dim locName As String = String.Empty
         Dim diffZ As Decimal = 1000
@@ -1096,9 +1096,9 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
                     y += 1 'Only increment when a "point-to-point comparison makes sense
                     If (diffX + diffY) < diffZ Then
                         diffZ = diffX + diffY
-                        pajeW34 = Advisory1(CurrentStormThisRecord).WindProb34kt(X)
-                        pajeW50 = Advisory1(CurrentStormThisRecord).WindProb50kt(X)
-                        pajeW64 = Advisory1(CurrentStormThisRecord).WindProb64kt(X)
+                        windProb34 = Advisory1(CurrentStormThisRecord).WindProb34kt(X)
+                        windProb50 = Advisory1(CurrentStormThisRecord).WindProb50kt(X)
+                        windProb64 = Advisory1(CurrentStormThisRecord).WindProb64kt(X)
                         locName = WindProbLoc(X).Name
                     End If
                 Next
@@ -1120,24 +1120,24 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
             ' Probabilities are listed from 64 kt down to 34 kt. A zero value is left out, and the
             ' joining words follow from which of the three values are present.
             Dim closestLoc = locName & ", the closest reporting location, has within the 5-day forecast period of this advisory, a "
-            If pajeW64 > 0 Then
-                closestLoc &= pajeW64.ToString
+            If windProb64 > 0 Then
+                closestLoc &= windProb64.ToString
                 closestLoc &= "% chance of at hurricane-force (64kt/74mph) winds"
             End If
-            If pajeW50 > 0 Then
-                If pajeW64 > 0 Then
-                    If pajeW34 > 0 Then
+            If windProb50 > 0 Then
+                If windProb64 > 0 Then
+                    If windProb34 > 0 Then
                         closestLoc &= ", a "
                     Else
                         closestLoc &= ", and a "
                     End If
                 End If
-                closestLoc &= pajeW50.ToString
+                closestLoc &= windProb50.ToString
                 closestLoc &= "% chance of at least strong tropical storm-force (50kt/58mph) winds"
             End If
-            If pajeW34 > 0 Then
-                If pajeW64 > 0 OrElse pajeW50 > 0 Then closestLoc &= ", and a "
-                closestLoc &= pajeW34.ToString
+            If windProb34 > 0 Then
+                If windProb64 > 0 OrElse windProb50 > 0 Then closestLoc &= ", and a "
+                closestLoc &= windProb34.ToString
                 closestLoc &= "% chance of at least tropical storm-force (34kt/39mph) winds"
             End If
             closestLoc &= "."
