@@ -4,10 +4,10 @@ Partial Module RiskProfile2
         Dim ThisStormRecNum As Short
         Dim MaxHurWindRadius(3) As Short
         Dim StrID As Short, IncreaseDecreaseNoChange As Short
-        Dim Esplain As String
+        Dim ResultString As String
         Dim ErrMessage As String
         Dim i As Short
-        Esplain = ""
+        ResultString = ""
         Try
 
             ThisStormRecNum = CurrentStormThisRecord
@@ -32,15 +32,15 @@ Partial Module RiskProfile2
                 End If
             Loop
             IncreaseDecreaseNoChange = 0
-            If (MaxHurWindRadius(1) > MaxHurWindRadius(2) And MaxHurWindRadius(2) > MaxHurWindRadius(3)) Then IncreaseDecreaseNoChange = 2 : Esplain = " Expanding last 2 advisories"
-            If (MaxHurWindRadius(1) > MaxHurWindRadius(2) And MaxHurWindRadius(2) <= MaxHurWindRadius(3)) Then IncreaseDecreaseNoChange = 1 : Esplain = " Expanding last advisory"
-            If (MaxHurWindRadius(1) <= MaxHurWindRadius(2)) Then IncreaseDecreaseNoChange = 0 : Esplain = " No expansion or decrease"
+            If (MaxHurWindRadius(1) > MaxHurWindRadius(2) And MaxHurWindRadius(2) > MaxHurWindRadius(3)) Then IncreaseDecreaseNoChange = 2 : ResultString = " Expanding last 2 advisories"
+            If (MaxHurWindRadius(1) > MaxHurWindRadius(2) And MaxHurWindRadius(2) <= MaxHurWindRadius(3)) Then IncreaseDecreaseNoChange = 1 : ResultString = " Expanding last advisory"
+            If (MaxHurWindRadius(1) <= MaxHurWindRadius(2)) Then IncreaseDecreaseNoChange = 0 : ResultString = " No expansion or decrease"
             If (RPLocalOrState = "Local") Then
                 Call RiskProfile.GetAmountCategory(IncreaseDecreaseNoChange)
-                LocalResultAmount(RPGroup, RPCriteria) = Esplain
+                LocalResultAmount(RPGroup, RPCriteria) = ResultString
             Else
                 Call RiskProfile.GetAmountCategoryState(IncreaseDecreaseNoChange)
-                StateResultAmount(RPGroup, RPCriteria) = Esplain
+                StateResultAmount(RPGroup, RPCriteria) = ResultString
             End If
         Catch ex As Exception
             ' Any failure shows a message box and leaves this criterion's result unchanged.
@@ -50,7 +50,7 @@ Partial Module RiskProfile2
     End Sub
 
     Public Sub AmountOfRainfallForCountyInches()
-        Dim Esplain As String = ""
+        Dim ResultString As String = ""
         Dim FIdx, ct_ss As Short
         Dim QPFAccumInches As Single
         Dim NumHrsFromNow As Long
@@ -73,22 +73,22 @@ Partial Module RiskProfile2
                 QPFAccumInches = QPFAccumInches + EdgeCoordsArray(ct_ss).QPFAmountDay(FIdx)
             Next
             ' Daily amounts are in hundredths of an inch: a three-day sum of 250 shows as "2.50".
-            Esplain = Format(QPFAccumInches / 100, "##0.00")
-            If QPFAccumInches = 0 Then Esplain = "None in 72 hours"
+            ResultString = Format(QPFAccumInches / 100, "##0.00")
+            If QPFAccumInches = 0 Then ResultString = "None in 72 hours"
             ' A forecast more than 24 hours from now, earlier or later, overrides the text and
             ' zeroes the amount. This comes after the zero-rain text so it wins.
             NumHrsFromNow = DateDiff(DateInterval.Hour, FcstHourDateTime(0), Now)
             If Math.Abs(NumHrsFromNow) > 24 Then
-                Esplain = "Data not available for advisory >24 hours old"
+                ResultString = "Data not available for advisory >24 hours old"
                 QPFAccumInches = 0
             End If
 
             If (RPLocalOrState = "Local") Then
                 Call RiskProfile.GetAmountCategory(QPFAccumInches)
-                LocalResultAmount(RPGroup, RPCriteria) = Esplain
+                LocalResultAmount(RPGroup, RPCriteria) = ResultString
             Else
                 Call RiskProfile.GetAmountCategoryState(QPFAccumInches)
-                StateResultAmount(RPGroup, RPCriteria) = Esplain
+                StateResultAmount(RPGroup, RPCriteria) = ResultString
             End If
 
         Catch ex As Exception
