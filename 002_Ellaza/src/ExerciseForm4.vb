@@ -130,7 +130,7 @@ Public Class ExerciseForm4
 
     Private Sub NextAdvyBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextAdvyBtn.Click
         Dim TimeZ As String = ""
-        Dim Datent As String = ""
+        Dim DateText As String = ""
         Dim tempadvy As Short
 
         ExerciseThisAdvisory = ExerciseThisAdvisory + 1
@@ -141,8 +141,8 @@ Public Class ExerciseForm4
         End If
         ' Advisory n is 6 * (n - 1) hours after ExerciseBeginDate and the time group cycles every
         ' four advisories: start index 2 and advisory 3 give (2 + 3 - 1) Mod 4 = 0.
-        Datent = "   " & Format(DateAdd("h", 6 * (ExerciseThisAdvisory - 1), ExerciseBeginDate), "MM/dd/yy") & "  " & ExerciseTimeGrp(((ExerciseDTGStartIndex + ExerciseThisAdvisory) - 1) Mod 4)
-        AdvisoryLabel.Text = "Advisory #" & Str(ExerciseThisAdvisory) & " of" & Str(ExerciseNumRegAdvys) & " " & Datent
+        DateText = "   " & Format(DateAdd("h", 6 * (ExerciseThisAdvisory - 1), ExerciseBeginDate), "MM/dd/yy") & "  " & ExerciseTimeGrp(((ExerciseDTGStartIndex + ExerciseThisAdvisory) - 1) Mod 4)
+        AdvisoryLabel.Text = "Advisory #" & Str(ExerciseThisAdvisory) & " of" & Str(ExerciseNumRegAdvys) & " " & DateText
         tempadvy = ExerciseThisAdvisory
 
         FillExerciseForm4Boxes(tempadvy)
@@ -152,7 +152,7 @@ Public Class ExerciseForm4
 
     Private Sub PrevAdvyBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevAdvyBtn.Click
         Dim TimeZ As String = ""
-        Dim Datent As String = ""
+        Dim DateText As String = ""
         Dim tempadvy As Short
 
         ExerciseThisAdvisory = ExerciseThisAdvisory - 1
@@ -161,8 +161,8 @@ Public Class ExerciseForm4
             ExerciseThisAdvisory = 1
             Beep()
         End If
-        Datent = "   " & Format(DateAdd("h", 6 * (ExerciseThisAdvisory - 1), ExerciseBeginDate), "MM/dd/yy") & "  " & ExerciseTimeGrp(((ExerciseDTGStartIndex + ExerciseThisAdvisory) - 1) Mod 4)
-        AdvisoryLabel.Text = "Advisory #" & Str(ExerciseThisAdvisory) & " of" & Str(ExerciseNumRegAdvys) & " " & Datent
+        DateText = "   " & Format(DateAdd("h", 6 * (ExerciseThisAdvisory - 1), ExerciseBeginDate), "MM/dd/yy") & "  " & ExerciseTimeGrp(((ExerciseDTGStartIndex + ExerciseThisAdvisory) - 1) Mod 4)
+        AdvisoryLabel.Text = "Advisory #" & Str(ExerciseThisAdvisory) & " of" & Str(ExerciseNumRegAdvys) & " " & DateText
         tempadvy = ExerciseThisAdvisory
 
         FillExerciseForm4Boxes(tempadvy)
@@ -185,13 +185,13 @@ Public Class ExerciseForm4
         Dim PrevLon As Single
         Dim MsgText As String = ""
         Dim TimeZ As String = ""
-        Dim Datent As String = ""
+        Dim DateText As String = ""
         Dim adv, j As Short
 
         ' Also raised when the form closes or hides; nothing below should run then.
         If Me.Visible = False Then Exit Sub
         TimeZ = ""
-        Datent = ""
+        DateText = ""
         MsgText = ""
 
         Me.Top = 50
@@ -383,8 +383,8 @@ Public Class ExerciseForm4
 
         ' Uses time group 0 whatever ExerciseDTGStartIndex is; the advisory buttons add that
         ' index.
-        Datent = "   " & Format(ExerciseBeginDate, "MM/dd/yy") & "  " & ExerciseTimeGrp(0)
-        AdvisoryLabel.Text = "Advisory #" & Str(ExerciseThisAdvisory) & " of" & Str(ExerciseNumRegAdvys) & " " & Datent
+        DateText = "   " & Format(ExerciseBeginDate, "MM/dd/yy") & "  " & ExerciseTimeGrp(0)
+        AdvisoryLabel.Text = "Advisory #" & Str(ExerciseThisAdvisory) & " of" & Str(ExerciseNumRegAdvys) & " " & DateText
         ExerciseWizardOn = True
         mapConnector.DrawWizardStorm(4)
         MovingBetweenExerWizardForms = False
