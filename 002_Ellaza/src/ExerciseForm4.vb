@@ -65,16 +65,16 @@ Public Class ExerciseForm4
         ' bend right, 5 rotate left, 6 rotate right), so set it before the call; the two Single
         ' arguments are not read afterwards.
         ExerFcstAdjustType = 3
-        Dim bogus1, bogus2 As Single
-        GetExerciseWizardPoint(bogus1, bogus2)
+        Dim ClickLon, ClickLat As Single
+        GetExerciseWizardPoint(ClickLon, ClickLat)
 
         mapConnector.DrawWizardStorm(4)
     End Sub
 
     Private Sub BendRightBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BendRightBtn.Click
         ExerFcstAdjustType = 4
-        Dim bogus1, bogus2 As Single
-        GetExerciseWizardPoint(bogus1, bogus2)
+        Dim ClickLon, ClickLat As Single
+        GetExerciseWizardPoint(ClickLon, ClickLat)
         mapConnector.DrawWizardStorm(4)
 
     End Sub
@@ -97,24 +97,24 @@ Public Class ExerciseForm4
 
     Private Sub ContractBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContractBtn.Click
         ExerFcstAdjustType = 2
-        Dim bogus1, bogus2 As Single
-        GetExerciseWizardPoint(bogus1, bogus2)
+        Dim ClickLon, ClickLat As Single
+        GetExerciseWizardPoint(ClickLon, ClickLat)
         mapConnector.DrawWizardStorm(4)
 
     End Sub
 
     Private Sub StretchBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StretchBtn.Click
         ExerFcstAdjustType = 1
-        Dim bogus1, bogus2 As Single
-        GetExerciseWizardPoint(bogus1, bogus2)
+        Dim ClickLon, ClickLat As Single
+        GetExerciseWizardPoint(ClickLon, ClickLat)
         mapConnector.DrawWizardStorm(4)
 
     End Sub
 
     Private Sub RotateLeftBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateLeftBtn.Click
         ExerFcstAdjustType = 5
-        Dim bogus1, bogus2 As Single
-        GetExerciseWizardPoint(bogus1, bogus2)
+        Dim ClickLon, ClickLat As Single
+        GetExerciseWizardPoint(ClickLon, ClickLat)
         mapConnector.DrawWizardStorm(4)
 
 
@@ -122,8 +122,8 @@ Public Class ExerciseForm4
 
     Private Sub RotateRightBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateRightBtn.Click
         ExerFcstAdjustType = 6
-        Dim bogus1, bogus2 As Single
-        GetExerciseWizardPoint(bogus1, bogus2)
+        Dim ClickLon, ClickLat As Single
+        GetExerciseWizardPoint(ClickLon, ClickLat)
         mapConnector.DrawWizardStorm(4)
 
     End Sub
