@@ -272,8 +272,8 @@ Partial Module RiskProfile
         Dim RPCountyElement As Short
         Dim NellLeastProb, NellMostProb As Single
         Dim CountyProbAbsoluteRel64 As Single
-        Dim MinnLeastProbBegin, MinnLeastProbEnd, MinnMostProbBegin, MinnMostProbEnd As Short
-        Dim WisLeastProb, WisMostProb As Single
+        Dim RPCountyBeginElement, RPCountyEndElement, MinnMostProbBegin, MinnMostProbEnd As Short
+        Dim EndWeight, BeginWeight As Single
         Dim NumProb As Short
         Dim LocalRankRel64kt As String = ""
         Dim StateOne As String = ""
@@ -301,28 +301,28 @@ Partial Module RiskProfile
             If FoundRPCounty = False Then
                 LocalResult(RPGroup, RPCriteria) = 3 ' use the least instead of the greatest criteria settings 
             Else
-                MinnLeastProbBegin = CShort(ProbCountyBegin(RPCountyElement))
-                MinnLeastProbEnd = CShort(ProbCountyEnd(RPCountyElement))
+                RPCountyBeginElement = CShort(ProbCountyBegin(RPCountyElement))
+                RPCountyEndElement = CShort(ProbCountyEnd(RPCountyElement))
                 ' Both weights are fractions that sum to 1. With a weight of 25 and 64kt
                 ' probabilities of 40 and 20: 40 * 0.75 + 20 * 0.25 = 35.
-                WisMostProb = (100 - ProbCountyPctWeight(RPCountyElement)) / 100
-                WisLeastProb = ProbCountyPctWeight(RPCountyElement) / 100
+                BeginWeight = (100 - ProbCountyPctWeight(RPCountyElement)) / 100
+                EndWeight = ProbCountyPctWeight(RPCountyElement) / 100
 
-                MinnMostProbBegin = Advisory1(CurrentStormThisRecord).WindProb64kt(MinnLeastProbBegin)
-                MinnMostProbEnd = Advisory1(CurrentStormThisRecord).WindProb64kt(MinnLeastProbEnd)
-                NellLeastProb = CInt(MinnMostProbBegin * WisMostProb + MinnMostProbEnd * WisLeastProb) 'least latest adv
+                MinnMostProbBegin = Advisory1(CurrentStormThisRecord).WindProb64kt(RPCountyBeginElement)
+                MinnMostProbEnd = Advisory1(CurrentStormThisRecord).WindProb64kt(RPCountyEndElement)
+                NellLeastProb = CInt(MinnMostProbBegin * BeginWeight + MinnMostProbEnd * EndWeight) 'least latest adv
 
                 ' Records are compared with the one before. The first record has nothing to
                 ' compare, so it gets category 3 and a zero change, which reads "Remained same".
                 If CurrentStormThisRecord > 1 Then
-                    MinnMostProbBegin = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(MinnLeastProbBegin)
-                    MinnMostProbEnd = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(MinnLeastProbEnd)
+                    MinnMostProbBegin = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(RPCountyBeginElement)
+                    MinnMostProbEnd = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(RPCountyEndElement)
                 Else
                     LocalResult(RPGroup, RPCriteria) = 3
                     GoTo TN340
                 End If
 
-                NellMostProb = CInt(MinnMostProbBegin * WisMostProb + MinnMostProbEnd * WisLeastProb)
+                NellMostProb = CInt(MinnMostProbBegin * BeginWeight + MinnMostProbEnd * EndWeight)
 
                 CountyProbAbsoluteRel64 = NellLeastProb - NellMostProb
 
