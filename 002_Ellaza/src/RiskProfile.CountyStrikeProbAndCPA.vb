@@ -270,9 +270,9 @@ Partial Module RiskProfile
         'adapted from probrel
         Dim FoundRPCounty As Boolean
         Dim RPCountyElement As Short
-        Dim NellLeastProb, NellMostProb As Single
+        Dim LatestProb64, PreviousProb64 As Single
         Dim CountyProbAbsoluteRel64 As Single
-        Dim RPCountyBeginElement, RPCountyEndElement, MinnMostProbBegin, MinnMostProbEnd As Short
+        Dim RPCountyBeginElement, RPCountyEndElement, BeginProb64, EndProb64 As Short
         Dim EndWeight, BeginWeight As Single
         Dim NumProb As Short
         Dim LocalRankRel64kt As String = ""
@@ -308,23 +308,23 @@ Partial Module RiskProfile
                 BeginWeight = (100 - ProbCountyPctWeight(RPCountyElement)) / 100
                 EndWeight = ProbCountyPctWeight(RPCountyElement) / 100
 
-                MinnMostProbBegin = Advisory1(CurrentStormThisRecord).WindProb64kt(RPCountyBeginElement)
-                MinnMostProbEnd = Advisory1(CurrentStormThisRecord).WindProb64kt(RPCountyEndElement)
-                NellLeastProb = CInt(MinnMostProbBegin * BeginWeight + MinnMostProbEnd * EndWeight) 'least latest adv
+                BeginProb64 = Advisory1(CurrentStormThisRecord).WindProb64kt(RPCountyBeginElement)
+                EndProb64 = Advisory1(CurrentStormThisRecord).WindProb64kt(RPCountyEndElement)
+                LatestProb64 = CInt(BeginProb64 * BeginWeight + EndProb64 * EndWeight) 'least latest adv
 
                 ' Records are compared with the one before. The first record has nothing to
                 ' compare, so it gets category 3 and a zero change, which reads "Remained same".
                 If CurrentStormThisRecord > 1 Then
-                    MinnMostProbBegin = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(RPCountyBeginElement)
-                    MinnMostProbEnd = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(RPCountyEndElement)
+                    BeginProb64 = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(RPCountyBeginElement)
+                    EndProb64 = Advisory1(CurrentStormThisRecord - 1).WindProb64kt(RPCountyEndElement)
                 Else
                     LocalResult(RPGroup, RPCriteria) = 3
                     GoTo TN340
                 End If
 
-                NellMostProb = CInt(MinnMostProbBegin * BeginWeight + MinnMostProbEnd * EndWeight)
+                PreviousProb64 = CInt(BeginProb64 * BeginWeight + EndProb64 * EndWeight)
 
-                CountyProbAbsoluteRel64 = NellLeastProb - NellMostProb
+                CountyProbAbsoluteRel64 = LatestProb64 - PreviousProb64
 
                 GetDifferenceCategory(CountyProbAbsoluteRel64)
             End If
@@ -332,9 +332,9 @@ TN340:
             If CountyProbAbsoluteRel64 > 0 Then
                 ' Str puts a leading space before non-negative numbers, so this reads " Increased
                 ' 20% to 35%".
-                LocalRankRel64kt = " Increased" & Str(NellMostProb) & "% to" & Str(NellLeastProb) & "%"
+                LocalRankRel64kt = " Increased" & Str(PreviousProb64) & "% to" & Str(LatestProb64) & "%"
             ElseIf CountyProbAbsoluteRel64 < 0 Then
-                LocalRankRel64kt = " Decreased" & Str(NellMostProb) & "% to" & Str(NellLeastProb) & "%"
+                LocalRankRel64kt = " Decreased" & Str(PreviousProb64) & "% to" & Str(LatestProb64) & "%"
             ElseIf CountyProbAbsoluteRel64 = 0 Then
                 LocalRankRel64kt = " Remained same"
             End If
@@ -345,7 +345,7 @@ TN340:
 
             LocalResultAmount(RPGroup, RPCriteria) = LocalRankRel64kt
 
-            If NellLeastProb < 3 Then
+            If LatestProb64 < 3 Then
                 LocalResult(RPGroup, RPCriteria) = 3
             End If
 
