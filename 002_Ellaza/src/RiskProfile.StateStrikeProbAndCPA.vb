@@ -262,10 +262,10 @@ Partial Module RiskProfile
         Dim MaxCountyName As String = ""
         Try
             Dim CountyMaxWind As Single = 0       'find max max wind for all counties in mph
-            Dim EdgePtearlyndex As Short = -1
+            Dim EdgeCoordsIndex As Short = -1
             For LPC As Short = 1 To RPCCounties
                 If InStr(StateCriteriaRoutineStatesAllowed, UCase(RPCCountyStateAbbrev(LPC))) = 0 Then Continue For
-                EdgePtearlyndex = RPCCountyEdgeCoordsIndex(LPC)
+                EdgeCoordsIndex = RPCCountyEdgeCoordsIndex(LPC)
                 Dim MaxWind As Short = 0          'find max wind for each county in raw knots
                 For FDP As Short = 0 To 72
                     'for each county need to loop to check the lat lon of the edge point
@@ -273,7 +273,7 @@ Partial Module RiskProfile
                     Dim YMLonDist, FMLonDist As Single
                     Dim GridLat As Single
                     Dim DefLatDist, DefLonDist As Single
-                    Dim ners, WithinFlag, FirstAzimuth, FallsWithin As Short
+                    Dim BaseAzimuth, WithinFlag, FirstAzimuth, FallsWithin As Short
                     Dim Azimuth, DistToCPA, DistFromFcstToEdgeLatLonConv As Single
                     'threshold used because if exactly on circle edge math calc not same as angle
                     Dim Threshold As Short
@@ -289,26 +289,26 @@ Partial Module RiskProfile
                         ' Exit For leaves the threshold loop, so a county outside the 8 degree
                         ' window never reaches the 50 or 64 kt rings, and one 6 degrees away is
                         ' tested against the 34 kt ring only.
-                        If Abs(EdgeCoordsArray(EdgePtearlyndex).Lat(1) - FcstLat(FDP)) > Threshold Then Exit For
-                        If Abs(EdgeCoordsArray(EdgePtearlyndex).Lon(1) - FcstLon(FDP)) > Threshold Then Exit For
+                        If Abs(EdgeCoordsArray(EdgeCoordsIndex).Lat(1) - FcstLat(FDP)) > Threshold Then Exit For
+                        If Abs(EdgeCoordsArray(EdgeCoordsIndex).Lon(1) - FcstLon(FDP)) > Threshold Then Exit For
                         'this value isnt exact but use as an indicator to gage where to start window 
                         Dim MinDistFromEdgeToFcst As Single = 10000
                         'New way that might be better
                         For LPT As Short = 0 To 4
-                            XMLatDist = EdgeCoordsArray(EdgePtearlyndex).Lat(LPT)
-                            YMLonDist = EdgeCoordsArray(EdgePtearlyndex).Lon(LPT)
+                            XMLatDist = EdgeCoordsArray(EdgeCoordsIndex).Lat(LPT)
+                            YMLonDist = EdgeCoordsArray(EdgeCoordsIndex).Lon(LPT)
                             FMLatDist = XMLatDist - FcstLat(FDP)
                             FMLonDist = YMLonDist - FcstLon(FDP)      'Should go negative and positive
                             GridLat = (FcstLat(FDP) + XMLatDist) / 2   'Grid mean
                             GetLonLatRatio(GridLat)
                             If FMLonDist = 0 Then FMLonDist = 0.1
-                            If FMLonDist < 0 Then ners = 270 Else ners = 90
+                            If FMLonDist < 0 Then BaseAzimuth = 270 Else BaseAzimuth = 90
                             ' Atan gives -90 to 90 degrees. With the 90 or 270 offset the bearing
                             ' spans 0 to 360, and it is then cut to tens of degrees, turned half a
                             ' circle and wrapped, so the index always lands in 1 to 36. For
                             ' example, offsets of 1 and 1 give 135, then 14 (CInt rounds 13.5 to
                             ' even), then 32.
-                            Azimuth = ners + Atan(FMLatDist / FMLonDist) * 180 / 3.1416F
+                            Azimuth = BaseAzimuth + Atan(FMLatDist / FMLonDist) * 180 / 3.1416F
                             Azimuth = CInt(Azimuth / 10)
                             Azimuth = Azimuth + 18
                             If Azimuth > 36 Then Azimuth -= 36
