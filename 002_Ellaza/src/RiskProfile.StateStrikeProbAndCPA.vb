@@ -178,7 +178,7 @@ Partial Module RiskProfile
 
         Try
             Dim AdvisoryIsRecord, PrevAdvisoryIsRecord, Prob1, Prob2, ProbTime1, ProbTime2 As Short
-            Dim AmountLatest, Amount, ProbCountyWeights, ProbCountiesPrev, ProbLatest, ProbPrev As Single
+            Dim AmountLatest, Amount, BeginWeight, EndWeight, ProbLatest, ProbPrev As Single
             AmountLatest = 0
             For SRX As Short = CurrentStormThisRecord To 1 Step -1
                 'adv type 1 prob =11 page
@@ -201,13 +201,12 @@ Partial Module RiskProfile
                 ProbTime1 = ProbCountyBegin(LPC)
                 ProbTime2 = ProbCountyEnd(LPC)
                 ' Begin and end times blend by the county weight. A weight of 25 with 40 and 60
-                ' gives 0.75 * 40 + 0.25 * 60 = 45. ProbCountiesPrev holds the end time share
-                ' here, not the previous advisory.
-                ProbCountyWeights = (100 - ProbCountyPctWeight(LPC)) / 100
-                ProbCountiesPrev = ProbCountyPctWeight(LPC) / 100
+                ' gives 0.75 * 40 + 0.25 * 60 = 45.
+                BeginWeight = (100 - ProbCountyPctWeight(LPC)) / 100
+                EndWeight = ProbCountyPctWeight(LPC) / 100
                 Prob1 = Advisory1(AdvisoryIsRecord).WindProb64kt(ProbTime1)
                 Prob2 = Advisory1(AdvisoryIsRecord).WindProb64kt(ProbTime2)
-                ProbLatest = CInt((Prob1 * ProbCountyWeights) + (Prob2 * ProbCountiesPrev))
+                ProbLatest = CInt((Prob1 * BeginWeight) + (Prob2 * EndWeight))
                 If ProbLatest > AmountLatest Then AmountLatest = ProbLatest
             Next
             '   Now only compute for counties with max probability >= VALUE 
@@ -221,11 +220,11 @@ Partial Module RiskProfile
                 If InStr(StateCriteriaRoutineStatesAllowed, UCase(ProbCountyStateAbbrev(LPC))) = 0 Then Continue For
                 ProbTime1 = ProbCountyBegin(LPC)
                 ProbTime2 = ProbCountyEnd(LPC)
-                ProbCountyWeights = (100 - ProbCountyPctWeight(LPC)) / 100
-                ProbCountiesPrev = ProbCountyPctWeight(LPC) / 100
+                BeginWeight = (100 - ProbCountyPctWeight(LPC)) / 100
+                EndWeight = ProbCountyPctWeight(LPC) / 100
                 Prob1 = Advisory1(PrevAdvisoryIsRecord).WindProb64kt(ProbTime1)
                 Prob2 = Advisory1(PrevAdvisoryIsRecord).WindProb64kt(ProbTime2)
-                ProbPrev = CInt((Prob1 * ProbCountyWeights) + (Prob2 * ProbCountiesPrev))
+                ProbPrev = CInt((Prob1 * BeginWeight) + (Prob2 * EndWeight))
                 If ProbPrev > Amount Then Amount = ProbPrev
             Next
             '#   Step 3. Find maximum % change between the two.  Ouput the change category.
