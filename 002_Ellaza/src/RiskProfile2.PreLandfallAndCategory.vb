@@ -95,7 +95,7 @@ Partial Module RiskProfile2
 
         Try
 
-            Dim ctclnx As Int16
+            Dim edgeCoordsIndex As Int16
             Dim lat, lon As Single
             Dim tau As Int16
             Dim anIndex As Int16
@@ -117,23 +117,23 @@ Partial Module RiskProfile2
 
 
             ' A value of -1 means no match. Nothing is written and the done flag stays false.
-            ctclnx = -1
+            edgeCoordsIndex = -1
             For X As Int16 = 1 To RPCCounties
                 If UCase(Abrev) = UCase(RPCCountyStateAbbrev(X)) Then
                     If UCase(RPCCountyName(X)) = UCase(countyName) Then
-                        ctclnx = RPCCountyEdgeCoordsIndex(X)
+                        edgeCoordsIndex = RPCCountyEdgeCoordsIndex(X)
                         Exit For
                     End If
                 End If
             Next
 
-            If ctclnx = -1 Then Exit Sub
+            If edgeCoordsIndex = -1 Then Exit Sub
 
 
             ' The county point is the mean of edge points 0 to 4. lat and lon start at 0.
             For X As Int16 = 0 To 4
-                lat += EdgeCoordsArray(ctclnx).Lat(X)
-                lon += EdgeCoordsArray(ctclnx).Lon(X)
+                lat += EdgeCoordsArray(edgeCoordsIndex).Lat(X)
+                lon += EdgeCoordsArray(edgeCoordsIndex).Lon(X)
             Next
 
             lat = lat / 5
