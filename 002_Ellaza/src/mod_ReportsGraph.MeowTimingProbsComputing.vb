@@ -152,10 +152,10 @@ Partial Module mod_ReportsGraph
         Dim CountyLat As Single
         Dim CountyLon As Single
         Dim FirstAzimuth, ThisAzimuth, WindDir As Short
-        Dim DistToCenter, LaNet34, ExierToFar As Single
+        Dim DistToCenter, LaNet34, DistToWindEdge As Single
         Dim StartAzimuth As Short
         Dim v As Short
-        Dim ExierToCenter, MinimumMilesToCent, MinimumMilesToTS, dX34, LoNet34 As Single
+        Dim AzimuthToCenter, MinimumMilesToCent, MinimumMilesToTS, dX34, LoNet34 As Single
         Dim WindSpd As Short
         Dim SelectedStorm As Storm
         Dim Projected As Boolean
@@ -273,7 +273,7 @@ Partial Module mod_ReportsGraph
                         If Math.Abs(FirstAzimuth - ThisAzimuth) >= 15 And Math.Abs(FirstAzimuth - ThisAzimuth) <= 21 Then
                             Projected = True
                             MinimumMilesToCent = 0
-                            ExierToCenter = Azimuth34kt
+                            AzimuthToCenter = Azimuth34kt
                         End If
                         dY34 = Math.Abs(SelectedStorm.SelectedAdvisory.Forecasts(v).LatLon.Lat - CountyLat)
                         dX34 = Math.Abs(SelectedStorm.SelectedAdvisory.Forecasts(v).LatLon.Lon - CountyLon) * LonToLatRatio
@@ -283,18 +283,18 @@ Partial Module mod_ReportsGraph
                         aa = Math.Atan(dY34 / dX34)
                         dCCir34 = Math.Cos(aa)
                         DistToCenter = dX34 / dCCir34
-                        ' ExierToCenter keeps the bearing bin of the nearest point. It is passed
+                        ' AzimuthToCenter keeps the bearing bin of the nearest point. It is passed
                         ' to WindHereFromAZRAN together with that distance.
                         If DistToCenter < MinimumMilesToCent Then
                             MinimumMilesToCent = DistToCenter
-                            ExierToCenter = Azimuth34kt
+                            AzimuthToCenter = Azimuth34kt
                         End If
                         ' Distance from this county point to the wind edge in the same bearing
                         ' bin. A negative value means the point lies inside the wind area, and it
                         ' is clamped to 0.
-                        ExierToFar = DistToCenter - LaNet34
-                        If ExierToFar < MinimumMilesToTS Then
-                            MinimumMilesToTS = ExierToFar
+                        DistToWindEdge = DistToCenter - LaNet34
+                        If DistToWindEdge < MinimumMilesToTS Then
+                            MinimumMilesToTS = DistToWindEdge
                             If MinimumMilesToTS < 0 Then
                                 MinimumMilesToTS = 0
                             End If
@@ -305,7 +305,7 @@ Partial Module mod_ReportsGraph
                     Next
                     ' Multiplying by 60 turns degrees of latitude into nautical miles.
                     PointForecast(v).MilesToCenter = Int(MinimumMilesToCent * 60)
-                    Call WindHereFromAZRAN(ExierToCenter, MinimumMilesToCent, v, WindSpd, WindDir)
+                    Call WindHereFromAZRAN(AzimuthToCenter, MinimumMilesToCent, v, WindSpd, WindDir)
                     Select Case i
                         Case 1
                             PointForecast(v).MilesTo34Kt = Int(MinimumMilesToTS * 60)
