@@ -20,14 +20,14 @@ Partial Public Class ManualEntryForm
         Dim MonthName As String = ""
         Dim WarnCount, Finish As Short
         Dim StatusStorm As String = ""
-        Dim NumNordir, NumSoudir, NumSouwir, NumNorwir As String
+        Dim NumNE, NumSE, NumSW, NumNW As String
         Testdir = ""
         Dir = ""
         Az = ""
-        NumNordir = ""
-        NumSoudir = ""
-        NumSouwir = ""
-        NumNorwir = ""
+        NumNE = ""
+        NumSE = ""
+        NumSW = ""
+        NumNW = ""
         Dim ft, ff, Al As Single
         ' Every field read with a leading dot below comes from this one advisory entry.
         With Advisory1(advis)
@@ -316,34 +316,34 @@ Partial Public Class ManualEntryForm
 
                 Case "[19]"
                     'Replace 64 knot
-                    NumNordir = Strings.Right("   " & Str(.Init64NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.Init64SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.Init64SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.Init64NW), 3)
-                    Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.Init64NE), 3)
+                    NumSE = Strings.Right("   " & Str(.Init64SE), 3)
+                    NumSW = Strings.Right("   " & Str(.Init64SW), 3)
+                    NumNW = Strings.Right("   " & Str(.Init64NW), 3)
+                    Replace = "64 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[20]"
                     'Replace 50 knot
-                    NumNordir = Strings.Right("   " & Str(.Init50NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.Init50SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.Init50SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.Init50NW), 3)
-                    Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.Init50NE), 3)
+                    NumSE = Strings.Right("   " & Str(.Init50SE), 3)
+                    NumSW = Strings.Right("   " & Str(.Init50SW), 3)
+                    NumNW = Strings.Right("   " & Str(.Init50NW), 3)
+                    Replace = "50 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[21]"
                     'Replace 34 knot
-                    NumNordir = Strings.Right("   " & Str(.Init34NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.Init34SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.Init34SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.Init34NW), 3)
-                    Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.Init34NE), 3)
+                    NumSE = Strings.Right("   " & Str(.Init34SE), 3)
+                    NumSW = Strings.Right("   " & Str(.Init34SW), 3)
+                    NumNW = Strings.Right("   " & Str(.Init34NW), 3)
+                    Replace = "34 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[22]"
                     'Replace No-Gust winds
-                    Replace = NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    Replace = NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 35 Then Replace = "NONE"
 
                 Case "[23]"
@@ -393,29 +393,29 @@ Partial Public Class ManualEntryForm
 
                 Case "[33]"
                     'Replace +24 Hr Advisory Radial 64 Knot
-                    NumNordir = Strings.Right("   " & Str(.F12Hr64NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F12Hr64SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F12Hr64SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F12Hr64NW), 3)
-                    Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F12Hr64NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F12Hr64SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F12Hr64SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F12Hr64NW), 3)
+                    Replace = "64 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[34]"
                     'Replace +24 Hr Advisory Radial 50 Knot
-                    NumNordir = Strings.Right("   " & Str(.F12Hr50NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F12Hr50SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F12Hr50SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F12Hr50NW), 3)
-                    Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F12Hr50NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F12Hr50SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F12Hr50SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F12Hr50NW), 3)
+                    Replace = "50 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[35]"
                     'Replace +24 Hr Advisory Radial 34 Knot
-                    NumNordir = Strings.Right("   " & Str(.F12Hr34NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F12Hr34SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F12Hr34SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F12Hr34NW), 3)
-                    Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F12Hr34NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F12Hr34SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F12Hr34SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F12Hr34NW), 3)
+                    Replace = "34 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[36]"
@@ -446,29 +446,29 @@ Partial Public Class ManualEntryForm
 
                 Case "[42]"
                     'Replace +36 Hr Advisory Radial 64 Knot
-                    NumNordir = Strings.Right("   " & Str(.F24Hr64NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F24Hr64SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F24Hr64SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F24Hr64NW), 3)
-                    Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F24Hr64NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F24Hr64SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F24Hr64SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F24Hr64NW), 3)
+                    Replace = "64 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[43]"
                     'Replace +36 Hr Advisory Radial 50 Knot
-                    NumNordir = Strings.Right("   " & Str(.F24Hr50NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F24Hr50SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F24Hr50SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F24Hr50NW), 3)
-                    Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F24Hr50NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F24Hr50SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F24Hr50SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F24Hr50NW), 3)
+                    Replace = "50 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[44]"
                     'Replace +36 Hr Advisory Radial 34 Knot
-                    NumNordir = Strings.Right("   " & Str(.F24Hr34NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F24Hr34SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F24Hr34SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F24Hr34NW), 3)
-                    Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F24Hr34NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F24Hr34SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F24Hr34SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F24Hr34NW), 3)
+                    Replace = "34 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[45]"
@@ -499,29 +499,29 @@ Partial Public Class ManualEntryForm
 
                 Case "[51]"
                     'Replace +48 Hr Advisory Radial 64 Knot
-                    NumNordir = Strings.Right("   " & Str(.F36Hr64NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F36Hr64SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F36Hr64SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F36Hr64NW), 3)
-                    Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F36Hr64NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F36Hr64SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F36Hr64SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F36Hr64NW), 3)
+                    Replace = "64 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[52]"
                     'Replace +48 Hr Advisory Radial 50 Knot
-                    NumNordir = Strings.Right("   " & Str(.F36Hr50NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F36Hr50SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F36Hr50SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F36Hr50NW), 3)
-                    Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F36Hr50NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F36Hr50SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F36Hr50SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F36Hr50NW), 3)
+                    Replace = "50 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[53]"
                     'Replace +48 Hr Advisory Radial 34 Knot
-                    NumNordir = Strings.Right("   " & Str(.F36Hr34NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F36Hr34SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F36Hr34SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F36Hr34NW), 3)
-                    Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F36Hr34NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F36Hr34SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F36Hr34SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F36Hr34NW), 3)
+                    Replace = "34 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[54]"
@@ -552,29 +552,29 @@ Partial Public Class ManualEntryForm
 
                 Case "[60]"
                     'Replace +60 Hr Advisory Radial 64 Knot
-                    NumNordir = Strings.Right("   " & Str(.F48Hr64NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F48Hr64SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F48Hr64SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F48Hr64NW), 3)
-                    Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F48Hr64NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F48Hr64SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F48Hr64SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F48Hr64NW), 3)
+                    Replace = "64 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[61]"
                     'Replace +60 Hr Advisory Radial 50 Knot
-                    NumNordir = Strings.Right("   " & Str(.F48Hr50NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F48Hr50SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F48Hr50SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F48Hr50NW), 3)
-                    Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F48Hr50NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F48Hr50SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F48Hr50SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F48Hr50NW), 3)
+                    Replace = "50 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[62]"
                     'Replace +60 Hr Advisory Radial 34 Knot
-                    NumNordir = Strings.Right("   " & Str(.F48Hr34NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F48Hr34SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F48Hr34SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F48Hr34NW), 3)
-                    Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F48Hr34NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F48Hr34SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F48Hr34SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F48Hr34NW), 3)
+                    Replace = "34 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[63]"
@@ -605,29 +605,29 @@ Partial Public Class ManualEntryForm
 
                 Case "[69]"
                     'Replace +72 Hr Advisory Radial 64 Knot
-                    NumNordir = Strings.Right("   " & Str(.F72Hr64NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F72Hr64SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F72Hr64SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F72Hr64NW), 3)
-                    Replace = "64 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F72Hr64NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F72Hr64SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F72Hr64SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F72Hr64NW), 3)
+                    Replace = "64 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 64 Then Replace = "NONE"
 
                 Case "[70]"
                     'Replace +72 Hr Advisory Radial 50 Knot
-                    NumNordir = Strings.Right("   " & Str(.F72Hr50NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F72Hr50SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F72Hr50SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F72Hr50NW), 3)
-                    Replace = "50 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F72Hr50NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F72Hr50SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F72Hr50SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F72Hr50NW), 3)
+                    Replace = "50 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 50 Then Replace = "NONE"
 
                 Case "[71]"
                     'Replace +72 Hr Advisory Radial 34 Knot
-                    NumNordir = Strings.Right("   " & Str(.F72Hr34NE), 3)
-                    NumSoudir = Strings.Right("   " & Str(.F72Hr34SE), 3)
-                    NumSouwir = Strings.Right("   " & Str(.F72Hr34SW), 3)
-                    NumNorwir = Strings.Right("   " & Str(.F72Hr34NW), 3)
-                    Replace = "34 KT......." & NumNordir & "NE " & NumSoudir & "SE " & NumSouwir & "SW " & NumNorwir & "NW."
+                    NumNE = Strings.Right("   " & Str(.F72Hr34NE), 3)
+                    NumSE = Strings.Right("   " & Str(.F72Hr34SE), 3)
+                    NumSW = Strings.Right("   " & Str(.F72Hr34SW), 3)
+                    NumNW = Strings.Right("   " & Str(.F72Hr34NW), 3)
+                    Replace = "34 KT......." & NumNE & "NE " & NumSE & "SE " & NumSW & "SW " & NumNW & "NW."
                     If InitWind < 34 Then Replace = "NONE"
 
                 Case "[72]"
