@@ -87,7 +87,7 @@ Public Class ExerciseForm2
         Dim tmpInitialDate As Date
         Dim daysInMonth As Int16
         Dim AdjZerothTime As Int16
-        Dim valio As Integer
+        Dim AdvisorySteps As Integer
         Dim Errormsg As String = ""
         Dim MessageStr As String
 
@@ -145,9 +145,9 @@ Public Class ExerciseForm2
 
         ' Counts whole 6-hour advisory steps. Under 6 hours either way gives 0, and 120 steps is
         ' 720 hours, or 30 days.
-        valio = CType((ExerciseNumberOfAdvisories \ 6), Integer)
+        AdvisorySteps = CType((ExerciseNumberOfAdvisories \ 6), Integer)
 
-        Select Case valio
+        Select Case AdvisorySteps
 
             Case 0
 
