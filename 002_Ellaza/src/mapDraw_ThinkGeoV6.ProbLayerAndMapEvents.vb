@@ -238,7 +238,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         End Select
 
         If MapDisplaySettings.DisplayWindProbabilities OrElse MapDisplaySettings.DisplayArchivedWindProbabilities Then
-            Dim _ttw As Double = 0
+            Dim _closestProb As Double = 0
             Dim _dm As Double = 999
             Dim winMemOverlay As LayerOverlay = Nothing
             Dim overlayFound As Boolean = True
@@ -296,16 +296,16 @@ Partial Public Class mapDraw_ThinkGeoV6
                             ' layers of the overlay supplies the value.
                             If Math.Abs(distance) < Math.Abs(_dm) Then
                                 _dm = Math.Abs(distance)
-                                _ttw = p1.Tag
+                                _closestProb = p1.Tag
                             End If
                         Next s
-                        _ttw = Math.Round(_ttw, 2)
+                        _closestProb = Math.Round(_closestProb, 2)
                     End If
 
                 Next
                 ' A zero result, whether nothing was found or the probability is zero, leaves the
                 ' label empty.
-                If _ttw > 0 Then _probsLabel.Text = _ttw.ToString
+                If _closestProb > 0 Then _probsLabel.Text = _closestProb.ToString
             End If
         End If
 

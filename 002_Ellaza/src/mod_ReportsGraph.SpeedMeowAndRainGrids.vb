@@ -136,7 +136,7 @@ Partial Module mod_ReportsGraph
 
         Dim TotalToShow, i, this, thickness As Short
         Dim a As String
-        Dim wsi As Short
+        Dim InConeHrs As Short
         Dim TypeDesc As String
         Dim mcolumn As DataGridViewColumn
         Dim mdirection As ListSortDirection
@@ -152,9 +152,9 @@ Partial Module mod_ReportsGraph
             If (MEOWEffectsLocalAreas) Then If (EdgeCoordsArray(i).DefaultCounty = False) Then GoTo Skip2End
 
             If (WindEffectsErrorCone) Then
-                ComputeCountyInErrorCone(1.0, wsi, i) 'See if this county is in the error cone
-                ' A negative wsi means the county lies outside the error cone.
-                If wsi < 0 Then GoTo Skip2End
+                ComputeCountyInErrorCone(1.0, InConeHrs, i) 'See if this county is in the error cone
+                ' A negative InConeHrs means the county lies outside the error cone.
+                If InConeHrs < 0 Then GoTo Skip2End
             End If
 
             ThisItem += 1
