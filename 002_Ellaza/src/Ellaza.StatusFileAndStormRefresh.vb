@@ -31,7 +31,7 @@ Partial Public Class Ellaza
         Dim stname As String
         Dim adnum As String
         Dim adv As String
-        Dim spad As String
+        Dim stbasin As String
         Dim IMMessage As String = ""
         Dim IMSenderaddress As String
         Dim j As Short = 0
@@ -63,10 +63,10 @@ Partial Public Class Ellaza
         ' The old storm list must be captured before GetStatusFromFilesizesFile runs. Each key
         ' joins basin, name and advisory count, e.g. "ATL" & "NAME" & "7" gives "ATLNAME7".
         For advisorycounter = 1 To previousNumberOfActiveStorms
-            spad = A_PublicSubs.StormStats(advisorycounter).Basin
+            stbasin = A_PublicSubs.StormStats(advisorycounter).Basin
             stname = A_PublicSubs.StormStats(advisorycounter).StormName
             adnum = CStr(A_PublicSubs.StormStats(advisorycounter).NumberOfAdvisories)
-            previousStormAdvisories(advisorycounter) = spad & stname & adnum
+            previousStormAdvisories(advisorycounter) = stbasin & stname & adnum
         Next advisorycounter
 
         ErrFileName = A_PublicSubs.Folders.HurrevacAppDataDirectory & "\GISStatus.txt"
@@ -80,10 +80,10 @@ Retry:
         Try
 
             For advisorycounter = 1 To A_PublicSubs.NumberActiveStorms
-                spad = A_PublicSubs.StormStats(advisorycounter).Basin
+                stbasin = A_PublicSubs.StormStats(advisorycounter).Basin
                 stname = A_PublicSubs.StormStats(advisorycounter).StormName
                 adnum = CStr(A_PublicSubs.StormStats(advisorycounter).NumberOfAdvisories)
-                currentStormAdvisories(advisorycounter) = spad & stname & adnum
+                currentStormAdvisories(advisorycounter) = stbasin & stname & adnum
             Next advisorycounter
 
             ' This is reached only when the key loop succeeded. The status file then becomes the

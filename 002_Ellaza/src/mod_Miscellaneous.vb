@@ -426,7 +426,7 @@ Module mod_Miscellaneous
         Dim DayProcess As String
         Dim ThisDayPolygons As Short
         Dim dtgDate As Date
-        Dim tbis, abis As Short
+        Dim MaxPointIndex, MaxPolyIndex As Short
         Dim offset As TimeSpan
         Dim StdOffset As Short
 
@@ -468,14 +468,14 @@ Module mod_Miscellaneous
             FileSystem.FileClose()
             ' The total number of points in the file must fit in ANumber * 10 + 1 slots; 30 lines
             ' give QPFPolygonPoints(300). The per-polygon arrays get one slot per polygon. With no
-            ' polygons abis is -1, and those arrays are empty.
-            tbis = ANumber * 10
-            abis = Holder - 1
+            ' polygons MaxPolyIndex is -1, and those arrays are empty.
+            MaxPointIndex = ANumber * 10
+            MaxPolyIndex = Holder - 1
             ReDim trakpts(ANumber)
-            ReDim QPFPolygonPoints(tbis)
-            ReDim QPFPolyRainAmount(abis)
-            ReDim QPFPolyNumItems(abis)
-            ReDim QPFDayNumber(abis)
+            ReDim QPFPolygonPoints(MaxPointIndex)
+            ReDim QPFPolyRainAmount(MaxPolyIndex)
+            ReDim QPFPolyNumItems(MaxPolyIndex)
+            ReDim QPFDayNumber(MaxPolyIndex)
 
 
             '---now read in the rest of the forecast info
