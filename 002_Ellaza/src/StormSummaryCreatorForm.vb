@@ -398,7 +398,6 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
 
         Dim Characteristics() As AdvisoryRecord
         Dim X As Integer
-        Dim CompassAbbrev As String
         Dim Direc As String = String.Empty
         Dim NSEWX As String = String.Empty
         Dim Azimuth As Short
@@ -415,10 +414,9 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
             InitLonLast = Advisory1(CurrentStormThisRecord - 1).InitLon
         End If
         ComputeAzimuth(InitLatLast, InitLonLast, Characteristics(X).InitLat, Characteristics(X).InitLon, Azimuth, NSEWX)
-        CompassAbbrev = NSEWX
         ' Only the 16 compass abbreviations are mapped. Any other value leaves Direc empty, and
         ' the sentence reads "moving  at".
-        Select Case CompassAbbrev
+        Select Case NSEWX
             Case "N" : Direc = "north"
             Case "NNE" : Direc = "north-northeast"
             Case "NE" : Direc = "northeast"
