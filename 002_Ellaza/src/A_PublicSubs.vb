@@ -1373,6 +1373,8 @@ Module A_PublicSubs
             Return True
         Catch Ex As Exception
             Return False
+        Finally
+            objEventLog.Dispose()
         End Try
     End Function
 
