@@ -118,7 +118,7 @@ Public Class Advisory
             Dim range As Decimal = 11.25
             Dim dir As Integer
             dir = Me.AdvisoryDirectionDegrees
-            If dir >= CInt(0 - range) And dir <= CInt(0 + range) Then
+            If dir >= CInt(0 - range) And dir <= CInt(0 + range) OrElse dir > CInt(337.5 + range) Then
                 Return "N"
             ElseIf dir >= CInt(22.5 - range) And dir <= CInt(22.5 + range) Then
                 Return "NNE"
@@ -419,11 +419,11 @@ Public Class Advisory
 
 
     ''' <summary>
-    ''' This is true only when entries exist past hour 96.
+    ''' This is true only when the line carried a 96 or 120 hour point.
     ''' </summary>
     Public ReadOnly Property Has5DayForecast() As Boolean
         Get
-            Return Forecasts.Count > 96
+            Return _has5DayForecastOnEntry
         End Get
     End Property
 
@@ -835,13 +835,13 @@ Public Class Advisory
 
     ''' <summary>
     ''' This returns the factor that shrinks a longitude difference to match latitude degrees. It
-    ''' falls as latitude rises and stays at 0.69 above 45. Negative latitudes reach the final Else
-    ''' and get 0.99.
+    ''' falls as latitude rises and stays at 0.69 above 45. Negative latitudes use their absolute
+    ''' value.
     ''' </summary>
     Public Function LonLatRatio(ByVal Lati As Single) As Single
 
         Dim lat As Single
-        lat = Lati
+        lat = Math.Abs(Lati)
         If lat >= 0 AndAlso lat <= 15 Then
             Return 0.99
 
@@ -1111,7 +1111,7 @@ Public Class Advisory
         Next
 
 
-        dupPoints = CShort(dupNo) ' The total number of points (official forecast) in the forecast
+        dupPoints = CShort(theForecasts.OfficialForecasts.Count) ' The total number of points (official forecast) in the forecast
         ' At least two control points are needed for a segment, so a single point is treated as
         ' two.
         If dupPoints = 1 Then dupPoints = 2
@@ -1319,7 +1319,7 @@ Public Class Advisory
             ' The same number of entries is removed here as is appended below, so Count does not
             ' change.
             For i = 1 To (12 - (9 - issuanceOffset))
-                theForecasts.RemoveAt(i)
+                theForecasts.RemoveAt(1)
             Next
             For i = 1 To (12 - (9 - issuanceOffset))
                 theForecasts.Add(New StormForecast(Me))
@@ -1387,8 +1387,8 @@ Public Class Advisory
         totalSpeed = 0
         stopHour = 72
 
-        ' Speeds are computed through hour 72, or through the last hour when more than 96 entries
-        ' exist.
+        ' Speeds are computed through hour 72, or through the last hour when the line carried
+        ' extended points.
         If Has5DayForecast Then
             stopHour = theForecasts.Count - 1
         End If
@@ -1494,7 +1494,7 @@ Public Class Advisory
                 Case 6
                     hour = val0
 
-                    Me.DateTimeUTC = CDate(month.ToString & "/" & day.ToString & "/" & StormYear.ToString) _
+                    Me.DateTimeUTC = New DateTime(StormYear, month, day) _
                         .AddHours(hour)
 
                     ' This clears Forecasts and refills it with one placeholder per hour from
