@@ -57,7 +57,7 @@ Public Class AdvisorySplitter
         Get
             If BulletinText.Length > 0 Then
                 ' If the bulletin lacks "advisory", InStr returns 0 and Substring(0, -1) throws.
-                Return BulletinText.Substring(0, InStr(BulletinText, "advisory") - 1).Trim
+                Return BulletinText.Substring(0, InStr(BulletinText, "advisory", CompareMethod.Text) - 1).Trim
             Else
                 Return "<Storm name not found>"
             End If
@@ -265,13 +265,13 @@ Public Class AdvisorySplitter
             Dim M As DateTime = CDate(tmp2)
             ' Only the hour is used. With fewer than three space-separated parts, the result is
             ' midnight of the date.
-            Dim theTime() As String = tmp3.Split(" ")
+            Dim theTime() As String = tmp3.TrimStart.Split(" ")
             If theTime.Length > 2 Then
                 If theTime(1).Trim.ToUpper = "AM" Then
-                    M = M.AddHours(CInt(theTime(0)))
+                    M = M.AddHours(CInt(theTime(0)) Mod 12)
                 Else
                     ' Example: "5 PM" followed by one more part adds 17 hours.
-                    M = M.AddHours(CInt(theTime(0)) + 12)
+                    M = M.AddHours((CInt(theTime(0)) Mod 12) + 12)
                 End If
             End If
             Return M
