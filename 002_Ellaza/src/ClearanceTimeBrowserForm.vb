@@ -35,6 +35,8 @@ Public Class ClearanceTimeBrowserForm
         Try
             ClrTimeTextBox.SaveFile(ClrTimeTextFile, RichTextBoxStreamType.PlainText)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Print", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
         My.Forms.PrintForm.ShowDialog()
     End Sub
