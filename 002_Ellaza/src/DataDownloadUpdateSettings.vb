@@ -308,7 +308,7 @@ Public Class DataDownloadUpdateSettings
                         Case "KMLPath" : Me.KMLPath = textReader.ReadString()
                         Case "XML" : Me.XML = textReader.ReadString()
                         Case "XMLPath" : Me.XMLPath = textReader.ReadString()
-                        Case "ScheduleTime" : Me.ScheduleTime = textReader.ReadElementContentAsInt()
+                        Case "ScheduleTime" : Me.ScheduleTime = CInt(textReader.ReadString())
                         Case "PauseDownload" : Me.PauseDownload = textReader.ReadString()
                         Case "ScriptFile" : Me.ScriptFile = textReader.ReadString()
                     End Select
