@@ -24,10 +24,11 @@ Public Class DataFileUpdater
     End Sub
 
     ''' <summary>
-    ''' fileLocation is joined to fileName with no separator, so it must end with one. Returns False
-    ''' even after a download.
+    ''' fileLocation is joined to fileName with no separator, so it must end with one. Returns True
+    ''' only after a download.
     ''' </summary>
     Public Function DownloadFileLatestVersionPW(ByVal fileLocation As String, ByVal fileName As String) As Boolean
+        ErrorMessage = Nothing
         Dim client As WebClient = New WebClient()
         client.Credentials = New NetworkCredential(_settings.UserName, _settings.Password(_key))
         Try
@@ -40,6 +41,7 @@ Public Class DataFileUpdater
             ' downloaded.
             If DateTime.Compare(remoteFileDate, File.GetLastWriteTime(_settings.DataFileLocation & "\" & fileName)) > 0 Then
                 client.DownloadFile(fileLocation & fileName, _settings.DataFileLocation & "\" & fileName)
+                Return True
             Else
                 Return False
             End If
@@ -55,6 +57,7 @@ Public Class DataFileUpdater
     ''' ErrorMessage set.
     ''' </summary>
     Public Function CheckForNewFileVersion(ByVal fileLocation As String, ByVal fileName As String) As Boolean
+        ErrorMessage = Nothing
         Dim client As WebClient = New WebClient()
         Try
             Dim remoteFileDate As DateTime
@@ -70,6 +73,7 @@ Public Class DataFileUpdater
         End Try
     End Function
     Public Function DownloadFileLatestVersion(ByVal fileLocation As String, ByVal fileName As String) As Boolean
+        ErrorMessage = Nothing
         Dim client As WebClient = New WebClient()
 
         Try
@@ -79,6 +83,7 @@ Public Class DataFileUpdater
             End Using
             If DateTime.Compare(remoteFileDate, File.GetLastWriteTime(_settings.DataFileLocation & "\" & fileName)) > 0 Then
                 client.DownloadFile(fileLocation & fileName, _settings.DataFileLocation & "\" & fileName)
+                Return True
             Else
                 Return False
             End If
