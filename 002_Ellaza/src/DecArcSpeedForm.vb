@@ -10,16 +10,17 @@ Public Class DecArcSpeedForm
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        DecArcCustomSpeedOn = True
         ' Val reads only the leading number, so "abc" gives 0 and "12kt" gives 12; CInt rounds and
         ' Abs drops the sign, so "-20" becomes 20.
-        DecArcCustomSpeed = Math.Abs(CInt(Val(AssumedSpeedText.Text)))
+        Dim enteredSpeed As Integer = Math.Abs(CInt(Val(AssumedSpeedText.Text)))
         ' Above 60 the dialog stays open for another entry.
-        If DecArcCustomSpeed > 60 Then
+        If enteredSpeed > 60 Then
             Dim msgstring1 As String
             msgstring1 = "No forward speeds greater than 60kt!"
             MsgBox(msgstring1)
         Else
+            DecArcCustomSpeedOn = True
+            DecArcCustomSpeed = enteredSpeed
             DialogResult = DialogResult.OK
             Me.Close()
         End If
