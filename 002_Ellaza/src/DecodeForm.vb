@@ -700,7 +700,7 @@ EndHeaderScan:
                             If Position = 5 Then TempLine = " " & Strings.Left(TempLine, 13)
                             ForecastLat = Val(Strings.Left(TempLine, 6))
                             ForecastLon = Val(Strings.Right(TempLine, 7))
-                            If InStr(TempLine, "E") > 0 Then LongitudeArray(NHCTimes) = 360 - (Val(Strings.Right(TempLine, 7)))
+                            If InStr(TempLine, "E") > 0 Then ForecastLon = 360 - (Val(Strings.Right(TempLine, 7)))
                             SpecialFixFound = True
                         End If
                     End If
@@ -1598,7 +1598,7 @@ ExitOutFileDecode:
                         For I = 1 To Len(ProbPeak) - 1
                             Print(1, Mid(ProbPeak, I, 1))
                         Next
-                        PrintLine(1, Mid(ProbPeak, Len(ProbPeak)), 1)
+                        PrintLine(1, Mid(ProbPeak, Len(ProbPeak)))
                         FileClose(1)
                     End If
                     ErrMsg = "The file " & FileStringFromPath(CurrentOutFAN, "\") & "was saved in the Archive/ Exercises folder"
@@ -1614,6 +1614,7 @@ ExitNHCDecode:
             ErrMsg = "There was an error " & AdvisoryNumNeeded & " in decoding"
             MsgBox(ErrMsg)
         Catch ex As Exception
+            FileClose()
             ErrMsg = "There was an undetermined error in decoding"
             MsgBox(ErrMsg)
         End Try
