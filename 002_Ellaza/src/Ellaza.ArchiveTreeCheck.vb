@@ -67,6 +67,8 @@ RedoForParentNode:
                 If InStr(LCase(HurricaneArchiveSource), "historical") > 0 Then
 
                     'we can't do an historical category plot; make that clear
+                    MainTimer.Enabled = OldMainTimerVal
+                    Call WaitCursorOff()
                     Exit Sub
 
                 ElseIf InStr(LCase(HurricaneArchiveSource), "rain/rivers/tides") > 0 Then
@@ -149,6 +151,8 @@ RedoForParentNode:
                             End If
                         Else
                             'do not allow the branches that have sub storms underneath to be selected
+                            MainTimer.Enabled = OldMainTimerVal
+                            Call WaitCursorOff()
                             Exit Sub
                         End If
                     End If
@@ -262,6 +266,8 @@ CheckLeafNodeClicked:
                     End If
 
                 Else
+                    MainTimer.Enabled = OldMainTimerVal
+                    Call WaitCursorOff()
                     Exit Sub
                 End If
 
@@ -286,6 +292,8 @@ CheckLeafNodeClicked:
                     End If
 
                 Else
+                    MainTimer.Enabled = OldMainTimerVal
+                    Call WaitCursorOff()
                     Exit Sub
                 End If
 
@@ -309,6 +317,8 @@ CheckLeafNodeClicked:
                     End If
 
                 Else
+                    MainTimer.Enabled = OldMainTimerVal
+                    Call WaitCursorOff()
                     Exit Sub
                 End If
 
@@ -535,9 +545,14 @@ CheckLeafNodeClicked:
                     If dlg.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                         ' Only names ending in .zip (any case) or .csv (lower case) go on. Any
-                        ' other file leaves here without changing the map.
+                        ' other file unchecks the node and leaves here.
                         If Not (dlg.SafeFileName.ToLower.EndsWith(".zip") OrElse dlg.SafeFileName.EndsWith(".csv")) Then
                             Me.Cursor = Cursors.Default
+                            _mapMaster.MapDisplaySettings.DisplayArchivedWindProbabilities = False
+                            WantedTreeNode.Checked = False
+                            Call FinalizeMap(False)
+                            MainTimer.Enabled = OldMainTimerVal
+                            Call WaitCursorOff()
                             Exit Sub
                         End If
 
@@ -546,7 +561,7 @@ CheckLeafNodeClicked:
                         Select Case True
                             ' Select Case True takes the first true case, so a zip is handled as a
                             ' zip even if its name also holds _34k, _50k or _64k.
-                            Case dlg.SafeFileName.Contains(".zip")
+                            Case dlg.SafeFileName.ToLower.Contains(".zip")
 
                                 ' Drops the 4-character extension. "D:\wp\probs.zip" gives
                                 ' "D:\wp\probs", and the archive is unzipped into
