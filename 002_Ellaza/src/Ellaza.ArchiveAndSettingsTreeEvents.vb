@@ -23,6 +23,7 @@ Partial Public Class Ellaza
 
             Else
                 node.Checked = nodeChecked
+                found = False
                 Dim stormName As New String("blank")
                 stormName = LCase(node.Text)
                 For n = 1 To NumberArchiveStorms
