@@ -454,18 +454,17 @@ LowerYears:
             chldTides.ShowCheckBox = True
 
             ' The current-year branch is at index 2 only when that year's archive file exists.
-            ' Otherwise this entry is Nothing, the exception goes to the Catch below, and the
-            ' lines after it are skipped.
-            ArchiveTreeNode(2).Expand()
+            ' Otherwise this entry is Nothing and nothing is expanded.
+            If Not ArchiveTreeNode(2) Is Nothing Then ArchiveTreeNode(2).Expand()
 
             '//END tree
 
             ArchivesTreeViewRefreshNeeded = False
 
             ' The loop leaves the archive globals holding the last file it loaded, which is the
-            ' oldest year that had a file. Reloading the current year's file makes it the working
-            ' archive again.
-            LoadThisYearArchiveFile(FindArchive)
+            ' oldest year that had a file. Reloading the current year's file, when it exists, makes
+            ' it the working archive again.
+            If Not ArchiveTreeNode(2) Is Nothing Then LoadThisYearArchiveFile(FindArchive)
 
             '//set the items in the archives treeview to unselected
             ArchiveTreeView.SelectedNode = ArchiveTreeNode(2)
