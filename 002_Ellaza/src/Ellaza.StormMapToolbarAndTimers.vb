@@ -574,7 +574,7 @@ Partial Public Class Ellaza
                 ' Only the first line is read, which is enough to find DOCTYPE in an HTML error
                 ' page. FileClose with no arguments closes every file opened with FileOpen.
                 FileOpen(1, LocalFil, OpenMode.Input)
-                AllLocalFilContents = LineInput(1)
+                If Not EOF(1) Then AllLocalFilContents = LineInput(1)
                 FileClose()
                 If InStr(AllLocalFilContents, "DOCTYPE") > 0 Then ' its the error file we put on the web server
                     FileNotFound = True
