@@ -219,7 +219,7 @@ Partial Public Class Ellaza
                             ' and leaves the controls unchanged.
                             If Filtype = "pub" Then
                                 Transposed_Advnextstring = Dir(AdvFileNameMarTransposed, vbNormal)
-                                If Transposed_Advnextstring <> "" Then
+                                If Transposed_Advnextstring <> "" AndAlso New System.IO.FileInfo(AdvFileNameMarTransposed).Length > 0 Then
                                     AdvisoryTextBox.LoadFile(AdvFileNameMarTransposed, RichTextBoxStreamType.PlainText)
                                     AdvisoryTextFile = AdvFileNameMarTransposed
                                     AdvisoryTextTab.Text = "Advisory"
@@ -256,10 +256,8 @@ Partial Public Class Ellaza
                                 If File.Exists(AdvFileNameMarNotTransposed) Then
                                     Dim fi As System.IO.FileInfo
                                     fi = New System.IO.FileInfo(AdvFileNameMarNotTransposed)
-                                    ' A zero-length .mar counts as missing and starts a download.
-                                    ' The .pub branch has no such check: an empty .pub makes
-                                    ' LineInput fail, the catch below runs, and the radio buttons
-                                    ' are left as they were.
+                                    ' A zero-length .mar counts as missing and starts a download,
+                                    ' as a zero-length .pub does in the branch above.
                                     If fi.Length > 0 Then
                                         NOT_Transposed_Advnextstring = Dir(AdvFileNameMarNotTransposed, vbNormal)
                                         If NOT_Transposed_Advnextstring <> "" Then
@@ -501,6 +499,7 @@ Partial Public Class Ellaza
             End If
 
         Catch ex As Exception
+            FileClose()
         End Try
 
         ' Be sure that something is in the box:
