@@ -22,20 +22,20 @@ Partial Public Class Ellaza
 
         Dim StatesAlreadyDoneArrayList As New ArrayList
 
-        ' Downloads one zip per state. A state is marked done only after its zip is present, so a
-        ' failed download is tried again, with a new message, for the next county of that state. A
+        ' Downloads one zip per state. A state is marked done only after its zip is present and
+        ' unzips, so a failure is tried again for the next county of that state. A
         ' county whose file is current does not mark its state.
         For Each EvacData As EvacDataInfo In AvailableEvacData
             If EvacData.County Is Nothing Then Continue For
             If EvacData.County.Trim.Length < 5 Then Continue For
-            ' Year holds a date as MMDDYYYY; for example, 06152009 becomes 06/15/2009, which CDate
-            ' parses with the current culture.
+            ' Year holds a date as MMDDYYYY; for example, 06152009 becomes 06/15/2009, which is
+            ' parsed as month/day/year in every culture.
             If EvacData.Year.Trim.Length <> 8 Then Continue For
 
             If StatesAlreadyDoneArrayList.Contains(EvacData.StateAbbrev) Then Continue For
 
             evacstringdate = EvacData.Year.Substring(0, 2) & "/" & EvacData.Year.Substring(2, 2) & "/" & EvacData.Year.Substring(4, 4)
-            evacdate = CDate(evacstringdate)
+            evacdate = Date.ParseExact(evacstringdate, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
             remotefile = remotepath & "/" & EvacData.StateAbbrev & "/"
 
 
@@ -53,9 +53,14 @@ Partial Public Class Ellaza
 
                     If System.IO.File.Exists(filepath) Then
 
+                        uncompressedok = False
                         UnzipThisFile(filepath, Folders.EvacDataDirectory, uncompressedok)
-                        LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Unzipped " & filepath)
-                        StatesAlreadyDoneArrayList.Add(EvacData.StateAbbrev)
+                        If Not uncompressedok Then
+                            LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Unzipped " & filepath)
+                            StatesAlreadyDoneArrayList.Add(EvacData.StateAbbrev)
+                        Else
+                            LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Failed to unzip " & filepath)
+                        End If
 
                     Else
                         messagestring = "The file " & EvacData.StateAbbrev & "evac.zip failed to download."
@@ -72,9 +77,14 @@ Partial Public Class Ellaza
 
                 If System.IO.File.Exists(filepath) Then
 
+                    uncompressedok = False
                     UnzipThisFile(filepath, Folders.EvacDataDirectory, uncompressedok)
-                    LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Unzipped " & filepath)
-                    StatesAlreadyDoneArrayList.Add(EvacData.StateAbbrev)
+                    If Not uncompressedok Then
+                        LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Unzipped " & filepath)
+                        StatesAlreadyDoneArrayList.Add(EvacData.StateAbbrev)
+                    Else
+                        LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Failed to unzip " & filepath)
+                    End If
                 Else
                     messagestring = "The file " & EvacData.StateAbbrev & "evac.zip failed to download."
                     MsgBox(messagestring)
@@ -644,12 +654,14 @@ Partial Public Class Ellaza
 
                         ' This is only a provisional bound; it is replaced by the real fix count
                         ' after the day lines.
-                        YearlyPlot(HurrCnt).NumPastPosits = CntNumber * 4
+                        If Not EndOfFileReached Then
+                            YearlyPlot(HurrCnt).NumPastPosits = CntNumber * 4
 
-                        If YearlyPlot(HurrCnt).NumPastPosits > 150 Then YearlyPlot(HurrCnt).NumPastPosits = 150
+                            If YearlyPlot(HurrCnt).NumPastPosits > 150 Then YearlyPlot(HurrCnt).NumPastPosits = 150
 
-                        YearlyPlot(HurrCnt).StormTitle = StormTitle
-                        YearlyPlot(HurrCnt).AdvyYear = PlotYear
+                            YearlyPlot(HurrCnt).StormTitle = StormTitle
+                            YearlyPlot(HurrCnt).AdvyYear = PlotYear
+                        End If
 
                         For Q = 1 To CntNumber
 
@@ -697,7 +709,7 @@ Partial Public Class Ellaza
 
                         ' Each storm block ends with one more line, which is read and discarded.
                         Ln = LineInput(1)
-                        YearlyPlot(HurrCnt).NumPastPosits = k
+                        If Not EndOfFileReached Then YearlyPlot(HurrCnt).NumPastPosits = k
 
                     End While
                     FileClose()
@@ -722,7 +734,11 @@ Partial Public Class Ellaza
 
                 ArchiveStormStats(i).AdvisoryHighlightDisplayed = False    ' don't show yellow advisory line if all true
 
-                ArchiveStormStats(i).Basin = "ATL"
+                If i > NumberArchiveATLStorms Then
+                    ArchiveStormStats(i).Basin = "EPC"
+                Else
+                    ArchiveStormStats(i).Basin = "ATL"
+                End If
 
                 Select Case ArchiveStormStats(i).Basin
                     Case "ATL"
