@@ -178,6 +178,7 @@ Partial Public Class Ellaza
                         Next
                     End If
                 Next
+                FileClose()
             Else
                 Message = "Please select a storm"
                 MsgBox(Message)
@@ -185,6 +186,7 @@ Partial Public Class Ellaza
             End If
 
         Catch ex As Exception
+            FileClose()
             TimedAlert("There was a problem in the CopyArchiveToAssortedFolder routine: " & ex.Message)
         End Try
 
