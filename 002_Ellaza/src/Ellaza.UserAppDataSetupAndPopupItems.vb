@@ -92,17 +92,16 @@ Partial Public Class Ellaza
 
 
             AllUserFolders.HurrevacAppDataBackupDirectory = AllUserFolders.HurrevacAppDataDirectory & "\backup"
-            ' Built from the current user root, not the all-users root, unlike the regional STM
-            ' subfolders that follow it.
-            AllUserFolders.STMFileDirectory = CurrentUserFolders.HurrevacAppDataDirectory & "\STMFiles"
+            ' Built from the all-users root, like the regional STM subfolders that follow it.
+            AllUserFolders.STMFileDirectory = AllUserFolders.HurrevacAppDataDirectory & "\STMFiles"
             AllUserFolders.STMFileDirectoryATL = AllUserFolders.HurrevacAppDataDirectory & "\STMFiles\Atlantic"
             AllUserFolders.STMFileDirectoryEPC = AllUserFolders.HurrevacAppDataDirectory & "\STMFiles\EastPac"
             AllUserFolders.STMFileDirectoryCPC = AllUserFolders.HurrevacAppDataDirectory & "\STMFiles\CentPac"
             AllUserFolders.STMFileDirectoryWPC = AllUserFolders.HurrevacAppDataDirectory & "\STMFiles\WestPac"
             AllUserFolders.STMFileDirectorySPC = AllUserFolders.HurrevacAppDataDirectory & "\STMFiles\SouthPac"
 
-            ' Like the STM root, this path is under the current user root, so its copy below also
-            ' has the same source and destination.
+            ' This path is under the current user root, so its copy below has the same source and
+            ' destination.
             AllUserFolders.ExerciseSTMFileDirectory = CurrentUserFolders.HurrevacAppDataDirectory & "\ExerciseSTMFiles"   'Changed to Current user
             AllUserFolders.ExerciseSTMFileDirectoryATL = AllUserFolders.HurrevacAppDataDirectory & "\ExerciseSTMFiles\Atlantic"
             AllUserFolders.ExerciseSTMFileDirectoryEPC = AllUserFolders.HurrevacAppDataDirectory & "\ExerciseSTMFiles\EastPac"
@@ -265,8 +264,8 @@ Partial Public Class Ellaza
             ' explicitly.
             CopyFolderContentsIfMissing(AllUserFolders.HurrevacAppDataDirectory, CurrentUserFolders.HurrevacAppDataDirectory)
 
-            ' The all-users STM path was set from the current user root, so source and destination
-            ' here are the same path.
+            ' The all-users STM path is set from the all-users root, so its files are copied to the
+            ' current user folder here.
             CopyFolderContentsIfMissing(AllUserFolders.STMFileDirectory, CurrentUserFolders.STMFileDirectory)
             CopyFolderContentsIfMissing(AllUserFolders.STMFileDirectoryATL, CurrentUserFolders.STMFileDirectoryATL)
             CopyFolderContentsIfMissing(AllUserFolders.STMFileDirectoryEPC, CurrentUserFolders.STMFileDirectoryEPC)
