@@ -64,6 +64,7 @@ Partial Public Class Ellaza
         End If
       End With
     Catch ex As Exception
+      MsgBox("The storm plot could not be exported." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Export Storm Plot")
     End Try
   End Sub
 
