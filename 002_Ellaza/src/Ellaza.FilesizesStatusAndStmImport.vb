@@ -195,6 +195,7 @@ Partial Public Class Ellaza
                 Catch ex As Exception
                     ' A storm whose STM file cannot be opened or read is skipped. Its advisories
                     ' are not loaded and NumberOfAdvisories is not updated.
+                    FileClose(1)
                     Continue For
                 End Try
 
@@ -446,7 +447,8 @@ Partial Public Class Ellaza
             End With
 
         Catch ex As Exception
-
+            FileClose(1)
+            MsgBox("There was an error importing the StormPlot file." & CRLF(2) & "Error: " & ex.Message)
         End Try
 
 
