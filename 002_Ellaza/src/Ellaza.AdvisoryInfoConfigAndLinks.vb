@@ -86,10 +86,10 @@ Partial Public Class Ellaza
         If BasinSelectHold > 0 Then YrHold = Mid(stmFileName, BasinSelectHold - 2, 2)
         AdvisoryStats(stormNumber, advNumber).DateTimeZ = MoHold & "/" & DayHold & "/" & YrHold & " " & HrHold
 
-        theDate = New DateTime(YrHold, MoHold, MoHold, HrHold, 0&, 0&)
+        theDate = New DateTime(System.Globalization.CultureInfo.InvariantCulture.Calendar.ToFourDigitYear(CInt(YrHold)), MoHold, DayHold, HrHold, 0&, 0&)
 
         ' Basin codes above 6 make latitudes negative. Codes above 3 store longitudes as 360 minus
-        ' the value. These tests are repeated for every position below.
+        ' the value. These tests are repeated for every position read below.
         BasinSelectHold = Asc(Mid(ThisAdvisoryLine, 3, 1)) - 32
 
         ' Latitude is a whole-degree character plus a hundredths character. For example, 25 and 50
@@ -109,8 +109,8 @@ Partial Public Class Ellaza
         ' only set their past point.
         If advNumber = StormStats(stormNumber).NumberOfAdvisories Then
             FcstPoints(stormNumber, 0).MaxWnd = AdvisoryStats(stormNumber, advNumber).MaxWindKts
-            If BasinSelectHold > 6 Then FcstPoints(stormNumber, 0).Lat = -AdvisoryStats(stormNumber, advNumber).PastPoints.Lat Else FcstPoints(stormNumber, 0).Lat = AdvisoryStats(stormNumber, advNumber).PastPoints.Lat
-            If BasinSelectHold > 3 Then FcstPoints(stormNumber, 0).Lon = 360 - AdvisoryStats(stormNumber, advNumber).PastPoints.Lon Else FcstPoints(stormNumber, 0).Lon = AdvisoryStats(stormNumber, advNumber).PastPoints.Lon
+            FcstPoints(stormNumber, 0).Lat = AdvisoryStats(stormNumber, advNumber).PastPoints.Lat
+            FcstPoints(stormNumber, 0).Lon = AdvisoryStats(stormNumber, advNumber).PastPoints.Lon
 
             ' Each forecast slot is five characters: wind, latitude degrees, latitude hundredths,
             ' longitude degrees and longitude hundredths. Slots start 17 characters apart, at 26,
@@ -215,6 +215,7 @@ Partial Public Class Ellaza
             BasinSTMFilePath(4) = Folders.STMFileDirectoryWPC
             BasinSTMFilePath(5) = Folders.STMFileDirectorySPC
         Catch ex As Exception
+            FileClose()
             ErrorMessage = " An error has occurred in loading " & ConfigFileName
             MsgBox(ErrorMessage, MsgBoxStyle.OkOnly)
         End Try
@@ -229,6 +230,7 @@ Partial Public Class Ellaza
             Input(1, HTTPSWanted)
             FileClose()
         Catch ex As Exception
+            FileClose()
             MsgBox(" An error has occurred in loading " & ConfigFileName & CRLF(1) & "Error: " & ex.Message, MsgBoxStyle.OkOnly)
         End Try
 
@@ -259,6 +261,7 @@ Partial Public Class Ellaza
             Input(1, AlertMessage.SPACAlertsOn)
             FileClose()
         Catch ex As Exception
+            FileClose()
             ErrorMessage = " An error has occurred in loading " & ConfigFileName
             MsgBox(ErrorMessage, MsgBoxStyle.OkOnly)
         End Try
