@@ -7,6 +7,7 @@ Partial Public Class Ellaza
         Dim ClosestDistanceSoFar As Decimal = 9999
         Dim ClosestSoFar As Decimal
         Dim ClosestWindTag As Wind_Tag = Nothing
+        Dim ClosestIsArchive As Boolean = False
         If activeStorms.Display = True Then
             For Each WT As Wind_Tag In CurrentSetupSettings.WindTagsActive
                 ' Distance is the mean of the absolute latitude and longitude differences, in
@@ -18,13 +19,6 @@ Partial Public Class Ellaza
                     ClosestWindTag = WT
                 End If
             Next
-            ' 9999 is the starting distance. If the list is empty, or every tag is at 9999 or
-            ' more, nothing is removed.
-            If ClosestDistanceSoFar < 9999 Then
-                ' The removal comes after the For Each has finished, because changing the list
-                ' inside the loop would break its enumerator.
-                CurrentSetupSettings.WindTagsActive.Remove(ClosestWindTag)
-            End If
         End If
 
         If archiveStorms.Display = True Then
@@ -36,10 +30,20 @@ Partial Public Class Ellaza
                 If ClosestSoFar < ClosestDistanceSoFar Then
                     ClosestDistanceSoFar = ClosestSoFar
                     ClosestWindTag = WT
+                    ClosestIsArchive = True
                 End If
             Next
-            If ClosestDistanceSoFar < 9999 Then
+        End If
+
+        ' 9999 is the starting distance. If the lists are empty, or every tag is at 9999 or
+        ' more, nothing is removed.
+        If ClosestDistanceSoFar < 9999 Then
+            ' The removal comes after the For Each loops have finished, because changing a list
+            ' inside its loop would break its enumerator.
+            If ClosestIsArchive Then
                 CurrentSetupSettings.WindTagsArchive.Remove(ClosestWindTag)
+            Else
+                CurrentSetupSettings.WindTagsActive.Remove(ClosestWindTag)
             End If
         End If
     End Sub
@@ -74,9 +78,12 @@ Partial Public Class Ellaza
             Do While Not SourceName = ""  ' Start the loop.
                 SourceFileSpec = Folders.HurrevacAppDataDirectory & "\" & SourceName
                 DestinationFileSpec = Folders.HurrevacAppDataBackupDirectory & "\" & SourceName
-                ' If one copy throws, the Catch ends the loop, so the remaining cfg files are not
+                ' If one copy throws, that file is skipped and the remaining cfg files are still
                 ' backed up.
-                FileCopy(SourceFileSpec, DestinationFileSpec)
+                Try
+                    FileCopy(SourceFileSpec, DestinationFileSpec)
+                Catch copyEx As Exception
+                End Try
                 SourceName = Microsoft.VisualBasic.Dir()   ' Get next entry.
             Loop
 SkipCFG:
