@@ -59,9 +59,9 @@ Partial Public Class Ellaza
         Try
             ' An address that is not well formed fails here with a FormatException, before any
             ' server is contacted.
-            Dim objMail As New System.Net.Mail.MailMessage(From, sTo, mailSubject, mailBody)
+            Using objMail As New System.Net.Mail.MailMessage(From, sTo, mailSubject, mailBody)
 
-            Dim objLocMail As New System.Net.Mail.SmtpClient(SMTP_Server)
+            Using objLocMail As New System.Net.Mail.SmtpClient(SMTP_Server)
 
             sMess = " "
 
@@ -79,6 +79,8 @@ Partial Public Class Ellaza
             Else
                 MessageBox.Show("The message has been sent to " + objMail.To.ToString, "Mail", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             End If
+            End Using
+            End Using
 
         Catch ex As System.FormatException
 
@@ -86,7 +88,7 @@ Partial Public Class Ellaza
                 ErrorString = "SMTP Error check IM setup.."
                 LogForm.LogListBox.Items.Add(" " + Format(Now, "hh:mm:ss tt") + ErrorString)
             Else
-                MessageBox.Show(" ", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(ex.Message, " ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
 
         Catch ex As System.Net.Mail.SmtpException
@@ -95,7 +97,7 @@ Partial Public Class Ellaza
                 ErrorString = "SMTP Error check IM setup.."
                 LogForm.LogListBox.Items.Add(" " + Format(Now, "hh:mm:ss tt") + ErrorString)
             Else
-                MessageBox.Show(" ", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(ex.Message, " ", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
 
         Catch ex As Exception
@@ -104,7 +106,7 @@ Partial Public Class Ellaza
                 ErrorString = "SMTP Error check IM setup.."
                 LogForm.LogListBox.Items.Add(" " + Format(Now, "hh:mm:ss tt") + ErrorString)
             Else
-                MessageBox.Show(" ", ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(ex.Message, " ", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End If
 
@@ -402,8 +404,8 @@ Partial Public Class Ellaza
             If .DisplayErrorCone34k Then
                 ErrorSwathButton.BorderStyleAdv = CType(4, ButtonAdvBorderStyle)
 
-                If activeStorms.Display Then SelectCheckBoxItem(ActiveSettingsTreeView, {"storm features", "120-hr error swath"}, "swath + winds", .DisplayErrorCone, Nothing)
-                If archiveStorms.Display Then SelectCheckBoxItem(ArchiveSettingsTreeView, {"storm features", "120-hr error swath"}, "swath + winds", .DisplayErrorCone, Nothing)
+                If activeStorms.Display Then SelectCheckBoxItem(ActiveSettingsTreeView, {"storm features", "120-hr error swath"}, "swath + winds", .DisplayErrorCone34k, Nothing)
+                If archiveStorms.Display Then SelectCheckBoxItem(ArchiveSettingsTreeView, {"storm features", "120-hr error swath"}, "swath + winds", .DisplayErrorCone34k, Nothing)
             End If
 
             If activeStorms.Display Then SelectCheckBoxItem(ActiveSettingsTreeView, {"storm features"}, "120-hr error swath", .DisplayErrorCone, Nothing)
@@ -454,7 +456,8 @@ Partial Public Class Ellaza
         ' The map cursor follows the pan button's style, so it becomes the hand only while that
         ' button is in the on style.
         If PanButton.BorderStyleAdv = CType(4, ButtonAdvBorderStyle) Then
-            StormMap.Cursor = New Cursor(My.Resources.Hand_Move.GetHicon())
+            If _panCursor Is Nothing Then _panCursor = New Cursor(My.Resources.Hand_Move.GetHicon())
+            StormMap.Cursor = _panCursor
         Else
             StormMap.Cursor = Cursors.Arrow
         End If
