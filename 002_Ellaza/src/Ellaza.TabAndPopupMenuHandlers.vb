@@ -49,7 +49,7 @@ Partial Public Class Ellaza
                     fileName = Dir()
                 Loop
             Catch ex As Exception
-                message = "Unable to remove file " & stormFolder & "\" & fileName & vbCrLf & "check to see if these files are protected in some way"
+                message = "Unable to remove file " & advisoryFolder & "\" & fileName & vbCrLf & "check to see if these files are protected in some way"
                 MsgBox(message, MsgBoxStyle.OkOnly)
             End Try
 
@@ -99,7 +99,7 @@ Partial Public Class Ellaza
         Dim answer As MsgBoxResult = MsgBox(prompt, MsgBoxStyle.OkCancel)
         Dim page As TabPageAdv
         If answer = MsgBoxResult.Ok Then
-            For Each page In TextAndMapTab.TabPages
+            For Each page In TextAndMapTab.TabPages.Cast(Of TabPageAdv)().ToList()
                 ' The flag is set again for every page because the SelectedIndexChanged
                 ' handler clears it after one event. Each removal that moves the selection is
                 ' then handled as a tab load or removal instead of running the "(+)" report
@@ -257,11 +257,14 @@ Partial Public Class Ellaza
     Private Sub txtSpecificHour_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtSpecificHour.KeyDown
         Select Case e.KeyCode
             Case Keys.Return
+                ' Text that is not a number, such as an empty box or a lone decimal point, is
+                ' ignored.
+                If Not IsNumeric(txtSpecificHour.Text) Then Exit Sub
                 ' Active storms take precedence. Once an active storm is handled, the archive
                 ' branch is skipped.
                 If A_PublicSubs.activeStorms.Display AndAlso A_PublicSubs.activeStorms.HasSelectedStorm Then
                     ' CInt rounds fractional text to even, so "12.5" becomes 12 and "13.5"
-                    ' becomes 14. Empty text cannot be converted and raises an exception.
+                    ' becomes 14. Only numeric text reaches this point.
                     A_PublicSubs.activeStorms.SelectedStorm().SelectedAdvisory.SelectHour(CInt(txtSpecificHour.Text))
                     FinalizeMap(True)
                     Exit Sub
@@ -382,8 +385,7 @@ Partial Public Class Ellaza
 
         If TextAndMapTab.SelectedTab.Tag Is Nothing Then TextAndMapTab.SelectedTab.Tag = String.Empty
 
-        RemoveAllAnalysisTabs.Enabled = hasReportTab
-        RemoveAllAnalysisTabs.Enabled = TextAndMapTab.SelectedTab.Tag.ToString.Trim.ToLower = "report" Or TextAndMapTab.SelectedTab.Tag.ToString.Trim.ToLower = "graph" Or TextAndMapTab.SelectedTab.Tag.ToString.Trim.ToLower = "risk profile"
+        RemoveAllAnalysisTabs.Enabled = hasReportTab Or TextAndMapTab.SelectedTab.Tag.ToString.Trim.ToLower = "report" Or TextAndMapTab.SelectedTab.Tag.ToString.Trim.ToLower = "graph" Or TextAndMapTab.SelectedTab.Tag.ToString.Trim.ToLower = "risk profile"
         popExportToExcel.Enabled = TextAndMapTab.SelectedTab.Tag.ToString.Trim.ToLower = "report"
     End Sub
 
