@@ -55,6 +55,7 @@ Partial Public Class Ellaza
 
         'Compare which is the nearest from past labels and forecast labels
         If ClickedPastLabelDifference = ClickedFcstLabelDifference Then
+            A_PublicSubs.MovingStormLabelsOn = False
             Exit Sub
         ElseIf ClickedPastLabelDifference < ClickedFcstLabelDifference Then
             A_PublicSubs.PastLabelData(index_LastClickedPastLabel).LocationChanged = True
@@ -375,10 +376,9 @@ Partial Public Class Ellaza
                 A_PublicSubs.archiveStorms.SelectedStorm.SelectedAdvisory.CurrentHour = 0
             End If
 
-            ' Restoring picks the extent by tab index 1, while saving above picks by
-            ' ArchiveStormShapesAreLoaded. The two must agree for a saved default extent to come
-            ' back.
-            If ActiveAndArchiveTab.SelectedIndex = 1 Then
+            ' Restoring picks the extent by ArchiveStormShapesAreLoaded, as saving above does.
+            ' The two must agree for a saved default extent to come back.
+            If A_PublicSubs.ArchiveStormShapesAreLoaded Then
                 StormMap.CurrentExtent = A_PublicSubs.MapHistoryArchive.DefaultExtent
             Else
                 StormMap.CurrentExtent = A_PublicSubs.MapHistory.DefaultExtent
