@@ -7,6 +7,7 @@ Partial Public Class Ellaza
     Inherits HurrevacBaseForm
 
 #Region " Main Form Declarations "
+    Private _panCursor As Cursor
 
 
 #End Region
@@ -22,7 +23,10 @@ Partial Public Class Ellaza
         PanButton.Appearance = CType(4, ButtonAppearance)
         AreaSelectButton.BorderStyleAdv = CType(10, ButtonAdvBorderStyle)
         AreaSelectButton.Appearance = CType(3, ButtonAppearance)
-        StormMap.Cursor = New Cursor(My.Resources.Hand_Move.GetHicon)
+        If _panCursor Is Nothing Then
+            _panCursor = New Cursor(My.Resources.Hand_Move.GetHicon)
+        End If
+        StormMap.Cursor = _panCursor
         StormMapCursor = StormMap.Cursor
         StormMap.Focus()
     End Sub
