@@ -478,6 +478,7 @@ Partial Public Class Ellaza
                                 GetFullDALMELIATideConfig = True
                                 DALMELIATidesLoaded = False
                                 GetDALMELIATidesConfig()
+                                DALMELIATideGagesOn = True
                                 _mapMaster.MapDisplaySettings.DisplayTides = True
                         End Select
 
