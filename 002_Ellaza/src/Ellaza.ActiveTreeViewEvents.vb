@@ -199,7 +199,7 @@ Partial Public Class Ellaza
                 FcstHour = 0
                 EllipseHr = 0
                 DisplayMode.WindEllipseON = True
-                ' Only the Active tab (index 0) plots. On other tabs the method returns here.
+                ' Only the Active tab (index 0) plots. On other tabs the saved state is restored and the method returns.
                 If ActiveAndArchiveTab.SelectedIndex = 0 Then
                     activeStorms.Display = True
                     archiveStorms.Display = False
@@ -229,8 +229,8 @@ Partial Public Class Ellaza
                     End If
                 Else
                     'Current not being shown in Active tabs
-                    'Do nothing
-                    Exit Sub
+                    'Restore the saved state only
+                    GoTo RestoreState
                 End If
 
                 ' While preLoad is set, the map history, default extent and advisory text are left
@@ -363,8 +363,14 @@ Partial Public Class Ellaza
                 If result = System.Windows.Forms.DialogResult.OK Then
                     ' The overwrite flag is True, so an existing file with the chosen name is
                     ' replaced.
-                    System.IO.File.Copy(CurrentUserFolders.WindProbabilitiesDirectory & "\LatestWindProbs.zip", dialog1.FileName, True)
+                    Try
+                        System.IO.File.Copy(CurrentUserFolders.WindProbabilitiesDirectory & "\LatestWindProbs.zip", dialog1.FileName, True)
+                    Catch exc As Exception
+                        StatusMessage = "Error copying LatestWindProbs.zip"
+                        MsgBox(StatusMessage)
+                    End Try
                 End If
+                dialog1.Dispose()
                 ActiveTreeView.SelectedNode = ClickedNode.Parent
         End Select
 
