@@ -15,10 +15,10 @@ Partial Public Class Ellaza
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        ' _mapMaster is disposed whether or not disposing is True, and before MyBase.Dispose tears
+        ' _mapMaster is disposed only when disposing is True, and before MyBase.Dispose tears
         ' down the form's controls. It is a field of this form, not a member of components, so it
         ' has to be released here.
-        If _mapMaster IsNot Nothing Then _mapMaster.Dispose()
+        If disposing AndAlso _mapMaster IsNot Nothing Then _mapMaster.Dispose()
         ' The base form is disposed last, after this form's own resources have been released.
         MyBase.Dispose(disposing)
     End Sub
