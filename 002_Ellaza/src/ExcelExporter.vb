@@ -68,7 +68,7 @@ Public Class ExcelExporter
 
         ' Worked example: title and heading give ExcelRow 2, raised to 4, which leaves row 2
         ' blank.
-        If ExcelRow > 1 Then ExcelRow += 2
+        If ExcelRow > 0 Then ExcelRow += 2
 
         ' The top R_StartRow rows stay frozen. With 4, rows 1 to 4, header included, stay in place
         ' and scrolling starts at A5.
