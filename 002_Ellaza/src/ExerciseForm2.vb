@@ -95,7 +95,6 @@ Public Class ExerciseForm2
         InitialAdvDay = CType(DateList.SelectedIndex, Int16)
         InitialAdvYear = CType(YearList.SelectedIndex, Int16)
         InitialAdvTime = CType(TimeList.SelectedIndex, Int16)
-        ExerciseDTGStartIndex = InitialAdvTime  '  index to initial time list for summary page 5
 
         '  store zeroth advisory params
         ExerWizard2IntParams(1) = InitialAdvMonth
@@ -103,8 +102,8 @@ Public Class ExerciseForm2
         ExerWizard2IntParams(3) = InitialAdvYear
         ExerWizard2IntParams(4) = InitialAdvTime
         ' "##.#" rounds to one decimal, so 25.46 is stored as 25.5.
-        ExerWizard2SngParams(1) = CType(Val(Format(Val(LatText.Text), "##.#")), Single)
-        ExerWizard2SngParams(2) = CType(Val(Format(Val(LonText.Text), "##.#")), Single)
+        ExerWizard2SngParams(1) = CType(Val(Val(LatText.Text).ToString("##.#", System.Globalization.CultureInfo.InvariantCulture)), Single)
+        ExerWizard2SngParams(2) = CType(Val(Val(LonText.Text).ToString("##.#", System.Globalization.CultureInfo.InvariantCulture)), Single)
 
 
         ' Converts the zero-based month index to a month number. The leap test uses the year
@@ -134,7 +133,7 @@ Public Class ExerciseForm2
         DateStr = DateStr & LTrim(Str(InitialAdvDay + 1) & "/")
         DateStr = DateStr & Strings.Right(Str(InitialAdvYear + 2000), 4)
 
-        tmpInitialDate = CType(DateStr, Date)
+        tmpInitialDate = Date.ParseExact(DateStr, "M/d/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         AdjZerothTime = CType(Val(Strings.Left(ExerciseTimeGrp(InitialAdvTime), 2)), Int16)
 
@@ -230,6 +229,10 @@ Public Class ExerciseForm2
         Me.Top = 50
         Me.Left = 20
 
+        MonthList.Items.Clear()
+        DateList.Items.Clear()
+        YearList.Items.Clear()
+        TimeList.Items.Clear()
         For i = 1 To 12
             MonthStr = Mid(MonthArray, i * 3 - 2, 3)
             MonthList.Items.Add(MonthStr)
@@ -256,8 +259,8 @@ Public Class ExerciseForm2
         Next
 
         'Adjust DST w ZtoDaylightOffset
-        LTime = CType("01/01/2009", Date)
-        ZTime = CType("06/01/2009", Date)
+        LTime = New Date(2009, 1, 1)
+        ZTime = New Date(2009, 6, 1)
 
         ZtoDaylightOffset = CType(LocalTimeZone.GetUtcOffset(ZTime).Hours, Int16)
 
@@ -289,7 +292,7 @@ Public Class ExerciseForm2
         TimeList.SelectedIndex = ExerWizard2IntParams(4)
         LatText.Text = Str(ExerWizard2SngParams(1))
         ' The box shows longitude without sign, matching the 0-255 check in NextBtn_Click.
-        LonText.Text = Abs(Math.Round(CDbl(ExerWizard2SngParams(2)), 1)).ToString
+        LonText.Text = Abs(Math.Round(CDbl(ExerWizard2SngParams(2)), 1)).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         ExerciseWizardOn = True
         mapConnector.DrawWizardStorm(1)
@@ -303,8 +306,8 @@ Public Class ExerciseForm2
         If Not Visible Then Return
         ' user has clicked on map
 
-        LatText.Text = Math.Round(CDbl(_mapMaster.LastClickedPosition.Lat), 1).ToString
-        LonText.Text = Abs(Math.Round(CDbl(Math.Abs(_mapMaster.LastClickedPosition.Lon)), 1)).ToString
+        LatText.Text = Math.Round(CDbl(_mapMaster.LastClickedPosition.Lat), 1).ToString(System.Globalization.CultureInfo.InvariantCulture)
+        LonText.Text = Abs(Math.Round(CDbl(Math.Abs(_mapMaster.LastClickedPosition.Lon)), 1)).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         ExerWizard2SngParams(1) = CSng(Math.Round(CDbl(_mapMaster.LastClickedPosition.Lat), 1))
 
