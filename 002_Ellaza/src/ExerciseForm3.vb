@@ -164,7 +164,7 @@ Public Class ExerciseForm3
         Next ThisLoop
 
         'reset title label and other labels
-        ThisTitle = "   " & Format(ExerciseBeginDate, "MM/dd/yy") & "  " & ExerciseTimeGrp(0)
+        ThisTitle = "   " & Format(ExerciseBeginDate, "MM/dd/yy") & "  " & ExerciseTimeGrp(ExerciseDTGStartIndex Mod 4)
         AdvisoryLabel.Text = "Advisory # 1 of" & Str(ExerciseNumRegAdvys) & " " & ThisTitle
         ExerciseThisAdvisory = 1
         For ThisLoop = 0 To 5
@@ -182,28 +182,27 @@ Public Class ExerciseForm3
             ExerWizard3Lats(ExerciseNumRegAdvys) = ExerWizard2SngParams(1)
             ExerWizard3Lons(ExerciseNumRegAdvys) = ExerWizard2SngParams(2)
             ' With one advisory, index 1 is also the last, and dividing by Count-1 would be by
-            ' zero. Returning here skips the text boxes and the flag resets below.
-            If ExerciseNumRegAdvys < 2 Then
-                Exit Sub
-            End If
+            ' zero, so the steps are only computed when there are at least two advisories.
             ' Steps come from the unrounded endpoints, e.g. lat 20.0 to 26.0 over 5 advisories
             ' gives 1.5, so the interior points are 21.5, 23.0 and 24.5.
-            LatIncr = (ExerWizard3Lats(ExerciseNumRegAdvys) - ExerWizard3Lats(1)) / (ExerciseNumRegAdvys - 1)
-            LonIncr = (ExerWizard3Lons(ExerciseNumRegAdvys) - ExerWizard3Lons(1)) / (ExerciseNumRegAdvys - 1)
+            If ExerciseNumRegAdvys >= 2 Then
+                LatIncr = (ExerWizard3Lats(ExerciseNumRegAdvys) - ExerWizard3Lats(1)) / (ExerciseNumRegAdvys - 1)
+                LonIncr = (ExerWizard3Lons(ExerciseNumRegAdvys) - ExerWizard3Lons(1)) / (ExerciseNumRegAdvys - 1)
+            End If
             ' Round-trip through text to keep one decimal place.
-            StrVal = Format(ExerWizard3Lats(1), "##.#")
+            StrVal = ExerWizard3Lats(1).ToString("##.#", System.Globalization.CultureInfo.InvariantCulture)
             ExerWizard3Lats(1) = Val(StrVal)
-            StrVal = Format(ExerWizard3Lons(1), "###.#")
+            StrVal = ExerWizard3Lons(1).ToString("###.#", System.Globalization.CultureInfo.InvariantCulture)
             ExerWizard3Lons(1) = Val(StrVal)
             For ThisLoop = 2 To ExerciseNumRegAdvys - 1
                 ExerWizard3Lats(ThisLoop) = (ExerWizard3Lats(1)) + (LatIncr * (ThisLoop - 1))
-                StrVal = Format(ExerWizard3Lats(ThisLoop), "##.#")
+                StrVal = ExerWizard3Lats(ThisLoop).ToString("##.#", System.Globalization.CultureInfo.InvariantCulture)
                 ExerWizard3Lats(ThisLoop) = Val(StrVal)
             Next ThisLoop
 
             For ThisLoop = 2 To ExerciseNumRegAdvys - 1
                 ExerWizard3Lons(ThisLoop) = ExerWizard3Lons(1) + (LonIncr * (ThisLoop - 1))
-                StrVal = Format(ExerWizard3Lons(ThisLoop), "###.#")
+                StrVal = ExerWizard3Lons(ThisLoop).ToString("###.#", System.Globalization.CultureInfo.InvariantCulture)
                 ExerWizard3Lons(ThisLoop) = Val(StrVal)
                 If ExerWizard3Lons(ThisLoop) > 0! Then
                     ExerWizard3Lons(ThisLoop) *= -1!
@@ -247,10 +246,10 @@ Public Class ExerciseForm3
             Exit Sub
         End If
 
-        ' The box shows the longitude without its sign, while the array keeps the signed value
+        ' The box shows the signed longitude, and the array keeps the same signed value
         ' rounded to one decimal.
-        LatText.Text = Math.Round(_mapMaster.LastClickedPosition.Lat, 1).ToString
-        LonText.Text = Math.Round(Math.Abs(_mapMaster.LastClickedPosition.Lon), 1).ToString
+        LatText.Text = Math.Round(_mapMaster.LastClickedPosition.Lat, 1).ToString(System.Globalization.CultureInfo.InvariantCulture)
+        LonText.Text = Math.Round(_mapMaster.LastClickedPosition.Lon, 1).ToString(System.Globalization.CultureInfo.InvariantCulture)
         ExerWizard3Lats(ExerciseThisAdvisory) = Math.Round(_mapMaster.LastClickedPosition.Lat, 1)
         ExerWizard3Lons(ExerciseThisAdvisory) = Math.Round(_mapMaster.LastClickedPosition.Lon, 1)
 
