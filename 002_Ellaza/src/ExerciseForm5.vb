@@ -104,11 +104,15 @@ Public Class ExerciseForm5
 
             ' This will get & interpolate the Exercise Advisories, then write it to a file:
             GetExerciseData()
-            ' The flag is raised only around the disk write and cleared right after.
+            ' The flag is raised only around the disk write and cleared right after, also when
+            ' the write fails.
             WritingExerciseData = True
-            ManualEntryForm.WriteCurrentDataToDisk(FilePathName)
-            DefaultBasin = SaveBasin
-            WritingExerciseData = False
+            Try
+                ManualEntryForm.WriteCurrentDataToDisk(FilePathName)
+            Finally
+                DefaultBasin = SaveBasin
+                WritingExerciseData = False
+            End Try
             ' The archive tree is rebuilt so the new .stm file appears under Archives.
             Ellaza.InitializeArchiveTreeView()
 
@@ -208,8 +212,9 @@ Public Class ExerciseForm5
         AdvisoryTemp(1).StormName = ExerciseStormName
         mod_TextFunctions.IsStandardOrDaylight(ExerciseBeginDate, Daylight)
         If Daylight Then
-            ' In daylight time the offset is reduced by the gap between the two offsets. For
-            ' example, a daylight offset of 4 and a standard offset of 5 give 4 - 1 = 3.
+            ' ExerciseBeginDate holds the standard-time hour of the chosen time group, so in
+            ' daylight time the offset is brought back to the standard one. For example, a
+            ' daylight offset of -4 and a standard offset of -5 give -4 - 1 = -5.
             CalcZ = ZtoDaylightOffset - Math.Abs(ZtoDaylightOffset - ZtoStandardOffset)
         Else
             CalcZ = ZtoStandardOffset
@@ -303,8 +308,8 @@ Public Class ExerciseForm5
                 ' Positions are rounded to one decimal in the shared wizard array itself (25.46
                 ' becomes 25.5). Later reads of ExerWizard4Fcsts therefore see the rounded values.
                 For MiscNum1 = 0 To 7
-                    ExerWizard4Fcsts(AdvNum2, MiscNum1).Lat = Val(Format(ExerWizard4Fcsts(AdvNum2, MiscNum1).Lat, "##.#"))
-                    ExerWizard4Fcsts(AdvNum2, MiscNum1).Lon = Val(Format(ExerWizard4Fcsts(AdvNum2, MiscNum1).Lon, "###.#"))
+                    ExerWizard4Fcsts(AdvNum2, MiscNum1).Lat = Val(ExerWizard4Fcsts(AdvNum2, MiscNum1).Lat.ToString("##.#", System.Globalization.CultureInfo.InvariantCulture))
+                    ExerWizard4Fcsts(AdvNum2, MiscNum1).Lon = Val(ExerWizard4Fcsts(AdvNum2, MiscNum1).Lon.ToString("###.#", System.Globalization.CultureInfo.InvariantCulture))
                 Next
 
                 .InitLat = ExerWizard4Fcsts(AdvNum2, 0).Lat
@@ -478,49 +483,49 @@ Public Class ExerciseForm5
                 CatForm = ExerWizard4Cats(AdvNum2, 6)
                 GetMaxWind(CatForm, initmomax)
                 AdvisoryTemp(AdvNum).F96HrMaxWind = initmomax
-                Latit1 = .F96Hr64NE
-                Longit1 = .F96Hr64NE
+                Latit1 = .F96HrLat
+                Longit1 = .F96HrLon
                 Latit2 = .F120HrLat
                 Longit2 = .F120HrLon
 
                 GetWindRanges(Latit1, Longit1, Latit2, Longit2, TempVals, CatForm, S34kt1, S50kt1, S64kt1)
 
                 .F96Hr64NE = TempVals(1) * S64kt1
-                .F96Hr64NE = TempVals(2) * S64kt1
-                .F96Hr64NE = TempVals(3) * S64kt1
-                .F96Hr64NE = TempVals(4) * S64kt1
-                .F96Hr64NE = TempVals(1) * S50kt1
-                .F96Hr64NE = TempVals(2) * S50kt1
-                .F96Hr64NE = TempVals(3) * S50kt1
-                .F96Hr64NE = TempVals(4) * S50kt1
-                .F96Hr64NE = TempVals(1) * S34kt1
-                .F96Hr64NE = TempVals(2) * S34kt1
-                .F96Hr64NE = TempVals(3) * S34kt1
-                .F96Hr64NE = TempVals(4) * S34kt1
+                .F96Hr64SE = TempVals(2) * S64kt1
+                .F96Hr64SW = TempVals(3) * S64kt1
+                .F96Hr64NW = TempVals(4) * S64kt1
+                .F96Hr50NE = TempVals(1) * S50kt1
+                .F96Hr50SE = TempVals(2) * S50kt1
+                .F96Hr50SW = TempVals(3) * S50kt1
+                .F96Hr50NW = TempVals(4) * S50kt1
+                .F96Hr34NE = TempVals(1) * S34kt1
+                .F96Hr34SE = TempVals(2) * S34kt1
+                .F96Hr34SW = TempVals(3) * S34kt1
+                .F96Hr34NW = TempVals(4) * S34kt1
 
                 '120hr Forecast Max Wind & Wind Radii
                 CatForm = ExerWizard4Cats(AdvNum2, 7)
                 GetMaxWind(CatForm, initmomax)
                 AdvisoryTemp(AdvNum).F120HrMaxWind = initmomax
-                Latit1 = .F120Hr64NE
-                Longit1 = .F120Hr64NE
+                Latit1 = .F96HrLat
+                Longit1 = .F96HrLon
                 Latit2 = .F120HrLat
                 Longit2 = .F120HrLon
 
                 GetWindRanges(Latit1, Longit1, Latit2, Longit2, TempVals, CatForm, S34kt1, S50kt1, S64kt1)
 
                 .F120Hr64NE = TempVals(1) * S64kt1
-                .F120Hr64NE = TempVals(2) * S64kt1
-                .F120Hr64NE = TempVals(3) * S64kt1
-                .F120Hr64NE = TempVals(4) * S64kt1
-                .F120Hr64NE = TempVals(1) * S50kt1
-                .F120Hr64NE = TempVals(2) * S50kt1
-                .F120Hr64NE = TempVals(3) * S50kt1
-                .F120Hr64NE = TempVals(4) * S50kt1
-                .F120Hr64NE = TempVals(1) * S34kt1
-                .F120Hr64NE = TempVals(2) * S34kt1
-                .F120Hr64NE = TempVals(3) * S34kt1
-                .F120Hr64NE = TempVals(4) * S34kt1
+                .F120Hr64SE = TempVals(2) * S64kt1
+                .F120Hr64SW = TempVals(3) * S64kt1
+                .F120Hr64NW = TempVals(4) * S64kt1
+                .F120Hr50NE = TempVals(1) * S50kt1
+                .F120Hr50SE = TempVals(2) * S50kt1
+                .F120Hr50SW = TempVals(3) * S50kt1
+                .F120Hr50NW = TempVals(4) * S50kt1
+                .F120Hr34NE = TempVals(1) * S34kt1
+                .F120Hr34SE = TempVals(2) * S34kt1
+                .F120Hr34SW = TempVals(3) * S34kt1
+                .F120Hr34NW = TempVals(4) * S34kt1
 
                 For CondCnt = 0 To 63
                     .Probability(CondCnt) = 0
