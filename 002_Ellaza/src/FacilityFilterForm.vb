@@ -23,7 +23,6 @@ Public Class FacilityFilterForm
         Dim o1 As Short
         Dim AddedJurisdictions As String = ""
         Dim Jurisdiction As String = ""
-        Dim AddedOwners As String = ""
         Dim Owner As String = ""
         Dim Type As String = ""
         Dim TypeString As String = ""
@@ -75,11 +74,10 @@ JurisdictionAlreadyAdded:
         For i = 1 To TotalFacilities
             Owner = Trim(FacilityData(i - 1).OwnerUsageName)
             AddedO1 = Trim(FacilityData(i - 1).OwnerUsageName)
-            If InStr(AddedOwners, "/" & Owner & "/") > 0 Then GoTo OwnerAlreadyAdded
-            AddedOwners = AddedOwners & "/" & Owner & "/"
+            If OwnerListBox.Items.Contains(Owner) Then GoTo OwnerAlreadyAdded
             OwnerListBox.Items.Add(AddedO1)
             o2 = o2 + 1
-            If InStr(FacilityFilter.SelectedOwner, "/" & Owner & "/") > 0 Or FacilityFilter.SelectedOwner = "" Then
+            If HasEntry(FacilityFilter.SelectedOwner, Owner) Or FacilityFilter.SelectedOwner = "" Then
                 Me.OwnerListBox.SetItemChecked(OwnerListBox.Items.Count - 1, True)
                 S2 = S2 + 1
             End If
@@ -172,7 +170,7 @@ TypeAlreadyAdded:
             End If
         Next i
 
-        FacilityFilter.SelectedJurisdiction = Items
+        Jurisdiction = Items
         Items = ""
 
         For i = 1 To OwnerListBox.Items.Count
@@ -185,7 +183,7 @@ TypeAlreadyAdded:
             End If
         Next i
 
-        FacilityFilter.SelectedOwner = Items
+        Owner = Items
         Items = ""
 
         For i = 1 To FacilityTypeListBox.Items.Count
@@ -216,6 +214,8 @@ TypeAlreadyAdded:
             If Answer = MsgBoxResult.No Then Exit Sub
         End If
 
+        FacilityFilter.SelectedJurisdiction = Jurisdiction
+        FacilityFilter.SelectedOwner = Owner
         FacilityFilter.SelectedFacilityType = Items
         Items = ""
 
@@ -241,6 +241,16 @@ TypeAlreadyAdded:
     Private Sub CancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelBtn.Click
         Me.Close()
     End Sub
+
+    Private Function HasEntry(ByVal List As String, ByVal Name As String) As Boolean
+        Dim Entry As String = "/" & Name & "/"
+        Dim p As Integer = InStr(List, Entry)
+        Do While p > 0
+            If (p = 1 OrElse Mid(List, p - 1, 1) = "/") AndAlso (p + Len(Entry) - 1 = Len(List) OrElse Mid(List, p + Len(Entry), 1) = "/") Then Return True
+            p = InStr(p + 1, List, Entry)
+        Loop
+        Return False
+    End Function
 
     ''' <summary>
     ''' ItemCheck fires before the state changes, so GetItemChecked returns the old value. True
