@@ -143,7 +143,7 @@ Public Class FloatingReportForm
             JustRefreshTheAnalysis = False
             Return
         End If
-        ' Both cone flags are set together. They are cleared only by bottombuttonallitems, not by
+        ' Both cone flags are set together. They are cleared by bottombuttonallitems and by
         ' bottombuttonallerroritems.
         If sender.name = "bottombuttonerrorcone" Then
             JustRefreshTheAnalysis = True
@@ -224,6 +224,8 @@ Public Class FloatingReportForm
         If sender.name = "bottombuttonallerroritems" Then
             JustRefreshTheAnalysis = True
             ErrorSwathLocalAreas = False
+            EvacEffectsErrorCone = False
+            WindEffectsErrorCone = False
             DoAnalysisReport(0)
             JustRefreshTheAnalysis = False
             Return
@@ -868,7 +870,7 @@ Public Class FloatingReportForm
                 CautionaryLabel.Text = ReportExplanation(i).ReportCautions
                 Exit For
             End If
-            If InStr(LCase(ReportExplanation(i).ReportName), "risk profile") > 0 Then
+            If InStr(LCase(CurrentReportName), "risk profile") > 0 AndAlso InStr(LCase(ReportExplanation(i).ReportName), "risk profile") > 0 Then
                 DescriptionLabel.Text = ReportExplanation(i).ReportExplain
                 CautionaryLabel.Text = ReportExplanation(i).ReportCautions
                 Exit For
