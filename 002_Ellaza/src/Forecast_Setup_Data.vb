@@ -94,8 +94,8 @@ Public Class CountyCoordinates
                 If lat < _S Then _S = lat - 0.5
                 If Math.Abs(lon) <= 180 Then
                     'This is done to not assign Alaskan coordinates to be equal to Maine's in random points
-                    If Math.Abs(lon) > Math.Abs(_W) Then _W = lon + 0.5
-                    If Math.Abs(lon) < Math.Abs(_E) Then _E = lon - 0.5
+                    If Math.Abs(lon) > Math.Abs(_W) Then _W = lon - 0.5
+                    If Math.Abs(lon) < Math.Abs(_E) Then _E = lon + 0.5
                 Else
                     'Alaska Ignored - A little offset shall not hurt in any event.
                 End If
@@ -104,8 +104,9 @@ Public Class CountyCoordinates
     End Sub
 
     Public Function IsPointWithinCountyExtreems(ByVal lat As Decimal, ByVal lon As Decimal) As Boolean
-        If lat <= North_Point AndAlso lat >= South_Point Then
-        ElseIf lon > West_Point OrElse lon < East_Point Then
+        If lat > North_Point OrElse lat < South_Point Then
+            Return False
+        ElseIf lon < West_Point OrElse lon > East_Point Then
             Return False
         End If
         Return True
