@@ -135,8 +135,8 @@ Public Class HistoricalScanForm
         End If
 
 
-        ScanHeightList.SelectedIndex = 5
-        ScanWidthList.SelectedIndex = 5
+        If HistoricScanAreaHeight = 0 Then ScanHeightList.SelectedIndex = 5
+        If HistoricScanAreaWidth = 0 Then ScanWidthList.SelectedIndex = 5
 
         'set the form values
         AllAreasCheck.Checked = HistoricalScanSetupSettings.TargetAllAreas
@@ -239,6 +239,7 @@ Public Class HistoricalScanForm
             HistoricScanAllAreas = True
         Else
             HistoricScanStormName = String.Empty
+            HistoricScanAllAreas = AllAreasCheck.Checked
             If HistoricScanAllAreas = False Then
                 ' Otherwise a target area must already be placed on the map, unless All Areas is
                 ' on.
@@ -497,8 +498,8 @@ Public Class HistoricalScanForm
             HistoricScanCatInTargetArea = InTargetAreaOption.Checked
 
 
-            HistoricalScanSetupSettings.TargetAreaHeight = Val(Trim(ScanWidthList.Text))
-            HistoricalScanSetupSettings.TargetAreaWidth = Val(Trim(ScanHeightList.Text))
+            HistoricalScanSetupSettings.TargetAreaHeight = Val(Trim(ScanHeightList.Text))
+            HistoricalScanSetupSettings.TargetAreaWidth = Val(Trim(ScanWidthList.Text))
 
             HistoricalScanSetupSettings.TargetAllAreas = AllAreasCheck.Checked
             HistoricalScanSetupSettings.ScanAllYears = AllYearsCheck.Checked
@@ -739,7 +740,14 @@ Public Class HistoricalScanForm
             GetAdvisoryData(tmpS)
 
         Catch ex As Exception
-
+            FileClose(1)
+            HistoricScanSelectedHits = 0
+            ReDim HistoricPlotIndex(0)
+            MsgBox("An error was encountered while building the historical track index" & CRLF(2) & "Error: " & ex.Message, MsgBoxStyle.Exclamation, "Error Computing Historical Scan")
+            Try
+                GetAdvisoryData(tmpS)
+            Catch
+            End Try
         End Try
 
 
@@ -827,7 +835,7 @@ Public Class HistoricalScanForm
             stmFile = Int(HistoricScanFirstYear / 10)
             lastyr = Int(HistoricScanLastYear / 10)
             ' Caps the last decade file read by the scan.
-            If lastyr > 201 Then lastyr = 200
+            If lastyr > 201 Then lastyr = 201
 
             If HistoricScanBasinFirstYear <> 0 Then
 
@@ -1134,6 +1142,7 @@ Public Class HistoricalScanForm
 
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("An error was encountered while computing the historical scan" & CRLF(2) & "Error: " & ex.Message, MsgBoxStyle.Exclamation, "Error Computing Historical Scan")
         End Try
 
