@@ -5,7 +5,7 @@ Public Class HurrevacBaseForm
             HandleInitializer(Me)
             MyBase.OnLoad(e)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 End Class
