@@ -83,14 +83,14 @@ Public Class MEOWChooseForm
         End If
 
         ' Scroll to make current item the middle of the Displayed group
-        ListIndex = CurrentMEOWItem - 6
+        ListIndex = CurrentMEOWItem - 7
         ' Starting six rows above the chosen entry keeps it near the middle of the list, which
         ' shows about 13 rows. Near the top the list cannot scroll above row 0.
         If ListIndex < 0 Then ListIndex = 0
         MEOWSelectList.TopIndex = ListIndex
 
         ' Select item in list with given name
-        MEOWSelectList.SelectedIndex = CurrentMEOWItem
+        MEOWSelectList.SelectedIndex = Math.Max(CurrentMEOWItem - 1, 0)
         ' Resetting to 0 makes the next load pick from the forecast again.
         CurrentMEOWItem = 0
     End Sub
