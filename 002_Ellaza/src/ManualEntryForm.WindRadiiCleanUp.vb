@@ -171,12 +171,12 @@ Partial Public Class ManualEntryForm
 
             'for first 34 knot contour
             For BoxIndex = 0 To 5
-                Lat1 = CSng(LatBox(BoxIndex))
-                Lon1 = CSng(LonBox(BoxIndex))
+                Lat1 = Single.Parse(LatBox(BoxIndex), System.Globalization.CultureInfo.InvariantCulture)
+                Lon1 = Single.Parse(LonBox(BoxIndex), System.Globalization.CultureInfo.InvariantCulture)
                 ' Reading row BoxIndex + 1 means LatBox and LonBox need at least seven entries. A
-                ' blank or non-numeric entry makes CSng throw, which lands in the Catch below.
-                Lat2 = CSng(LatBox(BoxIndex + 1))
-                Lon2 = CSng(LonBox(BoxIndex + 1))
+                ' blank or non-numeric entry makes the parse throw, which lands in the Catch below.
+                Lat2 = Single.Parse(LatBox(BoxIndex + 1), System.Globalization.CultureInfo.InvariantCulture)
+                Lon2 = Single.Parse(LonBox(BoxIndex + 1), System.Globalization.CultureInfo.InvariantCulture)
 
                 ' first get the directional angle the storm is moving
                 ComputeAzimuth(Lat1, Lon1, Lat2, Lon2, DisplayAzimuth, Correction)
@@ -240,6 +240,10 @@ Partial Public Class ManualEntryForm
             Next BoxIndex
             ' do 50kt contour
             For BoxIndex = 0 To 5
+                Lat1 = Single.Parse(LatBox(BoxIndex), System.Globalization.CultureInfo.InvariantCulture)
+                Lon1 = Single.Parse(LonBox(BoxIndex), System.Globalization.CultureInfo.InvariantCulture)
+                Lat2 = Single.Parse(LatBox(BoxIndex + 1), System.Globalization.CultureInfo.InvariantCulture)
+                Lon2 = Single.Parse(LonBox(BoxIndex + 1), System.Globalization.CultureInfo.InvariantCulture)
                 ' first get the directional angle the storm is moving
                 ComputeAzimuth(Lat1, Lon1, Lat2, Lon2, DisplayAzimuth, Correction)
                 'adjust the wind multipliers to represent the directional angle
@@ -281,6 +285,10 @@ Partial Public Class ManualEntryForm
 
             ' do 64kt contour
             For BoxIndex = 0 To 5
+                Lat1 = Single.Parse(LatBox(BoxIndex), System.Globalization.CultureInfo.InvariantCulture)
+                Lon1 = Single.Parse(LonBox(BoxIndex), System.Globalization.CultureInfo.InvariantCulture)
+                Lat2 = Single.Parse(LatBox(BoxIndex + 1), System.Globalization.CultureInfo.InvariantCulture)
+                Lon2 = Single.Parse(LonBox(BoxIndex + 1), System.Globalization.CultureInfo.InvariantCulture)
                 ' first get the directional angle the storm is moving
                 ComputeAzimuth(Lat1, Lon1, Lat2, Lon2, DisplayAzimuth, Correction)
                 'adjust the wind multipliers to represent the directional angle
