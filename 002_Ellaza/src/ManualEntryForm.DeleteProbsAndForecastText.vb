@@ -317,7 +317,6 @@ AllDone:
 		Dim Lett As String = ""
 
 		Dim FileDate As Date
-		Dim FileDateSt As String = ""
 		Dim FileYear As String
 		Dim BlankLineCount As Short
 		Dim TemplateLines(10) As String
@@ -358,11 +357,8 @@ AllDone:
 						' Keeps the last two digits: 7 gives XFA07, 123 gives XFA23.
 						PrintLine(1, "XFA" & Strings.Right("00" & LTrim(Str(.AdvyNumber)), 2))
 
-						FileDateSt = Str(.AdvyMonth) & "/"
-						FileDateSt = FileDateSt & Str(.AdvyDate) & "/"
 						ActiveStormYear = LTrim(Str(.AdvyYear))
-						FileDateSt = FileDateSt & Strings.Right(ActiveStormYear, 4)
-						FileDate = CDate(FileDateSt)
+						FileDate = DateSerial(.AdvyYear, .AdvyMonth, .AdvyDate)
 
 						Nxt = Advisory1(ThisRecorder).AdvyTimeZ
 
@@ -440,7 +436,8 @@ NextFA2:
 			FileClose()
 
 		Catch ex As Exception
-
+			FileClose()
+			MsgBox("The forecast file " & TextFileName & " could not be written completely. " & ex.Message, MsgBoxStyle.OkOnly)
 		End Try
 
 	End Sub
