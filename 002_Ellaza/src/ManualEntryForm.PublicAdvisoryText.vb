@@ -36,9 +36,7 @@ Partial Public Class ManualEntryForm
         Dim DOTDigit As Short
         Dim TextLine As String
         Dim AMPM As String
-        Dim PubYr1 As String
         Dim RawLine As String
-        Dim AdvyDtg As String
         Dim AdvyDtg1 As Date
         Dim AdvyLocalDtg As Date
         Dim FcstDtg As Date
@@ -74,8 +72,6 @@ Partial Public Class ManualEntryForm
         AdvyNum = ""
         Line4 = ""
         DirTo = ""
-        AdvyDtg = ""
-        PubYr1 = ""
         AdvySuffix = ""
         AMPM = ""
         AMPM1 = ""
@@ -122,14 +118,9 @@ Partial Public Class ManualEntryForm
                 If Advisory1(CurrStormPointer).AdvyType > 1 Then AdvyNum = AdvyNum & "A"
                 PrintLine(1, "XPUB" & AdvyNum)
 
-                AdvyDtg = Str(Advisory1(CurrStormPointer).AdvyMonth) & "/"
-                AdvyDtg = AdvyDtg & Str(Advisory1(CurrStormPointer).AdvyDate) & "/"
-                PubYr1 = LTrim$(Str$(Advisory1(CurrStormPointer).AdvyYear))
-                AdvyDtg = AdvyDtg & Strings.Right(PubYr1, 4)
-
-                ' The text is in month/day/year order, and CDate reads it according to the current
-                ' culture's date order.
-                InitDtg = CDate(AdvyDtg)
+                ' The date is built from its numeric month, day and year, so the current culture's
+                ' date order does not apply.
+                InitDtg = DateSerial(Advisory1(CurrStormPointer).AdvyYear, Advisory1(CurrStormPointer).AdvyMonth, Advisory1(CurrStormPointer).AdvyDate)
 
                 ZtoLTag = Advisory1(CurrStormPointer).AdvyTimeZ
 
@@ -165,6 +156,7 @@ Partial Public Class ManualEntryForm
                     ' ConFlag marks whether a blank separator line should follow this template
                     ' line.
                     ConFlag = 0
+                    STag = ""
                     RawLine = PubLine(J)
                     RemPart = RawLine
 
@@ -197,7 +189,7 @@ Partial Public Class ManualEntryForm
                                 Case "[05]" : DispLine = AdvySuffix
                                 Case "[06]"
                                     WeekDayNum = Weekday(AdvyLocalDtg, FirstDayOfWeek.Sunday)
-                                    DispLine = UCase$(Strings.Left(WeekdayName(WeekDayNum), 3))
+                                    DispLine = UCase$(Strings.Left(WeekdayName(WeekDayNum, False, FirstDayOfWeek.Sunday), 3))
                                 Case "[07]"
                                     MonNum = Month(AdvyLocalDtg)
                                     MonAbbrevList = "JANFEBMARAPRMAYJUNJULAUGSEPOCTNOVDEC"
@@ -300,9 +292,9 @@ Partial Public Class ManualEntryForm
                                         Line4 = "   "
                                     End If
                                     ' Motion is the bearing from the previous advisory's center to
-                                    ' this one. On the first advisory, LatCent1 and LonCent1 are
-                                    ' still 0.
-                                    ComputeAzimuth(LatCent1, LonCent1, Advisory1(CurrStormPointer).InitLat, Advisory1(CurrStormPointer).InitLon, LTAng, DirTo)
+                                    ' this one. On the first advisory there is no previous center,
+                                    ' so the field stays blank.
+                                    If CurrStormPointer > 1 Then ComputeAzimuth(LatCent1, LonCent1, Advisory1(CurrStormPointer).InitLat, Advisory1(CurrStormPointer).InitLon, LTAng, DirTo)
                                     Select Case DirTo
                                         Case "N" : Line4 = "NORTH"
                                         Case "NNE" : Line4 = "NORTH-NORTHEAST"
@@ -534,6 +526,7 @@ Partial Public Class ManualEntryForm
         Catch ex As Exception
             Dim StrX As String
             StrX = "Error in WritePub routine"
+            FileClose()
             MsgBox(StrX)
         End Try
     End Sub
