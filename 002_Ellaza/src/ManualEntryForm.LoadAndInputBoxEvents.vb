@@ -35,17 +35,17 @@ Partial Public Class ManualEntryForm
 
         'Copy current advisories to temp file (just in case someone does damage to "current" file)
         For i = 0 To 150
-            ReDim AdvisoryTemp(i).Probability(63)
-            ReDim AdvisoryTemp(i).WatchWarnType(10)
-            ReDim AdvisoryTemp(i).FromLoc(10)
-            ReDim AdvisoryTemp(i).ToLoc(10)
-            ReDim AdvisoryTemp(i).Basin(10)
-            ReDim AdvisoryTemp(i).EastOrWestLon(7)
-            ReDim AdvisoryTemp(i).WindProb34kt(252)
-            ReDim AdvisoryTemp(i).WindProb50kt(252)
-            ReDim AdvisoryTemp(i).WindProb64kt(252)
-            ReDim AdvisoryTemp(i).FcstPoint(7)
             AdvisoryTemp(i) = Advisory1(i)
+            ReDim Preserve AdvisoryTemp(i).Probability(63)
+            ReDim Preserve AdvisoryTemp(i).WatchWarnType(10)
+            ReDim Preserve AdvisoryTemp(i).FromLoc(10)
+            ReDim Preserve AdvisoryTemp(i).ToLoc(10)
+            ReDim Preserve AdvisoryTemp(i).Basin(10)
+            ReDim Preserve AdvisoryTemp(i).EastOrWestLon(7)
+            ReDim Preserve AdvisoryTemp(i).WindProb34kt(252)
+            ReDim Preserve AdvisoryTemp(i).WindProb50kt(252)
+            ReDim Preserve AdvisoryTemp(i).WindProb64kt(252)
+            ReDim Preserve AdvisoryTemp(i).FcstPoint(7)
             'Deal with east or west longitudes in temp file
             If (DefaultBasin = StormBasin.WestPac) Or (DefaultBasin = StormBasin.SouthPac) Or (DefaultBasin = StormBasin.CentPac) Then
                 EWInitBtn.Enabled = True
@@ -192,7 +192,7 @@ Partial Public Class ManualEntryForm
                     LastM = 31
                 Case 2
                     NextText = "FEB"
-                    LastM = 28
+                    If CurrentYear > 0 AndAlso Date.IsLeapYear(CurrentYear) Then LastM = 29 Else LastM = 28
                 Case 3
                     NextText = "MAR"
                     LastM = 31
