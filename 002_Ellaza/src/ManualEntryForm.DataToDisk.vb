@@ -17,7 +17,7 @@ Partial Public Class ManualEntryForm
     ''' Writes the storm name on one line, then one fixed-layout line for each record from 1 to
     ''' CurrentStormTotalRecords. The records in AdvisoryTemp are changed in place along the way:
     ''' status, longitudes, speed and negative wind probabilities. Any exception closes the files
-    ''' and returns without telling the caller, so a partly written file can be left behind.
+    ''' and passes the exception on to the caller, so a partly written file can be left behind.
     ''' </summary>
     Public Sub WriteCurrentDataToDisk(ByVal WriteFil As String)
         Dim tempval1 As Single
@@ -148,9 +148,8 @@ Partial Public Class ManualEntryForm
                     Select Case .AdvyPress
                         ' The pressure is split into an indicator and a remainder so each fits in
                         ' one character. For example, 985 gives 9 and 85, and 1012 gives 10 and
-                        ' 12. Remainders above 100 are cut to 100. A pressure below 800 matches no
-                        ' case, so both values stay as they were for the previous record, or 0 for
-                        ' the first record.
+                        ' 12. Remainders above 100 are cut to 100. A pressure below 800, such as 0
+                        ' for unknown, gives 0 for both values.
                         Case 800 To 899
                             EnvPressIndicator = 8
                             KeepEnvPress = .AdvyPress - 800
@@ -161,6 +160,9 @@ Partial Public Class ManualEntryForm
                             EnvPressIndicator = 10
                             KeepEnvPress = .AdvyPress - 1000
                             If KeepEnvPress > 100 Then KeepEnvPress = 100
+                        Case Else
+                            EnvPressIndicator = 0
+                            KeepEnvPress = 0
                     End Select
 
                     'eliminate negative sign on lat/lon to keep from messing up write package.
@@ -614,7 +616,7 @@ Partial Public Class ManualEntryForm
         Catch ex As Exception
             ' FileClose with no arguments closes every file opened by FileOpen, not only number 1.
             FileClose()
-            Exit Sub
+            Throw
         End Try
 
     End Sub
