@@ -127,32 +127,32 @@ Partial Public Class ManualEntryForm
         FormatString = " ##.0"
 
         '  Load various Lat  textboxes
-        InitLat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).InitLat), FormatString)
+        InitLat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).InitLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
         ' Latitude is shown without its sign. " ##.0" keeps a leading space and one decimal, so
         ' 25.46 gives " 25.5".
-        Fcst12Lat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F12HrLat), FormatString)
-        Fcst24Lat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F24HrLat), FormatString)
-        Fcst36Lat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F36HrLat), FormatString)
-        Fcst48Lat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F48HrLat), FormatString)
-        Fcst72Lat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F72HrLat), FormatString)
-        Fcst96Lat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F96HrLat), FormatString)
-        Fcst120Lat.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F120HrLat), FormatString)
+        Fcst12Lat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F12HrLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst24Lat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F24HrLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst36Lat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F36HrLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst48Lat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F48HrLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst72Lat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F72HrLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst96Lat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F96HrLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst120Lat.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F120HrLat).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
 
         ' Set the format to be used
         FormatString = " ###.0"
 
         '   Load various Lon  textboxes
 
-        InitLon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).InitLon), FormatString)
+        InitLon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).InitLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
         ' Longitude is shown without its sign, with the E/W buttons carrying the hemisphere; 80.27
         ' gives " 80.3".
-        Fcst12Lon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F12HrLon), FormatString)
-        Fcst24Lon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F24HrLon), FormatString)
-        Fcst36Lon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F36HrLon), FormatString)
-        Fcst48Lon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F48HrLon), FormatString)
-        Fcst72Lon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F72HrLon), FormatString)
-        Fcst96Lon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F96HrLon), FormatString)
-        Fcst120Lon.Text = Format(Abs(AdvisoryTemp(CurrentRecordNumber).F120HrLon), FormatString)
+        Fcst12Lon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F12HrLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst24Lon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F24HrLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst36Lon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F36HrLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst48Lon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F48HrLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst72Lon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F72HrLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst96Lon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F96HrLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
+        Fcst120Lon.Text = Abs(AdvisoryTemp(CurrentRecordNumber).F120HrLon).ToString(FormatString, System.Globalization.CultureInfo.InvariantCulture)
 
         ' Set the format to be used
         FormatString = " ###"
@@ -299,8 +299,8 @@ Partial Public Class ManualEntryForm
                 Max_Day = 31
             Case 3, 5, 8, 10 ' 30 day months
                 Max_Day = 30
-            Case 1 ' February - leap year not tested here
-                Max_Day = 28
+            Case 1 ' February
+                If Yr > 0 AndAlso Date.IsLeapYear(Yr) Then Max_Day = 29 Else Max_Day = 28
 
         End Select
 
@@ -317,7 +317,7 @@ Partial Public Class ManualEntryForm
 
                 Me.AdvyDateCombo.Items.Add(Str(I))
 
-                ' A Da missing from the list, such as 29 in February, leaves Ds at 0 and selects
+                ' A Da missing from the list, such as 30 in February, leaves Ds at 0 and selects
                 ' the month's last day.
                 If I = Da% Then
                     Ds = day
@@ -436,9 +436,11 @@ Partial Public Class ManualEntryForm
         ' Here, for hours 15 to 20, the 12-hour point is day 2 at 00Z and the 24-hour point is day
         ' 2 at 12Z.
         If HourNumber >= 15 And HourNumber < 21 Then PositionString = "200212300312412512612"
-        ' The Or lets this window wrap past midnight, so the four windows cover all hours 0 to 23
+        ' Hours 21 to 23 and 0 to 2 both start from 18Z; after midnight that 18Z falls on the
+        ' previous day, so each day index is one lower. The windows cover all hours 0 to 23
         ' and PositionString is always set.
-        If HourNumber >= 21 Or HourNumber < 3 Then PositionString = "206218306318418518618"
+        If HourNumber >= 21 Then PositionString = "206218306318418518618"
+        If HourNumber < 3 Then PositionString = "106118206218318418518"
         If HourNumber >= 3 And HourNumber < 9 Then PositionString = "112200212300400500600"
 
         ' The initial point always shows this fixed word rather than a day and hour.
