@@ -34,6 +34,7 @@ Partial Public Class ManualEntryForm
         Dim srNew As Single
         Dim tn As Long
         Dim tt As Long
+        Dim badRow As Short
 
         warningText = ""
         newFilename = ""
@@ -197,6 +198,7 @@ Partial Public Class ManualEntryForm
                 ' fails this check.
                 If TestValues50kt(rows, placer) > TestValues(rows, placer) Then WindProbs2003 = True
                 If TestValues64kt(rows, placer) > TestValues50kt(rows, placer) Then WindProbs2003 = True
+                If WindProbs2003 = True And badRow = 0 Then badRow = placer
 
             Next rows
         Next placer
@@ -210,7 +212,7 @@ Partial Public Class ManualEntryForm
         End If
         ' Any radius ordering failure stops the save entirely.
         If WindProbs2003 = True Then
-            MsgBox("In Row " + Str(placer) + " RANGES for 34kt winds must be larger than RANGES for 50kt (in the same quadrant). Also 50kt ranges must be larger than 64kt ranges")
+            MsgBox("In Row " + Str(badRow) + " RANGES for 34kt winds must be larger than RANGES for 50kt (in the same quadrant). Also 50kt ranges must be larger than 64kt ranges")
         Else
             For placer = 1 To 6
                 Max34kt = 0
