@@ -315,7 +315,7 @@ Public Class MapStack
 
 
         'we check the current extent first since the advisory extent is stored only once in the beginning
-        If _mapExtentBack.Count > 0 AndAlso mapExtent.Equals(_mapExtentBack(0)) Then
+        If _mapExtentBack.Count > 0 AndAlso RectanglesAreTheSame(mapExtent, CType(_mapExtentBack(0), RectangleShape)) Then
             'the map extent is the same, do not add to the stack again
             Return
         End If
