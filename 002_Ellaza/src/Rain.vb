@@ -25,7 +25,7 @@ Public Class Rain
     End Property
     Public ReadOnly Property RainDataExists() As Boolean
         Get
-            Return RainShapes.Count > 0
+            Return RainShapes IsNot Nothing AndAlso RainShapes.Count > 0
         End Get
     End Property
     Public Property RainDate_Day1 As Date
@@ -160,10 +160,9 @@ Public Class Rain
 
             Loop
             FileClose(1)
+            Dim dtg As Date
             ' Without a DTG line of three or more tokens, RainDate_Day1 keeps its earlier value.
-            If (QPFDate <> vbNullString AndAlso QPFTime <> vbNullString AndAlso IsDate(QPFDate)) Then
-                Dim dtg As Date
-                dtg = CDate(QPFDate)
+            If (QPFDate <> vbNullString AndAlso QPFTime <> vbNullString AndAlso Date.TryParse(QPFDate, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, dtg)) Then
                 ' The hour token is added to midnight of the date, so "18" gives 18:00.
                 ' ToLocalTime treats this unspecified-kind value as UTC.
                 dtg = dtg.AddHours(CInt(QPFTime))
@@ -181,6 +180,7 @@ Public Class Rain
             Next i
             Call mod_Miscellaneous.GetQPFData(TestStr)
         Catch ex As Exception
+            FileClose(1)
             ' Errors are shown to the user and not rethrown, so callers cannot tell that the load
             ' failed.
             TimedAlert("There was an error generated in GetQPFData routine: " & ex.Message)
