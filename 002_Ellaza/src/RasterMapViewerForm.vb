@@ -134,6 +134,9 @@ SkipAhead2:
 
         ' Setting SelectedIndex raises SelectedIndexChanged. Unless DontDoItAgain is set, that
         ' handler loads the item's map and overwrites CurrentRasterFil and DefaultRasterFil.
+        If MapsCombo.Items.Count = 0 Then
+            MapsCombo.Items.Add("NONE")
+        End If
         MapsCombo.SelectedIndex = 0
 
         For I = 0 To MapFileCount - 1
@@ -144,7 +147,7 @@ SkipAhead2:
         Next
 
 
-        ' "NONE" is the only entry when the folder holds no .png files.
+        ' "NONE" is the only entry when the folder holds no .png map of a listed state and type.
         If InStr(UCase(MapsCombo.Items(0)), "NONE") > 0 Then
             Exit Sub
         End If
@@ -259,8 +262,8 @@ SkipAhead2:
             ForwardButton.Enabled = True
             BackButton.Enabled = True
         Else
-            ForwardButton.Enabled = True
-            BackButton.Enabled = True
+            ForwardButton.Enabled = False
+            BackButton.Enabled = False
 
         End If
 
