@@ -86,15 +86,6 @@ Public Class ReportsSelectionForm
             If CurrentReportLocation = ReportLocation.Floating Then ReportLocation3.Checked = True
 
 
-            For i As Int16 = 0 To ReportsList.Items.Count - 1
-                If ReportsList.Items(i) = WantedReportName Then
-                    ' Setting SelectedIndex raises SelectedIndexChanged, which fills the meaning
-                    ' and caution labels.
-                    ReportsList.SelectedIndex = i
-                    Exit For
-                End If
-            Next
-
             If RPNamesAddedAlready = False Then
                 ' After a plug-in update the profiles listed before give way to those read then.
                 For i As Int16 = ReportsList.Items.Count - 1 To 0 Step -1
@@ -114,6 +105,15 @@ Public Class ReportsSelectionForm
                 Next
                 RPNamesAddedAlready = True
             End If
+
+            For i As Int16 = 0 To ReportsList.Items.Count - 1
+                If ReportsList.Items(i) = WantedReportName Then
+                    ' Setting SelectedIndex raises SelectedIndexChanged, which fills the meaning
+                    ' and caution labels.
+                    ReportsList.SelectedIndex = i
+                    Exit For
+                End If
+            Next
 
             'Remove facility times from list of reports when there are no facilities.
             If TotalFacilities = 0 Then
@@ -137,8 +137,8 @@ Public Class ReportsSelectionForm
     Private Sub ReportsList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReportsList.SelectedIndexChanged
         Dim SelectedReport As String = CStr(ReportsList.SelectedItem)
 
-        ' The loop stops at the first exact match or the first risk-profile entry, whichever comes
-        ' first, so risk-profile names with a display suffix show that entry's text.
+        ' The loop stops at the first exact match or, for a risk-profile report, the first
+        ' risk-profile entry, so risk-profile names with a display suffix show that entry's text.
         For i As Int16 = 1 To UBound(ReportExplanation)
             If ReportExplanation(i).ReportName = SelectedReport Then
                 ReportLabel.Text = ReportExplanation(i).ReportName
@@ -147,7 +147,7 @@ Public Class ReportsSelectionForm
                 Exit For
             End If
 
-            If InStr(ReportExplanation(i).ReportName, "Risk Profile for") > 0 Then
+            If InStr(SelectedReport, "Risk Profile") > 0 AndAlso InStr(ReportExplanation(i).ReportName, "Risk Profile for") > 0 Then
                 ReportLabel.Text = ReportExplanation(i).ReportName
                 MeaningLabel.Text = ReportExplanation(i).ReportExplain
                 CautionaryLabel.Text = ReportExplanation(i).ReportCautions
