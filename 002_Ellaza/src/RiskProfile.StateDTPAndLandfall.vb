@@ -262,9 +262,9 @@ Partial Module RiskProfile
       ' Str leaves a leading space, so hour 15 gives " 3 PM ".
       Select Case DateHrs
         Case 0
-          AMPM = "12 AM "
+          AMPM = " 12 AM "
         Case 12
-          AMPM = "noon "
+          AMPM = " noon "
         Case Is > 12
           AMPM = Str(DateHrs - 12) & " PM "
         Case Else
@@ -565,6 +565,8 @@ Partial Module RiskProfile
       ' CloseFigure joins the last point back to the first, so the Region is a closed polygon.
       GP.CloseFigure()
       R = New Region(GP)
+      GP.Dispose()
+      Using R
       ' FcstLat and FcstLon must hold hours 0 to 72. The first hour whose position lies inside the
       ' polygon is the landfall hour.
       For intX = 0 To 72
@@ -575,6 +577,7 @@ Partial Module RiskProfile
           Exit For
         End If
       Next
+      End Using
       ' A loop that never exits early leaves intX at 73, so this means no forecast position fell
       ' inside.
       If intX > 72 Then
