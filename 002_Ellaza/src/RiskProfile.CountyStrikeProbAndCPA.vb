@@ -74,9 +74,9 @@ Partial Module RiskProfile
                 ' For 3 and 4 degrees, Atan(4/3) = 53.13 degrees, cosine 0.6, and 3 / 0.6 = 5.
                 AngleInRadians = System.Math.Atan(FcstLatDifference / FcstLonDifference)
                 AngleCosine = System.Math.Cos(AngleInRadians)
-                ' Rounding happens before the multiply, so the distance counts whole degrees only:
-                ' 5.4 degrees becomes 5 * 60 = 300 minutes.
-                FcstProbMinutes = CInt(FcstLonDifference / AngleCosine) * 60
+                ' The distance is converted to minutes and then rounded:
+                ' 5.4 degrees becomes 5.4 * 60 = 324 minutes.
+                FcstProbMinutes = CInt(FcstLonDifference / AngleCosine * 60)
 
                 ProbMinutes = 0
                 FirstThreeDigits = 0
@@ -146,9 +146,9 @@ Partial Module RiskProfile
             For NumProb = 1 To ProbCounties
                 SelectedCountyName = UCase(ProbCountyName(NumProb))
                 OneCounty = UCase(RPCounty)
-                ' The match succeeds when the profile county contains the probability county name,
-                ' ignoring case. The first listed name found as a substring wins.
-                If InStr(OneCounty, SelectedCountyName) <> 0 Then
+                ' The match succeeds when the states agree and the profile county contains the
+                ' probability county name, ignoring case. The first listed name found as a substring wins.
+                If UCase(RPCountyStateAbbrev) = UCase(ProbCountyStateAbbrev(NumProb)) And InStr(OneCounty, SelectedCountyName) <> 0 Then
                     FoundRPCounty = True
                     RPCountyElement = NumProb
                     Exit For
