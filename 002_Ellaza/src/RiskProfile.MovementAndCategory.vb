@@ -18,11 +18,10 @@ Module RiskProfile
     ''' </summary>
     Sub CountyCPARelativeMovement()
         Dim Fcst12n18n24(4), DifferenceRollingAvg(4) As Single
+        Dim ThisRecord As Short = CurrentStormthisrecord
         Try
             'This first part is to find the county of interest
             'then find the lat lon of the center of the the county
-            Dim ThisRecord As Short
-            ThisRecord = CurrentStormthisrecord
             Dim EdgeIndex, ThisEdge, ThisIndex As Short
             Dim ThisLat As Short
             Dim ThisCoord As LatLon
@@ -166,6 +165,10 @@ GetNextRec:
         Catch myerror As Exception
             Dim Msg As String
             Msg = "error in risk profile routine CountyCPARelativeMovement"
+            If CurrentStormthisrecord <> ThisRecord Then
+                CurrentStormthisrecord = ThisRecord
+                ComputeHrlyPosits()
+            End If
             MsgBox(Msg)
         End Try
 
@@ -339,7 +342,7 @@ GoodCriteriaFound:
             'first, see if state cpa to landfall has been done. If not, need to do it first
             For ThisGroup = 1 To NumberLocalGroups
                 For ThisCriteria = 1 To NumLocalCriteria(ThisGroup)
-                    If UCase(LocalCriteriaRoutine(ThisGroup, ThisCriteria)) = "STATECPAHOURSTOLANDFALL" Then
+                    If RPLocalOrState = "Local" AndAlso UCase(LocalCriteriaRoutine(ThisGroup, ThisCriteria)) = "STATECPAHOURSTOLANDFALL" Then
                         SaveRPGroup = RPGroup
                         SaveRPCriteria = RPCriteria
                         RPGroup = ThisGroup
@@ -352,6 +355,13 @@ GoodCriteriaFound:
                     End If
                 Next
             Next
+
+            If Not StateCPAHoursToLandfallDone Then
+                Dim SaveDontWantResults As Boolean = DontWantResults
+                DontWantResults = True
+                StateCPAHoursToLandfall()
+                DontWantResults = SaveDontWantResults
+            End If
 
             AdvisoryCat = mod_TextFunctions.StormCat(Advisory1(CurrentStormthisrecord).InitMaxWind)
             Advisory1Cat = AdvisoryCat
@@ -379,14 +389,14 @@ GoodCriteriaFound:
                 GetDifferenceCategory(DifferenceCat)
                 If DifferenceCat > 0 Then
                     LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) _
-                              & " to" & Str(MaxForecastCatThisAdvisory)
+                              & " to" & Str(Advisory1Cat)
                 End If
             Else
                 GetDifferenceCategoryState(DifferenceCat)
                 ' The text reads like " Increase to 3"; Str supplies the space before the number.
                 If DifferenceCat > 0 Then
                     StateResultAmount(RPGroup, RPCriteria) = " " & StateResultAmount(RPGroup, RPCriteria) _
-                       & " to" & Str(MaxForecastCatThisAdvisory)
+                       & " to" & Str(Advisory1Cat)
                 End If
             End If
             CatOfStormChangeFromCurrentDone = True
@@ -443,6 +453,7 @@ GoodCriteriaFound:
                 pth.CloseFigure()
                 _reg.Union(pth)
 NextCounty:
+                pth.Dispose()
             Next
 
             ' 73 is one past the last forecast hour and marks that no forecast point fell inside
@@ -452,9 +463,9 @@ NextCounty:
             For ThatCounty = 0 To 72
                 x = (-FcstLon(ThatCounty)) * m
                 y = FcstLat(ThatCounty) * m
-                ' Every hit overwrites cpamiles, so it ends up holding the last forecast hour from
-                ' 0 to 72 whose point lies inside the state region, not the first one.
-                If _reg.IsVisible(x, y) Then
+                ' Only the first hit is kept, so cpamiles ends up holding the first forecast hour
+                ' from 0 to 72 whose point lies inside the state region.
+                If cpamiles > 72 AndAlso _reg.IsVisible(x, y) Then
                     cpamiles = ThatCounty
                 End If
             Next
@@ -462,7 +473,7 @@ NextCounty:
                 NoLandfall = True
                 cpamiles = 73
             Else
-                ' Example: a last inside hour of 30 with an RPRealTimeDiff of 3 gives 27.
+                ' Example: a first inside hour of 30 with an RPRealTimeDiff of 3 gives 27.
                 cpamiles = cpamiles - RPRealTimeDiff
             End If
             ' CPAHoursToLandfall is set before the DontWantResults exit, so callers that only need
@@ -492,6 +503,8 @@ NextCounty:
             Dim Msg As String
             Msg = "error in risk profile routine StateCPAHoursToLandfall"
             MsgBox(Msg)
+        Finally
+            _reg.Dispose()
         End Try
     End Sub
 
