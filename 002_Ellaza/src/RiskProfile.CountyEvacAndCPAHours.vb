@@ -273,6 +273,7 @@ Partial Module RiskProfile
                     If Math.Abs(TSSectorSmallestIndex - TSSector) >= 15 And Math.Abs(TSSectorSmallestIndex - TSSector) <= 21 Then
                         ZeroHrs = True
                         InsideFlag = True
+                        CPATSWindHr = InxClosestDist
                         SmallestBoxDistance = 0
                         Heading34kt = Heading
                     End If
@@ -437,6 +438,8 @@ Partial Module RiskProfile
 
             If HrsAdded = True Then
                 LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) & " hrs used as standard evac time"
+            ElseIf MaxClearance = 0 Then
+                LocalResultAmount(RPGroup, RPCriteria) = " No clearance time for county"
             Else
                 LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) & " hrs for Cat" & Str(MaxWindIndex) & " " & TempclearanceText & " " & LookUp2 & " " & LookUp
             End If
@@ -527,9 +530,9 @@ Partial Module RiskProfile
 
             Select Case NewDecisionHour
                 Case 0
-                    DecisionText = "12 AM "
+                    DecisionText = " 12 AM "
                 Case 12
-                    DecisionText = "noon "
+                    DecisionText = " noon "
                 Case Is > 12
                     DecisionText = Str(NewDecisionHour - 12) & " PM "
                 Case Else
