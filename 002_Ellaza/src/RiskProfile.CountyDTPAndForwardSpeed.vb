@@ -96,7 +96,7 @@ Partial Module RiskProfile
 
             Dim delhrs As Short = 0
             Dim totalhrs As Short = 0
-            Dim hrstodec As Short
+            Dim hrstodec As Short = -1
             Dim kthr As Short
             kthr = Fcst34Kt(0, angidx)
             ' The 34-kt radius at hour 0 already reaches the closest edge point.
@@ -106,7 +106,7 @@ Partial Module RiskProfile
             End If
             Dim j As Short
             ' The loop exits at the first hour whose cumulative speed plus that hour's radius
-            ' covers the distance. If no hour up to 72 does, hrstodec keeps its default of 0.
+            ' covers the distance. If no hour up to 72 does, hrstodec keeps its default of -1.
             For j = 1 To 72
                 delhrs = delhrs + StormSpeed(j)
                 kthr = Fcst34Kt(j, angidx)
@@ -123,9 +123,9 @@ Jump:
             Dim MaxClear As Single = CountyMaxClearanceTimeHrs
             Dim realdtp As Single
 
-            ' A 0 is reported as 73, which lands in the "greater than 72" branches. Otherwise, for
+            ' A -1 is reported as 73, which lands in the "greater than 72" branches. Otherwise, for
             ' example, arrival at hour 40 with 12.5 hrs clearance gives 27.5.
-            If hrstodec = 0 Then realdtp = 73 Else realdtp = hrstodec - MaxClear
+            If hrstodec = -1 Then realdtp = 73 Else realdtp = hrstodec - MaxClear
 
             ' Int floors toward minus infinity, so -2.5 becomes -3.
             CountyDTPHrsToDec = Int(realdtp)
@@ -140,7 +140,7 @@ Jump:
             Select Case j
 
                 Case 0
-                    s = "12 AM "
+                    s = " 12 AM "
                 Case 12
                     s = " noon "
                 Case Is > 12
