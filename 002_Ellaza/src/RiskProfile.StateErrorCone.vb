@@ -113,6 +113,8 @@ Partial Module RiskProfile
                 If StateMinErrorEllipseHours = 121 Then
                     StateResultAmount(RPGroup, RPCriteria) = " No counties in error cone"
                     StateResult(RPGroup, RPCriteria) = 3
+                ElseIf MaxClrCat = 0 Then
+                    StateResultAmount(RPGroup, RPCriteria) = " No clearance time in error cone"
                 End If
             Else
                 GetAmountCategory(Number)
@@ -120,6 +122,8 @@ Partial Module RiskProfile
                 If StateMinErrorEllipseHours = 121 Then
                     LocalResultAmount(RPGroup, RPCriteria) = " No counties in error cone"
                     LocalResult(RPGroup, RPCriteria) = 3
+                ElseIf MaxClrCat = 0 Then
+                    LocalResultAmount(RPGroup, RPCriteria) = " No clearance time in error cone"
                 End If
             End If
 
