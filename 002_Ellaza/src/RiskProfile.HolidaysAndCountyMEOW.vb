@@ -52,7 +52,7 @@ Partial Module RiskProfile
 
             ' The year is ActiveStormYear, not the forecast's year. DateDiff "d" counts day
             ' boundaries, so the forecast hour has no effect.
-            JulyFourth = "07/04/" & ActiveStormYear
+            JulyFourth = CStr(DateSerial(CInt(ActiveStormYear), 7, 4))
             ' This covers up to 7 days either side. A forecast on July 10 is 6 days away and
             ' goes RED.
             SpecialEventCountInDays = Math.Abs(DateDiff("d", JulyFourth, FcstHourDateTime(0)))
@@ -69,7 +69,7 @@ Partial Module RiskProfile
                 ' for Monday. Exactly one of September 1–7 is a Monday, so LaborDay is always
                 ' set.
                 For CountJulyWeek = 1 To 7
-                    LDCandidateDate = "09/" & Right("00" & LTrim(Str(CountJulyWeek)), 2) & "/" & ActiveStormYear
+                    LDCandidateDate = CStr(DateSerial(CInt(ActiveStormYear), 9, CountJulyWeek))
                     SpecialEventCandidateDayOfWeek = Weekday(CDate(LDCandidateDate), vbSunday)
                     If SpecialEventCandidateDayOfWeek = 2 Then 'Candidate is Monday
                         LaborDay = LDCandidateDate
