@@ -59,9 +59,9 @@ Partial Module RiskProfile
                 ' Dividing the longitude leg by the cosine of the angle gives the straight line
                 ' distance.
                 Dim CosAngleToProbLoc As Single = Cos(AngletoProbLoc)
-                ' The distance is rounded to whole degrees before the 60 is applied, so 2.3
-                ' degrees gives 120 minutes and anything under 0.5 degrees gives 0.
-                Dim MinutesToProbLoc As Short = CInt(DeltaLonConverted / CosAngleToProbLoc) * 60
+                ' The distance in degrees is turned into minutes, so 2.3 degrees gives 138
+                ' minutes.
+                Dim MinutesToProbLoc As Short = CShort(DeltaLonConverted / CosAngleToProbLoc * 60)
                 '#      *  2. Step through the advisory times until reach CPA
                 DistToCPA = 0
                 ProbTimeToCPA = 0
@@ -414,8 +414,8 @@ Partial Module RiskProfile
         Dim DefAngle, CosAngleFromFcstToEdge As Single
         Dim CPADist As Short
         Dim RPGsave, RPCsave As Short
+        Dim SaveCurrentStormThisRecord As Short = CurrentStormThisRecord
         Try
-            Dim SaveCurrentStormThisRecord As Short = CurrentStormThisRecord
             Do
                 ' Clearing the done flag forces StateCPAHoursToLandfall to rerun for each
                 ' advisory.
@@ -472,7 +472,7 @@ Partial Module RiskProfile
 
             'top of loop and end of loop
             PositiveChange = True
-            Dim TotalTime As Short = 0
+            Dim TotalTime As Single = 0
             For IX As Short = 3 To 0 Step -1   '#Computes hours rather than miles and speed
                 CPADist += 1
                 ' Multiplying by 60 gives minutes, shown as n.m. below. Any value over 50 clears
@@ -515,6 +515,10 @@ Partial Module RiskProfile
         Catch ex As Exception
             Dim errstring As String
             errstring = "error in risk profile routine StateCPARelativeMovement"
+            If CurrentStormThisRecord <> SaveCurrentStormThisRecord Then
+                CurrentStormThisRecord = SaveCurrentStormThisRecord
+                ComputeHrlyPosits()
+            End If
             MsgBox(errstring)
         End Try
     End Sub
