@@ -341,8 +341,8 @@ Partial Module RiskProfile
                         CountyBegin = WatchWarnCountyBegin(WhichCounty)
                         CountyEnd = WatchWarnCountyEnd(WhichCounty)
                         ' Segments may run in either direction, so the test is mirrored when From
-                        ' is greater than To. A segment counts only when it strictly straddles the
-                        ' county's begin or end point.
+                        ' is greater than To. A segment counts when it strictly straddles the
+                        ' county's begin or end point, or lies wholly between them.
                         If WatchWarnFrom <= WatchWarnTo Then
                             If WatchWarnFrom < CountyBegin And WatchWarnTo > CountyBegin Then TempWWIndex = Advisory1(CurrAdvisory).WatchWarnType(i)
                             If WatchWarnFrom < CountyEnd And WatchWarnTo > CountyEnd Then TempWWIndex = Advisory1(CurrAdvisory).WatchWarnType(i)
@@ -350,6 +350,7 @@ Partial Module RiskProfile
                             If WatchWarnFrom > CountyBegin And WatchWarnTo < CountyBegin Then TempWWIndex = Advisory1(CurrAdvisory).WatchWarnType(i)
                             If WatchWarnFrom > CountyEnd And WatchWarnTo < CountyEnd Then TempWWIndex = Advisory1(CurrAdvisory).WatchWarnType(i)
                         End If
+                        If (WatchWarnFrom - CountyBegin) * (WatchWarnFrom - CountyEnd) <= 0 And (WatchWarnTo - CountyBegin) * (WatchWarnTo - CountyEnd) <= 0 Then TempWWIndex = Advisory1(CurrAdvisory).WatchWarnType(i)
                         If TempWWIndex > 0 Then
                             If TempWWIndex < LowestWWIndex Then LowestWWIndex = TempWWIndex
                         End If
