@@ -291,6 +291,7 @@ Partial Module RiskProfile2
                     Lat = DALMELIATidalConfig(StNum).Lat : Lon = DALMELIATidalConfig(StNum).Lon
                     Call ComputeClosestApchPoint(Lat, Lon, TideCyclePosition, ClosestApchPt, CAForTides, DtForTides)
                     If TideCyclePosition < MinTideCyclePosition Then
+                        MinTideCyclePosition = TideCyclePosition
                         GageToUse = StNum
                         TideCycleHrsFromHighToCurrAdvy = ClosestApchPt
                         tName = DALMELIATidalConfig(RecNum).Name
@@ -306,7 +307,7 @@ Partial Module RiskProfile2
             ThisYr = Str(Advisory1(CurrentStormThisRecord).AdvyYear)
             ThisTStr = Microsoft.VisualBasic.Right("0" + LTrim(Str(Advisory1(CurrentStormThisRecord).AdvyTimeZ)), 2)
             TideIn = ThisMon + "/" + ThisDStr + "/" + ThisYr + " " + ThisTStr
-            TideGageForm.ComputeDALMELIATides(StNum, TideIn)
+            TideGageForm.ComputeDALMELIATides(GageToUse, TideIn)
             If TideCycleHrsFromHighToCurrAdvy > 0 And TideCycleHrsFromHighToCurrAdvy < 121 Then
                 ' Tide at the hour of closest approach, using the same offset of 48 into the
                 ' series.
