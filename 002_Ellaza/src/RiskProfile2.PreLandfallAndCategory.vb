@@ -49,9 +49,9 @@ Partial Module RiskProfile2
                 End If
 
             End If
-            ' This runs whether or not found is set. With fewer than 3 warned counties it replaces
-            ' an earlier error-cone "Yes".
-            If RPCountiesWithHurWarns < 3 Then
+            ' This runs only when found is not set, so an earlier error-cone "Yes" is kept with
+            ' fewer than 3 warned counties.
+            If Not found And RPCountiesWithHurWarns < 3 Then
                 AmtFl = RPCountiesWithHurWarns
                 AmtText = "Not likely.." & Str(AmtFl) & " Counties with hurricane warning"
                 found = True
