@@ -104,8 +104,8 @@ Partial Module RiskProfile2
     ''' Fills the risk profile page from either the floating report form or the given tab page. The
     ''' first two characters of RPStateFile pick the logo, while RiskStateAbbrev drives the county
     ''' list and matching. Each control is looked up by name among direct children only. If one is
-    ''' missing, its variable stays Nothing and its first use below throws. The empty Catch then
-    ''' ends the routine with no message and the later steps undone.
+    ''' missing, its variable stays Nothing and its first use below throws. The Catch then
+    ''' shows a message and ends the routine with the later steps undone.
     ''' </summary>
     Public Sub LoadRPStateSpecificItems(ByVal RPStateFile As String, ByVal ThisTabPage As Object)
         Dim i As Short
@@ -323,9 +323,10 @@ Partial Module RiskProfile2
                 ThisText = RiskProfileStateReferences(i).VisibleName
                 ReferenceCombo.Items.Add(ThisText)
             Next i
-            ' With no references loaded the combo is empty and setting index 0 throws, so the
-            ' county matching and button captions below are skipped.
-            ReferenceCombo.SelectedIndex = 0
+            ' With no references loaded the combo is empty, so no item is selected.
+            If ReferenceCombo.Items.Count > 0 Then
+                ReferenceCombo.SelectedIndex = 0
+            End If
 
 
             'once the entire risk profile counties array is populated, go to the riskprofilecountiesarray
@@ -380,7 +381,7 @@ Partial Module RiskProfile2
 
             'set the risk profile list index
 
-            If RiskProfileDefaultItem <= iTotal - 1 Then
+            If RiskProfileDefaultItem <= iTotal Then
                 listreference.SelectedIndex = RiskProfileDefaultItem
             Else
                 listreference.SelectedIndex = 0
@@ -418,7 +419,9 @@ Partial Module RiskProfile2
 
 
         Catch ex As Exception
-
+            Dim ls_message As String
+            ls_message = "error in risk profile routine LoadRPStateSpecificItems"
+            MsgBox(ls_message)
         End Try
 
     End Sub
