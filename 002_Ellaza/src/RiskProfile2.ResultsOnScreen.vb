@@ -338,7 +338,7 @@ Partial Module RiskProfile2
             End If
 
         Catch ex As Exception
-
+            MsgBox("error in risk profile routine DoResultsOnScreen")
         End Try
 
     End Sub
