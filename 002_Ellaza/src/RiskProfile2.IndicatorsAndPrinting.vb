@@ -118,12 +118,14 @@ Partial Module RiskProfile2
                 If WriteSize.Width > BoxLength Then
                     'can only print if more than one word in
 
+                    PreviousSpace = 0
                     For t = 1 To Len(ThisText)
                         If Mid(ThisText, t, 1) = " " Then
                             SoFar = Microsoft.VisualBasic.Left(ThisText, t)
                             WriteSize = gra.MeasureString(SoFar, WriteFont)
                             If WriteSize.Width > BoxLength Then
                                 ' print what's in so far 
+                                If PreviousSpace = 0 Then PreviousSpace = t
                                 Words = Microsoft.VisualBasic.Left(ThisText, PreviousSpace)
                                 'do the print 
                                 Rpx = StartLoc
