@@ -50,11 +50,14 @@ Partial Module RiskProfile2
         If LoadingLocSpeedGraph Then
             Exit Sub
         End If
-        LoadingLocSpeedGraph = True
         b = New Bitmap(RiskGraphic.Width, RiskGraphic.Height)
         t = Graphics.FromImage(b)
         t.Clear(Color.White)
+        Dim OldImage As Image = RiskGraphic.Image
         RiskGraphic.Image = b
+        If OldImage IsNot Nothing Then OldImage.Dispose()
+        LoadingLocSpeedGraph = True
+        Dim SavedThisRecord As Integer = CurrentStormThisRecord
 
         Try
             TitleFont = New Font("Courier", 12, FontStyle.Bold)
@@ -424,6 +427,7 @@ Partial Module RiskProfile2
             TextLocY = UprLeftY + 5 * PixPerUnitY
             t.DrawString(ThisText, smalltextfont, Brushes.Black, TextLocX, TextLocY)
             LatestAdvyShown = CurrentStormThisRecord
+            EarliestAdvyShown = 1
             Dim TotalAdvysToShow As Short = 0
             ' Walks back from the current record. Only types below 3 are counted; the first one
             ' found becomes the top row and the twelfth the bottom row. In show-all mode it takes
@@ -459,10 +463,10 @@ Partial Module RiskProfile2
                     If Advisory1(i).AdvyType > 2 Then Continue For
                 End If
                 numadvys += 1
-                ' The latest advisory's forecast data is already loaded. Older rows switch
+                ' The current record's forecast data is already loaded. Other rows switch
                 ' CurrentStormThisRecord and rebuild hours, positions and ranges before their
                 ' results are computed.
-                If i < LatestAdvyShown Then
+                If i <> CurrentStormThisRecord Then
                     CurrentStormThisRecord = i
 
                     ComputeFcstHours()
@@ -476,7 +480,7 @@ Partial Module RiskProfile2
                 IndicatorBoxTop = BoxTop + 8 * PixPerUnitY + ((numdone - 1) * IndicatorBoxHeight)
                 IndicatorBoxBottom = BoxTop + 8 * PixPerUnitY + (numdone * IndicatorBoxHeight)
                 AdvySuf = " "
-                Select Case Advisory1(CurrentStormThisRecord).AdvyType
+                Select Case Advisory1(i).AdvyType
                     Case 3
                         AdvySuf = "A"
                     Case 4
@@ -576,9 +580,9 @@ Partial Module RiskProfile2
                 End If
 
             Next
-            ' Restore the latest advisory and rebuild its forecast data so code run after this
+            ' Restore the current record and rebuild its forecast data so code run after this
             ' sees the same state as before the loop.
-            CurrentStormThisRecord = LatestAdvyShown
+            CurrentStormThisRecord = SavedThisRecord
             ComputeFcstHours()
             ComputeHrlyPosits()
             ComputeHrlyRanges()
@@ -594,11 +598,20 @@ Partial Module RiskProfile2
 
         Catch ex As Exception
             ErrMsg = "error in risk profile routine DoRiskProfileSummary"
+            If CurrentStormThisRecord <> SavedThisRecord Then
+                CurrentStormThisRecord = SavedThisRecord
+                ComputeFcstHours()
+                ComputeHrlyPosits()
+                ComputeHrlyRanges()
+                ClearProceduresDoneSettings()
+            End If
             MsgBox(ErrMsg)
             Ellaza.WaitCursorOff()
             LoadingLocSpeedGraph = False
 
 
+        Finally
+            If t IsNot Nothing Then t.Dispose()
         End Try
     End Sub
 
