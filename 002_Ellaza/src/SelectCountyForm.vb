@@ -69,7 +69,7 @@ Public Class SelectCountyForm
     If DefaultSingleLocCountyItem <= CountyList.Items.Count - 1 Then CountyList.SelectedIndex = DefaultSingleLocCountyItem
     LoadingNow = False
   End Sub
-  Private Sub StateList_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StateList.Click
+  Private Sub StateList_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StateList.Click, StateList.SelectedIndexChanged
     Call LoadCounties()
   End Sub
 
@@ -99,13 +99,13 @@ Public Class SelectCountyForm
     Select Case e.KeyCode
       Case Keys.Enter         'select county - Enter
         I = CShort(CountyList.SelectedIndex)
-        If Microsoft.VisualBasic.Right(CountyList.SelectedItem(I), 6) = "County" Then
-          County = RTrim(Microsoft.VisualBasic.Left(CountyList.SelectedItem(I), Len(CountyList.SelectedItem(I)) - 6))
+        If Microsoft.VisualBasic.Right(CStr(CountyList.SelectedItem), 6) = "County" Then
+          County = RTrim(Microsoft.VisualBasic.Left(CStr(CountyList.SelectedItem), Len(CStr(CountyList.SelectedItem)) - 6))
         Else
-          County = RTrim(CountyList.SelectedItem(I))
+          County = RTrim(CStr(CountyList.SelectedItem))
         End If
         For cI = 0 To NumCountiesWithWindsComputed - 1
-          If EdgeCoordsArray(cI).StateNumber = StateList.SelectedIndex + 1 Then
+          If EdgeCoordsArray(cI).StateNumber = CShort(Val(Microsoft.VisualBasic.Right(CStr(StateList.SelectedItem), 3))) Then
             If County = RTrim(EdgeCoordsArray(cI).CountyName) Then SelectedCounty = cI
           End If
         Next cI
