@@ -24,16 +24,19 @@ Public Class SettingsFileConverter
             Dim newDoc As New XmlDataDocument
             ' With no resolver, external DTDs or entities referenced by the file are not fetched.
             newDoc.XmlResolver = Nothing
-            Dim fsReadNewXmlFile As New System.IO.FileStream(CurrentUserFolders.HurrevacAppDataDirectory & "\UserSettings.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Dim fsReadNewXmlFile As System.IO.FileStream = Nothing
+            Dim fsReadOldXmlFile As System.IO.FileStream = Nothing
+            Dim xmlDoc As New XmlDataDocument
+            xmlDoc.XmlResolver = Nothing
+            Try
+            fsReadNewXmlFile = New System.IO.FileStream(CurrentUserFolders.HurrevacAppDataDirectory & "\UserSettings.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read)
             newDoc.Load(fsReadNewXmlFile)
             Dim newNodes As XmlNodeList
             ' "*" returns every element in document order, including the root and nested ones; the
             ' loop below only acts on direct children of the root.
             newNodes = newDoc.GetElementsByTagName("*")
 
-            Dim xmlDoc As New XmlDataDocument
-            xmlDoc.XmlResolver = Nothing
-            Dim fsReadOldXmlFile As New System.IO.FileStream(CurrentUserFolders.HurrevacAppDataDirectory & "\tempSettings.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            fsReadOldXmlFile = New System.IO.FileStream(CurrentUserFolders.HurrevacAppDataDirectory & "\tempSettings.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim flagFound As Boolean = False
             xmlDoc.Load(fsReadOldXmlFile)
             Dim oldNodeList As XmlNodeList
@@ -71,10 +74,17 @@ Public Class SettingsFileConverter
                     End If
                 End If
             Next
-            ' Both streams must be closed here, because the read stream on tempSettings.xml would
-            ' keep Save below from writing that file.
-            fsReadNewXmlFile.Close()
-            fsReadOldXmlFile.Close()
+            Catch ex As Exception
+                ' A file that cannot be read or merged is logged, and the defaults are used.
+                WriteToEventLog("ConvertSettingsFile: " & ex.Message, "Hurrevac", EventLogEntryType.Error, "Application")
+                CurrentSetupSettings = currentSettings
+                Exit Sub
+            Finally
+                ' Both streams must be closed here, because the read stream on tempSettings.xml would
+                ' keep Save below from writing that file.
+                If fsReadNewXmlFile IsNot Nothing Then fsReadNewXmlFile.Close()
+                If fsReadOldXmlFile IsNot Nothing Then fsReadOldXmlFile.Close()
+            End Try
 
             Try
                 xmlDoc.Save(CurrentUserFolders.HurrevacAppDataDirectory & "\tempSettings.xml")
