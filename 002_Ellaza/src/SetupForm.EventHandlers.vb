@@ -31,7 +31,7 @@ Partial Public Class SetupForm
         RecordNumber = CountiesListBox.SelectedIndex
         NowChecked = CountiesListBox.GetItemChecked(RecordNumber)
 
-        Dim TempRecordNum As Short = Microsoft.VisualBasic.IIf(IsNumeric(ChangedAbbreviation), CInt(ChangedAbbreviation), 0)
+        Dim TempRecordNum As Short = If(IsNumeric(ChangedAbbreviation), CInt(ChangedAbbreviation), 0)
 
         '**********************************************************
         'Set Defaultcounty to value currently in list box
@@ -52,10 +52,10 @@ Partial Public Class SetupForm
         Dim TempNewStateStr As String = ""
         Dim TempStateRecordNumber As Integer = 0
         NumCountiesStr = ThisSelectedState
-        ' The state is found by substring match against ThisSelectedState, and the first match
-        ' wins. State is 1-based and NumSelectedThisState is 0-based, hence the "- 1" below.
+        ' The state is the one whose trimmed name and " (" start ThisSelectedState. State is
+        ' 1-based and NumSelectedThisState is 0-based, hence the "- 1" below.
         For RecCount = 1 To NumStatesWithWindsComputed
-            If InStr(NumCountiesStr, Trim(State(RecCount).Name)) > 0 Then
+            If InStr(NumCountiesStr, Trim(State(RecCount).Name) & " (") = 1 Then
                 TempStateRecordNumber = RecCount    'here is the recordnumber of the "new" state selected by user
                 Exit For
             End If
@@ -231,7 +231,7 @@ Partial Public Class SetupForm
             End If
         Next
         InundationMapCountiesListBox.Sorted = True
-        Label6.Text = NumCountiesStr & " Counties / Parishes"
+        Label6.Text = StateRecordNumber.ToString() & " Counties / Parishes"
 
         LoadingBoxes = False
 
@@ -294,7 +294,7 @@ Partial Public Class SetupForm
         If LoadingForm Then Exit Sub
         If SystemTimeRadioButton.Checked Then
             UseOptionalTimeZone = False
-            UserSelectedTimeZone = TimeZoneInfo.FindSystemTimeZoneById(TimeZone.CurrentTimeZone.StandardName)
+            UserSelectedTimeZone = TimeZoneInfo.Local
 
             'If DST was not supported, the abbreviation would be just like when it was, but without the " Daylight", so we need to look at daylight property to determine. 
             'we will split these into words, and then get word by word the first character for the abbreviation
@@ -534,7 +534,7 @@ Partial Public Class SetupForm
             If CurrentSetupSettings.UseSelectedTimeZone Then
                 ' -99 is the marker for "use the system time zone".
                 If CurrentSetupSettings.TimeZoneOffset = -99 Then
-                    UserSelectedTimeZone = TimeZoneInfo.FindSystemTimeZoneById(TimeZone.CurrentTimeZone.StandardName)
+                    UserSelectedTimeZone = TimeZoneInfo.Local
                 Else
                     ' The custom zone has a whole-hour offset and no DST, and its name is used as
                     ' id, display name and standard name. CreateCustomTimeZone throws for offsets
@@ -622,7 +622,7 @@ Partial Public Class SetupForm
         TempSelectedThisState = CountiesListBox.CheckedItems.Count
         TempStateName = ThisSelectedState
         For RecCount = 1 To NumStatesWithWindsComputed
-            If InStr(TempStateName, Trim(State(RecCount).Name)) > 0 Then
+            If InStr(TempStateName, Trim(State(RecCount).Name) & " (") = 1 Then
                 RecordNum = RecCount    'here is the recordnumber of the "Changed state
                 Exit For
             End If
@@ -665,7 +665,7 @@ Partial Public Class SetupForm
         TempSelectedThisState = 0
         TempStateName = ThisSelectedState
         For RecCount = 1 To NumStatesWithWindsComputed
-            If InStr(TempStateName, Trim(State(RecCount).Name)) > 0 Then
+            If InStr(TempStateName, Trim(State(RecCount).Name) & " (") = 1 Then
                 RecordNum = RecCount    'here is the recordnumber of the "Unchanged state in the state list"
                 Exit For
             End If
