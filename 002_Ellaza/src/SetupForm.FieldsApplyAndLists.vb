@@ -110,8 +110,8 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
         ReDim _tempCountyHolder(TempCountyList.Length - 1)
         ReDim _edgeHolder(EdgeCoordsArray.Length - 1)
 
-        Array.Copy(TempCountyList, _tempCountyHolder, TempCountyList.Length - 1)
-        Array.Copy(EdgeCoordsArray, _edgeHolder, EdgeCoordsArray.Length - 1)
+        Array.Copy(TempCountyList, _tempCountyHolder, TempCountyList.Length)
+        Array.Copy(EdgeCoordsArray, _edgeHolder, EdgeCoordsArray.Length)
 
         txtInterval.Text = UserSetupSetting.Range_Mark.Interval.ToString
 
@@ -183,11 +183,11 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
         PollTimerStats.PollIntervalInSeconds = CurrentSetupSettings.DownLoadScheduleTime * 60
 
         ' Rangemark setting
-        UserSetupSetting.Range_Mark.Interval = CInt(txtInterval.Text)
-
         If UserSetupSetting.Range_Mark.Interval <> CInt(txtInterval.Text) Then
             _changed = True
         End If
+
+        UserSetupSetting.Range_Mark.Interval = CInt(txtInterval.Text)
 
         If optStatute.Checked Then
             UserSetupSetting.Range_Mark.Mileage = RangeMark.RangeMarkMilageType.Statute
@@ -207,13 +207,12 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
 
     Private Function CloneTimeZone(ByVal cloneMe As TimeZoneInfo) As TimeZoneInfo
         If cloneMe Is Nothing Then
-            ' A missing zone falls back to the system zone whose id equals the current standard
-            ' name.
-            Return TimeZoneInfo.FindSystemTimeZoneById(TimeZone.CurrentTimeZone.StandardName)
+            ' A missing zone falls back to the system zone.
+            Return TimeZoneInfo.Local
         Else
-            ' The custom zone copies only the name and base offset and gets no adjustment rules,
-            ' so it never shifts for daylight saving time.
-            Return TimeZoneInfo.CreateCustomTimeZone(cloneMe.StandardName, cloneMe.BaseUtcOffset, cloneMe.DisplayName, cloneMe.StandardName)
+            ' The custom zone copies the name, base offset and adjustment rules, so it shifts for
+            ' daylight saving time like the original.
+            Return TimeZoneInfo.CreateCustomTimeZone(cloneMe.StandardName, cloneMe.BaseUtcOffset, cloneMe.DisplayName, cloneMe.StandardName, cloneMe.DaylightName, cloneMe.GetAdjustmentRules())
         End If
     End Function
 
@@ -473,10 +472,10 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
 
             tempCounty = ThisSelectedState
             For lb = 1 To NumStatesWithWindsComputed
-                ' The state is found by searching for its trimmed name inside the list text, which
+                ' The state is found by matching its trimmed name at the start of the list text, which
                 ' has the form "Name (n)" built in LoadStatesListBox. If nothing matches,
                 ' TempStateNumber stays 0.
-                If InStr(tempCounty, Trim(State(lb).Name)) > 0 Then
+                If InStr(tempCounty, Trim(State(lb).Name) & " (") = 1 Then
                     TempStateNumber = lb
                     Label25.Text = State(lb).Name & "  COUNTIES / PARISHES  Select"
                     Exit For
