@@ -89,10 +89,10 @@ Partial Public Class SetupForm
         If UserSelectedTimeZone Is Nothing Then
             ' Reached only while UserSelectedTimeZone is still Nothing, so a zone set earlier,
             ' including the custom one above, is kept.
-            If (SystemTimeRadioButton.Checked = True) OrElse (ListTimeRadioButton.Checked = True) Then
-                UserSelectedTimeZone = TimeZoneInfo.FindSystemTimeZoneById(TimeZone.CurrentTimeZone.StandardName)
+            If (ListTimeRadioButton.Checked = False) Then
+                UserSelectedTimeZone = TimeZoneInfo.Local
             Else
-                UserSelectedTimeZone = TimeZoneInfo.FindSystemTimeZoneById(cboTimeZones.SelectedText)
+                UserSelectedTimeZone = CType(cboTimeZones.SelectedItem, TimeZoneInfo)
             End If
         End If
 
@@ -348,12 +348,12 @@ Partial Public Class SetupForm
                 ' Select Case on True takes the first radio label that contains the event text.
                 ' InStr returns 1 for an empty search string, so an empty event takes base 400.
                 Select Case tSwitch
-                    Case InStr(RadioButton1a.Text, tTimeLineItem.StormEvent.Trim) > 0 : sort = 400
-                    Case InStr(RadioButton2a.Text, tTimeLineItem.StormEvent.Trim) > 0 : sort = 600
-                    Case InStr(RadioButton3a.Text, tTimeLineItem.StormEvent.Trim) > 0 : sort = 800
-                    Case InStr(RadioButton4a.Text, tTimeLineItem.StormEvent.Trim) > 0 : sort = 1000
-                    Case InStr(RadioButton5a.Text, tTimeLineItem.StormEvent.Trim) > 0 : sort = 200
-                    Case Else
+                    Case InStr(RadioButton1a.Text, If(tTimeLineItem.StormEvent, "").Trim) > 0 : sort = 400
+                    Case InStr(RadioButton2a.Text, If(tTimeLineItem.StormEvent, "").Trim) > 0 : sort = 600
+                    Case InStr(RadioButton3a.Text, If(tTimeLineItem.StormEvent, "").Trim) > 0 : sort = 800
+                    Case InStr(RadioButton4a.Text, If(tTimeLineItem.StormEvent, "").Trim) > 0 : sort = 1000
+                    Case InStr(RadioButton5a.Text, If(tTimeLineItem.StormEvent, "").Trim) > 0 : sort = 200
+                    Case Else : sort = 0
                 End Select
 
                 ' The sort key is the event's base plus its offset. An event under the second
@@ -399,6 +399,7 @@ Partial Public Class SetupForm
 
                     ' Each check can overwrite k, so the last label that contains the event
                     ' decides k.
+                    k = 0
                     If InStr(RadioButton1a.Text, LTrim(RTrim(TimeLines(i + 1).ThisEvent))) > 0 Then
                         k = 0
                     End If
