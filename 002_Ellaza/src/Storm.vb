@@ -34,13 +34,13 @@ Public Class Storm
     End Enum
 
     ''' <summary>
-    ''' Last-access time of the storm file at the last load; compared by IsLatestStormFile.
+    ''' Last-write time of the storm file at the last load; compared by IsLatestStormFile.
     ''' </summary>
     Private _stormFileDate As DateTime
 
     ''' <summary>
-    ''' Each flag records that the matching alternate property has saved _regularSelectedAdvisory.
-    ''' RestoreStandardAdvisoryAsSelection clears all three.
+    ''' Each flag records that the matching alternate property was read; the first of them to be
+    ''' read saves _regularSelectedAdvisory. RestoreStandardAdvisoryAsSelection clears all three.
     ''' </summary>
     Private _directHitAdvisorySelected As Boolean = False
     Private _altRightAdvisorySelected As Boolean = False
@@ -461,9 +461,9 @@ Public Class Storm
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function IsLatestStormFile() As Boolean
-        ' True only while the file's last-access time still equals the one recorded at the last
+        ' True only while the file's last-write time still equals the one recorded at the last
         ' load.
-        Return (_stormFileDate = File.GetLastAccessTime(StormFileFullPath))
+        Return (_stormFileDate = File.GetLastWriteTime(StormFileFullPath))
     End Function
 
     ''' <summary>
@@ -708,12 +708,13 @@ Public Class Storm
             Dim archstorm As Boolean = True
 
             ' The time recorded here is what IsLatestStormFile compares against.
-            _stormFileDate = File.GetLastAccessTime(StormFileFullPath)
+            _stormFileDate = File.GetLastWriteTime(StormFileFullPath)
 
             Advisories.Clear()
             ' Uses the fixed VB file number 1, so no other code may have file number 1 open while
             ' this runs.
             FileOpen(1, StormFileFullPath, OpenMode.Input)
+            Try
             ' Input reads only the first delimited field, which becomes the storm name. Every line
             ' after it becomes one Advisory.
             Input(1, tempString)
@@ -729,7 +730,9 @@ Public Class Storm
                 Advisories.Add(newAdv)
             Loop
 
-            FileClose(1)
+            Finally
+                FileClose(1)
+            End Try
 
             'Check if the storm was a Hurricane at any time
             For Each adv As Advisory In Advisories
@@ -2120,12 +2123,12 @@ Public Class Storm
 
     ''' <summary>
     ''' Every read recomputes the direct-hit track and makes it SelectedAdvisory. The first read
-    ''' after the flag is cleared saves a clone of the selection, so
+    ''' after the flags are cleared saves a clone of the selection, so
     ''' RestoreStandardAdvisoryAsSelection can return to it.
     ''' </summary>
     Public ReadOnly Property DirectHitAdvisory() As Advisory
         Get
-            If Not _directHitAdvisorySelected Then
+            If Not (_directHitAdvisorySelected OrElse _altLeftAdvisorySelected OrElse _altRightAdvisorySelected) Then
                 _regularSelectedAdvisory = SelectedAdvisory.Clone()
                 _directHitAdvisorySelected = True
             End If
@@ -2139,7 +2142,7 @@ Public Class Storm
     ''' </summary>
     Public ReadOnly Property AlternateTrackLeftAdvisory() As Advisory
         Get
-            If Not _altLeftAdvisorySelected Then
+            If Not (_directHitAdvisorySelected OrElse _altLeftAdvisorySelected OrElse _altRightAdvisorySelected) Then
                 _regularSelectedAdvisory = SelectedAdvisory.Clone()
                 _altLeftAdvisorySelected = True
             End If
@@ -2153,7 +2156,7 @@ Public Class Storm
     ''' </summary>
     Public ReadOnly Property AlternateTrackRightAdvisory() As Advisory
         Get
-            If Not _altRightAdvisorySelected Then
+            If Not (_directHitAdvisorySelected OrElse _altLeftAdvisorySelected OrElse _altRightAdvisorySelected) Then
                 _regularSelectedAdvisory = SelectedAdvisory.Clone()
                 _altRightAdvisorySelected = True
             End If
@@ -2645,7 +2648,7 @@ Public Class Storm
 
                 DirecFac(1) = 0.5
                 DirecFac(2) = 0.75
-                DirecFac(3) = 0.1
+                DirecFac(3) = 1
                 DirecFac(4) = 0.75
 
             Case 180 To 240
