@@ -46,6 +46,7 @@ Public Class StormForecast
         End Get
         Set(ByVal value As Integer)
             _maxWindsKts = value
+            LatLon.MaxWind = value
         End Set
     End Property
     ''' <summary>
@@ -476,9 +477,8 @@ Public Class StormForecast
         End If
         Select Case (Hour)
             ' The first official forecast is taken to be hour 0, so Hour /
-            ' OfficialForecasts(1).Hour runs from just above 0 to 1 across this segment. Hour 0
-            ' matches none of the ranges and falls to Case Else.
-            Case 1 To MyAdvisory.OfficialForecasts(1).Hour
+            ' OfficialForecasts(1).Hour runs from 0 to 1 across this segment.
+            Case 0 To MyAdvisory.OfficialForecasts(1).Hour
                 '     Set to input storm values
                 tmpMaxWinds0 = MyAdvisory.OfficialForecasts(0).MaximumWindsKts
                 tmpMaxWinds1 = MyAdvisory.OfficialForecasts(1).MaximumWindsKts
@@ -664,6 +664,7 @@ Public Class StormForecast
                 tmpMaxWinds0 = MyAdvisory.OfficialForecasts(7).MaximumWindsKts
                 tmpMaxWinds1 = MyAdvisory.OfficialForecasts(7).MaximumWindsKts
         End Select
+        If Single.IsNaN(factor) Then factor = 1
 
         '     tmpMaxWinds is then interpolated between the two maximum wind values
         '     of the row * the interpolation factor of each row
@@ -773,6 +774,7 @@ Public Class StormForecast
         WindEdge34k.Clear()
         WindEdge50k.Clear()
         WindEdge64k.Clear()
+        WindEdge34kAverageError.Clear()
 
         ' Must run before the error outline is built, because it sets BasinErrorDegree. When it
         ' returns early, BasinErrorDegree keeps its previous value, which is 0 on a new instance.
@@ -882,11 +884,11 @@ Public Class StormForecast
             Case MyAdvisory.OfficialForecasts(3).Hour + 1 To MyAdvisory.OfficialForecasts(4).Hour
                 _basinErrorDegree = CSng(A_PublicSubs.BasinErrorMiles36 + ((A_PublicSubs.BasinErrorMiles48 - A_PublicSubs.BasinErrorMiles36) / 12) * (Me.Hour - 33))
             Case MyAdvisory.OfficialForecasts(4).Hour + 1 To MyAdvisory.OfficialForecasts(5).Hour
-                _basinErrorDegree = CSng(A_PublicSubs.BasinErrorMiles72 + ((A_PublicSubs.BasinErrorMiles72Plus3 - A_PublicSubs.BasinErrorMiles72) / 3) * (Me.Hour - 69))
+                _basinErrorDegree = CSng(A_PublicSubs.BasinErrorMiles48 + ((A_PublicSubs.BasinErrorMiles72 - A_PublicSubs.BasinErrorMiles48) / 24) * (Me.Hour - 45))
             Case MyAdvisory.OfficialForecasts(5).Hour + 1 To MyAdvisory.OfficialForecasts(6).Hour
-                _basinErrorDegree = CSng(A_PublicSubs.BasinErrorMiles96 + ((A_PublicSubs.BasinErrorMiles120 - A_PublicSubs.BasinErrorMiles96) / 24) * (Me.Hour - 93))
+                _basinErrorDegree = CSng(A_PublicSubs.BasinErrorMiles72 + ((A_PublicSubs.BasinErrorMiles96 - A_PublicSubs.BasinErrorMiles72) / 24) * (Me.Hour - 69))
             Case MyAdvisory.OfficialForecasts(6).Hour + 1 To MyAdvisory.OfficialForecasts(7).Hour
-                _basinErrorDegree = CSng(A_PublicSubs.BasinErrorMiles120 + ((A_PublicSubs.BasinErrorMiles120Plus3 - A_PublicSubs.BasinErrorMiles120) / 3) * (Me.Hour - 117))
+                _basinErrorDegree = CSng(A_PublicSubs.BasinErrorMiles96 + ((A_PublicSubs.BasinErrorMiles120 - A_PublicSubs.BasinErrorMiles96) / 24) * (Me.Hour - 93))
         End Select
 
         Try
