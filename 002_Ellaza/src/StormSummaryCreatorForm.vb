@@ -226,7 +226,7 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
         Dim FilType As String = "pub"
         If Me._pubFile = False Then FilType = "mar"
         Me._advisory = New AdvisorySplitter(Me.GetAdvisoryText(FilType), _theStorm)
-        If _advisory Is Nothing Then
+        If _advisory Is Nothing OrElse Not _advisory.AdvisoryTextLoaded Then
             MsgBox("The storm advisory data was not successfully loaded.  This can occur if new data is being downloaded.  Please wait until all downloads finish, and then reopen the Storm Summary creator.", MsgBoxStyle.OkOnly, "Storm Data Not Loaded")
             Me.Close()
         End If
@@ -295,7 +295,7 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
                 ' and the file's contents are replaced by the not-found message. FileClose with no
                 ' arguments closes every file opened with FileOpen, not just file number 1.
                 FileOpen(1, LocalFilSpec, OpenMode.Input)
-                Buffer = LineInput(1)
+                If Not EOF(1) Then Buffer = LineInput(1)
                 FileClose()
 
                 If InStr(Buffer, "DOCTYPE") > 0 Then WasNoFil = True
@@ -913,10 +913,7 @@ Public Class StormSummaryCreatorForm : Inherits HurrevacBaseForm
             If PointForecast(X).WindSpeed > peakWindSpeed Then
                 'new max wind speed for forecast
                 peakWindSpeed = PointForecast(X).WindSpeed
-                Me.windWhen = FcstHourDateTime(X).Month.ToString & "/" & _
-                                    FcstHourDateTime(X).Day.ToString & "/" & _
-                                    FcstHourDateTime(X).Year.ToString & " " & _
-                                    FcstHourDateTime(X).TimeOfDay.ToString
+                Me.windWhen = FcstHourDateTime(X).ToString()
             End If
 
             If PointForecast(X).WindSpeed >= 64 Then
