@@ -240,10 +240,13 @@ Public Class TideGageForm
                 bluepen = New Pen(Color.Blue, 1)
                 redpen = New Pen(Color.Red, 1)
 
+                CamBlueFont.Dispose()
+                ArialFont.Dispose()
                 CamBlueFont = New Font("Arial", 10, FontStyle.Bold)
                 ArialFont = New Font("Arial", 8, FontStyle.Regular)
 
                 BitMapGrphics.Clear(Color.White)           ' delete any old bitmaps
+                If .Image IsNot Nothing Then .Image.Dispose()
                 .Image = TideBitmap                        ' Send the tide pic to picture box
                 TempStr = ""
                 ActiveTimeZ = ""
@@ -397,7 +400,7 @@ Public Class TideGageForm
                     End If
                 Next N
 
-                AvgTideOffset = AvgTide / Num_Tide_Obs
+                If Num_Tide_Obs > 0 Then AvgTideOffset = AvgTide / Num_Tide_Obs
 
                 For N = 0 To 168
                     TotalDALMELIATideValue(N) = TotalDALMELIATideValue(N) + AvgTideOffset
@@ -681,9 +684,9 @@ Public Class TideGageForm
 
                 ' Tide table values for the 48 hours of observations
                 For N = 0 To 48
-                    ' Each segment joins hour N-1 to hour N, so drawing starts at N=1. A missing
-                    ' value at N-1 is still used as the segment start.
-                    If N > 0 And DALMELIATidalData(ThisGage).PredTide(N) > -10 Then
+                    ' Each segment joins hour N-1 to hour N, so drawing starts at N=1. A segment
+                    ' is drawn only when both hours have values.
+                    If N > 0 AndAlso DALMELIATidalData(ThisGage).PredTide(N) > -10 AndAlso DALMELIATidalData(ThisGage).PredTide(N - 1) > -10 Then
                         TempVar1 = BoxUprLeftX + (HorizontalDataInterval * N)
                         TempVar2 = BoxLwrRightY - (DALMELIATidalData(ThisGage).PredTide(N - 1) - GraphMinVal) * HorizIncr
                         TempVar3 = BoxUprLeftX + (HorizontalDataInterval * (N + 1))
@@ -698,8 +701,8 @@ Public Class TideGageForm
                         TempVar1 = BoxUprLeftX + (HorizontalDataInterval * N)
                         TempVar2 = BoxLwrRightY - (TotalDALMELIATideValue(N - 1) - GraphMinVal) * HorizIncr
                         ' TempVar3 and TempVar4 still hold the end point of the last tide-table
-                        ' segment drawn above. If PredTide(48) was missing, they hold the end of
-                        ' an earlier drawn segment instead.
+                        ' segment drawn above. If the segment ending at hour 48 was not drawn,
+                        ' they hold the end of an earlier drawn segment instead.
                         If N = 49 Then        ' connect to end of tide table line
                             TempVar1 = TempVar3
                             TempVar2 = TempVar4
@@ -1026,6 +1029,15 @@ SkipRedHighlightedBox:
 
         Catch E As Exception
 
+        Finally
+            If BitMapGrphics IsNot Nothing Then BitMapGrphics.Dispose()
+            If PressureGraph IsNot Nothing Then PressureGraph.Dispose()
+            If blackpen IsNot Nothing Then blackpen.Dispose()
+            If bluepen IsNot Nothing Then bluepen.Dispose()
+            If redpen IsNot Nothing Then redpen.Dispose()
+            If CamBlueFont IsNot Nothing Then CamBlueFont.Dispose()
+            If ArialFont IsNot Nothing Then ArialFont.Dispose()
+            If RightBlackFont IsNot Nothing Then RightBlackFont.Dispose()
         End Try
 
     End Sub
@@ -1403,6 +1415,7 @@ SkipCat5:
 
 
         Catch E As Exception
+            FileClose()
         End Try
 
     End Sub
@@ -1752,6 +1765,7 @@ SkipCat5:
         BoxLwrRightY = YPos * 78
 
         ClickX = e.Location.X
+        If HorizontalDataInterval = 0 Then Exit Sub
         ' This inverts the plotting x = left + interval * (hour + 1). For example, a click at
         ' x=100 with left 44.1 and 6.87 px/hr gives CInt(8.14) - 1 = hour 7. CInt rounds halves to
         ' the even number.
