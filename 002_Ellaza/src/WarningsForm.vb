@@ -181,9 +181,12 @@ Public Class WarningsForm
             End If
         Next
         NumberOfAreas = NumberOfAreas + 1
-        ' Capped at 10, so adds fill slots 0 to 9; once ten are stored, each further add rewrites
-        ' slot 9.
-        If NumberOfAreas > 10 Then NumberOfAreas = 10
+        ' Capped at 11, so adds fill slots 0 to 10; once eleven are stored, a further add is
+        ' ignored.
+        If NumberOfAreas > 11 Then
+            NumberOfAreas = 11
+            Exit Sub
+        End If
         WatchWarnList.Items.Add(ToLineTemp)
         ' Scrolls so the new line shows with up to five lines above it; with 8 lines the top index
         ' is 2.
@@ -318,14 +321,18 @@ Public Class WarningsForm
             SelectedLine = WatchWarnList.SelectedIndex
             NumItems = WatchWarnList.Items.Count - 1
             If SelectedLine >= 0 Then
-                ' Shifts later slots down over the deleted one, reading slot I + 1, so it stays
-                ' within the 0 to 10 bounds only while the list holds at most 10 lines.
-                For I = SelectedLine To NumItems
+                ' Shifts later slots down over the deleted one, reading slot I + 1, then clears the
+                ' last used slot.
+                For I = SelectedLine To NumItems - 1
                     WatchWarnType(I) = WatchWarnType(I + 1)
                     FromLoc(I) = FromLoc(I + 1)
                     ToLoc(I) = ToLoc(I + 1)
                     BasinNum(I) = BasinNum(I + 1)
                 Next
+                WatchWarnType(NumItems) = 0
+                FromLoc(NumItems) = 0
+                ToLoc(NumItems) = 0
+                BasinNum(NumItems) = 0
             Else
                 Exit Sub
             End If
@@ -346,9 +353,9 @@ Public Class WarningsForm
             AdvisoryTemp(CS).ToLoc(i) = 0
             AdvisoryTemp(CS).Basin(i) = 0
         Next
-        ' Copies NumberOfAreas + 1 slots, one past the last entry; with 3 entries, slots 0 to 3
-        ' are written. The Temp arrays get the same values.
-        For i = 0 To NumberOfAreas
+        ' Copies NumberOfAreas + 1 slots, one past the last entry, up to slot 10; with 3 entries,
+        ' slots 0 to 3 are written. The Temp arrays get the same values.
+        For i = 0 To CShort(Math.Min(NumberOfAreas, 10))
             AdvisoryTemp(CS).WatchWarnType(i) = WatchWarnType(i)
             AdvisoryTemp(CS).FromLoc(i) = FromLoc(i)
             AdvisoryTemp(CS).ToLoc(i) = ToLoc(i)
@@ -440,6 +447,7 @@ Public Class WarningsForm
                 BasinNum(i) = 0
             Next
         End If
+        NumberOfAreas = 0
         ' The previous advisory is the record just before the current one; for record 1 there is
         ' none, so CS is put back and nothing is loaded.
         CS = CurrentStormThisRecord - 1
