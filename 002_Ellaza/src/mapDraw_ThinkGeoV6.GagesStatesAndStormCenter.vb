@@ -59,9 +59,9 @@ Partial Public Class mapDraw_ThinkGeoV6
                 If Gage.GageLatLon Is Nothing Then
                     Continue For
                 End If
-                ' A missing time becomes today's date as MM/dd/yyyy, so the first five characters
-                ' parse as today.
-                If Gage.ObsDataLatestDTG Is Nothing Then Gage.ObsDataLatestDTG = Now.Month.ToString("00") & "/" & Now.Day.ToString("00") & "/" & Now.Year.ToString()
+                ' A missing time becomes today's date as MM/dd/yyyy followed by hour 00, so the
+                ' first five characters parse as today.
+                If Gage.ObsDataLatestDTG Is Nothing Then Gage.ObsDataLatestDTG = Now.Month.ToString("00") & "/" & Now.Day.ToString("00") & "/" & Now.Year.ToString() & " 00"
                 ' See if time fits (only Hours)
                 Dim the_eastern_date As Date = DateAdd("h", Val(Microsoft.VisualBasic.Right(Gage.ObsDataLatestDTG, 2)), CDate(Microsoft.VisualBasic.Left(Gage.ObsDataLatestDTG, 5) & "/" & LTrim(Str(Year(Now)))))
                 ' The observation time is built from the first five characters of ObsDataLatestDTG
@@ -100,6 +100,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 If Gage.ValidData = False Then
                     ' We got no data at all.
                     tthe_gage_size = 0.03 * theEllipse_size
+                    the_on_off_flag = True
                     draw_border_color = GeoColor.SimpleColors.Black
                     draw_background_color = GeoColor.SimpleColors.White
                     the_outline_width = 1
