@@ -197,9 +197,9 @@ Partial Public Class mapDraw_ThinkGeoV6
                     header += hour + " " + forecaseTime.ToString("tt ") + _
                         TimeZoneAbbreviation(forecaseTime) + " "
 
-                    tmpStr = "Location " & theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lat & _
+                    tmpStr = "Location " & Math.Abs(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lat) & _
                         IIf(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lat > 0, " N ", " S ") & " "
-                    tmpStr += Math.Abs(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon) & _
+                    tmpStr += Math.Abs(If(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon > 180, 360 - theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon, theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon)) & _
                         IIf(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon > 180, " E", " W") & " "
                     header += tmpStr
 
