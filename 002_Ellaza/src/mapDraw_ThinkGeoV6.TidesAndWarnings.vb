@@ -85,7 +85,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             ' A location of 0 means no reach. The layer is still added, but it stays empty.
             If warningOrWatch.FromLocation <> 0 AndAlso warningOrWatch.ToLocation <> 0 Then
                 Dim warningReach As LatLonPointCollection = theAdvisory.Storm.WatchWarningLocations.WatchWarningsReach(warningOrWatch.FromLocation, warningOrWatch.ToLocation, warningOrWatch.Basin)
-                If warningReach(0).Behavior = Advisory.WatchWarnBehavior.Island Then 'this is a hack  for 2011 until they resolve how to cover the Bahamas
+                If warningReach IsNot Nothing AndAlso warningReach.Count > 0 AndAlso warningReach(0).Behavior = Advisory.WatchWarnBehavior.Island Then 'this is a hack  for 2011 until they resolve how to cover the Bahamas
                     ' Min and Max make the island range work whichever way From and To are given.
                     ' Each island location in the range becomes its own line feature.
                     Dim firstLoc As Integer = Math.Min(warningOrWatch.FromLocation, warningOrWatch.ToLocation)
@@ -97,9 +97,9 @@ Partial Public Class mapDraw_ThinkGeoV6
                             ' Each point is written as "x y, " with the longitude negated. Points
                             ' at 80.1/25.7 and 81/26.5 give "LINESTRING (-80.1 25.7, -81 26.5)"
                             ' once the trailing ", " is dropped.
-                            warningString += (-loc.Lon).ToString
+                            warningString += (-loc.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                             warningString += " "
-                            warningString += loc.Lat.ToString
+                            warningString += loc.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             warningString += ", "
                         Next
                         ' The test reuses HURRICANE_LINE_WIDTH only because its value, 12, equals
@@ -122,9 +122,9 @@ Partial Public Class mapDraw_ThinkGeoV6
                 Else
                     If warningReach IsNot Nothing AndAlso warningReach.Count > 0 Then
                         For Each loc As LatLonPoint In warningReach
-                            warningString += (-loc.Lon).ToString
+                            warningString += (-loc.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                             warningString += " "
-                            warningString += loc.Lat.ToString
+                            warningString += loc.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             warningString += ", "
                         Next
                         If warningString.Length > HURRICANE_LINE_WIDTH Then
@@ -196,7 +196,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             If warningOrWatch.FromLocation <> 0 AndAlso warningOrWatch.ToLocation <> 0 Then
                 Dim warningReach As LatLonPointCollection = theAdvisory.Storm.WatchWarningLocations.WatchWarningsReach(warningOrWatch.FromLocation, warningOrWatch.ToLocation, warningOrWatch.Basin)
                 ' Island reaches get no flag, but their empty layer is still added.
-                If warningReach(0).Behavior = Advisory.WatchWarnBehavior.Island Then 'this is a hack  for 2011 until they resolve how to cover the Bahamas
+                If warningReach IsNot Nothing AndAlso warningReach.Count > 0 AndAlso warningReach(0).Behavior = Advisory.WatchWarnBehavior.Island Then 'this is a hack  for 2011 until they resolve how to cover the Bahamas
                 ElseIf warningReach IsNot Nothing AndAlso warningReach.Count > 0 Then
                     '==========================================================================================================================================
                     'draw a filled rectangle starting at upper right to lower left - a very small rect
