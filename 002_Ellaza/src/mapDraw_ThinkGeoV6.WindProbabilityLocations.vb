@@ -230,7 +230,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             theLayerOverlay.Name = strOverlayName
             ' Inserting at Count appends the overlay at the end of the collection, which places it
             ' above every existing overlay.
-            Me.Map.Overlays.Insert(Me.Map.Overlays.Count, theLayerOverlay)
+            Me.Map.Overlays.Insert(Me.Map.Overlays.Count, strOverlayName, theLayerOverlay)
 
         End If
 
