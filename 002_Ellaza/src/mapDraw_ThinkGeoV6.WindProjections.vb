@@ -24,6 +24,13 @@ Partial Public Class mapDraw_ThinkGeoV6
 				Exit Sub
 		End Select
 
+		' Every wind probability overlay, current or archived, is hidden first, so only the one
+		' shown or built below is visible.
+		For Each ov As Overlay In Map.Overlays
+			If ov.Name IsNot Nothing AndAlso ov.Name.Contains("_WindProbabilities") Then
+				ov.IsVisible = False
+			End If
+		Next
 		If Map.Overlays.Contains(overlayname) Then
 			If Map.Overlays.Contains("_WindProbabilities34") Then
 				Map.Overlays("_WindProbabilities34").IsVisible = False
@@ -81,8 +88,8 @@ Partial Public Class mapDraw_ThinkGeoV6
 		Select Case speed
 			Case NHCProduct.WindStrenghKts.TropicalStorm
 				bPts = Storm.LoadWindProjections(NHCProduct.WindStrenghKts.TropicalStorm, False, hour)
-				' Only the other two speeds are hidden here. This speed's overlay cannot exist
-				' yet, because the reuse branch above would have returned.
+				' This speed's overlay cannot exist yet, because the reuse branch above would have
+				' returned.
 				If Map.Overlays.Contains("_WindProbabilities50") Then
 					Map.Overlays("_WindProbabilities50").IsVisible = False
 				End If
@@ -255,6 +262,11 @@ Partial Public Class mapDraw_ThinkGeoV6
 			' The overlay name was built from the folder before this line, so it stays keyed by
 			' folder. Only the file read changes, e.g. folder & "\Latest_34k.csv" for speed 34.
 			probsFile = probsFile & "\Latest_" & speed.GetHashCode.ToString & "k.csv"
+			For Each ov As Overlay In Map.Overlays
+				If ov.Name IsNot Nothing AndAlso ov.Name.Contains("_WindProbabilities") Then
+					ov.IsVisible = False
+				End If
+			Next
 
 			Dim bPts() As Dictionary(Of PointShape, Double)
 			Select Case speed
