@@ -30,7 +30,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' stays in the map.
         Dim existingOverlayName As String = theAdvisory.StormName & "_" _
             & theAdvisory.AdvisoryNumber & "_" & theAdvisory.CurrentHour & "_WindElipse" & MapDisplaySettings.ForecastType.ToString
-        ' In border-only mode the filled version for the same key is hidden first so the two
+        ' Each mode first hides the other mode's version for the same key so the two
         ' versions never show at once.
         If MapDisplaySettings.DisplayWindRingBoardersOnly Then
             If (Map.Overlays.Contains(existingOverlayName)) Then
@@ -39,6 +39,8 @@ Partial Public Class mapDraw_ThinkGeoV6
             ' Border-only overlays get their own key, so the filled and outline-only versions
             ' are both cached and switching between them needs no rebuild.
             existingOverlayName = existingOverlayName & "_boarderOnly"
+        ElseIf (Map.Overlays.Contains(existingOverlayName & "_boarderOnly")) Then
+            Map.Overlays(existingOverlayName & "_boarderOnly").IsVisible = False
         End If
 
         ' A cached overlay is only made visible again. Nothing in it is rebuilt, so later
