@@ -81,7 +81,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
         ' Longitudes above 180 are shown east as 360 minus the value, e.g. 190 becomes 170 E.
         ' Otherwise the absolute value is shown west, e.g. -80.5 becomes 80.5 W.
-        If theAdvisory.CurrentLocation.Lon > 180 Then ' convert 3-4 digit longitude
+        If theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon > 180 Then ' convert 3-4 digit longitude
             itemText &= Math.Round(Math.Abs(360 - theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon), 1) & " E   "
         Else
             itemText &= Math.Round(Math.Abs(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lon), 1) & " W   "
