@@ -291,25 +291,25 @@ Partial Public Class mapDraw_ThinkGeoV6
         For Each ndx As KeyValuePair(Of PointShape, Double) In windProjs
             lat = CDec(ndx.Key.Y)
             lon = CDec(ndx.Key.X)
-            If lat > maxLat Then
+            If lat + surroundingPointsBuffer > maxLat Then
                 maxLat = lat + surroundingPointsBuffer
             End If
 
-            If lat < minLat Then
+            If lat - surroundingPointsBuffer < minLat Then
                 minLat = lat - surroundingPointsBuffer
             End If
 
             ' Longitudes outside -180..180 do not affect the box.
             If Math.Abs(lon) <= 180 Then
-                If Math.Abs(lon) > Math.Abs(minLon) Then
-                    minLon = lon + surroundingPointsBuffer
+                If Math.Abs(lon) + surroundingPointsBuffer > Math.Abs(minLon) Then
+                    minLon = lon + Math.Sign(lon) * surroundingPointsBuffer
                 End If
-                If Math.Abs(lon) < Math.Abs(maxLon) Then
-                    maxLon = lon - surroundingPointsBuffer
+                If Math.Abs(lon) - surroundingPointsBuffer < Math.Abs(maxLon) Then
+                    maxLon = lon - Math.Sign(lon) * surroundingPointsBuffer
                 End If
             End If
         Next
-        ' Points are keyed by their "X,Y" text so that a padding point is only added where no
+        ' Points are keyed by their "X;Y" text so that a padding point is only added where no
         ' point with the same text already exists.
         Dim dictDataPoints As Dictionary(Of String, Double)
         dictDataPoints = ChangePointDataToString(windProjs)
@@ -317,17 +317,17 @@ Partial Public Class mapDraw_ThinkGeoV6
 
         Dim bIsNW As Boolean = False 'NorthWest
         'Determine if the NW quadrant exists in the windProjs
-        If Not dictDataPoints.ContainsKey(minLon & "," & maxLat.ToString) Then
-            dictDataPoints.Add(minLon.ToString & "," & maxLat.ToString, 0)
+        If Not dictDataPoints.ContainsKey(minLon & ";" & maxLat.ToString) Then
+            dictDataPoints.Add(minLon.ToString & ";" & maxLat.ToString, 0)
         End If
-        If Not dictDataPoints.ContainsKey(maxLon & "," & maxLat.ToString) Then
-            dictDataPoints.Add(maxLon.ToString & "," & maxLat.ToString, 0)
+        If Not dictDataPoints.ContainsKey(maxLon & ";" & maxLat.ToString) Then
+            dictDataPoints.Add(maxLon.ToString & ";" & maxLat.ToString, 0)
         End If
-        If Not dictDataPoints.ContainsKey(maxLon & "," & minLat.ToString) Then
-            dictDataPoints.Add(maxLon.ToString & "," & minLat.ToString, 0)
+        If Not dictDataPoints.ContainsKey(maxLon & ";" & minLat.ToString) Then
+            dictDataPoints.Add(maxLon.ToString & ";" & minLat.ToString, 0)
         End If
-        If Not dictDataPoints.ContainsKey(minLon & "," & minLat.ToString) Then
-            dictDataPoints.Add(minLon.ToString & "," & minLat.ToString, 0)
+        If Not dictDataPoints.ContainsKey(minLon & ";" & minLat.ToString) Then
+            dictDataPoints.Add(minLon.ToString & ";" & minLat.ToString, 0)
         End If
         ' i = 1 makes every step below exactly one buffer width (5 degrees). Setting bIsNW to True
         ' makes the test below hold only when both longitude bounds are negative.
@@ -338,11 +338,11 @@ Partial Public Class mapDraw_ThinkGeoV6
             ' Fills the top and bottom edges every 5 degrees. The loop runs only when maxLon is
             ' not below minLon.
             For j As Decimal = maxLon To minLon Step -surroundingPointsBuffer * i
-                If Not dictDataPoints.ContainsKey(j.ToString & "," & maxLat.ToString) Then
-                    dictDataPoints.Add(j.ToString & "," & maxLat.ToString, 0)
+                If Not dictDataPoints.ContainsKey(j.ToString & ";" & maxLat.ToString) Then
+                    dictDataPoints.Add(j.ToString & ";" & maxLat.ToString, 0)
                 End If
-                If Not dictDataPoints.ContainsKey(j.ToString & "," & minLat.ToString) Then
-                    dictDataPoints.Add(j.ToString & "," & minLat.ToString, 0)
+                If Not dictDataPoints.ContainsKey(j.ToString & ";" & minLat.ToString) Then
+                    dictDataPoints.Add(j.ToString & ";" & minLat.ToString, 0)
                 End If
             Next
         End If
@@ -350,11 +350,11 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' Fills the left and right edges from maxLat down to minLat. For example, 35 down to 20
         ' adds points at 35, 30, 25 and 20.
         For j As Decimal = maxLat To minLat Step -surroundingPointsBuffer * i
-            If Not dictDataPoints.ContainsKey(maxLon.ToString & "," & j.ToString) Then
-                dictDataPoints.Add(maxLon.ToString & "," & j.ToString, 0)
+            If Not dictDataPoints.ContainsKey(maxLon.ToString & ";" & j.ToString) Then
+                dictDataPoints.Add(maxLon.ToString & ";" & j.ToString, 0)
             End If
-            If Not dictDataPoints.ContainsKey(minLon.ToString & "," & j.ToString) Then
-                dictDataPoints.Add(minLon.ToString & "," & j.ToString, 0)
+            If Not dictDataPoints.ContainsKey(minLon.ToString & ";" & j.ToString) Then
+                dictDataPoints.Add(minLon.ToString & ";" & j.ToString, 0)
             End If
         Next
         windProjs = ChangeStringDataToPointShape(dictDataPoints)
@@ -364,9 +364,9 @@ Partial Public Class mapDraw_ThinkGeoV6
     Private Function ChangePointDataToString(ByVal windProjs As Dictionary(Of PointShape, Double)) As Dictionary(Of String, Double)
         Dim newWindProjs As New Dictionary(Of String, Double)
         For Each ndx As KeyValuePair(Of PointShape, Double) In windProjs
-            ' Two points with the same X,Y text make Add throw, so input coordinates must be
+            ' Two points with the same X;Y text make Add throw, so input coordinates must be
             ' distinct.
-            newWindProjs.Add(ndx.Key.X.ToString & "," & ndx.Key.Y.ToString, ndx.Value)
+            newWindProjs.Add(ndx.Key.X.ToString & ";" & ndx.Key.Y.ToString, ndx.Value)
         Next
         Return newWindProjs
     End Function
@@ -375,9 +375,9 @@ Partial Public Class mapDraw_ThinkGeoV6
         Dim newWindProjs As New Dictionary(Of PointShape, Double)
         Dim newProjData() As String
         For Each ndx As KeyValuePair(Of String, Double) In windProjs
-            ' Each key must contain exactly one comma, between X and Y, for this split to read it
+            ' Each key must contain exactly one semicolon, between X and Y, for this split to read it
             ' back.
-            newProjData = ndx.Key.Split(","c)
+            newProjData = ndx.Key.Split(";"c)
             ' Coordinates come back through their text form, so a point may not be bit-identical
             ' to the Double it started from.
             newWindProjs.Add(New PointShape(CDbl(CDec(newProjData(0))), CDbl(CDec(newProjData(1)))), ndx.Value)
