@@ -104,8 +104,8 @@ Partial Public Class mapDraw_ThinkGeoV6
             ' Layers are drawn in the order added, so lakes come last and their water fill covers
             ' land from every layer here.
             layerOverlay.Layers.Add(countries2)
-            layerOverlay.Layers.Add(County)
             layerOverlay.Layers.Add(stateLayer)
+            layerOverlay.Layers.Add(County)
             layerOverlay.Layers.Add(stateLayer2)
             layerOverlay.Layers.Add(lakes)
 
@@ -200,13 +200,13 @@ Partial Public Class mapDraw_ThinkGeoV6
                 sPoint = String.Empty
                 If reverseLon Then
                     ' With reverseLon the sign is flipped, so 80.5 is written as -80.5.
-                    sPoint += CType((-point.Lon.ToString()), String)
+                    sPoint += (-point.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 Else
-                    sPoint += (point.Lon).ToString()
+                    sPoint += (point.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
                 End If
                 sPoint += Space(1)
-                sPoint += point.Lat.ToString()
+                sPoint += point.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 sPoint += ", "
                 ' A coordinate whose text is already in the string is not added again.
                 If (Not (wellknowndata.Contains(sPoint))) Then
@@ -240,15 +240,15 @@ Partial Public Class mapDraw_ThinkGeoV6
                 If reverseLon Then
                     ' sPoint still holds the last kept point plus ", ", so the text ends on the
                     ' first input point's lon and lat with no trailing separator.
-                    sPoint += CType((-thePoints(0).Lon.ToString()), String)
+                    sPoint += (-thePoints(0).Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 Else
-                    sPoint += (thePoints(0).Lon).ToString()
+                    sPoint += (thePoints(0).Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
                 End If
                 wellknowndata += sPoint
 
                 wellknowndata += Space(1)
-                wellknowndata += thePoints(0).Lat.ToString()
+                wellknowndata += thePoints(0).Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             End If
 
@@ -302,27 +302,27 @@ Partial Public Class mapDraw_ThinkGeoV6
             For cnt = 35 To 8 Step -1
                 wkd = String.Empty
                 ' Longitudes are always negated here; there is no reverseLon choice.
-                wkd += CType((-thePointsOuter(cnt).Lon.ToString()), String)
+                wkd += (-thePointsOuter(cnt).Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += Space(1)
-                wkd += thePointsOuter(cnt).Lat.ToString()
+                wkd += thePointsOuter(cnt).Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += ", "
                 WellknownDataOuter += wkd  'Outer
             Next
 
             For cnt = 8 To 35
                 wkd = String.Empty
-                wkd += CType((-thePointsInner(cnt).Lon.ToString()), String)
+                wkd += (-thePointsInner(cnt).Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += Space(1)
-                wkd += thePointsInner(cnt).Lat.ToString()
+                wkd += thePointsInner(cnt).Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += ", "
                 WellknownDataOuter += wkd 'Inner
             Next
 
             For cnt = 0 To 8
                 wkd = String.Empty
-                wkd += CType((-thePointsInner(cnt).Lon.ToString()), String)
+                wkd += (-thePointsInner(cnt).Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += Space(1)
-                wkd += thePointsInner(cnt).Lat.ToString()
+                wkd += thePointsInner(cnt).Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += ", "
                 WellknownDataOuter += wkd ' the 'eye' is added back to the inner
             Next
@@ -330,9 +330,9 @@ Partial Public Class mapDraw_ThinkGeoV6
             For cnt = 8 To 0 Step -1
 
                 wkd = String.Empty
-                wkd += CType((-thePointsOuter(cnt).Lon.ToString()), String)
+                wkd += (-thePointsOuter(cnt).Lon).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += Space(1)
-                wkd += thePointsOuter(cnt).Lat.ToString()
+                wkd += thePointsOuter(cnt).Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 wkd += ", "
                 WellknownDataOuter += wkd  'Outer
             Next
