@@ -146,6 +146,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
         If Not MapCurrentExtent Is Nothing Then
             If MapCurrentExtent.Equals(_theMap.CurrentExtent) Then
+                MapBoundaryLimitReached = False
                 Exit Sub
             Else
                 MapCurrentExtent = _theMap.CurrentExtent
@@ -288,10 +289,10 @@ Partial Public Class mapDraw_ThinkGeoV6
 
                             Dim p1 As PointShape = s.GetShape
 
-                            ' Candidates are ranked by summed differences of absolute X and Y,
+                            ' Candidates are ranked by summed absolute differences of absolute X and Y,
                             ' using the unwrapped click. Clicking (-80.0, 25.0) against a point at
-                            ' (-80.1, 25.05) gives -0.1 + -0.05 = -0.15, ranked as 0.15.
-                            distance = (Math.Abs(e.WorldX) - Math.Abs(p1.X)) + (Math.Abs(e.WorldY) - Math.Abs(p1.Y))
+                            ' (-80.1, 25.05) gives 0.1 + 0.05 = 0.15.
+                            distance = Math.Abs(Math.Abs(e.WorldX) - Math.Abs(p1.X)) + Math.Abs(Math.Abs(e.WorldY) - Math.Abs(p1.Y))
                             ' _dm is not reset between layers, so the closest feature across all
                             ' layers of the overlay supplies the value.
                             If Math.Abs(distance) < Math.Abs(_dm) Then
