@@ -140,7 +140,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             erasedist = 10000
             ' Only slots 1 to 10 are searched, and slots with empty text are skipped. Nearness is
             ' the sum of the latitude and longitude gaps in degrees. If every slot is empty,
-            ' FirstPoint stays 0 and slot 0 is cleared.
+            ' nothing is cleared.
             For erasenum = 1 To 10
                 erasedistLat = 10000
                 erasedistLon = 10000
@@ -158,10 +158,10 @@ Partial Public Class mapDraw_ThinkGeoV6
                     FirstPoint = erasenum
                 End If
             Next erasenum
-            CustomAnnotation(FirstPoint).Text = ""
-            ' The nearest text is cleared however far away it is. Annotations are redrawn only
-            ' when that text was within 10 combined degrees, but the map is always refreshed.
+            ' The nearest text is cleared and annotations are redrawn only when that text was
+            ' within 10 combined degrees, but the map is always refreshed.
             If erasedist < 10 Then
+                CustomAnnotation(FirstPoint).Text = ""
                 DoTextAnnotations()
             End If
             ErasingAnnotationLocation = False
@@ -173,8 +173,14 @@ Partial Public Class mapDraw_ThinkGeoV6
             CoordinatesMeasurementLineOn = True
             'increment lines on: add one
             CoordinatesMeasurementLines = CoordinatesMeasurementLines + 1
-            ' After 30 lines, each further click overwrites slot 30.
+            ' After 30 lines, earlier points shift down one slot so each further click lands in
+            ' slot 30.
             If CoordinatesMeasurementLines > 30 Then
+                Dim shiftnum As Integer
+                For shiftnum = 0 To 29
+                    CoordinatesMeasurePoints(shiftnum).Lat = CoordinatesMeasurePoints(shiftnum + 1).Lat
+                    CoordinatesMeasurePoints(shiftnum).Lon = CoordinatesMeasurePoints(shiftnum + 1).Lon
+                Next shiftnum
                 CoordinatesMeasurementLines = 30 ' bound to a max of 30 lines
             End If
             'store the basic coordinates for dist, bearing computations.
