@@ -305,7 +305,11 @@ Partial Public Class mapDraw_ThinkGeoV6
             ' Added to inform that at least one error cone has been computed.. and must be displayed based on the main screen
             DecArcComputed = True
 
-            myLayerOverlay = New DesktopEdition.LayerOverlay
+            If Map.Overlays.Contains(SettingsFilename) Then
+                myLayerOverlay = CType(Map.Overlays(SettingsFilename), DesktopEdition.LayerOverlay)
+            Else
+                myLayerOverlay = New DesktopEdition.LayerOverlay
+            End If
             TextLayer = New InMemoryFeatureLayer
             myLayerOverlay.Name = SettingsFilename
 
@@ -345,7 +349,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
             ' end of creating the error cone mult-polygon
 
-            Map.Overlays.Add(SettingsFilename, myLayerOverlay)
+            If Not Map.Overlays.Contains(SettingsFilename) Then Map.Overlays.Add(SettingsFilename, myLayerOverlay)
 
             ' County legends get one line per arc, facilities get a single line.
             If Not EvacScenario(CircleAreaColor).Facility Then DecArcNumberOfLines = DecArcNum Else DecArcNumberOfLines = 1
@@ -358,7 +362,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     DecArcMessage(1) &= " (Avg Speed" & Str(CInt(SavedDecArcSpeed)) & " kt)"
                 Else
                     DecArcMessage(1) = "WIND ARCS (use 34Kt Ring) for: " & DAlocation & " " & ThisScenario & " - Hours: Mobilize" & Str(MobilizeTime)
-                    DecArcMessage(1) &= "  Evac" & Str(EvacTime) & "  Close" & Str(CloseTime - FloodHours) & " Elevation Adjust" & Str(FloodHours)
+                    DecArcMessage(1) &= "  Evac" & Str(EvacTime) & "  Close" & Str(CloseTime - If(IsWindZone, FloodHours, 0S)) & " Elevation Adjust" & Str(FloodHours)
                     DecArcMessage(1) &= " (Avg Speed" & Str(CInt(SavedDecArcSpeed)) & " kt)"
                 End If
             Else
