@@ -133,7 +133,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 theOverlay.Layers.Add(theFeatureLayer)
             Next
             theOverlay.Name = layerPrefix
-            Map.Overlays.Insert(3, theOverlay)
+            Map.Overlays.Insert(3, layerPrefix, theOverlay)
             ' Borders are reshown after the rain overlay is placed.
             ShowStatesBoarder()
             ShowCountyBoarders()
@@ -165,9 +165,9 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' Each call replaces the previous rings under the same overlay name.
         RemoveExistingMapLayer(layerPrefix)
 
-        Dim latMid As Single = rangeMarkCenter.Center.Lat
-        ' The ratio approximates how much shorter a longitude degree is at the center's latitude.
-        ' Latitudes above 50 share 0.69, and anything that matches no band gets 0.99.
+        Dim latMid As Single = Math.Abs(rangeMarkCenter.Center.Lat)
+        ' The ratio approximates how much shorter a longitude degree is at the center's latitude,
+        ' north or south. Latitudes above 50 share 0.69, and anything that matches no band gets 0.99.
         If latMid >= 0 AndAlso latMid <= 15 Then
             LonToLatRatio = 0.99
         ElseIf latMid >= 15.0001 AndAlso latMid <= 20 Then
@@ -313,6 +313,9 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' Range rings are appended after all other overlays, unlike rain, which is placed at index
         ' 3.
         Map.Overlays.Add(layerPrefix, theOverlay)
+
+        dlgPen.Dispose()
+        dlgFont.Dispose()
 
     End Sub
 
