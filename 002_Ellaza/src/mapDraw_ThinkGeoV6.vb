@@ -278,7 +278,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
     Public ReadOnly Property WindProbabilitiesDate() As String
         Get
-            Return _archiveWindProbsFileDate.ToLocalTime.ToShortTimeString & " " & mod_DefaultSettings.TimeZoneAbbreviation(Now) & " " & mod_Miscellaneous.DayOfTheWeek(CInt(_archiveWindProbsFileDate.ToLocalTime.DayOfWeek)) & " " & _archiveWindProbsFileDate.ToLocalTime.ToShortDateString
+            Return _archiveWindProbsFileDate.ToLocalTime.ToShortTimeString & " " & mod_DefaultSettings.TimeZoneAbbreviation(_archiveWindProbsFileDate.ToLocalTime) & " " & mod_Miscellaneous.DayOfTheWeek(CInt(_archiveWindProbsFileDate.ToLocalTime.DayOfWeek)) & " " & _archiveWindProbsFileDate.ToLocalTime.ToShortDateString
         End Get
     End Property
 
