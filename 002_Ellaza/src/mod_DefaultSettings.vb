@@ -131,6 +131,7 @@ Module mod_DefaultSettings
             Loop
             FileClose()
         Catch ex As Exception
+            FileClose()
             TimedAlert("There was an error generated in DefaultSetup_PlugIns routine" & vbCrLf & "File was " & PlugInFile & " : " & ex.Message)
         End Try
     End Sub
@@ -384,8 +385,8 @@ Module mod_DefaultSettings
             Else
                 For A = 1 To DefaultCounties
                     Input(1, countySelection)
-                    ' Indices above NumCountiesWithWindsComputed are skipped.
-                    If countySelection <= NumCountiesWithWindsComputed Then
+                    ' Indices of NumCountiesWithWindsComputed or above are skipped.
+                    If countySelection < NumCountiesWithWindsComputed Then
                         EdgeCoordsArray(countySelection).DefaultCounty = True
                     End If
                 Next A
@@ -404,6 +405,7 @@ Module mod_DefaultSettings
                 ShowDecisionTimeAlerts = False
             End If
         Catch ex As Exception
+            FileClose()
             TimedAlert("There was an error generated in DefaultSetup_CountyData routine: " & ex.Message)
         End Try
     End Sub
@@ -662,6 +664,7 @@ Module mod_DefaultSettings
 
             FileClose()
         Catch ex As Exception
+            FileClose()
             TimedAlert("There was an error generated in DefaultSetup_FcstError routine: " & ex.Message)
         End Try
     End Sub
@@ -683,6 +686,7 @@ Module mod_DefaultSettings
                 mapSettings.StormInfoBox_Y = UserSetupSetting.StormInfoBox_Y
             End If
         Catch ex As Exception
+            FileClose()
             TimedAlert("There was an error generated in DefaultSetup_InfoBox: " & ex.Message)
         End Try
     End Sub
@@ -731,6 +735,7 @@ Module mod_DefaultSettings
                     MapLocalExtent = mapExtent
                     MapCurrentExtent = MapStandardExtent
                 Catch ex As Exception
+                    FileClose(1)
                     ' Any read error falls back to the same fixed extent used when the file is
                     ' missing, for both the standard and local views.
                     mapExtent = New RectangleShape(-140, 63, -10, -30)
@@ -903,7 +908,7 @@ Module mod_DefaultSettings
                     SEMEOWArray(ItemCount).MEOWFwdSpeed = FwdSpeed
                     SEMEOWArray(ItemCount).MEOWCat = cat
                     ItemCount = ItemCount + 1
-                    If ItemCount > TotalSEMEOWItems Then Exit For
+                    If ItemCount >= TotalSEMEOWItems Then Exit For
                 Next Loop1
                 If ItemCount >= TotalSEMEOWItems Then Exit Do
             Loop
@@ -940,7 +945,7 @@ Module mod_DefaultSettings
                     NEMEOWArray(ItemCount).MEOWFwdSpeed = FwdSpeed
                     NEMEOWArray(ItemCount).MEOWCat = cat
                     ItemCount = ItemCount + 1
-                    If ItemCount > TotalNEMEOWItems Then Exit For
+                    If ItemCount >= TotalNEMEOWItems Then Exit For
                 Next Loop1
                 If ItemCount >= TotalNEMEOWItems Then Exit Do
             Loop
@@ -1037,6 +1042,7 @@ Module mod_DefaultSettings
             Next A
             FileClose()
         Catch ex As Exception
+            FileClose()
             TimedAlert("There was an error generated in DefaultSetup_Probabilities routine: " & ex.Message)
         End Try
     End Sub
@@ -1104,8 +1110,8 @@ Module mod_DefaultSettings
                 Dim Count As Integer
 
                 Try
-                    ' Any read error is swallowed without an alert, keeping whatever entries were
-                    ' already read.
+                    ' Any read error raises an alert and discards whatever entries were already
+                    ' read.
                     FileOpen(1, timeLineFl, OpenMode.Input)
                     Input(1, NumTimeLines)
                     If NumTimeLines > 0 Then
@@ -1120,7 +1126,10 @@ Module mod_DefaultSettings
                     End If
                     FileClose()
                 Catch ex As Exception
-
+                    FileClose()
+                    ReDim TimeLines(0)
+                    NumTimeLines = 0
+                    TimedAlert("There was an error generated in DefaultSetup_Timeline routine: " & ex.Message)
                 End Try
             End If
         Else
@@ -1147,9 +1156,8 @@ Module mod_DefaultSettings
         End If
         If CurrentSetupSettings IsNot Nothing Then
             If CurrentSetupSettings.TimeZoneName.Trim.Length = 0 Then
-                ' An empty name falls back to the machine's zone, looked up using its standard
-                ' name as the ID.
-                UserSelectedTimeZone = TimeZoneInfo.FindSystemTimeZoneById(TimeZone.CurrentTimeZone.StandardName)
+                ' An empty name falls back to the machine's zone.
+                UserSelectedTimeZone = TimeZoneInfo.Local
             Else
                 Try
                     UserSelectedTimeZone = TimeZoneInfo.FindSystemTimeZoneById(CurrentSetupSettings.TimeZoneName)
@@ -1165,7 +1173,7 @@ Module mod_DefaultSettings
                 End Try
             End If
         Else
-            UserSelectedTimeZone = TimeZoneInfo.FindSystemTimeZoneById(TimeZone.CurrentTimeZone.StandardName)
+            UserSelectedTimeZone = TimeZoneInfo.Local
             SetTimeZoneAbbreviation()
         End If
     End Sub
@@ -1231,6 +1239,7 @@ Module mod_DefaultSettings
                 Next loopW
             Next loopA
         Catch ex As Exception
+            FileClose()
             TimedAlert("There was an error generated in DefaultSetup_Warnings routine: " & ex.Message)
         End Try
     End Sub
