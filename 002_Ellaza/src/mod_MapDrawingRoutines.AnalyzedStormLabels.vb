@@ -246,13 +246,12 @@ Partial Module mod_MapDrawingRoutines
                     CurrentLongitude = PreviousLongitude + NewIndex * LongitudeStep
                     If CurrentLatitude < TopLatitude And CurrentLatitude > BottomLatitude Then
                         If CurrentLongitude > LeftLongitude And CurrentLongitude < RightLongitude Then
-                            ' Int gives the 0-based cell offset, so +2 centres the 7x7 block one
-                            ' row below the cell that holds the point, and -2 centres it three
-                            ' columns left of it. For example, a point 2.1 degrees below the top
-                            ' with a 0.75-degree increment gives Int(2.8) + 2 = row 4, while the
-                            ' point lies in row 3.
-                            TrackRowIndex = CShort(Int((TopLatitude - CurrentLatitude) / LatitudeIncrement) + 2)
-                            TrackColIndex = CShort(Int((CurrentLongitude - LeftLongitude) / LongitudeIncrement) - 2)
+                            ' Int gives the 0-based cell offset, so +1 centres the 7x7 block on
+                            ' the cell that holds the point. For example, a point 2.1 degrees
+                            ' below the top with a 0.75-degree increment gives Int(2.8) + 1 =
+                            ' row 3, the row the point lies in.
+                            TrackRowIndex = CShort(Int((TopLatitude - CurrentLatitude) / LatitudeIncrement) + 1)
+                            TrackColIndex = CShort(Int((CurrentLongitude - LeftLongitude) / LongitudeIncrement) + 1)
                             ' BufferSize 3 marks a 7x7 block, which is 126 x 105 px with 18x15
                             ' cells.
                             For CheckColIndex = TrackColIndex - BufferSize To TrackColIndex + BufferSize
@@ -282,8 +281,8 @@ Partial Module mod_MapDrawingRoutines
                 End If
                 If CurrentLatitude < TopLatitude And CurrentLatitude > BottomLatitude Then
                     If CurrentLongitude > LeftLongitude And CurrentLongitude < RightLongitude Then
-                        TrackRowIndex = CShort(Int((TopLatitude - CurrentLatitude) / LatitudeIncrement) + 2)
-                        TrackColIndex = CShort(Int((CurrentLongitude - LeftLongitude) / LongitudeIncrement) - 2)
+                        TrackRowIndex = CShort(Int((TopLatitude - CurrentLatitude) / LatitudeIncrement) + 1)
+                        TrackColIndex = CShort(Int((CurrentLongitude - LeftLongitude) / LongitudeIncrement) + 1)
                         For CheckColIndex = TrackColIndex - BufferSize To TrackColIndex + BufferSize
                             For CheckRowIndex = TrackRowIndex - BufferSize To TrackRowIndex + BufferSize
                                 If CheckRowIndex > 0 And CheckRowIndex <= NumberOfRows Then
@@ -338,6 +337,9 @@ Partial Module mod_MapDrawingRoutines
             ' The width is measured once, from the first advisory's text, and every label is
             ' assumed to have that width.
             TextSize = DisplayGraphic.MeasureString(TempTextString, PastCharFont)
+            DisplayGraphic.Dispose()
+            DisplayImage.Dispose()
+            MovingRadius.Dispose()
             LabelPixelWidth = CShort(TextSize.Width)
             LabelLonWidth = LabelPixelWidth / ModifiedLongitudeIncrement
             ' The width is rounded to whole cells. For example, 100 px / 18 gives 5.56, which
@@ -471,6 +473,7 @@ NextStormLabelTypeStartHere2:
             If AdvisoryLabelsWanted.AdvisoryLabelsOn = False Then GoTo AdvisoryLabelsNotOn
 
             If AdvisoryLabelsWanted.LabelPastAdvisories = True AndAlso AnalyzedStorm_WantedItems.BriefingDisplay = False Then
+                If PastCharFont IsNot Nothing Then PastCharFont.Dispose()
                 If AdvisoryLabelsWanted.FontBold Then
                     Dim TempFont As New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
                     PastCharFont = TempFont
@@ -612,6 +615,7 @@ EndofLONGdegree:
                                 End If
                             Next CheckRowIndex
                         Next CheckColIndex
+                        If BestLeftLabelDistance = 10000 And BestMiddleLabelDistance = 10000 And BestRightLabelDistance = 10000 Then GoTo DontLabel
                         LabelLon = BestLeftLabelLon
                         LabelLat = BestLeftLabelLat
                         LabelTrackLon = BestLeftLabelTrackLon
@@ -671,6 +675,7 @@ EndofLONGdegree:
                         End If
                         PastLabelData(NumberOfPastLabels).OriginalLocation.Lon = LabelLon
                         PastLabelData(NumberOfPastLabels).OriginalLocation.Lat = LabelLat
+                        If PastCharFont IsNot Nothing Then PastCharFont.Dispose()
                         If AdvisoryLabelsWanted.FontBold Then
                             Dim TempFont As New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
                             PastCharFont = TempFont
@@ -731,8 +736,8 @@ DoForecastLabels:
 
             If AdvisoryLabelsWanted.LabelForecastPoints = False Then GoTo DontDoForecast
 
-            ' The first pass is diverted to index 0, the current position. After that label is
-            ' placed, the code jumps back with the start index restored, so the step sequence is
+            ' The first pass is diverted to index 0, the current position. After it is labelled or
+            ' skipped, the code jumps back with the start index restored, so the step sequence is
             ' unchanged. For example, CharWidth 12 and RightIndex 2 give indices 0, 7, 19, 31 …
             ' 115.
             For NewIndex = CShort(CharWidth - (3 + RightIndex)) To 117 - RightIndex Step CharWidth
@@ -875,6 +880,7 @@ EndofDegree:
                 Next CheckColIndex
 
 
+                If BestLeftLabelDistance = 10000 And BestMiddleLabelDistance = 10000 And BestRightLabelDistance = 10000 Then GoTo NextMapPoint
                 LabelLon = BestLeftLabelLon
                 LabelLat = BestLeftLabelLat
                 LabelTrackLon = BestLeftLabelTrackLon
@@ -919,6 +925,7 @@ EndofDegree:
                 FcstLabelData(NumberOfFcstLabels).OriginalLocation.Lon = LabelLon
                 FcstLabelData(NumberOfFcstLabels).OriginalLocation.Lat = LabelLat
 
+                If PastCharFont IsNot Nothing Then PastCharFont.Dispose()
                 If AdvisoryLabelsWanted.FontBold = True Then
                     Dim TempFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Bold)
                     PastCharFont = TempFont
@@ -959,6 +966,7 @@ EndofDegree:
 
 
                 NumberOfFcstLabelLines = NumberOfFcstLabelLines + 1
+NextMapPoint:
                 ' This restores the start index and re-enters the loop body. Without it, the Next
                 ' would step from 0 instead of from the start index.
                 If DoFiveDayPoint = True Then
@@ -966,13 +974,14 @@ EndofDegree:
                     NewIndex = CShort(CharWidth - (3 + RightIndex))
                     GoTo traverseLoopandDoFive
                 End If
-NextMapPoint:
             Next NewIndex
             ' Only reached when the loop completes. An exception in the Try leaves
             ' NumberFcstLabels at the value reset earlier.
             NumberFcstLabels = NumberOfFcstLabels
 DontDoForecast:
         Catch ex As Exception
+        Finally
+            If PastCharFont IsNot Nothing Then PastCharFont.Dispose()
         End Try
 
     End Sub
