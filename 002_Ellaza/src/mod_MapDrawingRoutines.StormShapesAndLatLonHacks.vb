@@ -133,6 +133,7 @@ Partial Module mod_MapDrawingRoutines
             End If
         Else
             SolidBrush = New SolidBrush(Color.FromArgb(255, 0, 0, 0))
+            SolidBrush.Dispose()
             A_PublicSubs.AnalyzedStorm_DisplayedItems.StormSymbol = True
         End If
 
@@ -156,6 +157,7 @@ Partial Module mod_MapDrawingRoutines
                     Else
                         Pen = New Pen(Color.Blue, 1)
                         Pen.DashStyle = Drawing2D.DashStyle.Dash
+                        Pen.Dispose()
                     End If
                 Next
                 A_PublicSubs.AnalyzedStorm_DisplayedItems.FutureTrackAhead = True
@@ -179,6 +181,7 @@ Partial Module mod_MapDrawingRoutines
                             Thiscolor = Color.Transparent
                     End Select
                     SolidBrush = New SolidBrush(Thiscolor)
+                    SolidBrush.Dispose()
                     SizeX = 0.07
                 Next
                 A_PublicSubs.AnalyzedStorm_DisplayedItems.FutureTrackAhead = True
@@ -199,6 +202,7 @@ Partial Module mod_MapDrawingRoutines
                         Thiscolor = Color.Transparent
                 End Select
                 PenBrush = New SolidBrush(Thiscolor)
+                PenBrush.Dispose()
                 LabelSize = 0.07
                 'Set Analyzed Storm track items to all points
                 A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_Points = A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_Points + 1
@@ -239,6 +243,7 @@ Partial Module mod_MapDrawingRoutines
                                 FcstColor = Color.DarkGoldenrod
                         End Select
                         FcstPointbrush = New SolidBrush(FcstColor)
+                        FcstPointbrush.Dispose()
                         FcstBeginBrushSize = FcstPointSize
                         A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_AdvyOverlays = A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_AdvyOverlays + 1
                         ' After the loop, Lon and Lat hold the last non-empty forecast point, and
@@ -255,6 +260,8 @@ Partial Module mod_MapDrawingRoutines
                     ' Str puts a leading space before positive numbers, so advisory 5 is written
                     ' as " 5". The stored longitude is negated before it is placed.
                     TextLabelHere(-Lon, Lat, Str(A_PublicSubs.Advisory1(Advy).AdvyNumber), -6, -2, 30, 0, Color.Black, False, PenPoint, LabelFont, "", 0)
+                    PenPoint.Dispose()
+                    LabelFont.Dispose()
                     For FcstPoint = 1 To 7
                         If A_PublicSubs.Advisory1(Advy).FcstPoint(FcstPoint).Lon = 0 And A_PublicSubs.Advisory1(Advy).FcstPoint(FcstPoint).Lat = 0 Then
                             Continue For
@@ -324,6 +331,7 @@ Partial Module mod_MapDrawingRoutines
                 End If
             End If
             SolidBrush = New SolidBrush(Thiscolor)
+            SolidBrush.Dispose()
             PenSize = FcstPointSize
             ' Points skipped by the GoTo above are not counted.
             A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_FcstPoints = A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_FcstPoints + 1
@@ -591,6 +599,7 @@ StormShapeDone:
 DoLatHacks:
         'Now write NHC designators on the screen
 EndTryHacks:
+        bm_img.Dispose()
         Try
             ' Runs on both the on and off paths, so one latitude line is always counted here.
             NumberLatHackLines = NumberLatHackLines + 1
