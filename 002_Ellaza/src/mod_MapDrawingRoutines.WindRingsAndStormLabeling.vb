@@ -182,6 +182,7 @@ Partial Module mod_MapDrawingRoutines
 
 
                         'added 6/6/2013
+                        EllipseBrushTransparent.Dispose()
                         EllipseBrushTransparent = New SolidBrush(EllipseColorTransparent)
 
                         ' This flag is what the erase branch checks. It stays set until an erase
@@ -232,6 +233,8 @@ Partial Module mod_MapDrawingRoutines
                 ' Any failure, including one in the export, ends up here. Zones handled before the
                 ' failure keep the shown flag.
                 TimedAlert("There was an error generated in DrawWindEllipses routine")
+            Finally
+                If EllipseBrushTransparent IsNot Nothing Then EllipseBrushTransparent.Dispose()
             End Try
 
 
@@ -353,6 +356,8 @@ Partial Module mod_MapDrawingRoutines
                 End If
             Catch ex As Exception
                 TimedAlert("There was an error generated in DrawWindRings routine")
+            Finally
+                If EllipseBrushTransparent IsNot Nothing Then EllipseBrushTransparent.Dispose()
             End Try
 
         Else
