@@ -99,7 +99,7 @@ Partial Module mod_MapDrawingRoutines
 
         ' Str$ supplies the space in "SSCat 3 ".
         AdvisoryLabelComponents.SSCat = "SSCat" & Str$(StormCat(Advisory1(ThisAdvy).InitMaxWind)) & " "
-        AdvisoryLabelComponents.Press = Str$(Advisory1(CurrentStormThisRecord).AdvyPress) & "mb "
+        AdvisoryLabelComponents.Press = Str$(Advisory1(ThisAdvy).AdvyPress) & "mb "
         If (AdvisoryLabelsWanted.SpeedsInMPH) Then
             ' Under the "##" format a speed that rounds to 0 prints as an empty string, leaving
             ' "movg mph ". For example, 12 kt is 13.8 and shows as "movg 14mph ".
@@ -391,9 +391,11 @@ Partial Module mod_MapDrawingRoutines
                     If J <> ArchiveStormStats(i).NumberOfAdvisories Then
                         ICurrentAdvNum = J
                         HighlightBrush = New SolidBrush(Color.FromArgb(200, 255, 255, 255))
+                        HighlightBrush.Dispose()
                         ArchiveStormStats(i).AdvisoryHighlightDisplayed = True
                         YY = 0.05!
                         ClearBrush = New SolidBrush(Color.FromArgb(0, 255, 255, 255))
+                        ClearBrush.Dispose()
                     End If
                 End If
             Next J
@@ -413,11 +415,13 @@ Partial Module mod_MapDrawingRoutines
                 ElseIf WkgCat >= 34 Then
                     AdmCatColor = Color.Blue
                 End If
+                If WkgCatBrush IsNot Nothing Then WkgCatBrush.Dispose()
                 WkgCatBrush = New SolidBrush(AdmCatColor)
                 WkgCatOffset = 0.05!
             Next J
 
             AdmCatBrush = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
+            AdmCatBrush.Dispose()
 
             NewTable = New DataTable
             NewColumn = New DataColumn("Name")
@@ -452,6 +456,7 @@ Partial Module mod_MapDrawingRoutines
 NextStormIndex:
 
         Next i
+        If WkgCatBrush IsNot Nothing Then WkgCatBrush.Dispose()
 
         ' The year label is shown first and then cleared again if an analysis display was turned
         ' on during the loop.
@@ -525,6 +530,7 @@ NextStormIndex:
                     HrNow = HrNow + 1
                 Loop While HrNow <= 36
                 HighlightBrush = New SolidBrush(Color.FromArgb(0, 255, 255, 255))
+                HighlightBrush.Dispose()
                 J = J + 1
             Loop While J <= 7
             If StormStats(i).NumberOfAdvisories > 1 Then
@@ -544,6 +550,7 @@ NextStormIndex:
                 End If
 
                 WkgCatBrush = New SolidBrush(AdmCatColor)
+                WkgCatBrush.Dispose()
                 YY = 0.05!
             Next J
 
@@ -558,6 +565,7 @@ NextStormIndex:
             Do
                 AdmCatColor = Color.Transparent
                 AdmCatBrush = New SolidBrush(AdmCatColor)
+                AdmCatBrush.Dispose()
                 J = J + 1
             Loop While J <= 7
 
