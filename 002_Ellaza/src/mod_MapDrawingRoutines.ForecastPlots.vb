@@ -304,6 +304,7 @@ End_of_Ellipse:
             End If
 
         Catch ex As System.Exception
+            TimedAlert("There was an error in PlotAvgErrorExtended routine")
         End Try
     End Sub
 
@@ -363,6 +364,7 @@ End_of_Ellipse:
                             Case 3
                         End Select
                         Dim br As New SolidBrush(LineColor)
+                        br.Dispose()
                         Select Case WindSpeed
                             Case 1
                                 AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_34KtSwaths = AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_34KtSwaths + 1
@@ -440,6 +442,7 @@ End_of_Ellipse:
                     For PointIndex = NP To (NP + NumItems) - 1
                     Next PointIndex
                     myBrush = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(polycolor, 0, 220, 0))
+                    myBrush.Dispose()
                 End If
                 TitleString = QPFPolyRainAmount(i) + " " + """"
 
