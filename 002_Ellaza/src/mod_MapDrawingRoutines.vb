@@ -144,6 +144,7 @@ Partial Module mod_MapDrawingRoutines
                 DrawLine(LonFrom, LatFrom, LonTo, LatTo, 2, Color.Red)
 
                 DottedBrush = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
+                DottedBrush.Dispose()
                 NumberCoordinatesMeasurementCircleShapes = NumberCoordinatesMeasurementCircleShapes + 1
 
                 ' The last segment adds one more circle, so a full loop leaves one more circle
@@ -151,6 +152,7 @@ Partial Module mod_MapDrawingRoutines
                 If LineI = CoordinatesMeasurementLines - 1 Then
                     'put a hole in it
                     Dim HoleBrush As SolidBrush = New SolidBrush(Color.FromArgb(120, 255, 255, 255))
+                    HoleBrush.Dispose()
                     NumberCoordinatesMeasurementCircleShapes = NumberCoordinatesMeasurementCircleShapes + 1
                 End If
 
@@ -234,8 +236,8 @@ NextArc:
         ' With no matching county the routine returns at once, so on a later pass the arcs already
         ' drawn stay but the tide note and the legend are skipped.
         If TempEdgeCoordsNumber = -1 Then Exit Sub
-        ' This is reset on each pass, so only the last scenario decides whether the note is drawn.
-        DisplayTideNote = False
+        ' This is reset on the first pass only, so any scenario with a tide problem draws the note.
+        If NumLine = 0 Then DisplayTideNote = False
         If EvacScenario(EvacLocationIndex).HasTideProblem Then DisplayTideNote = True
         ' The start value exceeds any distance, so the first of the five edge points is always
         ' taken.
