@@ -730,7 +730,7 @@ Module mod_MapLinesBoxes
         ' A layer draws all its lines with one pen, so each colour and width gets its own layer. A
         ' line drawn again is kept once.
         Dim penName As String = "Pen" & LineColor.ToArgb() & "_" & LineWidth
-        Dim lineText As String = "LINESTRING (" & Lon1.ToString & " " & Lat1.ToString & ", " & Lon2.ToString & " " & Lat2.ToString & ")"
+        Dim lineText As String = "LINESTRING (" & Lon1.ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Lat1.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & Lon2.ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Lat2.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
         Dim linesOverlay As LayerOverlay = MapLinesOverlay()
         If Not linesOverlay.Layers.Contains(penName) Then
             Dim lineLayer As New InMemoryFeatureLayer
@@ -807,6 +807,10 @@ Module mod_MapLinesBoxes
         RowToAdd.Item("NaEllaza") = ThisText
         dtbTransect.Rows.Add(RowToAdd)
 
+        TextRectangleBrush.Dispose()
+        g.Dispose()
+        bmp.Dispose()
+
 
     End Sub
 
@@ -875,6 +879,7 @@ Module mod_MapLinesBoxes
 
         ULY = ULX / PixelsToLat
         LRY = LRX / PixelsToLon
+        TextRectangleBrush.Dispose()
         TextRectangleBrush = New SolidBrush(Color.LightYellow)
 
         dtbTransect = New System.Data.DataTable()
@@ -890,6 +895,7 @@ Module mod_MapLinesBoxes
 
         ULY = ULX / PixelsToLat
         LRY = LRX / PixelsToLon
+        TextRectangleBrush.Dispose()
         TextRectangleBrush = New SolidBrush(Color.Pink)
 
         dtbTransect = New System.Data.DataTable()
@@ -901,6 +907,10 @@ Module mod_MapLinesBoxes
 
         RowToAdd.Item("NaEllaza") = Prob64
         dtbTransect.Rows.Add(RowToAdd)
+
+        TextRectangleBrush.Dispose()
+        g.Dispose()
+        bmp.Dispose()
 
     End Sub
 
