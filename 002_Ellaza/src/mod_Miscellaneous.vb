@@ -681,6 +681,7 @@ Module mod_Miscellaneous
                     myProcess.Arguments = myExpression
                     System.Diagnostics.Process.Start(myProcess)
                 Catch exp As Exception
+                    TimedAlert("The web resource could not be opened: " & exp.Message)
                 End Try
 
             Case "hurrevac" 'can be an internal call to certain Hurrevac windows (decision arcs...
@@ -842,8 +843,8 @@ Module mod_Miscellaneous
     ''' Pacific, central Pacific and forecast points. Each group is an identifier, a count and
     ''' name/latitude/longitude triples. Names are stored from WindProb(1) on, group after group,
     ''' with Basin set to 1, 2, 3 and 9. The four group counts together must not exceed the total
-    ''' read first, because WindProb is sized by it. A read error ends loading silently and leaves
-    ''' whatever was read.
+    ''' read first, because WindProb is sized by it. A read error ends loading with an alert,
+    ''' closes the file and leaves whatever was read.
     ''' </summary>
     Sub GetWindProbLocations()
         '--this is to read in the list of locations which can be gotten probabilities
@@ -914,7 +915,8 @@ Module mod_Miscellaneous
             FileSystem.FileClose()
 
         Catch ex As Exception
-
+            FileSystem.FileClose()
+            TimedAlert("There was an error generated in GetWindProbLocations routine: " & ex.Message)
         End Try
 
     End Sub
@@ -1123,15 +1125,14 @@ Module mod_Miscellaneous
 
 
         Dim j As Short
-        ' Scanning starts at 1. The first entry that either matches the report name exactly or
-        ' contains "risk profile" wins, so a risk profile entry placed before the report's own
-        ' entry supplies the text.
+        ' Scanning starts at 1. The first entry that matches the report name exactly wins. For a
+        ' risk profile report, an entry containing "risk profile" also matches.
         For j = 1 To UBound(ReportExplanation)
             If ReportExplanation(j).ReportName = CurrentReportName Then
                 explanationLabel_.Text = ReportExplanation(j).ReportExplain
                 cautionary.Text = ReportExplanation(j).ReportCautions
                 Exit For
-            ElseIf InStr(LCase(ReportExplanation(j).ReportName), "risk profile") > 0 Then
+            ElseIf InStr(LCase(CurrentReportName), "risk profile") > 0 AndAlso InStr(LCase(ReportExplanation(j).ReportName), "risk profile") > 0 Then
                 explanationLabel_.Text = ReportExplanation(j).ReportExplain
                 cautionary.Text = ReportExplanation(j).ReportCautions
                 Exit For
@@ -1716,7 +1717,11 @@ Module mod_Miscellaneous
                 AddHandler evacOptionsButton.Click, AddressOf My.Forms.Ellaza.ReportButtons_Click
                 ReferenceLabel = New Windows.Forms.Label
                 ReferenceLabel.Name = "evacsettingslabel"
-                ReportTab.Controls.Add(ReferenceLabel)
+                If NewTabDeleted Then
+                    My.Forms.Ellaza.TextAndMapTab.SelectedTab.Controls.Add(ReferenceLabel)
+                Else
+                    ReportTab.Controls.Add(ReferenceLabel)
+                End If
                 ReferenceLabel.Top = reportListDataGridView_.Bottom + 8
                 ReferenceLabel.Left = reportListDataGridView_.Left
                 ReferenceLabel.AutoSize = True
@@ -2379,6 +2384,7 @@ Module mod_Miscellaneous
             Next f
             CountyShape.CloseFigure()
             Region1 = New Region(CountyShape)
+            CountyShape.Dispose()
 
             If Region1.IsVisible(Lon * Scale, Lat * Scale) Then '--match for this county is found
                 StateInfo = State(EdgeCoordsArray(Rec).StateNumber).Abbrev
@@ -2403,8 +2409,10 @@ Module mod_Miscellaneous
                     TheseNotes = " "
                 End If
                 ' The search stops at the first county that contains the point.
+                Region1.Dispose()
                 Exit For
             End If
+            Region1.Dispose()
         Next Rec
 
         Dim ctBox As RichTextBox = My.Forms.ClearanceTimeBrowserForm.ClrTimeTextBox
@@ -2778,8 +2786,8 @@ Module mod_Miscellaneous
         Else
             Name1 = "" : NewStringName = "" : Name2 = "" : Ranking1 = "" : Ranking2 = ""
             Ranking3 = "" : Ranking4 = "" : Ranking5 = "" : OceanRank = 10
-            ThisMap.Refresh()
             OtherDisplayedItems.PlaceNames = True
+            ThisMap.Refresh()
         End If
     End Sub
 
@@ -3169,6 +3177,10 @@ Module mod_Miscellaneous
             ' FileClose with no argument closes every file opened with FileOpen, including all
             ' three used here.
             FileSystem.FileClose()
+            GISExportFieldType = 0
+            GISFileToWrite = ""
+            GISNumFiles = 0
+            TimedAlert("There was an error generated in WriteGISToFile: " & ex.Message)
         End Try
     End Sub
 
