@@ -228,12 +228,15 @@ Partial Module mod_ReportsGraph
                 If Strings.Right(WorkingCurrentString, 1) <> " " Then WorkingCurrentString = WorkingCurrentString & " "
                 If Len(WorkingCurrentString) <= DotPosn Then Exit While
 
+                LastSpace = 0
                 For j = 1 To Len(WorkingCurrentString)
                     If Mid(WorkingCurrentString, j, 1) = " " Then
                         WorkingString = Left(WorkingCurrentString, j)
                         If Len(WorkingString) > DotPosn Then
-                            ' Cuts at the last space that still fit within the limit, and the rest
-                            ' carries to the next column.
+                            ' Cuts at the last space that still fit within the limit, or after the
+                            ' first word when even that does not fit, and the rest carries to the
+                            ' next column.
+                            If LastSpace = 0 Then LastSpace = j
                             CurrentLine = Left(WorkingCurrentString, LastSpace)
 
 
@@ -243,6 +246,8 @@ Partial Module mod_ReportsGraph
 
                             If LastSpace < Len(WorkingCurrentString) Then
                                 WorkingCurrentString = Right(WorkingCurrentString, Len(WorkingCurrentString) - LastSpace)
+                            Else
+                                Exit Sub
                             End If
                             GoTo NextColumn
                         Else
