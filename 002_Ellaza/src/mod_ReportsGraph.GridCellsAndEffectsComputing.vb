@@ -287,6 +287,7 @@ Get_Next_County:
         ' StormSpeed 12 that is 0.2 per hour, so HoursToUse is 6 and the window is 18 to 30,
         ' clamped to 0..72.
         TimeError = BasinHrlyError * EdgeCoordsArray(CurIndex).ClosestHr
+        HoursToUse = 0
         ' The division is skipped at zero speed to avoid dividing by zero.
         If StormSpeed(EdgeCoordsArray(CurIndex).ClosestHr) <> 0.0F Then HoursToUse = CShort(TimeError / (StormSpeed(EdgeCoordsArray(CurIndex).ClosestHr) / 60))
         EdgeCoordsArray(CurIndex).ErrorEarliestHr = CShort(EdgeCoordsArray(CurIndex).ClosestHr - HoursToUse)
