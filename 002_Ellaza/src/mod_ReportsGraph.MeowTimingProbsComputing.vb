@@ -189,7 +189,7 @@ Partial Module mod_ReportsGraph
 
             ' Forecasts, PointForecast and MaxWind are indexed 0 to 72, so each needs at least 73
             ' entries. The three wind passes below write to the same PointForecast(v).WindSpeed
-            ' and WindDirection. The values from the 64-kt pass are the ones left at the end.
+            ' and WindDirection. WindSpeed keeps the highest value of the three passes.
             For v = 0 To 72 'loop through all forecast times
                 For i = 1 To 3 'loop through all wind 'circle' types
                     Projected = False 'address issue of unreported bulge
@@ -342,7 +342,9 @@ Partial Module mod_ReportsGraph
                         WindSpd = MaxWind(v)
                     End If
 
-                    PointForecast(v).WindSpeed = WindSpd
+                    If i = 1 Or WindSpd > PointForecast(v).WindSpeed Then
+                        PointForecast(v).WindSpeed = WindSpd
+                    End If
                     PointForecast(v).WindDirection = WindDir 'this holds the direction from the storm center
                 Next 'next wind opening size
             Next 'next forecast time (v)
@@ -411,7 +413,7 @@ Partial Module mod_ReportsGraph
                             windProbsByLocation.Add(kvp.Key.Y.ToString() & " " & kvp.Key.X.ToString(), kvp.Value)
                         End If
                     Next
-                    anyAffectedCountiesST(hr) = FindAllCountiesInWindProbsForecast(countyCoords, windProbsByLocation, NHCProduct.WindStrenghKts.TropicalStorm)
+                    anyAffectedCountiesST(hr) = FindAllCountiesInWindProbsForecast(countyCoords, windProbsByLocation, NHCProduct.WindStrenghKts.StrongTropicalStorm)
             End Select
         Next
         For hr As Integer = 19 To 1 Step -2
@@ -424,7 +426,7 @@ Partial Module mod_ReportsGraph
                             windProbsByLocation.Add(kvp.Key.Y.ToString() & " " & kvp.Key.X.ToString(), kvp.Value)
                         End If
                     Next
-                    anyAffectedCountiesHC(hr) = FindAllCountiesInWindProbsForecast(countyCoords, windProbsByLocation, NHCProduct.WindStrenghKts.TropicalStorm)
+                    anyAffectedCountiesHC(hr) = FindAllCountiesInWindProbsForecast(countyCoords, windProbsByLocation, NHCProduct.WindStrenghKts.Hurricane)
             End Select
         Next
         LoadWindProbsAllAffected(theGrid, anyAffectedCountiesTS, anyAffectedCountiesST, anyAffectedCountiesHC)
