@@ -91,7 +91,7 @@ Partial Module mod_ReportsGraph
                     Next
 
                     ' - County Points
-                    tempLocalCCCPointsDictList_34(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.TropicalStorm)
+                    tempLocalCCCPointsDictList_34(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.StrongTropicalStorm)
             End Select
 
         Next
@@ -110,7 +110,7 @@ Partial Module mod_ReportsGraph
                     Next
 
                     ' - County Points
-                    tempLocalCCCPointsDictList_64(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.TropicalStorm)
+                    tempLocalCCCPointsDictList_64(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.Hurricane)
             End Select
 
         Next
@@ -219,7 +219,7 @@ Partial Module mod_ReportsGraph
 
             ' The 50 kt and 64 kt lists below are indexed with no count check, so each must hold
             ' at least 20 entries, one per row.
-            If _34kblPts.Count >= i Then
+            If _34kblPts.Count > i Then
                 If IsNumeric(_34kblPts(i).Value) Then
                     ' Loaded values are running totals, so the step change is this total minus the
                     ' last one shown. For example, 12 then 20 gives "8 (20)". A zero change or
