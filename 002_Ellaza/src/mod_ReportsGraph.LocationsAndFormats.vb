@@ -373,9 +373,9 @@ Partial Module mod_ReportsGraph
             For Each coord In coordSet.Coordinates
                 If probPoints.ContainsKey(coord) Then
                     If cnties.ContainsKey(coordSet.ID + ", " + coordSet.Name) Then
-                        cnties.Item(coordSet.ID + ", " + coordSet.Name) = Math.Max(cnties.Item(coordSet.ID + ", " + coordSet.Name), probPoints.Item(coord))
+                        cnties.Item(coordSet.ID + ", " + coordSet.Name) = Math.Max(cnties.Item(coordSet.ID + ", " + coordSet.Name), Round(probPoints.Item(coord)))
                     Else
-                        ' Only the first value is rounded. Later maxima are stored unrounded.
+                        ' Every stored value is rounded.
                         cnties.Add(coordSet.ID + ", " + coordSet.Name, Round(probPoints.Item(coord)))
                     End If
                 End If
@@ -390,7 +390,7 @@ Partial Module mod_ReportsGraph
             For Each coord In coordSet.Coordinates
                 If probPoints.ContainsKey(coord) Then
                     If cnties.ContainsKey(coordSet.ID + ", " + coordSet.Name) Then
-                        cnties.Item(coordSet.ID + ", " + coordSet.Name) = Math.Max(cnties.Item(coordSet.ID + ", " + coordSet.Name), probPoints.Item(coord))
+                        cnties.Item(coordSet.ID + ", " + coordSet.Name) = Math.Max(cnties.Item(coordSet.ID + ", " + coordSet.Name), Round(probPoints.Item(coord)))
                     Else
                         cnties.Add(coordSet.ID + ", " + coordSet.Name, Round(probPoints.Item(coord)))
                     End If
