@@ -51,11 +51,14 @@ Partial Module mod_ReportsGraph
 
             If Len(Temp) > MaxColWidthPercent Then
                 ' Remainder of the string does not fit in a single cell, parse out parts that do fit.
+                StartChar2 = 0
                 For StoppingPoint = 1 To Len(Temp)
 
                     If Mid(Temp, StoppingPoint, 1) = " " Then
                         LeftHalf = Left(Temp, StoppingPoint)
                         If Len(LeftHalf) > MaxColWidthPercent Then
+                            ' When even the first word is over the limit, the cell takes that whole word.
+                            If StartChar2 = 0 Then StartChar2 = StoppingPoint
                             s = Left(Temp, StartChar2)
                             TargetGrid.Rows(Row).Cells(Loc2).Value = s
                             Temp = Right(Temp, Len(Temp) - StartChar2)
@@ -156,9 +159,13 @@ Partial Module mod_ReportsGraph
 
                 Next Area
 
+                PolyReg.Dispose()
+                RegPath.Dispose()
+
             Next J
 
         Catch ex As Exception
+            MsgBox("Flood outlook categories could not be fully assigned: " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
         My.Forms.Ellaza.WaitCursorOff()
