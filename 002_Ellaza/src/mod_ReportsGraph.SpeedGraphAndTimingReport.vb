@@ -51,10 +51,11 @@ Partial Module mod_ReportsGraph
         Dim sa As Short
 
         ' This guard stops a second call from drawing while one is already in progress. The
-        ' flag is cleared only at the end of this Sub.
+        ' flag is cleared in the Finally at the end of this Sub, so also after an error.
         If LoadingLocSpeedGraph Then Exit Sub
         If Not LocationSpeedDone Then ComputeLocationSpeed()
         LoadingLocSpeedGraph = True
+        Try
         NowPic = Graph
         NowPic.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         '   Now construct the borders (these will be the numbers above the graph and not drawn on
@@ -94,7 +95,9 @@ Partial Module mod_ReportsGraph
         MBottom = TickFont.Height
         DrawGraph.Clear(Drawing.Color.White)
         DrawGraph.DrawRectangle(OutLinePen, GraphBorderRectangle)
+        Dim OldGraphImage As System.Drawing.Image = NowPic.Image
         NowPic.Image = GraphBitMapImage
+        If OldGraphImage IsNot Nothing Then OldGraphImage.Dispose()
 
 
         ' ActiveReportTitle is set before drawing and is reused for the report title label.
@@ -391,7 +394,16 @@ SkipMovementLine:
             End If
         Next sa
 
-        LoadingLocSpeedGraph = False
+        Finally
+            DisposeGraphItems(DrawGraph, TitleFont, TickFont, OutLinePen, RedOutLinePen, BlueOutLinePen, GridPen, cDash, cDashBlue, cLine)
+            LoadingLocSpeedGraph = False
+        End Try
+    End Sub
+
+    Private Sub DisposeGraphItems(ByVal ParamArray Items() As IDisposable)
+        For Each Item As IDisposable In Items
+            If Item IsNot Nothing Then Item.Dispose()
+        Next Item
     End Sub
 
     Public Sub NoArchiveAnalysisWanted()
