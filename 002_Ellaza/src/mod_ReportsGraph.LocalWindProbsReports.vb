@@ -232,6 +232,8 @@ Partial Module mod_ReportsGraph
                             "Percent Probabilities for Local Areas - Individual and (Cumulative) Time Periods"
 
         Catch ex As Exception
+            MessageBox.Show("The Wind Probabilities - Local Areas report could not be completed." + CrLf(1) + ex.Message, _
+                            "Wind Probabilities - Local Areas", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             tellEm.Dispose()
         End Try
@@ -381,6 +383,8 @@ Partial Module mod_ReportsGraph
                             thisTabPage.Controls(1).Text.Replace("Report ", String.Empty)
             oDataGridView.AutoResizeColumns()
         Catch ex As Exception
+            MessageBox.Show("The Wind Probabilities - Single Location report could not be completed." + CrLf(1) + ex.Message, _
+                            "Wind Probabilities - Single Location", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             tellEm.Dispose()
         End Try
