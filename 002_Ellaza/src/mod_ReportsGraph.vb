@@ -369,6 +369,7 @@ Partial Module mod_ReportsGraph
             Next
 
         Catch ex As Exception
+            TimedAlert("There was an error generated in DoAnalysisReport: " & ex.Message)
         Finally
             ' The Finally block runs on every Exit Sub and on errors, so the flag and the wait
             ' cursor are always reset.
@@ -511,6 +512,9 @@ Partial Module mod_ReportsGraph
             Next
 
         Catch ex As Exception
+            TimedAlert("There was an error generated in IsCountyInAvgError: " & ex.Message)
+        Finally
+            DoAvgErrorPlus34Kt = tmpDoAvgErrorPlus34Kt
         End Try
 
     End Sub
