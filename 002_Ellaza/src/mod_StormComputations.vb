@@ -648,6 +648,7 @@ SkipRangeCompute:
                 CurrentAdvisoryTemp1 = archiveStorms.SelectedStorm().SelectedAdvisory
             End If
 
+            If CurrentAdvisoryTemp1 IsNot Nothing Then
             For ListPosition As Short = 0 To CurrentAdvisoryTemp1.Forecasts.Count - 1
                 Dim FcstTemp_ListPosition As Short = CShort(CurrentStormTotalRecordsStartPosition + ListPosition)
 
@@ -666,6 +667,7 @@ SkipRangeCompute:
                 Stats(FcstTemp_ListPosition).Movement = CSng(Math.Round(CurrentAdvisoryTemp1.Forecasts.Item(ListPosition).StormSpeedKTS, 1))
                 Stats(FcstTemp_ListPosition).MaxWind = CType(CurrentAdvisoryTemp1.Forecasts.Item(ListPosition).MaximumWindsMPH, Short)
             Next
+            End If
 
             ' Row 1 has no earlier position, so it borrows row 2's movement.
             Stats(1).Movement = Stats(2).Movement
@@ -918,9 +920,8 @@ SkipRangeCompute:
                     'see if tides are in area
                     If ProgramHasTides Then
                         ' This runs after ArriveHr34Kt is final, because ComputeTidalFlooding
-                        ' flags only water that reaches the elevation before that hour. The empty
-                        ' location matches any station in the county for i > 0, but for scenario 0
-                        ' only stations whose location is empty.
+                        ' flags only water that reaches the elevation before that hour. A scenario
+                        ' index skips the location test, so every station in the county counts.
                         EvacScenario(i).HasTideProblem = False
                         TempState = EvacScenario(i).StateAbbrev
                         TempCounty = EvacScenario(i).CountyName
@@ -1280,7 +1281,7 @@ NextState:
 
 
         Try
-            GetLonLatRatio(La)
+            GetLonLatRatio(InitLa)
 
             ' The table is 1 at bins 0, 18 and 36 and rises linearly to 1/LonToLatRatio at bins 9
             ' and 27. Example: a ratio of 0.8 gives steps of 0.0278 and a value of 1.25 at bin 9.
@@ -1356,7 +1357,7 @@ NextState:
     ''' selected one) and then the forecast hours up to 72 or 120. It returns the distance in
     ''' nautical miles, the hour relative to forecast hour 0 Z (negative for past advisories), that
     ''' time, and a direction. Strict comparisons keep the earliest position on ties, and errors are
-    ''' swallowed.
+    ''' reported.
     ''' </summary>
     Sub ComputeClosestApchPoint(ByVal ThisLat As Single, ByVal ThisLon As Single, ByRef MinDist As Short, ByRef ClosestHr As Short, ByRef ClosestDir As String, ByRef ClosDateTime As DateTime)
         'finds the closest approach of the past advisories and the current forecast
@@ -1423,9 +1424,9 @@ NextState:
                     ' As a side effect, this overwrites the global ActiveStormYear.
                     ActiveStormYear = Trim(Str(Advisory1(ProgramAdvisoryCounter).AdvyYear))
                     StartDTG = StartDTG & ActiveStormYear
-                    ' The m/d/yyyy string is parsed with the current culture, so month/day order
-                    ' is assumed.
-                    CurrentHourTemp = CType(StartDTG, Date)
+                    ' The m/d/yyyy string is parsed with the invariant culture, which reads the
+                    ' month first.
+                    CurrentHourTemp = Date.Parse(StartDTG, System.Globalization.CultureInfo.InvariantCulture)
                     CurrentZHour = Advisory1(ProgramAdvisoryCounter).AdvyTimeZ
                     'convert local time to GMT
                     CurrentHourZTemp = DateAdd("h", CurrentZHour, CurrentHourTemp)
@@ -1469,7 +1470,7 @@ NextState:
                 End If
             Next hour
         Catch ex As Exception
-
+            TimedAlert("There was an error generated in ComputeClosestApchPoint routine")
         End Try
     End Sub
 
@@ -1553,8 +1554,8 @@ NextState:
             ' selected record.
             StartDTG = StartDTG & Right(ActiveStormYear, 4)
 
-            ' The string is parsed with the current culture, so month/day order is assumed.
-            NewTime = CType(StartDTG, Date)
+            ' The string is parsed with the invariant culture, which reads the month first.
+            NewTime = Date.Parse(StartDTG, System.Globalization.CultureInfo.InvariantCulture)
             TimeZoneNumber = CShort(Advisory1(I).AdvyTimeZ)
 
             ' Midnight of the advisory date plus its Z hour gives hour 0 in Z time.
@@ -1574,20 +1575,20 @@ NextState:
                 CurrentUtcOffset = WhichTimezone.GetUtcOffset(PrevHoursDateTimeZ(fhour))
                 AdjustPrevHoursOffset = CShort(CurrentUtcOffset.Hours)
                 If UseOptionalTimeZone Then
-                    If IsDaylightSavings Then
+                    If IsDaylightSavings2 Then
                         AdjustPrevHoursOffset = OptionalTimeZoneDaylightOffset
                     Else
                         AdjustPrevHoursOffset = OptionalTimeZoneStandardOffset
                     End If
                 End If
 
-                FcstHourSuffix(fhour) = TimeZoneAbbreviation(FcstHourDateTime(fhour))
                 ' Local hour n is hour 0 Z plus n plus that hour's offset. Example: 15Z with
                 ' offset −4 makes hour 0 read 11.
                 FcstHourDateTime(fhour) = DateAdd("h", CShort(fhour + AdjustFcstHoursOffset), FcstHourDateTimeZ(0))
+                FcstHourSuffix(fhour) = TimeZoneAbbreviation(FcstHourDateTime(fhour))
 
-                PrevHoursSuffix(fhour) = TimeZoneAbbreviation(PrevHoursDateTimeZ(fhour))
-                PrevHoursDateTime(fhour) = DateAdd("h", CShort(-fhour + AdjustFcstHoursOffset), PrevHoursDateTimeZ(0))
+                PrevHoursDateTime(fhour) = DateAdd("h", CShort(-fhour + AdjustPrevHoursOffset), PrevHoursDateTimeZ(0))
+                PrevHoursSuffix(fhour) = TimeZoneAbbreviation(PrevHoursDateTime(fhour))
 
             Next fhour
         Catch ex As Exception
@@ -1981,7 +1982,8 @@ NextState:
 
     ''' <summary>
     ''' The spline knots are fixed at hours 0, 9, 21, 33, 45, 69, 93 and 117 and are read from the
-    ''' linearly filled track, so that fill must run first. Hours 118–120 lie past the last knot,
+    ''' linearly filled track (without a five-day forecast the last two continue the 45–69 line),
+    ''' so that fill must run first. Hours 118–120 lie past the last knot,
     ''' are clamped to it, and end up at the hour-117 position.
     ''' </summary>
     Public Sub AkimaSplineTrack()
@@ -2010,6 +2012,10 @@ NextState:
         xc(6) = 93
         yc(7) = FcstLat(117)
         xc(7) = 117
+        If Not Has5DayFcst Then
+            yc(6) = 2 * yc(5) - yc(4)
+            yc(7) = 3 * yc(5) - 2 * yc(4)
+        End If
 
         ReDim FcstAkimaLat(120)
         ReDim FcstAkimaLon(120)
@@ -2044,6 +2050,10 @@ NextState:
         xc(6) = 93
         yc(7) = FcstLon(117)
         xc(7) = 117
+        If Not Has5DayFcst Then
+            yc(6) = 2 * yc(5) - yc(4)
+            yc(7) = 3 * yc(5) - 2 * yc(4)
+        End If
 
         For u = 0 To 120
             xx(u) = u
@@ -2166,6 +2176,7 @@ NextState:
                 YY = CInt(FcstLat(I))
                 OverLandThisHour(I) = p.IsVisible(XX, YY)
             Next I
+            p.Dispose()
 
 
         Catch ex As Exception
@@ -2300,7 +2311,7 @@ NextState:
                     ' cosine does not mind.
                     TideArgument = TideArgument Mod 360
                     TideArgument = TideArgument * 3.1416F / 180
-                    TideValue(I) = TideAmplitude(I) * Math.Cos(TideArgument)
+                    TideValue(I) = TideAmplitude(I) * Multiplier * Math.Cos(TideArgument)
                     TotalTideValue(ForecastedHoursItemLoop) = TotalTideValue(ForecastedHoursItemLoop) + TideValue(I)
                 Next I
             Next ForecastedHoursItemLoop
@@ -2329,9 +2340,9 @@ NextState:
                 If TidalInundationLocation(ForecastedHoursItemLoop).State = State Then
                     If UCase(Trim(TidalInundationLocation(ForecastedHoursItemLoop).County)) = UCase(Trim(County)) Then
                         ' A station matches on state, on county (ignoring case and surrounding
-                        ' spaces) and on trimmed location. Any scenario index above 0 skips the
-                        ' location test.
-                        If Trim(TidalInundationLocation(ForecastedHoursItemLoop).Location) = Location Or EvacLoc > 0 Then
+                        ' spaces) and on trimmed location. Any scenario index of 0 or more skips
+                        ' the location test.
+                        If Trim(TidalInundationLocation(ForecastedHoursItemLoop).Location) = Location Or EvacLoc > -1 Then
                             HarmonicsFileNum = CShort(TidalInundationLocation(ForecastedHoursItemLoop).HarmonicFileNum)
                             HourOffset = CShort(TidalInundationLocation(ForecastedHoursItemLoop).HighTideTimeOffset)
                             TideWaterLevel = TidalInundationLocation(ForecastedHoursItemLoop).HighTideHeightFactor
@@ -2428,7 +2439,7 @@ NextState:
             Dim AdvyZ As Short
             AdvyZ = Advisory1(CurrentAdvisoryToCompute).AdvyTimeZ
 
-            NewTime = CType(StartDTG, Date)
+            NewTime = Date.Parse(StartDTG, System.Globalization.CultureInfo.InvariantCulture)
             TotalfcstZhours = 0
             tempTime = DateAdd("h", AdvyZ, NewTime)
 
@@ -2445,6 +2456,8 @@ NextState:
                 IsDaylightSavings = CurrentTimeZone.IsDaylightSavingTime(FcstHourDateTimeZ(tz))
                 CurrentUtcOffset = CurrentTimeZone.GetUtcOffset(FcstHourDateTimeZ(tz))
                 TotalfcstZhours = CShort(CurrentUtcOffset.Hours)
+                ' Local hour n is hour 0 Z plus n plus that hour's whole-hour offset.
+                FcstHourDateTime(tz) = DateAdd("h", CShort(tz + TotalfcstZhours), FcstHourDateTimeZ(0))
                 If IsDaylightSavings Then
                     FcstHourSuffix(tz) = TimeZoneAbbreviation(FcstHourDateTime(tz))
                     If TotalfcstZhours = -10 Then
@@ -2453,9 +2466,6 @@ NextState:
                 Else
                     FcstHourSuffix(tz) = TimeZoneAbbreviation(FcstHourDateTime(tz))
                 End If
-
-                ' Local hour n is hour 0 Z plus n plus that hour's whole-hour offset.
-                FcstHourDateTime(tz) = DateAdd("h", CShort(tz + TotalfcstZhours), FcstHourDateTimeZ(0))
 
             Next tz
 
@@ -2467,9 +2477,9 @@ NextState:
                 StartDTG = Str(Advisory1(ii).AdvyMonth) & "/" & Str(Advisory1(ii).AdvyDate) & "/" & ActiveStormYear
                 DSTZLineNumber = Advisory1(ii).AdvyTimeZ
                 'NewTime holds the advisory datetime shifted to the Z time
-                NewTime = DateAdd("h", DSTZLineNumber, StartDTG)
-                ' The date string is converted with the current culture, so month/day order is
-                ' assumed. CurrentTimeZone was set inside the hourly loop, which always runs, so
+                NewTime = DateAdd("h", DSTZLineNumber, Date.Parse(StartDTG, System.Globalization.CultureInfo.InvariantCulture))
+                ' The date string is parsed with the invariant culture, which reads the month
+                ' first. CurrentTimeZone was set inside the hourly loop, which always runs, so
                 ' it is available here.
                 IsDaylightSavings = CurrentTimeZone.IsDaylightSavingTime(NewTime)
                 CurrentUtcOffset = CurrentTimeZone.GetUtcOffset(NewTime)
@@ -2487,11 +2497,7 @@ NextState:
                 Advisory1(ii).AdvyDateTimeZ = NewTime
                 Advisory1(ii).AdvyDateTimeL = DateAdd("h", TotalfcstZhours, NewTime)
 
-                If IsDaylightSavings Then
-                    Advisory1(ii).AdvyDTLocalSuffix = TimeAbbreviationDaylightSavings
-                Else
-                    Advisory1(ii).AdvyDTLocalSuffix = TimeAbbreviationStandard
-                End If
+                Advisory1(ii).AdvyDTLocalSuffix = TimeZoneAbbreviation(Advisory1(ii).AdvyDateTimeL)
 
             Next ii
 
