@@ -175,7 +175,7 @@ Module mod_StormPlots
                 EllipseCoord2 As PointF
             ' A Region built with no shape is infinite, so it starts from a tiny rectangle and
             ' each ellipse is added to it with Union.
-            Dim AvgErrEXTRect As New RectangleF(TempFcstLon(72) * EllipseZoomFactor, TempFcstLat(72) * EllipseZoomFactor, 0.1, 0.1)
+            Dim AvgErrEXTRect As New RectangleF(-TempFcstLon(72) * EllipseZoomFactor, TempFcstLat(72) * EllipseZoomFactor, 0.1, 0.1)
             Dim AvgErrEXTRegion As New Region(AvgErrEXTRect)
 
             For x = 0 To 48
@@ -193,6 +193,7 @@ Module mod_StormPlots
                 Next
                 AvgErrEXTPoly.CloseFigure()
                 AvgErrEXTRegion.Union(AvgErrEXTPoly)
+                AvgErrEXTPoly.Dispose()
             Next
 
             AvgErrEXTRegionAsSurface = New Drawing.Drawing2D.GraphicsPath
@@ -221,8 +222,10 @@ Module mod_StormPlots
 
             AvgErrEXTRegionAsSurface.CloseFigure()
             AvgErrEXTRegion.Union(AvgErrEXTRegionAsSurface)
+            AvgErrEXTRegionAsSurface.Dispose()
             ' Only reached when every step succeeded. On an error the previous region stays and
             ' only an alert is shown.
+            If AverageErrorEXTRegion IsNot Nothing AndAlso AverageErrorEXTRegion IsNot AvgErrEXTRegion Then AverageErrorEXTRegion.Dispose()
             AverageErrorEXTRegion = AvgErrEXTRegion
 
         Catch ex As System.Exception
@@ -486,10 +489,10 @@ Module mod_StormPlots
                     SwathCoordList(36).Lat = SwathCoordList(0).Lat
 
                     For i = 1 To 36
-                        ' Each hour's ring takes 36 slots starting at TempEdgeIndex * 36. The
-                        ' reset to -1 at an end point makes the next hour write from slot 0 again.
-                        WindSwathPlot(TempEdgeIndex * 36 + i - 1).Lat = SwathCoordList(i).Lat
-                        WindSwathPlot(TempEdgeIndex * 36 + i - 1).Lon = SwathCoordList(i).Lon
+                        ' Each hour's ring takes 36 slots starting at Hour * 36, which is where
+                        ' CreateWindSwathPolygons reads it.
+                        WindSwathPlot(Hour * 36 + i - 1).Lat = SwathCoordList(i).Lat
+                        WindSwathPlot(Hour * 36 + i - 1).Lon = SwathCoordList(i).Lon
                     Next i
 
                     If NumWindRegions = 1 Then
@@ -578,6 +581,7 @@ Module mod_StormPlots
                 Next m
                 GISWindSwathPolygon.CloseFigure()
                 GISWindSwathRegion.Union(GISWindSwathPolygon)
+                GISWindSwathPolygon.Dispose()
             Next GISWindCenterGridNumber
 
             OtherWindCenter = False
@@ -673,6 +677,8 @@ Module mod_StormPlots
 
             TimedAlert("There was an error generated in CreateWindSwathPolygons ")
 
+        Finally
+            GISWindSwathRegion.Dispose()
         End Try
 
     End Sub
@@ -801,6 +807,7 @@ Module mod_StormPlots
             Next storm
         Catch ex As System.Exception
 
+            TimedAlert("There was an error generated in PlotCurrentStormsAvgError routine")
 
         End Try
 
