@@ -161,4 +161,13 @@ Public Class AdvisoryTextTests
             CurrentStormThisRecord = record : FcstHour = hour : Advisory1(1) = saved
         End Try
     End Sub
+
+    ' Job 19: an empty public advisory on disk (a failed download) is fetched again.
+    <Fact>
+    Public Sub EmptyPublicAdvisoryOnDiskIsFetchedAgain()
+        Dim f As Global.Ellaza.Ellaza = SelectTalon()
+        File.WriteAllText(AppFile("AdvyText/Atlantic/2026/TALON03.pub"), "")
+        f.rdoPubAdv.PerformClick()
+        Assert.Contains("HURRICANE TALON Advisory Number 3", f.AdvisoryTextBox.Text)
+    End Sub
 End Class

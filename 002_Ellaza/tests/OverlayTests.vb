@@ -264,4 +264,22 @@ Public Class OverlayTests
         Assert.False(CBool(fl.FloodDataExists))
         Assert.True(fl.FloodShapes Is Nothing OrElse fl.FloodShapes.Count = 0)
     End Sub
+
+    ' Job 43 with job 3: choosing another day of an archived rain file leaves the update timer running.
+    <Fact>
+    Public Sub ArchivedRainDayChoiceKeepsTheUpdateTimer()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim saved As String = TempFile("121312z_2026.qpf", File.ReadAllText(Path.Combine(_host.AppData, "rain", "LATEST.qpf")))
+        Dim node As TreeNodeAdv = ShowArchivedRain(f, saved)
+        f.MainTimer.Enabled = True
+        Try
+            Click(f.ArchiveTreeView, TestTools.NodeWith(node.Nodes, "Day 2"))
+            Assert.True(f.MainTimer.Enabled)
+        Finally
+            f.MainTimer.Enabled = False
+            Click(f.ArchiveTreeView, TestTools.NodeWith(node.Nodes, "Day 1"))
+            If node.Checked Then Click(f.ArchiveTreeView, node)
+            BackToCurrentStorm(f)
+        End Try
+    End Sub
 End Class

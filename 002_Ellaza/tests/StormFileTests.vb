@@ -332,4 +332,16 @@ NNNN
             BackToCurrentStorm(f)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ImportOfAFileTooShortToReadIsReported()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim source As String = Path.Combine(_host.DataRoot, "SHORT_2026.stm")
+        File.WriteAllText(source, "SHORT" & vbCrLf)
+        _host.Messages.Clear()
+        Using TestTools.AnswerFileDialog(source)
+            TestTools.Choose(f.ActiveSettingsTreeView, "Import Plot (.stm)...")
+        End Using
+        Assert.Contains(_host.Messages, Function(m) m.StartsWith("There was an error importing the StormPlot file."))
+    End Sub
 End Class
