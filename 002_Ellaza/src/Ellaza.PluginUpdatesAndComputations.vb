@@ -18,7 +18,7 @@ Partial Public Class Ellaza
         Dim messagestring As String
         Dim remotepath As String = PrimaryWebSiteURL & "/EvacData"
         Dim filepath As String
-        Dim uncompressedok As Boolean
+        Dim unzipFailed As Boolean
 
         Dim StatesAlreadyDoneArrayList As New ArrayList
 
@@ -53,9 +53,9 @@ Partial Public Class Ellaza
 
                     If System.IO.File.Exists(filepath) Then
 
-                        uncompressedok = False
-                        UnzipThisFile(filepath, Folders.EvacDataDirectory, uncompressedok)
-                        If Not uncompressedok Then
+                        unzipFailed = False
+                        UnzipThisFile(filepath, Folders.EvacDataDirectory, unzipFailed)
+                        If Not unzipFailed Then
                             LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Unzipped " & filepath)
                             StatesAlreadyDoneArrayList.Add(EvacData.StateAbbrev)
                         Else
@@ -77,9 +77,9 @@ Partial Public Class Ellaza
 
                 If System.IO.File.Exists(filepath) Then
 
-                    uncompressedok = False
-                    UnzipThisFile(filepath, Folders.EvacDataDirectory, uncompressedok)
-                    If Not uncompressedok Then
+                    unzipFailed = False
+                    UnzipThisFile(filepath, Folders.EvacDataDirectory, unzipFailed)
+                    If Not unzipFailed Then
                         LogForm.LogListBox.Items.Add(" " & Format(Now, "hh:mm:ss tt") & " Unzipped " & filepath)
                         StatesAlreadyDoneArrayList.Add(EvacData.StateAbbrev)
                     Else
