@@ -114,7 +114,7 @@ Partial Public Class Ellaza
         Dim ArrDist As Single
         Dim LastFcstPos As LatLon
         Dim Pt(8) As LatLon
-        Dim RadarPos As LatLon
+        Dim TargetOffset As LatLon
         Dim ArrayDist(36) As Single
         Dim NumFcstHours As Short
         Dim TimeDiff As Short
@@ -141,14 +141,14 @@ Partial Public Class Ellaza
         LastFcstPos.Lon = SumLon / 5
 
 
-        RadarPos.Lat = LastFcstPos.Lat - FcstLat(0)
+        TargetOffset.Lat = LastFcstPos.Lat - FcstLat(0)
 
-        RadarPos.Lon = LastFcstPos.Lon - FcstLon(0)
+        TargetOffset.Lon = LastFcstPos.Lon - FcstLon(0)
 
         ' Keeps the Atan argument finite when the target lies due north or south.
-        If RadarPos.Lon = 0 Then RadarPos.Lon = 0.1
+        If TargetOffset.Lon = 0 Then TargetOffset.Lon = 0.1
 
-        If RadarPos.Lon < 0 Then
+        If TargetOffset.Lon < 0 Then
             j = 270
         Else
             j = 90
@@ -157,7 +157,7 @@ Partial Public Class Ellaza
         ' Direction is in tens of degrees, and the +18 turns it by 180 degrees. With j at 90 or
         ' 270 the result always lies in 0 to 36, the bounds of ArrayDist; a Single index is
         ' rounded to the nearest whole slot.
-        Direction = j + Math.Atan(RadarPos.Lat / RadarPos.Lon) * 180 / 3.1416F
+        Direction = j + Math.Atan(TargetOffset.Lat / TargetOffset.Lon) * 180 / 3.1416F
         Direction = Direction / 10
         Direction = Direction + 18
         If Direction > 36 Then Direction = Direction - 36
@@ -309,7 +309,7 @@ Partial Public Class Ellaza
         Dim HorizDownDirDeg As Single
 
 
-        Dim PressState As Short
+        Dim EdgeSide As Short
 
         Dim DistToMovePts As Single
 
@@ -325,9 +325,9 @@ Partial Public Class Ellaza
 
             Multiplier = 0.009666666F
 
-            ' PressState 1 builds the left edge and 2 the right. Any exception ends the routine
+            ' EdgeSide 1 builds the left edge and 2 the right. Any exception ends the routine
             ' silently, keeping the points already set.
-            For PressState = 1 To 2
+            For EdgeSide = 1 To 2
 
                 AvgErrorTrack(1).LatLeft = FcstLat(0)
                 AvgErrorTrack(1).LonLeft = FcstLon(0)
@@ -368,14 +368,14 @@ Partial Public Class Ellaza
 
                     ' This establishes the shift of the lines due to storm maneuvers
 
-                    If PressState = 1 Then DistToMovePts = -AvgDirection
+                    If EdgeSide = 1 Then DistToMovePts = -AvgDirection
                     ' The left edge turns by minus the angle and the right edge by plus it; both
                     ' are divided by 10 below to match the direction units.
-                    If PressState = 2 Then DistToMovePts = AvgDirection
+                    If EdgeSide = 2 Then DistToMovePts = AvgDirection
 
                     ' NumFcstHours is reused here as the forecast hour used to index FcstLat. The
                     ' For limit above was fixed when the loop began, so this does not change how
-                    ' many legs run, and it is reset at the top of the next PressState pass.
+                    ' many legs run, and it is reset at the top of the next EdgeSide pass.
                     NumFcstHours = ForecastedHours(hour)
 
                     ' The sixth point is always the 72 hour forecast.
@@ -419,7 +419,7 @@ Partial Public Class Ellaza
 
                     End If
 
-                    Select Case PressState
+                    Select Case EdgeSide
                         Case 1
 
                             ' Latitude must be advanced first, because the longitude stretch below
@@ -472,7 +472,7 @@ Partial Public Class Ellaza
                     End Select
 
                 Next hour
-            Next PressState
+            Next EdgeSide
 
 
             'Now compute and plot the butterfly edges of the average error at 72 hours
