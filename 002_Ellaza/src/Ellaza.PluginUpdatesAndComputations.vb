@@ -157,7 +157,7 @@ Partial Public Class Ellaza
         ' Direction is in tens of degrees, and the +18 turns it by 180 degrees. With j at 90 or
         ' 270 the result always lies in 0 to 36, the bounds of ArrayDist; a Single index is
         ' rounded to the nearest whole slot.
-        Direction = j + Math.Atan(TargetOffset.Lat / TargetOffset.Lon) * 180 / 3.1416F
+        Direction = j + Math.Atan(TargetOffset.Lat / TargetOffset.Lon) * 180 / PI
         Direction = Direction / 10
         Direction = Direction + 18
         If Direction > 36 Then Direction = Direction - 36
@@ -223,11 +223,11 @@ Partial Public Class Ellaza
             Do
                 ' Longitudes are positive west, so moving east subtracts. Dividing nautical miles
                 ' by 60 gives degrees of latitude.
-                Pt(K).Lon = Pt(K - 1).Lon - Math.Sin(Direction * 10 * 0.0174533F) * (ArrDist / 60) * ArrayDist(Direction)
+                Pt(K).Lon = Pt(K - 1).Lon - Math.Sin(Direction * 10 * RADIANFACTOR) * (ArrDist / 60) * ArrayDist(Direction)
 
                 If Pt(K).Lon < 0 Then Pt(K).Lon = 0
 
-                Pt(K).Lat = Pt(K - 1).Lat + Math.Cos(Direction * 10 * 0.0174533F) * (ArrDist / 60)
+                Pt(K).Lat = Pt(K - 1).Lat + Math.Cos(Direction * 10 * RADIANFACTOR) * (ArrDist / 60)
 
                 If Pt(K).Lat < 0 Then Pt(K).Lat = 0
 
@@ -425,7 +425,7 @@ Partial Public Class Ellaza
                             ' Latitude must be advanced first, because the longitude stretch below
                             ' is rebuilt for the edge point's new latitude.
                             AvgErrorTrack(hour).LatLeft = _
-                                AvgErrorTrack(hour - 1).LatLeft + Math.Cos(Direction * 10 * 0.0174533F) * (AvgSpeed / 60)
+                                AvgErrorTrack(hour - 1).LatLeft + Math.Cos(Direction * 10 * RADIANFACTOR) * (AvgSpeed / 60)
 
                             GetLonLatRatio(AvgErrorTrack(hour).LatLeft)
 
@@ -446,11 +446,11 @@ Partial Public Class Ellaza
                             ' THe ArrayDist(Direction) MUST be the Direction computed in the Arraydist routine
                             ' which is the NEW direction, NOT the OldDirection.
                             AvgErrorTrack(hour).LonLeft = _
-                                AvgErrorTrack(hour - 1).LonLeft - Math.Sin(Direction * 10 * 0.0174533F) * (AvgSpeed / 60) * ArrayDist(Direction)
+                                AvgErrorTrack(hour - 1).LonLeft - Math.Sin(Direction * 10 * RADIANFACTOR) * (AvgSpeed / 60) * ArrayDist(Direction)
                         Case 2
 
                             AvgErrorTrack(hour).LatRight = _
-                                 AvgErrorTrack(hour - 1).LatRight + Math.Cos(Direction * 10 * 0.0174533F) * (AvgSpeed / 60)
+                                 AvgErrorTrack(hour - 1).LatRight + Math.Cos(Direction * 10 * RADIANFACTOR) * (AvgSpeed / 60)
 
                             GetLonLatRatio(AvgErrorTrack(hour).LatRight)
 
@@ -467,7 +467,7 @@ Partial Public Class Ellaza
                             Next k
 
                             AvgErrorTrack(hour).LonRight = _
-                               AvgErrorTrack(hour - 1).LonRight - Math.Sin(Direction * 10 * 0.0174533F) * (AvgSpeed / 60) * ArrayDist(Direction)
+                               AvgErrorTrack(hour - 1).LonRight - Math.Sin(Direction * 10 * RADIANFACTOR) * (AvgSpeed / 60) * ArrayDist(Direction)
 
                     End Select
 
@@ -522,18 +522,18 @@ Partial Public Class Ellaza
 
             ' The three end points lie at that radius around the 72 hour point: along HorizDownDir
             ' from the last leg, and 4.5 units (45 degrees) either side of it.
-            AvgErrorEndPoint(1).Lat = FcstLat(72) + Math.Cos(Direction * 10 * 0.0174533F) * (ArrDist / 60)
+            AvgErrorEndPoint(1).Lat = FcstLat(72) + Math.Cos(Direction * 10 * RADIANFACTOR) * (ArrDist / 60)
             ' ArrayDist here is the table left from the last right-edge leg.
             AvgErrorEndPoint(1).Lon = _
-                FcstLon(72) - Math.Sin(Direction * 10 * 0.0174533F) * (ArrDist / 60) * ArrayDist(Direction)
+                FcstLon(72) - Math.Sin(Direction * 10 * RADIANFACTOR) * (ArrDist / 60) * ArrayDist(Direction)
 
-            AvgErrorEndPoint(2).Lat = FcstLat(72) + Math.Cos(HorizDownDir * 10 * 0.0174533F) * (ArrDist / 60)
+            AvgErrorEndPoint(2).Lat = FcstLat(72) + Math.Cos(HorizDownDir * 10 * RADIANFACTOR) * (ArrDist / 60)
             AvgErrorEndPoint(2).Lon = _
-                FcstLon(72) - Math.Sin(HorizDownDir * 10 * 0.0174533F) * (ArrDist / 60) * ArrayDist(HorizDownDir)
+                FcstLon(72) - Math.Sin(HorizDownDir * 10 * RADIANFACTOR) * (ArrDist / 60) * ArrayDist(HorizDownDir)
 
-            AvgErrorEndPoint(3).Lat = FcstLat(72) + Math.Cos(HorizDownDirDeg * 10 * 0.0174533F) * (ArrDist / 60)
+            AvgErrorEndPoint(3).Lat = FcstLat(72) + Math.Cos(HorizDownDirDeg * 10 * RADIANFACTOR) * (ArrDist / 60)
             AvgErrorEndPoint(3).Lon = _
-                FcstLon(72) - Math.Sin(HorizDownDirDeg * 10 * 0.0174533F) * (ArrDist / 60) * ArrayDist(HorizDownDirDeg)
+                FcstLon(72) - Math.Sin(HorizDownDirDeg * 10 * RADIANFACTOR) * (ArrDist / 60) * ArrayDist(HorizDownDirDeg)
 
 
         Catch ex As Exception
