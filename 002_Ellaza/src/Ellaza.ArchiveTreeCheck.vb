@@ -25,7 +25,6 @@ Partial Public Class Ellaza
         ' at the start.
         Dim CheckParentNodeOnly As Boolean
         Dim WantedTreeNode As TreeNodeAdv
-        Dim DrewNewActiveOrReset As Boolean
         Static LastTime As Date
         Static TimeSinceLastRecentered As Date
 
@@ -106,7 +105,6 @@ RedoForParentNode:
                         If InStr(ParentSearchNode.Text, "#") = 0 Then
 
                             Dim YearSelected As String = YearOfThisArchiveFile
-                            DrewNewActiveOrReset = True
                             Call NoArchiveAnalysisWanted()
                             Call DeActivateAnalysisButtons()
 
@@ -129,17 +127,6 @@ RedoForParentNode:
                                 Else
                                     'Display and load up the yearly plot graph page
                                     If Val(StormArchiveTreeSelected) < 1995 Then  'only display the chart for historic (prior to 1995)
-                                        Dim YearsDayOneNode As TreeNodeAdv = Nothing
-                                        Dim HistoricNode As TreeNodeAdv = Nothing
-                                        Dim TestNode As TreeNodeAdv = Nothing
-
-                                        For Each TestNode In ArchiveTreeView.Nodes
-                                            If InStr(LCase(TestNode.Text), "historical") > 0 Then
-                                                HistoricNode = TestNode
-                                                Exit For
-                                            End If
-                                        Next
-
                                         UncheckingOtherYears = True
                                         CheckUncheckSiblings(WantedTreeNode, False) 'need to not uncheck the ones made active!
                                         UncheckingOtherYears = False
@@ -170,13 +157,7 @@ RedoForParentNode:
 
 
 CheckIfNodeIsLeaf:
-        Dim CurrentArchivedStorm As String = New String("blank")
-        CurrentArchivedStorm = LCase(WantedTreeNode.Text)
-        Dim StormsToBeLoaded As Short
-
-        For i As Int32 = 1 To NumberArchiveStorms Step 1
-            If ArchiveStormStats(i).StormSelected Then StormsToBeLoaded += 1
-        Next i
+        Dim CurrentArchivedStorm As String = LCase(WantedTreeNode.Text)
 
         ' A change reported with TreeViewAdvAction.Unknown skips storm selection and all file
         ' handling below, and only reaches the final FinalizeMap.
@@ -234,15 +215,12 @@ CheckIfNodeIsLeaf:
 
 
 CheckLeafNodeClicked:
-        Dim LeafNodeClicked As String = New String("blank")
-        LeafNodeClicked = LCase(WantedTreeNode.Text)
+        Dim LeafNodeClicked As String = LCase(WantedTreeNode.Text)
 
         If Not e.Action = TreeViewAdvAction.Unknown Then
 
             'This code block will be called when the user is clicking on a RAIN or RIVER or TIDE sub-node from the archive tree
-            Dim DropBoxViewFile As String = ""
             Dim FileToLoad As String = ""
-            Dim ArchiveWorkingFolder As String = ""
             ' A day node that was just un-optioned leaves at once. If no saved rain file is found,
             ' the code falls through. The day node's text matches none of the later tests, so it
             ' ends at CheckIfNodeParent.
@@ -325,8 +303,6 @@ CheckLeafNodeClicked:
             End If
 
             If InStr(LeafNodeClicked, "rain") > 0 Then
-                ArchiveWorkingFolder = Folders.RainDirectory & "\latest.qpf"
-                DropBoxViewFile = Folders.RainDirectory & "\latest.tmp"
                 If WantedTreeNode.Checked Then
                     Try
                         OpenFileDialog1.FileName = ""
@@ -426,8 +402,6 @@ CheckLeafNodeClicked:
                 _mapMaster.MapDisplaySettings.DisplayArchivedRiverGages = WantedTreeNode.Checked
 
                 If WantedTreeNode.Checked Then
-                    ArchiveWorkingFolder = Folders.RiversDirectory & "\latest.riv"
-                    DropBoxViewFile = Folders.RiversDirectory & "\latest.tmp"
 
                     Try
                         OpenFileDialog1.FileName = ""
@@ -476,8 +450,6 @@ CheckLeafNodeClicked:
 
             ElseIf InStr(LeafNodeClicked, "flood outlook") > 0 Then
                 If WantedTreeNode.Checked Then
-                    ArchiveWorkingFolder = Folders.FloodDirectory & "\latest.rfo"
-                    DropBoxViewFile = Folders.FloodDirectory & "\latest.tmp"
 
                     Try
                         OpenFileDialog1.FileName = ""
@@ -700,8 +672,6 @@ CheckLeafNodeClicked:
 
             ElseIf InStr(LeafNodeClicked, "tide gages") > 0 Then
                 If WantedTreeNode.Checked Then
-                    ArchiveWorkingFolder = Folders.TidesDirectory & "\latest.tid"
-                    DropBoxViewFile = Folders.TidesDirectory & "\latest.tmp"
 
                     Try
                         OpenFileDialog1.FileName = ""
