@@ -24,8 +24,7 @@ Partial Public Class Ellaza
             Else
                 node.Checked = nodeChecked
                 found = False
-                Dim stormName As New String("blank")
-                stormName = LCase(node.Text)
+                Dim stormName As String = LCase(node.Text)
                 For n = 1 To NumberArchiveStorms
                     If stormName = LCase(ArchiveStormStats(n).StormName) Then
                         ArchiveStormStats(n).StormSelected = node.Checked
