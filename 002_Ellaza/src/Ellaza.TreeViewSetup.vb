@@ -17,7 +17,6 @@ Partial Public Class Ellaza
         For Each node In treeNode.Nodes
 
             node.Checked = nodeChecked
-            TempName = New String("blank")
             TempName = LCase(node.Text)
             ' StormStats is read from 1 to NumberActiveStorms. With zero storms the inner loop
             ' does nothing.
