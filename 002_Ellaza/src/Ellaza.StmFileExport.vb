@@ -21,7 +21,7 @@ Partial Public Class Ellaza
     Dim fileName As String
     Dim newFileName As String
     Dim fileExt As String
-    Dim firstDotPosition As Int16
+    Dim lastDotPosition As Int16
     Dim charPosition As Int16
     fullPath = ""
     fileName = ""
@@ -47,13 +47,13 @@ Partial Public Class Ellaza
             ' Keeps the last dot rather than the first, so everything from the last dot anywhere
             ' in the path is replaced, e.g. "plot.v2.txt" becomes "plot.v2.stm".
             For charPosition = 1 To Len(newFileName)
-              If Mid(newFileName, charPosition, 1) = "." Then firstDotPosition = charPosition
+              If Mid(newFileName, charPosition, 1) = "." Then lastDotPosition = charPosition
             Next charPosition
             ' A name with no dot gets ".stm" appended, so "plot" becomes "plot.stm".
-            If firstDotPosition = 0 Then 'There was no current extension
+            If lastDotPosition = 0 Then 'There was no current extension
               newFileName = newFileName & "." & fileExt
             Else
-              newFileName = Strings.Left(newFileName, firstDotPosition - 1) & "." & fileExt
+              newFileName = Strings.Left(newFileName, lastDotPosition - 1) & "." & fileExt
             End If
             newFullPath = newFileName
           Else 'Cancel was clicked, or no file selected
