@@ -351,7 +351,7 @@ Partial Public Class Ellaza
 
             Dim HeaderString As String = ""
 
-            Dim A2 As Short, A1 As Short
+            Dim LastDotPosition As Short, CharPosition As Short
 
             Dim FileExists As String = ""
 
@@ -375,17 +375,17 @@ Partial Public Class Ellaza
 
                         TempFileName = .FileName
                         TempFileName = RTrim(TempFileName)
-                        ' A2 ends at the last dot, so any extension is replaced with .stm. For
-                        ' example, "storm.txt" becomes "storm.stm" and "storm" becomes
-                        ' "storm.stm".
-                        For A1 = 1 To Len(TempFileName)
-                            If Mid(TempFileName, A1, 1) = "." Then A2 = A1
-                        Next A1
+                        ' LastDotPosition ends at the last dot, so any extension is replaced
+                        ' with .stm. For example, "storm.txt" becomes "storm.stm" and "storm"
+                        ' becomes "storm.stm".
+                        For CharPosition = 1 To Len(TempFileName)
+                            If Mid(TempFileName, CharPosition, 1) = "." Then LastDotPosition = CharPosition
+                        Next CharPosition
 
-                        If A2 = 0 Then
+                        If LastDotPosition = 0 Then
                             TempFileName = TempFileName & "." & Extension
                         Else
-                            TempFileName = Strings.Left(TempFileName, A2 - 1) & "." & Extension
+                            TempFileName = Strings.Left(TempFileName, LastDotPosition - 1) & "." & Extension
                         End If
 
                         'Note: we assume that the files are unique for drive,directory, and the file name within the directory
