@@ -14,7 +14,7 @@ Partial Public Class Ellaza
 
         Dim StatusLine As String = ""
 
-        Dim ftp_entry As Object = Folders.HurrevacAppDataDirectory & "\filesizes.txt"
+        Dim FilesizesFile As String = Folders.HurrevacAppDataDirectory & "\filesizes.txt"
 
         Dim ThisArray() As String
 
@@ -59,7 +59,7 @@ Partial Public Class Ellaza
 
         Try
 
-            FileOpen(1, ftp_entry, OpenMode.Input)
+            FileOpen(1, FilesizesFile, OpenMode.Input)
 
             Do While Not (EOF(1))
 
