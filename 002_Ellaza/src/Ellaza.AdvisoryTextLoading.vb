@@ -81,14 +81,14 @@ Partial Public Class Ellaza
         Dim RdrName As String
         Dim FoundAdvIsTransposed As String
         Dim FoundFile, NonTransposedFile, Tstr As String
-        Dim AdvFileNameMarTransposed As String
+        Dim AdvFileNamePub As String
         Dim AdvFileNameMarNotTransposed As String
-        AdvFileNameMarTransposed = ""
+        AdvFileNamePub = ""
         AdvFileNameMarNotTransposed = ""
         RdrName = String.Empty
 
         Dim ANonT As Boolean
-        Dim FoundMAR As Boolean
+        Dim FoundPub As Boolean
         Dim HTMLFound As Boolean
         Dim ActiveOrArchiveIndex As Integer
 
@@ -208,7 +208,7 @@ Partial Public Class Ellaza
                 End Select
 
                 Try
-                    AdvFileNameMarTransposed = Folders.HurrevacAppDataDirectory + "\AdvyText\" + BasinStr + "\" + Year.ToString + "\" + FoundFile + ".pub"
+                    AdvFileNamePub = Folders.HurrevacAppDataDirectory + "\AdvyText\" + BasinStr + "\" + Year.ToString + "\" + FoundFile + ".pub"
                     AdvFileNameMarNotTransposed = Folders.HurrevacAppDataDirectory + "\AdvyText\" + BasinStr + "\" + Year.ToString + "\" + NonTransposedFile + ".mar"
 
                     Transposed_Advnextstring = ""
@@ -218,14 +218,14 @@ Partial Public Class Ellaza
                             ' For these basins a Filtype other than "pub" or "mar" loads nothing
                             ' and leaves the controls unchanged.
                             If Filtype = "pub" Then
-                                Transposed_Advnextstring = Dir(AdvFileNameMarTransposed, vbNormal)
-                                If Transposed_Advnextstring <> "" AndAlso New System.IO.FileInfo(AdvFileNameMarTransposed).Length > 0 Then
-                                    AdvisoryTextBox.LoadFile(AdvFileNameMarTransposed, RichTextBoxStreamType.PlainText)
-                                    AdvisoryTextFile = AdvFileNameMarTransposed
+                                Transposed_Advnextstring = Dir(AdvFileNamePub, vbNormal)
+                                If Transposed_Advnextstring <> "" AndAlso New System.IO.FileInfo(AdvFileNamePub).Length > 0 Then
+                                    AdvisoryTextBox.LoadFile(AdvFileNamePub, RichTextBoxStreamType.PlainText)
+                                    AdvisoryTextFile = AdvFileNamePub
                                     AdvisoryTextTab.Text = "Advisory"
-                                    FoundMAR = True
+                                    FoundPub = True
                                     ' Look for the <!DOCTYPE as first line in file
-                                    FileOpen(1, AdvFileNameMarTransposed, OpenMode.Input)
+                                    FileOpen(1, AdvFileNamePub, OpenMode.Input)
                                     NOT_Transposed_Advnextstring = LineInput(1)
                                     FileClose()
                                     If (InStr(NOT_Transposed_Advnextstring, "DOCTYPE", CompareMethod.Binary) > 0) Then
@@ -233,7 +233,7 @@ Partial Public Class Ellaza
                                     End If
                                 End If
 
-                                If FoundMAR Then
+                                If FoundPub Then
                                     RetrieveTextButton.Enabled = False
                                 Else
                                     ' if not found, start new Public Advisory text retreive Thread
