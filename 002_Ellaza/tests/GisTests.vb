@@ -193,4 +193,34 @@ Public Class GisTests
             f.ActiveSettingsTreeView.SelectedNode = n.Parent
         End Try
     End Sub
+
+    ' Job 46: a scan by area after a scan by name lists only the storms that reach the target area (OSWIN 2024 stays
+    ' far from a box at 40N 100W).
+    <Fact>
+    Public Sub HistoricalScanByAreaAfterANameScanKeepsToTheArea()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        File.Copy(Path.Combine(_host.RepoRoot, "stubs", "datahost", "site", "STMFiles", "Atlantic", "OSWIN_2024.stm"),
+                  Path.Combine(_host.AppData, "STMFiles", "Atlantic", "OSWIN_2024.stm"), True)
+        Dim h As Global.Ellaza.HistoricalScanForm = Global.Ellaza.My.MyProject.Forms.HistoricalScanForm
+        h.Show()
+        Try
+            h.AllAreasCheck.Checked = False
+            ClickMap(f.StormMap, 40, -100)
+            h.ScanYearFromList.SelectedItem = h.ScanYearFromList.Items.Cast(Of Object).First(Function(x) x.ToString().Trim = "2024")
+            h.ScanYearToList.SelectedItem = h.ScanYearFromList.SelectedItem
+            h.AllMonthsCheck.Checked = True
+            For Each c As CheckBox In {h.StormCatTSCheck, h.StormCat1Check, h.StormCat2Check, h.StormCat3Check, h.StormCat4Check, h.StormCat5Check}
+                c.Checked = True
+            Next
+            h.AnywhereOption.Checked = True
+            h.StormNameText.Text = "Oswin"
+            h.ScanExecuteBtn.PerformClick()
+            Assert.Contains(h.ResultsList.Items.Cast(Of Object), Function(x) x.ToString().Contains("OSWIN"))
+            h.StormNameText.Text = ""
+            h.ScanExecuteBtn.PerformClick()
+            Assert.DoesNotContain(h.ResultsList.Items.Cast(Of Object), Function(x) x.ToString().Contains("OSWIN"))
+        Finally
+            h.Close()
+        End Try
+    End Sub
 End Class

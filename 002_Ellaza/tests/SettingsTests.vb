@@ -167,4 +167,20 @@ Public Class SettingsTests
         CType(events(key.GetValue(Nothing)), FormClosedEventHandler).Invoke(f, New FormClosedEventArgs(CloseReason.UserClosing))
         Assert.Equal(File.ReadAllText(Path.Combine(_host.AppData, "comms.cfg")), File.ReadAllText(backup))
     End Sub
+
+    <Fact>
+    Public Sub ConverterGoesOnWithTheDefaultsWhenTheSettingsFileIsCutShort()
+        _host.MainForm()
+        Dim xml As String = Path.Combine(_host.AppData, "UserSettings.xml")
+        Dim saved As String = File.ReadAllText(xml), settings As Global.Ellaza.settingsImportExport = CurrentSetupSettings
+        Try
+            File.WriteAllText(xml, "<?xml version=""1.0"" encoding=""utf-8""?>" & vbCrLf & "<settingsImportExport>" & vbCrLf &
+                              "  <WindSpeedMPH>true</WindSpeedMPH>" & vbCrLf & "  <DownLoadScheduleTime>60")
+            Global.Ellaza.SettingsFileConverter.ConvertSettingsFile()
+            Assert.Equal(New Global.Ellaza.settingsImportExport().DownLoadScheduleTime, CurrentSetupSettings.DownLoadScheduleTime)
+        Finally
+            File.WriteAllText(xml, saved)
+            CurrentSetupSettings = settings
+        End Try
+    End Sub
 End Class
