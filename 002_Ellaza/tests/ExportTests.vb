@@ -44,4 +44,20 @@ Public Class ExportTests
         Assert.False(File.Exists(xlsx))
         Assert.Contains(_host.Messages, Function(m) m.StartsWith("There was an error saving the exported report."))
     End Sub
+
+    <Fact>
+    Public Sub ExportWithoutAHeadingKeepsTheTitleAboveTheTable()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim tab As Control = RunReport(f, "Storm Statistics")
+        Dim xlsx As String = Path.Combine(_host.DataRoot, "titled.xlsx")
+        GemBox.Spreadsheet.SpreadsheetInfo.Licensed = True
+        Try
+            ExcelExporter.ExportReport(Grid(tab), xlsx, "Storm Statistics", "")
+        Finally
+            GemBox.Spreadsheet.SpreadsheetInfo.Licensed = False
+        End Try
+        Using book As New ClosedXML.Excel.XLWorkbook(xlsx)
+            Assert.Equal("Storm Statistics", book.Worksheet(1).Cell("A1").GetString())
+        End Using
+    End Sub
 End Class
