@@ -189,15 +189,12 @@ Partial Public Class SetupForm
         ' the Array "AvailableInundationMaps" to obtain the filename
 
         Dim TempCountyName As String
-        Dim TempFileType As String
-        Dim TempSize As String
         Dim ListBoxLine As String
         Dim TempIncludedInMap As Boolean
 
-        Dim StateRecordNumber As Short
-        Dim StateNumCounties As Short
+        Dim CountiesListed As Short
+        Dim NumInundationMaps As Short
 
-        Dim NumCountiesStr As String = ""
         Dim StateName As String = InundationMapListBox.Text
 
         InundationMapCountiesListBox.Items.Clear()
@@ -208,14 +205,12 @@ Partial Public Class SetupForm
         ' The flag keeps the ItemCheck handler from writing PlugInWanted back while items are
         ' added with their stored checked state.
         LoadingBoxes = True
-        StateNumCounties = UBound(AvailableInundationMaps)
-        For recnum = 1 To StateNumCounties
+        NumInundationMaps = UBound(AvailableInundationMaps)
+        For recnum = 1 To NumInundationMaps
             Dim TempStateNameStr = AvailableInundationMaps(recnum).StateName
             If TempStateNameStr = StateName Then
                 'Now we know this state is the One!
                 TempCountyName = AvailableInundationMaps(recnum).County
-                TempFileType = AvailableInundationMaps(recnum).TypeFile
-                TempSize = AvailableInundationMaps(recnum).Size
                 TempIncludedInMap = AvailableInundationMaps(recnum).PlugInWanted
                 ' Only the first EdgeCoordsArray entry whose CountyFIPS contains the code is
                 ' listed. A plug-in with no match there is not shown.
@@ -223,15 +218,14 @@ Partial Public Class SetupForm
                     If InStr(EdgeCoordsArray(CountyListNumber).CountyFIPS, TempCountyName) <> 0 Then
                         ListBoxLine = EdgeCoordsArray(CountyListNumber).CountyName & " (" & AvailableInundationMaps(recnum).County.Trim & ")"
                         InundationMapCountiesListBox.Items.Add(ListBoxLine, TempIncludedInMap)
-                        NumCountiesStr = Microsoft.VisualBasic.Left(EdgeCoordsArray(CountyListNumber).CountyFIPS, 2)
-                        StateRecordNumber = StateRecordNumber + 1
+                        CountiesListed = CountiesListed + 1
                         Exit For
                     End If
                 Next
             End If
         Next
         InundationMapCountiesListBox.Sorted = True
-        Label6.Text = StateRecordNumber.ToString() & " Counties / Parishes"
+        Label6.Text = CountiesListed.ToString() & " Counties / Parishes"
 
         LoadingBoxes = False
 
