@@ -461,7 +461,7 @@ Public Class HistoricalScanForm
         ' switched off.
         If Me.Visible Then
             ' The basin is the form's own; its storm reloads set the shared one to the reloaded storm's.
-            DefaultBasin = IIf(EastPacBasinButton.Checked, 2, 1)
+            DefaultBasin = IIf(EastPacBasinButton.Checked, StormBasin.EastPac, StormBasin.Atlantic)
             ' Val turns an item such as " 1987" into 1987.
             HistoricScanFirstYear = Val(ScanYearFromList.Items(ScanYearFromList.SelectedIndex))
             HistoricScanLastYear = Val(ScanYearToList.Items(ScanYearToList.SelectedIndex))
