@@ -846,13 +846,13 @@ Module mod_DefaultSettings
                 Input(1, press)
                 If cat = 1 Then
                     ' Only cat 1 groups add a title and key. Speeds are padded to a fixed width,
-                    ' and 1.1508 converts knots to miles per hour, so 100 kt shows as "100kt
-                    ' (115mph)".
+                    ' and NAUTICAL_TO_STATUTE converts knots to miles per hour, so 100 kt shows as
+                    ' "100kt (115mph)".
                     tempTitle = "Gulf Coast Approach -     " & _
                         "Max Wind " & Right("  " & Str(WindSpd), 3) & "kt (" & _
-                        Right("  " & Str(CInt(WindSpd * 1.1508)), 3) & "mph)" & _
+                        Right("  " & Str(CInt(WindSpd * NAUTICAL_TO_STATUTE)), 3) & "mph)" & _
                         "     Forward Spd " & Right("  " & Str(FwdSpeed), 2) & "kt (" & _
-                        Right("  " & Str(CInt(FwdSpeed * 1.1508)), 2) & "mph)"
+                        Right("  " & Str(CInt(FwdSpeed * NAUTICAL_TO_STATUTE)), 2) & "mph)"
                     ' Titles from the three files accumulate in one list, counted from the zero
                     ' set above.
                     NumMEOWTitles = NumMEOWTitles + 1
@@ -892,9 +892,9 @@ Module mod_DefaultSettings
                 If cat = 1 Then
                     tempTitle = "SE U.S.Coast Approach -   " & _
                         "Max Wind " & Right("  " & Str(WindSpd), 3) & "kt (" & _
-                        Right("  " & Str(CInt(WindSpd * 1.1508)), 3) & "mph)" & _
+                        Right("  " & Str(CInt(WindSpd * NAUTICAL_TO_STATUTE)), 3) & "mph)" & _
                         "     Forward Spd " & Right("  " & Str(FwdSpeed), 2) & "kt (" & _
-                        Right("  " & Str(CInt(FwdSpeed * 1.1508)), 2) & "mph)"
+                        Right("  " & Str(CInt(FwdSpeed * NAUTICAL_TO_STATUTE)), 2) & "mph)"
                     NumMEOWTitles = NumMEOWTitles + 1
                     MEOWKey(NumMEOWTitles) = "SEUS" & _
                         Right("0" & LTrim(Str(WindSpd)), 3) & Right("0" & LTrim(Str(FwdSpeed)), 2)
@@ -929,9 +929,9 @@ Module mod_DefaultSettings
                 If cat = 1 Then
                     tempTitle = "NE U.S.Coast Approach -   " & _
                         "Max Wind " & Right("  " & Str(WindSpd), 3) & "kt (" & _
-                        Right("  " & Str(CInt(WindSpd * 1.1508)), 3) & "mph)" & _
+                        Right("  " & Str(CInt(WindSpd * NAUTICAL_TO_STATUTE)), 3) & "mph)" & _
                         "     Forward Spd " & Right("  " & Str(FwdSpeed), 2) & "kt (" & _
-                        Right("  " & Str(CInt(FwdSpeed * 1.1508)), 2) & "mph)"
+                        Right("  " & Str(CInt(FwdSpeed * NAUTICAL_TO_STATUTE)), 2) & "mph)"
                     NumMEOWTitles = NumMEOWTitles + 1
                     MEOWKey(NumMEOWTitles) = "NEUS" & _
                         Right("0" & LTrim(Str(WindSpd)), 3) & Right("0" & LTrim(Str(FwdSpeed)), 2)
