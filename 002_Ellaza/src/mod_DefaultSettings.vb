@@ -7,8 +7,8 @@ Module mod_DefaultSettings
         Dim Temp_String, Answer, Header_Text As String
         Dim ItemCount As Short
 
-        Dim PlugInFile As Object = Folders.HurrevacAppDataDirectory & "\plugins.cfg"
-        Dim SelectedPlugInFile As Object = Folders.HurrevacAppDataDirectory & "\selplugins.cfg"
+        Dim PlugInFile As String = Folders.HurrevacAppDataDirectory & "\plugins.cfg"
+        Dim SelectedPlugInFile As String = Folders.HurrevacAppDataDirectory & "\selplugins.cfg"
         Dim ItemNum As Short
         Dim A As Short
         Dim NumItems As Short, MaxAreas As Short, TextName As String
@@ -559,7 +559,7 @@ Module mod_DefaultSettings
     End Sub
 
     Private Sub DefaultSetup_FcstError()
-        Dim ErrDir As Object
+        Dim ErrDir As String
         Dim ErrOrder As String
 
         ErrDir = Folders.HurrevacAppDataDirectory & "\fcsterr.cfg"
@@ -1104,7 +1104,7 @@ Module mod_DefaultSettings
 
     Private Sub DefaultSetup_Timeline()
         If CurrentSetupSettings Is Nothing Then
-            Dim timeLineFl As Object
+            Dim timeLineFl As String
             timeLineFl = Folders.HurrevacAppDataDirectory & "\timeline.cfg"
             If File.Exists(timeLineFl) Then
                 Dim Count As Integer
@@ -1402,7 +1402,7 @@ foo:
         ' settings file and CurrentSetupSettings is no longer Nothing for the rest of the session.
         If TimeLines IsNot Nothing AndAlso TimeLines.Length > 1 AndAlso CurrentSetupSettings Is Nothing Then
             CurrentSetupSettings = New settingsImportExport
-            Dim timeLineList As New ArrayList(CInt(NumTimeLines))
+            Dim timeLineList As New ArrayList(NumTimeLines)
             For A As Integer = 1 To TimeLines.Length - 1
                 Dim stimeLine As New TimeLineItem
                 stimeLine.StormEvent = TimeLines(A).ThisEvent
