@@ -202,7 +202,7 @@ Partial Public Class SetupForm
         Next
         CurrentSetupSettings.InundationCounties = CType(tArrayList2.ToArray(GetType(String)), String())
 
-        Dim tArrayListTimeLine As New ArrayList(CInt(NumTimeLines))
+        Dim tArrayListTimeLine As New ArrayList(NumTimeLines)
 
         ' Grid rows are zero-based, so row i-1 is read here. An empty offset cell converts to 0,
         ' and an empty text cell converts to Nothing.
