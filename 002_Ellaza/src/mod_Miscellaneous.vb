@@ -2777,15 +2777,11 @@ Module mod_Miscellaneous
     ''' Switches place names on the storm map through OtherDisplayedItems.PlaceNames.
     ''' </summary>
     Public Sub TurnOnOffPlaceNames(ByVal NamesWantedOn As Boolean)
-        Dim Name1, NewStringName, Name2, Ranking1, Ranking2, Ranking3, Ranking4, Ranking5 As String
-        Dim OceanRank As Single
         Dim ThisMap As ThinkGeo.MapSuite.DesktopEdition.WinformsMap = My.Forms.Ellaza.StormMap
         If Not NamesWantedOn Then
             OtherDisplayedItems.PlaceNames = False
             ThisMap.Refresh()
         Else
-            Name1 = "" : NewStringName = "" : Name2 = "" : Ranking1 = "" : Ranking2 = ""
-            Ranking3 = "" : Ranking4 = "" : Ranking5 = "" : OceanRank = 10
             OtherDisplayedItems.PlaceNames = True
             ThisMap.Refresh()
         End If
