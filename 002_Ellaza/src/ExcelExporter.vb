@@ -45,12 +45,12 @@ Public Class ExcelExporter
         If title.Trim.Length = 0 Then title = "Report"
 
         reportFile.Worksheets.Add("Report")
-        If title.Trim.ToLower.Length > 0 Then
+        If title.Trim.Length > 0 Then
             reportFile.Worksheets("Report").Cells(ExcelRow, 0).Value = title.Trim
             ExcelRow = ExcelRow + 1
         End If
 
-        If heading.Trim.ToLower.Length > 0 Then
+        If heading.Trim.Length > 0 Then
             reportFile.Worksheets("Report").Cells(ExcelRow, 0).Value = heading.Trim
             ExcelRow = ExcelRow + 1
         End If
@@ -152,11 +152,11 @@ Public Class ExcelExporter
         ' stays blank. With a title only it goes on row 3, and with neither on row 1.
         Dim myRow As Integer = 1
 
-        If title.Trim.ToLower.Length > 0 Then
+        If title.Trim.Length > 0 Then
             SH.Cells(myRow, 1) = title
             myRow = myRow + 1
         End If
-        If heading.Trim.ToLower.Length > 0 Then
+        If heading.Trim.Length > 0 Then
             SH.Cells(myRow, 1) = heading
             myRow = myRow + 1
         End If
