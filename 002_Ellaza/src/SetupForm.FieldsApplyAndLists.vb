@@ -218,7 +218,7 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
 
     Private Sub GetIMapsPlugins()
 
-        Dim ZipErr As Boolean
+        Dim UnzipFailed As Boolean
         Dim ThisState As String = String.Empty
         Dim FipCode As String
         Dim State As String
@@ -240,7 +240,7 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
         Dim CtyDirectory As String = Folders.MapsFileDirectory
         Dim imapTypeFile As String
 
-        ZipErr = False
+        UnzipFailed = False
 
         WebSite = PrimaryWebSiteURL & "/Maps"
         localFolder = Folders.MapsFileDirectory
@@ -310,8 +310,8 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
                 'Only unzip the file when the download did not report an HTTP error.
                 If HttpError = "" Then
                     If InStr(LocalMapFile, ".zip") Then
-                        UnzipThisFile(localFolder, CtyDirectory, ZipErr)
-                        If ZipErr = True Then
+                        UnzipThisFile(localFolder, CtyDirectory, UnzipFailed)
+                        If UnzipFailed = True Then
                             NewsFlash = " Unzip " & LocalMapFile & " failed"
                             TimedAlert(NewsFlash)
                         Else
@@ -330,7 +330,7 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
 
     Private Sub GetGageMapPlugins()
 
-        Dim ZipErr As Boolean
+        Dim UnzipFailed As Boolean
         Dim GageStateAbbrev As String = ""
         Dim FileName As String
         Dim SelectedStateName As String
@@ -413,9 +413,9 @@ Partial Public Class SetupForm : Inherits HurrevacBaseForm
                                 Me.Refresh()
 
                                 'Unzip the file
-                                UnzipThisFile(localFolder, GageMapSubFolder, ZipErr)
+                                UnzipThisFile(localFolder, GageMapSubFolder, UnzipFailed)
 
-                                If ZipErr = True Then
+                                If UnzipFailed = True Then
                                     FileName = " Unzip " & localMap & " failed"
                                     TimedAlert(FileName)
                                 Else
