@@ -437,4 +437,14 @@ Public Class MapStormTests
         Assert.NotEmpty(Features(f.StormMap, "_MEOW"))
         Assert.Contains(f.StormMap.AdornmentOverlay.Layers, Function(l) l.IsVisible AndAlso l.Name = "_WindDecayLegend")
     End Sub
+
+    ' Job 10: Enter in an empty Specific Forecast Hour box of the map menu leaves the hour shown.
+    <Fact>
+    Public Sub EmptySpecificForecastHourIsIgnored()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim hour As Integer = P.activeStorms.SelectedStorm.SelectedAdvisory.CurrentHour
+        f.txtSpecificHour.Text = ""
+        f.txtSpecificHour.TextBox.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtSpecificHour.TextBox, {New KeyEventArgs(Keys.Return)})
+        Assert.Equal(hour, P.activeStorms.SelectedStorm.SelectedAdvisory.CurrentHour)
+    End Sub
 End Class
