@@ -344,4 +344,18 @@ NNNN
         End Using
         Assert.Contains(_host.Messages, Function(m) m.StartsWith("There was an error importing the StormPlot file."))
     End Sub
+
+    ' Job 21: a West Pacific advisory (centre 150.2E) is filed as a West Pacific storm, its initial longitude
+    ' stored as its forecast ones are, 360 less the east longitude.
+    <Fact>
+    Public Sub DecoderStoresAnEastLongitudeAsItsForecastLongitudes()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim text As String = Path.Combine(_host.DataRoot, "zelda12-westpac.txt")
+        File.WriteAllText(text, ForecastAdvisory.Replace("25.4N  71.2W", "15.4N 150.2E").Replace("26.5N  73.0W", "16.5N 149.0E").Replace("27.8N  75.1W", "17.8N 147.5E").Replace(vbLf, vbCrLf))
+        Dim stm As String = AppFile("ExerciseSTMFiles/WestPac/Z_2026.STM")
+        File.Delete(stm)
+        Decode(f, text)
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(stm)
+        Assert.Equal({209.8, 211.0}, {Math.Round(CDbl(Advisory1(1).InitLon), 2), Math.Round(CDbl(Advisory1(1).F12HrLon), 2)})
+    End Sub
 End Class
