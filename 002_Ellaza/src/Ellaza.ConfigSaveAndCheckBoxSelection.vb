@@ -153,7 +153,7 @@ SkipCFG:
     Private Function SelectCheckBoxItem(ByVal theTree As TreeViewAdv, ByVal parentNodes() As String, ByVal nodeText As String, ByVal checked As Boolean, ByVal parentNode As TreeNodeAdv) As Boolean
         ' Case 1: there is no path and no parent, so nodeText is searched among the top-level
         ' nodes.
-        If True AndAlso ((parentNodes Is Nothing OrElse parentNodes.Length = 0) AndAlso parentNode Is Nothing) Then
+        If (parentNodes Is Nothing OrElse parentNodes.Length = 0) AndAlso parentNode Is Nothing Then
             ' looking at the beginning of the tree...so High Level...
             For Each ANode As TreeNodeAdv In theTree.Nodes
                 ' A node without a checkbox behaves as an option button. Nodes passed before the
@@ -170,7 +170,7 @@ SkipCFG:
                     Return True
                 End If
             Next
-        ElseIf True AndAlso (parentNode Is Nothing AndAlso parentNodes.Length > 0) Then
+        ElseIf parentNode Is Nothing AndAlso parentNodes.Length > 0 Then
             ' look recursively through all child nodes...
             For Each AParentNode As TreeNodeAdv In theTree.Nodes
                 If AParentNode.Text.Trim.ToLower = parentNodes(0).Trim.ToLower Then
@@ -189,7 +189,7 @@ SkipCFG:
                     End If
                 End If
             Next
-        ElseIf True AndAlso ((parentNodes Is Nothing OrElse parentNodes.Length = 0) AndAlso parentNode IsNot Nothing) Then
+        ElseIf (parentNodes Is Nothing OrElse parentNodes.Length = 0) AndAlso parentNode IsNot Nothing Then
             For Each childNode As TreeNodeAdv In parentNode.Nodes
                 If Not childNode.ShowCheckBox Then childNode.Optioned = False
                 If childNode.Text.Trim.ToLower = nodeText.Trim.ToLower Then
@@ -205,7 +205,7 @@ SkipCFG:
             ' This returns True even when no child matched, so the first matching parent path ends
             ' the search.
             Return True
-        ElseIf True AndAlso (parentNodes.Length > 0 AndAlso parentNode IsNot Nothing) Then
+        ElseIf parentNodes.Length > 0 AndAlso parentNode IsNot Nothing Then
             For Each childNode As TreeNodeAdv In parentNode.Nodes
                 If childNode.Text.Trim.ToLower = parentNodes(0).Trim.ToLower Then
                     If parentNodes.Length <= 1 Then
