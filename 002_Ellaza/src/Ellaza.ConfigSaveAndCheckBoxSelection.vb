@@ -226,7 +226,6 @@ SkipCFG:
 
     Private Sub SelectGeneralCheckBoxItems(ByVal theTree As TreeViewAdv)
 
-        Dim [nothing]() As String = {}
         ' Nothing as the path means a top-level node. "flood outlook" and "river gages" sit under
         ' "rivers".
         SelectCheckBoxItem(theTree, Nothing, "wind probabilities", _mapMaster.MapDisplaySettings.DisplayWindProbabilities, Nothing)
