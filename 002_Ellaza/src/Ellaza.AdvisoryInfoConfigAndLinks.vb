@@ -37,8 +37,6 @@ Partial Public Class Ellaza
 
         Dim ALatHold As Single
         Dim ALonHold As Single
-        Dim Lat2Hold As Single
-        Dim Lon2Hold As Single
 
 
         ' Each field in the advisory line is one character whose ASCII code minus 32 is the value,
