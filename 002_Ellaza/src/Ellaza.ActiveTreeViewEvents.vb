@@ -69,11 +69,6 @@ Partial Public Class Ellaza
         For ind = 1 To NumberActiveStorms
             SelectedStorm.ArchiveIndex = 0
             If InStr(stmname, LCase(StormStats(ind).StormName)) > 0 Then
-                Dim xLo As Short = 10000
-                Dim xHi As Short = -10000
-                Dim yLo As Short = 10000
-                Dim yHi As Short = -10000
-                Dim wwy As Short = 5
                 For activeindex = 0 To TreeViewPopUp1.Items.Count - 1
                     TreeViewPopUp1.Items(activeindex).Enabled = True
                 Next
@@ -136,7 +131,6 @@ Partial Public Class Ellaza
                 Filename = CType(ClickedNode.Tag, String)
                 CurrentActiveSTMFile = Filename
 
-                Dim WebFileName As String = ""
                 Dim LocalFileName As String = ""
                 Dim WebBasinName As String = ""
                 Dim WebURL As String = ""
@@ -272,7 +266,6 @@ Partial Public Class Ellaza
 
         Dim DestinationFile As String = "", DatedName As String = ""
         Dim SourceFile As String = ""
-        Dim LastUpdatedDate As Date = DateAdd(DateInterval.Hour, LocalTimeZone.GetUtcOffset(Now).Hours, Now)
         ' Str adds a leading space, so Trim and then Right pad to two digits. Month 3 gives "03"
         ' and month 12 gives "12". Month 3, day 5, hour 14 makes a dated name starting "030514z_".
         Dim Cmonth As String = Strings.Right("0" + Trim(Str(Month(Now))), 2)
@@ -403,7 +396,6 @@ RestoreState:
     End Sub
 
     Private Sub ActiveTreeView_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ActiveTreeView.Leave
-        Dim aa As Integer = 1
     End Sub
 
     Private Sub ActiveTreeView_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ActiveTreeView.MouseMove
