@@ -258,10 +258,7 @@ Partial Public Class Ellaza
         If SettingMenuValues Then Exit Sub
 
         Dim t As Short = 0
-        Dim tempstring As String = ""
         Dim sC As Storm
-
-        Dim TempNode As TreeNodeAdv = ActiveTreeCheckedNode
 
         PlotIsForActives = True
 
@@ -609,8 +606,7 @@ Partial Public Class Ellaza
             ' Storm nodes match when the node text contains the storm name, ignoring case.
             ' StormStats runs from 1 to NumberActiveStorms, and the first match wins. The storm
             ' object itself is looked up by the node's Tag, not by t.
-            Dim tempText As String = New String("blank")
-            tempText = LCase(e.Node.Text)
+            Dim tempText As String = LCase(e.Node.Text)
             WaitCursorOn()
             For t = 1 To NumberActiveStorms
                 If InStr(tempText, LCase(StormStats(t).StormName)) > 0 Then
