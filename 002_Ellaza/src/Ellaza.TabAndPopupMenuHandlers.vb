@@ -373,7 +373,6 @@ Partial Public Class Ellaza
 
     Private Sub TextAndMapTabPopUp_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TextAndMapTabPopUp.VisibleChanged
         Dim hasReportTab As Boolean
-        Dim tabText As String = TextAndMapTab.SelectedTab.Text.Trim.ToLower
         Dim page As TabPageAdv
 
         For Each page In TextAndMapTab.TabPages
