@@ -434,7 +434,6 @@ Public Class FloatingReportForm
             Return
         End If
 
-        Dim localbox As Windows.Forms.ListBox = Nothing
         Dim localtemp As String = ""
         Dim State1 As String = ""
 
@@ -792,9 +791,6 @@ Public Class FloatingReportForm
         End If
 
         HeadlineLabel = New Windows.Forms.Label
-        Dim LabelString As String = ""
-        Dim LabelString2 As String = ""
-        Dim State1 As String = ""
         Dim LastRain As Short
 
         Dim PrevFont As Font
