@@ -139,7 +139,7 @@ Partial Public Class Ellaza
         End If
         PreviousAdvyRecord = 0 'default to 0 so it can be redetermined
         AlternateTrackOn = True
-        AlternateTrack = 3 'selected alternate track is direct hit
+        AlternateTrack = AlternateTrackType.atDirectHit
 
         ComputeAlternateDirectHit()
 
