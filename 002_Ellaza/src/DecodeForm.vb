@@ -121,7 +121,7 @@ Public Class DecodeForm
 
     ''' <summary>
     ''' This method merges both files into TempFile.nhc, decodes them in two passes, encodes one
-    ''' record into ProbPeak and merges it into the storm's archive file. A missing field reports
+    ''' record into AdvisoryLine and merges it into the storm's archive file. A missing field reports
     ''' which item failed; any exception shows a generic message. WindProb must already hold
     ''' TotalWindProbLocs entries.
     ''' </summary>
@@ -263,7 +263,7 @@ Public Class DecodeForm
         Dim FirstSpecialFound As Boolean
         Dim Count50Kt As Short
         Dim CurrentOutFAN As String
-        Dim ProbPeak As String
+        Dim AdvisoryLine As String
         Dim Count34Kt As Short, NEQFound As Short, Count64Kt As Short
         Dim ForecastLat As Single, ForecastLon As Single
         Dim SpecialFixFound As Boolean
@@ -534,7 +534,7 @@ EndHeaderScan:
                 HoldName = ""
                 HoldName4 = ""
                 NewHoldName = ""
-                ProbPeak = ""
+                AdvisoryLine = ""
                 YearString = ""
                 DALMELIAFile = ""
                 DALMELIABinFile = ""
@@ -1067,11 +1067,11 @@ EndHeaderScan:
                     Next
 
                     'encode advisory number, intensity, date and time
-                    ProbPeak = "!"
+                    AdvisoryLine = "!"
                     ' Every numeric field is stored as one character whose code is the value + 32,
                     ' so zero becomes a space. Advisory 12 becomes Chr(44). This character is also
                     ' the key that the archive merge below uses to find and order records.
-                    ProbPeak = ProbPeak & Chr(Val(NumberTemp) + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(Val(NumberTemp) + 32)
                     'storm intensity
                     Select Case StormIntensity
                         Case "Depression"
@@ -1084,13 +1084,13 @@ EndHeaderScan:
                             StormIndx = 2
 
                     End Select
-                    ProbPeak = ProbPeak & Chr(StormIndx + 32) 'storm intensity 1 = depression to 3 = hurricane
+                    AdvisoryLine = AdvisoryLine & Chr(StormIndx + 32) 'storm intensity 1 = depression to 3 = hurricane
                     ' The record keeps the advisory's own month, day and hour; the shifted values
                     ' are only checked for zero. Example: month 8, day 1 and hour 3 become
                     ' Chr(40), Chr(33) and Chr(35).
-                    ProbPeak = ProbPeak & Chr(StormMonth + 32)
-                    ProbPeak = ProbPeak & Chr(StormyDay + 32)
-                    ProbPeak = ProbPeak & Chr(AdvyHour + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(StormMonth + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(StormyDay + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(AdvyHour + 32)
 
                     'central pressure
                     Select Case MinPressureNumber
@@ -1106,112 +1106,112 @@ EndHeaderScan:
                             StormIndx = 10
                             PressureEntry = MinPressureNumber - 1000
                     End Select
-                    ProbPeak = ProbPeak & Chr(StormIndx + 32)
-                    ProbPeak = ProbPeak & Chr(PressureEntry + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(StormIndx + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(PressureEntry + 32)
                     For I = 1 To 6
-                        ProbPeak = ProbPeak & Chr(WindNumbers(I) + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(WindNumbers(I) + 32)
                         If I = 1 Then
-                            ProbPeak = ProbPeak & Chr(Int(ForecastLat) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(Int(ForecastLat) + 32)
                             ' The fraction is stored as hundredths and rounded to an integer
                             ' character code. Example: 25.4 gives Int 25, which becomes Chr(57),
                             ' and about 40 hundredths, which becomes Chr(72).
-                            ProbPeak = ProbPeak & Chr(((ForecastLat - Int(ForecastLat)) * 100) + 32) 'put in initial location
-                            ProbPeak = ProbPeak & Chr(Int(ForecastLon) + 32)
-                            ProbPeak = ProbPeak & Chr(((ForecastLon - Int(ForecastLon)) * 100) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((ForecastLat - Int(ForecastLat)) * 100) + 32) 'put in initial location
+                            AdvisoryLine = AdvisoryLine & Chr(Int(ForecastLon) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((ForecastLon - Int(ForecastLon)) * 100) + 32)
 
                         Else
-                            ProbPeak = ProbPeak & Chr(Int(LatitudeArray(I - 1)) + 32)
-                            ProbPeak = ProbPeak & Chr(((LatitudeArray(I - 1) - Int(LatitudeArray(I - 1))) * 100) + 32) 'put in forecast location
-                            ProbPeak = ProbPeak & Chr(Int(LongitudeArray(I - 1)) + 32)
-                            ProbPeak = ProbPeak & Chr(((LongitudeArray(I - 1) - Int(LongitudeArray(I - 1))) * 100) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(Int(LatitudeArray(I - 1)) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((LatitudeArray(I - 1) - Int(LatitudeArray(I - 1))) * 100) + 32) 'put in forecast location
+                            AdvisoryLine = AdvisoryLine & Chr(Int(LongitudeArray(I - 1)) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((LongitudeArray(I - 1) - Int(LongitudeArray(I - 1))) * 100) + 32)
 
                         End If
 
 
                         ' Radii are stored in steps of 5 using integer division. For example, 150
                         ' gives 30 and then Chr(62), while 12 gives 2.
-                        ProbPeak = ProbPeak & Chr(Radii64(1, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii64(2, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii64(3, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii64(4, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(1, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(2, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(3, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(4, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(1, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(2, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(3, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(4, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(1, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(2, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(3, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(4, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(1, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(2, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(3, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(4, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(1, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(2, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(3, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(4, I) \ 5 + 32)
                     Next
                     ' Both branches write exactly 63 characters, so the fields after this block
                     ' stay at fixed positions. Without probabilities, char 133 takes the slot of
                     ' location 1.
                     If TotalProbFound = False Then
-                        ProbPeak = ProbPeak & Chr(133)
+                        AdvisoryLine = AdvisoryLine & Chr(133)
                         For J = 2 To 62
-                            ProbPeak = ProbPeak & Chr(NWSHazardWindSpeed(J) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(NWSHazardWindSpeed(J) + 32)
                         Next
                         ' After the first special advisory detected above, "!" replaces the value
                         ' of the last location.
                         If FirstSpecialFound = True Then
-                            ProbPeak = ProbPeak & "!"
+                            AdvisoryLine = AdvisoryLine & "!"
                         Else
-                            ProbPeak = ProbPeak & Chr(NWSHazardWindSpeed(63) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(NWSHazardWindSpeed(63) + 32)
                         End If
                     Else
                         For J = 1 To 62
-                            ProbPeak = ProbPeak & Chr(NWSHazardWindSpeed(J) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(NWSHazardWindSpeed(J) + 32)
                         Next
                         If FirstSpecialFound = True Then
-                            ProbPeak = ProbPeak & "!"
+                            AdvisoryLine = AdvisoryLine & "!"
                         Else
-                            ProbPeak = ProbPeak & Chr(NWSHazardWindSpeed(63) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(NWSHazardWindSpeed(63) + 32)
                         End If
                     End If
 
                     'add blanks here to pad out header
                     For J = 1 To 33
-                        ProbPeak = ProbPeak & " "
+                        AdvisoryLine = AdvisoryLine & " "
                     Next
                     For J = 1 To 11
-                        ProbPeak = ProbPeak & " "
+                        AdvisoryLine = AdvisoryLine & " "
                     Next
                     'add the last forecast points here
                     For I = 7 To 8
-                        ProbPeak = ProbPeak & Chr(WindNumbers(I) + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(WindNumbers(I) + 32)
                         If I = 1 Then
-                            ProbPeak = ProbPeak & Chr(Int(ForecastLat) + 32)
-                            ProbPeak = ProbPeak & Chr(((ForecastLat - Int(ForecastLat)) * 100) + 32)
-                            ProbPeak = ProbPeak & Chr(Int(ForecastLon) + 32)
-                            ProbPeak = ProbPeak & Chr(((ForecastLon - Int(ForecastLon)) * 100) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(Int(ForecastLat) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((ForecastLat - Int(ForecastLat)) * 100) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(Int(ForecastLon) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((ForecastLon - Int(ForecastLon)) * 100) + 32)
                         Else
-                            ProbPeak = ProbPeak & Chr(Int(LatitudeArray(I - 1)) + 32)
-                            ProbPeak = ProbPeak & Chr(((LatitudeArray(I - 1) - Int(LatitudeArray(I - 1))) * 100) + 32)
-                            ProbPeak = ProbPeak & Chr(Int(LongitudeArray(I - 1)) + 32)
-                            ProbPeak = ProbPeak & Chr(((LongitudeArray(I - 1) - Int(LongitudeArray(I - 1))) * 100) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(Int(LatitudeArray(I - 1)) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((LatitudeArray(I - 1) - Int(LatitudeArray(I - 1))) * 100) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(Int(LongitudeArray(I - 1)) + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(((LongitudeArray(I - 1) - Int(LongitudeArray(I - 1))) * 100) + 32)
                         End If
 
-                        ProbPeak = ProbPeak & Chr(Radii64(1, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii64(2, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii64(3, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii64(4, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(1, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(2, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(3, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii50(4, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(1, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(2, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(3, I) \ 5 + 32)
-                        ProbPeak = ProbPeak & Chr(Radii34(4, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(1, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(2, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(3, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii64(4, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(1, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(2, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(3, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii50(4, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(1, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(2, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(3, I) \ 5 + 32)
+                        AdvisoryLine = AdvisoryLine & Chr(Radii34(4, I) \ 5 + 32)
 
                     Next
                     'put in storm movement here
-                    ProbPeak = ProbPeak & Chr(StormDirection \ 10 + 32)
-                    ProbPeak = ProbPeak & Chr(StormSpeed + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(StormDirection \ 10 + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(StormSpeed + 32)
                     ' The location count comes from the scan, which counts distinct consecutive
                     ' names matched. It is not the number of entries written below.
-                    ProbPeak = ProbPeak & Chr(TotalProbLocsAdded + 32)
-                    ProbPeak = ProbPeak & Chr(StateInfo + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(TotalProbLocsAdded + 32)
+                    AdvisoryLine = AdvisoryLine & Chr(StateInfo + 32)
 
                     'state info
 
@@ -1235,10 +1235,10 @@ EndHeaderScan:
                                     If WindProb(I).Prob50kt < 0 Then WindProb(I).Prob50kt = 0
                                     If WindProb(I).Prob64kt < 0 Then WindProb(I).Prob64kt = 0
 
-                                    ProbPeak = ProbPeak & Chr(StateAdder + 32)
-                                    ProbPeak = ProbPeak & Chr(WindProb(I).Prob34Kt + 32)
-                                    ProbPeak = ProbPeak & Chr(WindProb(I).Prob50kt + 32)
-                                    ProbPeak = ProbPeak & Chr(WindProb(I).Prob64kt + 32)
+                                    AdvisoryLine = AdvisoryLine & Chr(StateAdder + 32)
+                                    AdvisoryLine = AdvisoryLine & Chr(WindProb(I).Prob34Kt + 32)
+                                    AdvisoryLine = AdvisoryLine & Chr(WindProb(I).Prob50kt + 32)
+                                    AdvisoryLine = AdvisoryLine & Chr(WindProb(I).Prob64kt + 32)
                                     ProbLocCount = ProbLocCount + 1
                                 End If
                             End If
@@ -1253,10 +1253,10 @@ EndHeaderScan:
                             If WindProb(I).Prob34Kt < 0 Then WindProb(I).Prob34Kt = 0
                             If WindProb(I).Prob50kt < 0 Then WindProb(I).Prob50kt = 0
                             If WindProb(I).Prob64kt < 0 Then WindProb(I).Prob64kt = 0
-                            ProbPeak = ProbPeak & " "
-                            ProbPeak = ProbPeak & Chr(WindProb(I).Prob34Kt + 32)
-                            ProbPeak = ProbPeak & Chr(WindProb(I).Prob50kt + 32)
-                            ProbPeak = ProbPeak & Chr(WindProb(I).Prob64kt + 32)
+                            AdvisoryLine = AdvisoryLine & " "
+                            AdvisoryLine = AdvisoryLine & Chr(WindProb(I).Prob34Kt + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(WindProb(I).Prob50kt + 32)
+                            AdvisoryLine = AdvisoryLine & Chr(WindProb(I).Prob64kt + 32)
                         End If
                     Next
 
@@ -1487,9 +1487,9 @@ ExitNHCOut1:
                             ' Char 133 marks the record as having no probabilities, and positions
                             ' 112 to 173 are blanked in place, so the record length does not
                             ' change.
-                            Mid(ProbPeak, 111, 1) = Chr(133)
+                            Mid(AdvisoryLine, 111, 1) = Chr(133)
                             For J = 2 To 63
-                                Mid(ProbPeak, 110 + J, 1) = " "
+                                Mid(AdvisoryLine, 110 + J, 1) = " "
                             Next
                             ProbsDropped = True
                         End If
@@ -1550,11 +1550,11 @@ ExitNHCOut1:
                         ' Records are keyed by their first two characters, "!" plus the advisory
                         ' character. An existing record for the same advisory is replaced by the
                         ' new one, because the GoTo skips copying the old line.
-                        If Mid(OutFileData, 1, 1) = Mid(ProbPeak, 1, 1) Then
-                            If Mid(OutFileData, 2, 1) = Mid(ProbPeak, 2, 1) Then
+                        If Mid(OutFileData, 1, 1) = Mid(AdvisoryLine, 1, 1) Then
+                            If Mid(OutFileData, 2, 1) = Mid(AdvisoryLine, 2, 1) Then
                                 If FoundProb = False Then
                                     OutFileMax = OutFileMax + 1
-                                    OutFile(OutFileMax) = ProbPeak
+                                    OutFile(OutFileMax) = AdvisoryLine
                                     FoundProb = True
                                 End If
                                 GoTo ExitOutFileDecode
@@ -1563,11 +1563,11 @@ ExitNHCOut1:
                         ' If a stored record has a higher advisory character, the new record is
                         ' inserted just ahead of it, so records stay in advisory order. The
                         ' characters are compared as one-character strings.
-                        If Mid(OutFileData, 1, 1) = Mid(ProbPeak, 1, 1) Then
-                            If Mid(OutFileData, 2, 1) > Mid(ProbPeak, 2, 1) Then
+                        If Mid(OutFileData, 1, 1) = Mid(AdvisoryLine, 1, 1) Then
+                            If Mid(OutFileData, 2, 1) > Mid(AdvisoryLine, 2, 1) Then
                                 If FoundProb = False Then
                                     OutFileMax = OutFileMax + 1
-                                    OutFile(OutFileMax) = ProbPeak
+                                    OutFile(OutFileMax) = AdvisoryLine
                                     OutFileMax = OutFileMax + 1
                                     OutFile(OutFileMax) = OutFileData
                                     FoundProb = True
@@ -1595,10 +1595,10 @@ ExitOutFileDecode:
                     If FoundProb = False Then
                         'lastly output probability in last string here
                         FileOpen(1, CurrentOutFAN, OpenMode.Append)
-                        For I = 1 To Len(ProbPeak) - 1
-                            Print(1, Mid(ProbPeak, I, 1))
+                        For I = 1 To Len(AdvisoryLine) - 1
+                            Print(1, Mid(AdvisoryLine, I, 1))
                         Next
-                        PrintLine(1, Mid(ProbPeak, Len(ProbPeak)))
+                        PrintLine(1, Mid(AdvisoryLine, Len(AdvisoryLine)))
                         FileClose(1)
                     End If
                     ErrMsg = "The file " & FileStringFromPath(CurrentOutFAN, "\") & "was saved in the Archive/ Exercises folder"
