@@ -1080,9 +1080,12 @@ SkipOneQPFPolygon:
             End If
 
         Catch ex As Exception
-            ' An exception closes all open file numbers but leaves the static counter and
-            ' positions as they were.
+            ' An exception closes all open file numbers and ends the export, as a finished one does.
             FileClose()
+            GISExportFieldType = 0
+            GISFileToWrite = ""
+            K = 0
+            TimedAlert("There was an error generated in WriteGISLinesToFile: " & ex.Message)
         End Try
     End Sub
 
@@ -1406,6 +1409,8 @@ SkipOneQPFPolygon:
             If GISFinished = True Then Counting = 0
         Catch ex As Exception
             FileClose()
+            Counting = 0
+            TimedAlert("There was an error generated in WriteGISPointsToFile: " & ex.Message)
         End Try
     End Sub
     ''' <summary>
