@@ -13,13 +13,14 @@ Public Class GisTests
         _host = host
     End Sub
 
-    ' Job 44: the base map holds the land, county, state and lake shapefiles of the data folder, the
-    ' second countries layer shifted by 360 degrees for the date line.
+    ' Job 44: the base map holds the land, state, county and lake shapefiles of the data folder (the
+    ' counties over the states' land, so that they show when zoomed in), the second countries layer
+    ' shifted by 360 degrees for the date line.
     <Fact>
     Public Sub BaseMapLoadsTheShapefiles()
         Dim f As Global.Ellaza.Ellaza = _host.MainForm()
         Dim shapes As List(Of ShapeFileFeatureLayer) = CType(f.StormMap.Overlays("DEFAULT_MapBase"), LayerOverlay).Layers.OfType(Of ShapeFileFeatureLayer)().ToList()
-        Assert.Equal({"countrieswoUS.shp", "countrieswoUS2.shp", "counties.shp", "states.shp", "states.shp", "lakes.shp"},
+        Assert.Equal({"countrieswoUS.shp", "countrieswoUS2.shp", "states.shp", "counties.shp", "states.shp", "lakes.shp"},
                      shapes.Select(Function(l) Path.GetFileName(l.ShapePathFilename.Replace("\", "/"))).ToArray())
         Assert.All(shapes, Sub(l) Assert.StartsWith(_host.AppData, l.ShapePathFilename.Replace("\", "/")))
         Assert.Equal(360, CType(shapes(1).FeatureSource.Projection, Global.Ellaza.OffsetProjection).offset)
