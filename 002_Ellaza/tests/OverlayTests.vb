@@ -282,4 +282,46 @@ Public Class OverlayTests
             BackToCurrentStorm(f)
         End Try
     End Sub
+
+    ' Job 16: zoomed in on the probabilities, a click at 29.54N 86.04W shows the value of the nearest point,
+    ' the grid point 29.5N 86.0W (35.5 %), not that of a farther point off to the north or west.
+    <Fact>
+    Public Sub WindProbabilityClickReadsTheNearestPoint()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim extent As RectangleShape = f.StormMap.CurrentExtent
+        SetChecked(f.ActiveTreeView, "Wind Probabilities", True)
+        Try
+            f.StormMap.CurrentExtent = New RectangleShape(-86.5, 30.0, -85.5, 29.0)
+            ClickMap(f.StormMap, 29.54, -86.04)
+            Assert.Equal("35.5", f.lblWindProb.Text)
+        Finally
+            f.StormMap.CurrentExtent = extent
+            SetChecked(f.ActiveTreeView, "Wind Probabilities", False)
+        End Try
+    End Sub
+
+    ' Job 43: with the current wind probabilities on, an archived 34-kt file opened for an archived storm
+    ' is drawn in their place: the current 34-kt probabilities are hidden.
+    <Fact>
+    Public Sub ArchivedWindProbabilitiesReplaceTheCurrentOnes()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim folder As String = Path.Combine(_host.DataRoot, "archivedprobs")
+        Directory.CreateDirectory(folder)
+        File.Copy(Path.Combine(_host.RepoRoot, "stubs", "datahost", "zips", "WindProbs", "LatestWindProbs", "Latest_34k.csv"), Path.Combine(folder, "Latest_34k.csv"), True)
+        Dim node As TreeNodeAdv = TestTools.NodeWith(TestTools.NodeWith(f.ArchiveTreeView.Nodes, "Other Archived Data").Nodes, "Wind Probabilities")
+        SetChecked(f.ActiveTreeView, "Wind Probabilities", True)
+        Try
+            f.ActiveAndArchiveTab.SelectedIndex = 1
+            SetChecked(f.ArchiveTreeView, "2024", True)
+            SetChecked(f.ArchiveTreeView, "OSWIN", True)
+            SaveAs(Path.Combine(folder, "Latest_34k.csv"))
+            Click(f.ArchiveTreeView, node)
+            Assert.True(f.StormMap.Overlays(folder & "_WindProbabilities34").IsVisible)
+            Assert.False(f.StormMap.Overlays("_WindProbabilities34").IsVisible)
+        Finally
+            If node.Checked Then Click(f.ArchiveTreeView, node)
+            BackToCurrentStorm(f)
+            SetChecked(f.ActiveTreeView, "Wind Probabilities", False)
+        End Try
+    End Sub
 End Class
