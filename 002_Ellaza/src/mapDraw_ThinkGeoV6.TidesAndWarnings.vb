@@ -71,11 +71,11 @@ Partial Public Class mapDraw_ThinkGeoV6
                     JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Width = HURRICANE_LINE_WIDTH
                     JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Color = HURR_WATCH_LINE_COLOR
                 Case WatchWarning.WatchWarningType.TropicalStormWarning
-                    ' Tropical storm lines are half as wide as hurricane lines: 12 / 2 = 6.
-                    JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Width = CInt(HURRICANE_LINE_WIDTH / 2)
+                    ' Tropical storm lines are half as wide as hurricane lines.
+                    JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Width = TS_LINE_WIDTH
                     JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Color = TS_WARNING_LINE_COLOR
                 Case WatchWarning.WatchWarningType.TropicalStormWatch
-                    JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Width = CInt(HURRICANE_LINE_WIDTH / 2)
+                    JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Width = TS_LINE_WIDTH
                     JustWarningsLayer.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Color = TS_WATCH_LINE_COLOR
                 ' Other watch or warning types get no layer at all.
                 Case Else
@@ -102,10 +102,8 @@ Partial Public Class mapDraw_ThinkGeoV6
                             warningString += loc.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             warningString += ", "
                         Next
-                        ' The test reuses HURRICANE_LINE_WIDTH only because its value, 12, equals
-                        ' the length of "LINESTRING (". A longer string therefore holds at least
-                        ' one point, and changing the line width would also change this test.
-                        If warningString.Length > HURRICANE_LINE_WIDTH Then
+                        ' A string longer than "LINESTRING (" holds at least one point.
+                        If warningString.Length > "LINESTRING (".Length Then
                             warningString = warningString.Substring(0, warningString.Length - 2)
                             warningString += ")"
                             Dim warningFeature As New Core.Feature(New Core.LineShape(warningString))
@@ -127,7 +125,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                             warningString += loc.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             warningString += ", "
                         Next
-                        If warningString.Length > HURRICANE_LINE_WIDTH Then
+                        If warningString.Length > "LINESTRING (".Length Then
                             warningString = warningString.Substring(0, warningString.Length - 2)
                             warningString += ")"
                             ' A comma is left only when two or more points were written. A single
