@@ -38,10 +38,9 @@ Partial Public Class mapDraw_ThinkGeoV6
         legendAdornmentLayer.Height += (_lineHeight * 1.5) + 4
         Dim dt As Date = theAdvisory.DateTimeLocal
         dt = dt.AddHours(theAdvisory.CurrentHour)
-        ' HURRICANE_LINE_WIDTH is 12, and that value turns the 24-hour clock into a 12-hour one
-        ' here, so changing the constant changes the hour text. For example, 15 becomes 3, 12
-        ' stays 12, and 0 stays 0 until the next line.
-        Dim pHour As String = IIf(dt.Hour > HURRICANE_LINE_WIDTH, dt.Hour - HURRICANE_LINE_WIDTH, dt.Hour)
+        ' This turns the 24-hour clock into a 12-hour one. For example, 15 becomes 3, 12 stays 12,
+        ' and 0 stays 0 until the next line.
+        Dim pHour As String = IIf(dt.Hour > 12, dt.Hour - 12, dt.Hour)
         ' Hour 0 (midnight) would read "0 AM", so it is shown as 12. pHour is a string, so it is
         ' converted before the comparison.
         If CDbl(pHour) = 0 Then pHour = "12"
