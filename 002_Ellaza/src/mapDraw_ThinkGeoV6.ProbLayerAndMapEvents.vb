@@ -13,8 +13,6 @@ Partial Public Class mapDraw_ThinkGeoV6
 
 #Region "Wind Probabilities"
 
-    Private r As Integer
-
     ''' <summary>
     ''' Create a wind probability inmemory feature layer
     ''' </summary>
@@ -37,7 +35,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 sizeCalc = CType(1, Decimal)
                 size_Diff = 1
             Case Storm.WindProbabilityDetail.Medium
-                sizeCalc = New Decimal(CDbl(HURRICANE_LINE_WIDTH) / 10.0)
+                sizeCalc = New Decimal(12 / 10.0)
                 size_Diff = 0
             Case Storm.WindProbabilityDetail.Minimum
                 sizeCalc = New Decimal(CDbl(285) / 100.0)
@@ -51,9 +49,9 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' Levels 2 to 4 reuse the level 1 style.
         probLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level04
 
-        ' Sizes double at each zoom level. For Quarter_Degree the size_Diff terms give 2, 3, 6, 12
-        ' and so on up to 768 at level 14. Half_degree gives 1.2 at levels 1-4, then 2.4 up to
-        ' 1228.8. One_Degree gives 2.85, then 5.7 and so on.
+        ' Sizes double at each zoom level. For Maximum the size_Diff terms give 2, 3, 6, 12 and so
+        ' on up to 768 at level 14. Medium gives 1.2 at levels 1-4, then 2.4 up to 1228.8. Minimum
+        ' gives 2.85, then 5.7 and so on.
         probLayer.ZoomLevelSet.ZoomLevel05.DefaultPointStyle.SymbolSize = CSng(Convert.ToDouble(sizeCalc) * 2)
         probLayer.ZoomLevelSet.ZoomLevel05.DefaultPointStyle.SymbolType = PointSymbolType.Square
         probLayer.ZoomLevelSet.ZoomLevel05.DefaultPointStyle.SymbolSolidBrush = New GeoSolidBrush(New GeoColor(255, penColor))
@@ -93,8 +91,8 @@ Partial Public Class mapDraw_ThinkGeoV6
 
     Private Sub Map_CurrentExtentChanged(ByVal sender As Object, ByVal e As CurrentExtentChangedWinformsMapEventArgs)
 
-        Dim lowerleft As New PointShape
-        Dim upperright As New PointShape
+        Dim upperLeft As New PointShape
+        Dim lowerRight As New PointShape
         Dim s2 As Single
 
         ' While a clamped extent is being assigned below, the flag is still True, so a change
@@ -107,39 +105,39 @@ Partial Public Class mapDraw_ThinkGeoV6
 
         If ScreenHeight > 180 Then ScreenHeight = 180
 
-        lowerleft.X = _theMap.CurrentExtent.UpperLeftPoint.X
-        If lowerleft.X < -355 Then
-            lowerleft.X = -355
+        upperLeft.X = _theMap.CurrentExtent.UpperLeftPoint.X
+        If upperLeft.X < -355 Then
+            upperLeft.X = -355
             MapBoundaryLimitReached = True
         End If
-        lowerleft.Y = _theMap.CurrentExtent.UpperLeftPoint.Y
-        If lowerleft.Y > 70 Then
-            lowerleft.Y = 70
+        upperLeft.Y = _theMap.CurrentExtent.UpperLeftPoint.Y
+        If upperLeft.Y > 70 Then
+            upperLeft.Y = 70
             MapBoundaryLimitReached = True
         End If
-        upperright.Y = _theMap.CurrentExtent.LowerRightPoint.Y
-        If upperright.Y < -60 Then
-            upperright.Y = -60
+        lowerRight.Y = _theMap.CurrentExtent.LowerRightPoint.Y
+        If lowerRight.Y < -60 Then
+            lowerRight.Y = -60
             MapBoundaryLimitReached = True
         End If
-        ScreenHeight = lowerleft.Y - upperright.Y
+        ScreenHeight = upperLeft.Y - lowerRight.Y
         ' Width is derived from the clamped height and the control's aspect ratio, less 5 degrees.
         ' With top 70, bottom -60 and an 800x400 control: 130 * 2 - 5 = 255, so a left edge of
         ' -355 gives a right edge of -100.
         s2 = (ScreenHeight * MapAspectRatio) - 5
-        upperright.X = lowerleft.X + s2
+        lowerRight.X = upperLeft.X + s2
         ' The right edge may not pass 0. The left edge is then moved back by the same width, so a
         ' left edge of -200 becomes -255 with the right edge at 0.
-        If upperright.X > 0 Then
-            upperright.X = 0
-            lowerleft.X = upperright.X - s2
+        If lowerRight.X > 0 Then
+            lowerRight.X = 0
+            upperLeft.X = lowerRight.X - s2
             MapBoundaryLimitReached = True
         End If
 
         ' The extent is only reassigned when a bound was hit, so an ordinary pan is left
         ' untouched.
         If MapBoundaryLimitReached Then
-            _theMap.CurrentExtent = New RectangleShape(lowerleft.X, lowerleft.Y, upperright.X, upperright.Y)
+            _theMap.CurrentExtent = New RectangleShape(upperLeft.X, upperLeft.Y, lowerRight.X, lowerRight.Y)
         End If
         LatitudeHeight = CSng(_theMap.CurrentExtent.Height)
         LongitudeWidth = CSng(_theMap.CurrentExtent.Width)
@@ -239,13 +237,13 @@ Partial Public Class mapDraw_ThinkGeoV6
         End Select
 
         If MapDisplaySettings.DisplayWindProbabilities OrElse MapDisplaySettings.DisplayArchivedWindProbabilities Then
-            Dim _closestProb As Double = 0
-            Dim _dm As Double = 999
+            Dim closestProb As Double = 0
+            Dim closestDistance As Double = 999
             Dim winMemOverlay As LayerOverlay = Nothing
             Dim overlayFound As Boolean = True
 
             Dim inMemWindProbLayer As InMemoryFeatureLayer
-            Dim TrailingPoint As PointShape
+            Dim clickPoint As PointShape
             Dim SearchFeaturesFound As Collection(Of Feature)
             Dim distance As Double
 
@@ -272,15 +270,15 @@ Partial Public Class mapDraw_ThinkGeoV6
                 ' cast throws.
                 For Each inMemWindProbLayer In winMemOverlay.Layers
 
-                    TrailingPoint = e.WorldLocation
+                    clickPoint = e.WorldLocation
                     ' X values below -180 are wrapped by adding 360, so -200 becomes 160.
-                    If TrailingPoint.X < -180.0 Then
-                        TrailingPoint.X = 360.0 - Math.Abs(TrailingPoint.X)
+                    If clickPoint.X < -180.0 Then
+                        clickPoint.X = 360.0 - Math.Abs(clickPoint.X)
                     End If
 
                     inMemWindProbLayer.Open()
                     ' Candidates are features within 8 miles of the wrapped point.
-                    SearchFeaturesFound = inMemWindProbLayer.QueryTools.GetFeaturesWithinDistanceOf(TrailingPoint, GeographyUnit.DecimalDegree, DistanceUnit.Mile, 8, New String() {})
+                    SearchFeaturesFound = inMemWindProbLayer.QueryTools.GetFeaturesWithinDistanceOf(clickPoint, GeographyUnit.DecimalDegree, DistanceUnit.Mile, 8, New String() {})
                     inMemWindProbLayer.Close()
 
                     If SearchFeaturesFound.Count > 0 Then
@@ -293,20 +291,20 @@ Partial Public Class mapDraw_ThinkGeoV6
                             ' using the unwrapped click. Clicking (-80.0, 25.0) against a point at
                             ' (-80.1, 25.05) gives 0.1 + 0.05 = 0.15.
                             distance = Math.Abs(Math.Abs(e.WorldX) - Math.Abs(p1.X)) + Math.Abs(Math.Abs(e.WorldY) - Math.Abs(p1.Y))
-                            ' _dm is not reset between layers, so the closest feature across all
-                            ' layers of the overlay supplies the value.
-                            If Math.Abs(distance) < Math.Abs(_dm) Then
-                                _dm = Math.Abs(distance)
-                                _closestProb = p1.Tag
+                            ' closestDistance is not reset between layers, so the closest feature across
+                            ' all layers of the overlay supplies the value.
+                            If Math.Abs(distance) < Math.Abs(closestDistance) Then
+                                closestDistance = Math.Abs(distance)
+                                closestProb = p1.Tag
                             End If
                         Next s
-                        _closestProb = Math.Round(_closestProb, 2)
+                        closestProb = Math.Round(closestProb, 2)
                     End If
 
                 Next
                 ' A zero result, whether nothing was found or the probability is zero, leaves the
                 ' label empty.
-                If _closestProb > 0 Then _probsLabel.Text = _closestProb.ToString
+                If closestProb > 0 Then _probsLabel.Text = closestProb.ToString
             End If
         End If
 
