@@ -4,8 +4,6 @@ Imports ThinkGeo.MapSuite.DesktopEdition
 Partial Public Class mapDraw_ThinkGeoV6
 	Implements IStormRenderHelper
 
-	Private k As Integer
-
 	Protected Sub ShowWindProjections(ByVal speed As NHCProduct.WindStrenghKts) Implements IStormRenderHelper.ShowWindProjections
 		_currentWindProbs = True
 		' For an enum, GetHashCode gives its underlying value, so these names only line up with
