@@ -156,11 +156,6 @@ Partial Public Class mapDraw_ThinkGeoV6
         Dim layerPrefix As String = "_rangeMarks"
 
         Dim plines(36) As Single
-        Dim pRings(36) As LatLon
-
-        Dim sEmpty As String = ""
-        Dim dlgPen As New Pen(Color.Black, 2)
-        Dim dlgFont As New Font("Arial", 8, FontStyle.Regular)
 
         ' Each call replaces the previous rings under the same overlay name.
         RemoveExistingMapLayer(layerPrefix)
@@ -313,9 +308,6 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' Range rings are appended after all other overlays, unlike rain, which is placed at index
         ' 3.
         Map.Overlays.Add(layerPrefix, theOverlay)
-
-        dlgPen.Dispose()
-        dlgFont.Dispose()
 
     End Sub
 
