@@ -697,7 +697,6 @@ Module mod_MapLinesBoxes
 
         'NOTE - for BorderWidth, setting a border color AND width makes line black in Map Suite
 
-        Dim fillbrush As New SolidBrush(FillColor)
         DrawArea(New RectangleShape(ULX, ULY, LRX, LRY), "BOX " & ULX & " " & ULY & " " & LRX & " " & LRY, BorderWidth, BorderColor, FillColor)
     End Sub
 
