@@ -9,8 +9,8 @@ Partial Public Class mapDraw_ThinkGeoV6
     Implements IStormRenderHelper, IDisposable
 
     Protected Sub ShowRiverGages(ByVal theGages As RiverGageCollection, ByVal refresh As Boolean, archive As Boolean)
-        Dim tthe_gage_size As Single
-        Dim the_on_off_flag As Boolean
+        Dim the_gage_size As Single
+        Dim the_circle_flag As Boolean
         Dim archiveAdd As String = "_RiverGages"
         Dim layerName As String
         Dim layerSmallName As String
@@ -23,7 +23,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         Dim theEllipseSmall As EllipseShape
         Dim theLayers As Dictionary(Of String, InMemoryFeatureLayer)
 
-        ' Drawing variales
+        ' Drawing variables
         Dim draw_background_color As GeoColor
         Dim draw_border_color As GeoColor
 
@@ -99,8 +99,8 @@ Partial Public Class mapDraw_ThinkGeoV6
 
                 If Gage.ValidData = False Then
                     ' We got no data at all.
-                    tthe_gage_size = 0.03 * theEllipse_size
-                    the_on_off_flag = True
+                    the_gage_size = 0.03 * theEllipse_size
+                    the_circle_flag = True
                     draw_border_color = GeoColor.SimpleColors.Black
                     draw_background_color = GeoColor.SimpleColors.White
                     the_outline_width = 1
@@ -108,13 +108,13 @@ Partial Public Class mapDraw_ThinkGeoV6
                 Else
                     ' OBS data only gages are drawn as squares
                     If Gage.OBSDataOnly = True Then
-                        ' Squares never use tthe_gage_size or theEllipse_size. They are always 0.1
+                        ' Squares never use the_gage_size or theEllipse_size. They are always 0.1
                         ' wide (0.05 on each side of the gage), with a 0.05 wide small copy, even
                         ' in Hawaii.
-                        the_on_off_flag = False
+                        the_circle_flag = False
                     Else
-                        tthe_gage_size = FORECAST_POINT_SIZE * theEllipse_size
-                        the_on_off_flag = True
+                        the_gage_size = FORECAST_POINT_SIZE * theEllipse_size
+                        the_circle_flag = True
                     End If
                 End If
 
@@ -124,7 +124,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     ' Old observation. Show gage as white square.
                     draw_background_color = GeoColor.SimpleColors.White
                     draw_border_color = GeoColor.SimpleColors.Black
-                    the_on_off_flag = False
+                    the_circle_flag = False
                     the_outline_width = 1
                 End If
                 ' Ages over 30 and under 72 hours only change the layer key to width 1. Ages of
@@ -135,11 +135,11 @@ Partial Public Class mapDraw_ThinkGeoV6
                 End If
 
                 ' Add layer to collection
-                If the_on_off_flag = True Then
-                    theEllipse = New EllipseShape(New PointShape(Gage.GageLatLon.Lon, Gage.GageLatLon.Lat), tthe_gage_size)
+                If the_circle_flag = True Then
+                    theEllipse = New EllipseShape(New PointShape(Gage.GageLatLon.Lon, Gage.GageLatLon.Lat), the_gage_size)
                     ' The small symbol is half the size of the large one, so each gage has a
                     ' matching shape in both zoom bands.
-                    theEllipseSmall = New EllipseShape(New PointShape(Gage.GageLatLon.Lon, Gage.GageLatLon.Lat), tthe_gage_size / 2)
+                    theEllipseSmall = New EllipseShape(New PointShape(Gage.GageLatLon.Lon, Gage.GageLatLon.Lat), the_gage_size / 2)
 
                 Else
                     theGagePointShape = New PointShape(Gage.GageLatLon.Lon - FORECAST_POINT_SIZE, Gage.GageLatLon.Lat + FORECAST_POINT_SIZE)
@@ -162,7 +162,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     ' The small layer is always added together with its large twin, so if
                     ' layerName exists then layerSmallName exists too.
                     theGagePointLayerSmall = theLayers(layerSmallName)
-                    If the_on_off_flag = True Then
+                    If the_circle_flag = True Then
                         theGagePointLayer.InternalFeatures.Add(New Feature(theEllipse))
                         theGagePointLayerSmall.InternalFeatures.Add(New Feature(theEllipseSmall))
                     Else
@@ -173,7 +173,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     ' Create new floater
                     theGagePointLayer = New InMemoryFeatureLayer
                     theGagePointLayerSmall = New InMemoryFeatureLayer
-                    If the_on_off_flag = True Then
+                    If the_circle_flag = True Then
                         theGagePointLayer.InternalFeatures.Add(New Feature(theEllipse))
                         theGagePointLayerSmall.InternalFeatures.Add(New Feature(theEllipseSmall))
                     Else
