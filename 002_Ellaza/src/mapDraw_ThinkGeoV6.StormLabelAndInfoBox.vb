@@ -17,7 +17,6 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' LayerOverlay to hold Label layer - and anything else we might want
         Dim overlay As New LayerOverlay()
         overlay.Name = Layername
-        LabelLayer = New InMemoryFeatureLayer()
         LabelLayer.IsVisible = True
 
         LabelLayer.Open()
@@ -33,16 +32,16 @@ Partial Public Class mapDraw_ThinkGeoV6
         Dim BoxRec As RectangleShape
 
         ' Create Rectangle around current location
-        Dim feature2 As New Feature(New PointShape(-theAdvisory.CurrentLocation.Lon - 2, theAdvisory.CurrentLocation.Lat - 2))
+        Dim labelFeature As New Feature(New PointShape(-theAdvisory.CurrentLocation.Lon - 2, theAdvisory.CurrentLocation.Lat - 2))
 
         ' Lon is stored as a positive number for west, so -Lon gives the map X; the label point
         ' sits 2 degrees west and south of the storm.
-        feature2.ColumnValues("StormName") = theAdvisory.StormName.ToString()
+        labelFeature.ColumnValues("StormName") = theAdvisory.StormName.ToString()
         Dim offset As Decimal = 0.5D
 
         ' A point's bounding box has no size; the edits below widen it by offset on each side. For
         ' a point at (-82, 23) the box runs from (-82.5, 22.5) to (-81.5, 23.5).
-        BoxRec = feature2.GetBoundingBox()
+        BoxRec = labelFeature.GetBoundingBox()
         BoxRec.UpperLeftPoint.Y += Convert.ToDouble(offset)
         BoxRec.UpperLeftPoint.X -= Convert.ToDouble(offset)
         BoxRec.UpperRightPoint.Y += Convert.ToDouble(offset)
@@ -52,35 +51,26 @@ Partial Public Class mapDraw_ThinkGeoV6
         BoxRec.LowerLeftPoint.Y -= Convert.ToDouble(offset)
         BoxRec.LowerLeftPoint.X -= Convert.ToDouble(offset)
 
-        'Build Line
-        Dim labellinestring As String = ""
-        labellinestring = (-theAdvisory.CurrentLocation.Lon - Convert.ToSingle(offset)) & " " & (theAdvisory.CurrentLocation.Lat - Convert.ToSingle(offset)) & ","
-        labellinestring += (-theAdvisory.CurrentLocation.Lon - Convert.ToSingle(offset)) & " " & (theAdvisory.CurrentLocation.Lat + Convert.ToSingle(offset)) & ","
-        labellinestring += (-theAdvisory.CurrentLocation.Lon + Convert.ToSingle(offset)) & " " & (theAdvisory.CurrentLocation.Lat + Convert.ToSingle(offset)) & ","
-        labellinestring += (-theAdvisory.CurrentLocation.Lon + Convert.ToSingle(offset)) & " " & (theAdvisory.CurrentLocation.Lat - Convert.ToSingle(offset)) & ","
-        labellinestring += (-theAdvisory.CurrentLocation.Lon - Convert.ToSingle(offset)) & " " & (theAdvisory.CurrentLocation.Lat - Convert.ToSingle(offset))
-        labellinestring = "POLYGON((" + labellinestring + "))"
+        Dim boxFeature As New Feature(BoxRec)
 
-        Dim feature3 As New Feature(BoxRec)
+        Dim boxLayer As New InMemoryFeatureLayer()
+        boxLayer.InternalFeatures.Add(boxFeature)
 
-        Dim In3 As New InMemoryFeatureLayer()
-        In3.InternalFeatures.Add(feature3)
-
-        In3.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.FillSolidBrush.Color = GeoColor.SimpleColors.White
-        In3.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.OutlinePen.Color = GeoColor.SimpleColors.Black
-        In3.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
-        In3.Transparency = 80
+        boxLayer.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.FillSolidBrush.Color = GeoColor.SimpleColors.White
+        boxLayer.ZoomLevelSet.ZoomLevel01.DefaultAreaStyle.OutlinePen.Color = GeoColor.SimpleColors.Black
+        boxLayer.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
+        boxLayer.Transparency = 80
 
         ' The box layer goes into the overlay before the label layer, so the text is drawn over
         ' the white box.
-        overlay.Layers.Add(In3)
+        overlay.Layers.Add(boxLayer)
 
         LabelLayer.Open()
 
         ' EditTools needs the layer open; the column added above must already exist before a
         ' feature sets a StormName value.
         LabelLayer.EditTools.BeginTransaction()
-        LabelLayer.EditTools.Add(feature2)
+        LabelLayer.EditTools.Add(labelFeature)
         ' call CommitTransaction to complete edit
         LabelLayer.EditTools.CommitTransaction()
 
@@ -174,14 +164,14 @@ Partial Public Class mapDraw_ThinkGeoV6
             End Select
 
 
-            Dim forecaseTime As DateTime = theAdvisory.DateTimeLocal
+            Dim forecastTime As DateTime = theAdvisory.DateTimeLocal
             ' The forecast time is the advisory's local time plus CurrentHour hours; 10:00 plus 36
             ' gives 22:00 the next day.
-            forecaseTime = forecaseTime.AddHours(theAdvisory.CurrentHour)
+            forecastTime = forecastTime.AddHours(theAdvisory.CurrentHour)
 
             ' This converts to a 12-hour clock: 15 becomes "3" and 12 stays "12", but midnight
             ' gives "0", which the next line turns into "12". AM or PM comes from the "tt" format.
-            Dim hour As String = CStr(IIf(forecaseTime.Hour > 12, forecaseTime.Hour - 12, forecaseTime.Hour))
+            Dim hour As String = CStr(IIf(forecastTime.Hour > 12, forecastTime.Hour - 12, forecastTime.Hour))
 
             If CDbl(hour) = 0 Then hour = "12"  '7-18-07
 
@@ -192,10 +182,10 @@ Partial Public Class mapDraw_ThinkGeoV6
                     theLayer.Width = Map.Width
 
                     Dim header As String = theAdvisory.FullStormName.Trim + " "
-                    header += forecaseTime.DayOfWeek.ToString + " " + forecaseTime.ToShortDateString() + " "
+                    header += forecastTime.DayOfWeek.ToString + " " + forecastTime.ToShortDateString() + " "
 
-                    header += hour + " " + forecaseTime.ToString("tt ") + _
-                        TimeZoneAbbreviation(forecaseTime) + " "
+                    header += hour + " " + forecastTime.ToString("tt ") + _
+                        TimeZoneAbbreviation(forecastTime) + " "
 
                     tmpStr = "Location " & Math.Abs(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lat) & _
                         IIf(theAdvisory.Forecasts(theAdvisory.CurrentHour).LatLon.Lat > 0, " N ", " S ") & " "
@@ -277,7 +267,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     ' 3-14-08 adjust when to move line down
                     Dim line2 As LegendItem = New LegendItem()
                     '2-27-08 Line below moved down 6
-                    tmpStr = forecaseTime.ToString("MMMM ") & CStr(forecaseTime.Day) & ", " & CStr(forecaseTime.Year)
+                    tmpStr = forecastTime.ToString("MMMM ") & CStr(forecastTime.Day) & ", " & CStr(forecastTime.Year)
                     ' On the normal track the advisory number goes on the date line; other tracks
                     ' get a separate line naming the alternate track.
                     If AlternateTrackSelection = AlternateTrack.Normal Then tmpStr += " - Advisory " & theAdvisory.AdvisoryNumber
@@ -306,7 +296,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     End If
 
                     Dim line3 As LegendItem = New LegendItem()
-                    line3.TextStyle = New TextStyle(hour & " " & forecaseTime.ToString("tt ") & TimeZoneAbbreviation(forecaseTime) & " " & forecaseTime.DayOfWeek.ToString(), New GeoFont("Arial", fontsize, DrawingFontStyles.Italic), New GeoSolidBrush(GeoColor.SimpleColors.Black))
+                    line3.TextStyle = New TextStyle(hour & " " & forecastTime.ToString("tt ") & TimeZoneAbbreviation(forecastTime) & " " & forecastTime.DayOfWeek.ToString(), New GeoFont("Arial", fontsize, DrawingFontStyles.Italic), New GeoSolidBrush(GeoColor.SimpleColors.Black))
                     ' Each later line gets a larger text top padding so the lines stack down the
                     ' box.
                     line3.TextTopPadding = 16 ' 28 using orig fontsize=10, m.b. shifts down (2-27-08)
