@@ -19,12 +19,12 @@ Partial Public Class mapDraw_ThinkGeoV6
     Protected Sub ShowDecisionArc(ByVal theAdvisory As Advisory)
         Static GcLon, GcLat As Single
         Dim CntyLat, CntyLon, Dist, AngleFromCenter, CenDirectHitLat, LatDiffNM, LonDiffNM As Single
-        Dim BearingQuadrant, TidalFloodTime As Single
-        Dim JunkValue As Short
+        Dim BearingQuadrant, CosBearing As Single
+        Dim EdgeCoordsNum As Short
         Dim AngleNumber, NextAngle, JLat As Short
         Dim CurrentTotMiles As Short
         Dim StormMiles, BigTotalMiles As Integer
-        Dim ClrTimeInXYZ, ClrTimeInXY, ClrTimeInGroup As Short
+        Dim ResponseIndex, OccupancyIndex, CategoryIndex As Short
         Dim AngleNum34Kt, Storm34KtExtent As Short
         Dim FloodHours As Short
         Dim Bearing_Storm_to_EvacLocation, MobilizeTime, EvacTime, CloseTime As Short
@@ -35,8 +35,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         Dim Dist_EEC_To_CenDirectHitLatLon_NM As Single
         Dim AzimuthArray(36) As Single
         Dim ColorPen As System.Drawing.Pen
-        Dim DecArcNum, CircleAreaColor, EveryOtherDecArc, NumDecArcsToDo As Short
-        Dim GeoRing As RingShape
+        Dim DecArcNum, EvacIndex, EveryOtherDecArc, NumDecArcsToDo As Short
         Dim TextLayer, StormErrorConelayer As InMemoryFeatureLayer
         ' Static values persist between calls. The saved speed is what lets a locked arc keep its
         ' size.
@@ -44,51 +43,51 @@ Partial Public Class mapDraw_ThinkGeoV6
         Dim TextFont As System.Drawing.Font
         Dim CircleArc As EllipseShape
         Dim myLayerOverlay As DesktopEdition.LayerOverlay
-        Dim SettingsFilename As String
+        Dim overlayName As String
         Static DAlocation As String
         Static ClearanceHours As Integer
         Dim CEFnum, AzimuthArrayCEF, AnglePos As Short
         Dim CollinearDist, CollinearAngle As Short
         Dim StretchLatBy As Single
 
-        Dim IsWindZone, ClrTimeNotMinPreDecArc As Boolean
+        Dim IsWindZone, IsFacility As Boolean
 
         Static Lon(36) As Single
         Static Lat(36) As Single
 
         ' New code to create a Dec Arc layer name for the overlay
-        SettingsFilename = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_DecisionArc_" & ChosenEvacLocation
+        overlayName = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_DecisionArc_" & ChosenEvacLocation
         ' The overlay key is built from storm, advisory and location, so redrawing the same case
         ' replaces the earlier overlay rather than stacking another.
-        If Map.Overlays.Contains(SettingsFilename) Then
-            RemoveExistingMapLayer(SettingsFilename)
+        If Map.Overlays.Contains(overlayName) Then
+            RemoveExistingMapLayer(overlayName)
         End If
 
         If ProgramHasTides Then ComputeDirectHitTimes()
 
         DecArcNum = 0
         Do
-            CircleAreaColor = DecArcEvacLocation(1)
-            CircleAreaColor = ChosenEvacLocation
+            EvacIndex = DecArcEvacLocation(1)
+            EvacIndex = ChosenEvacLocation
 
             ClosestEdgeCoordsNum = -1
-            For JunkValue = 0 To NumCountiesWithWindsComputed - 1
+            For EdgeCoordsNum = 0 To NumCountiesWithWindsComputed - 1
 
-                If State(EdgeCoordsArray(JunkValue).StateNumber).Abbrev = EvacScenario(CircleAreaColor).StateAbbrev AndAlso UCase(RTrim(EdgeCoordsArray(JunkValue).CountyName)) = UCase(RTrim(EvacScenario(CircleAreaColor).CountyName)) Then
+                If State(EdgeCoordsArray(EdgeCoordsNum).StateNumber).Abbrev = EvacScenario(EvacIndex).StateAbbrev AndAlso UCase(RTrim(EdgeCoordsArray(EdgeCoordsNum).CountyName)) = UCase(RTrim(EvacScenario(EvacIndex).CountyName)) Then
 
-                    ClosestEdgeCoordsNum = JunkValue
-                    DAlocation = EvacScenario(CircleAreaColor).StateAbbrev & " " & RTrim(EvacScenario(CircleAreaColor).CountyName)
-                    ThisScenario = EvacScenario(CircleAreaColor).ScenarioAbbrev
-                    EvacScenario(CircleAreaColor).EdgeCoordsNumber = JunkValue
+                    ClosestEdgeCoordsNum = EdgeCoordsNum
+                    DAlocation = EvacScenario(EvacIndex).StateAbbrev & " " & RTrim(EvacScenario(EvacIndex).CountyName)
+                    ThisScenario = EvacScenario(EvacIndex).ScenarioAbbrev
+                    EvacScenario(EvacIndex).EdgeCoordsNumber = EdgeCoordsNum
                     Exit For
                 End If
-            Next JunkValue
+            Next EdgeCoordsNum
             ' The location has no computed edge coordinates, so nothing more is drawn.
             ' DecArcComputed and the legend flag stay as they were.
             If ClosestEdgeCoordsNum = -1 Then Exit Sub
 
             DisplayTideNote = False
-            If EvacScenario(CircleAreaColor).HasTideProblem Then DisplayTideNote = True
+            If EvacScenario(EvacIndex).HasTideProblem Then DisplayTideNote = True
 
             ' Starts larger than any real distance, so the first edge point is always taken.
             Dist_EEC_To_CenDirectHitLatLon_NM = 10000
@@ -106,7 +105,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 If LonDiffNM < 0 Then Bearing_Storm_to_EvacLocation = 270 Else Bearing_Storm_to_EvacLocation = 90
                 ' Turns the storm-to-location direction into a reversed 10-degree sector from 1 to
                 ' 36. Example: due east with no latitude difference gives 90, then 9, then 27.
-                AngleFromCenter = Bearing_Storm_to_EvacLocation + (System.Math.Atan(LatDiffNM / LonDiffNM) * 180 / 3.1416F)
+                AngleFromCenter = Bearing_Storm_to_EvacLocation + (System.Math.Atan(LatDiffNM / LonDiffNM) * 180 / PI)
                 AngleFromCenter = CInt(AngleFromCenter / 10)  ' to see what number set this angle is in
                 AngleFromCenter = AngleFromCenter + 18  '* five less than the actual 180 degree difference, in other words to match the arc angles (CirX's)
                 If AngleFromCenter > 36 Then AngleFromCenter = AngleFromCenter - 36
@@ -122,8 +121,8 @@ Partial Public Class mapDraw_ThinkGeoV6
                 ' the straight-line distance. Example: Lat 3 and Lon 4 give cos = 0.8, so the
                 ' distance is 5.
                 BearingQuadrant = System.Math.Atan(LatDiffNM / LonDiffNM) ' 2nd and 4th Quadrant angles will be reciprocals of this, ie difference from 180 degrees (or pi radians)
-                TidalFloodTime = System.Math.Cos(BearingQuadrant)
-                Dist = LonDiffNM / TidalFloodTime
+                CosBearing = System.Math.Cos(BearingQuadrant)
+                Dist = LonDiffNM / CosBearing
 
                 If Dist < Dist_EEC_To_CenDirectHitLatLon_NM Then
                     Dist_EEC_To_CenDirectHitLatLon_NM = Dist
@@ -137,22 +136,22 @@ Partial Public Class mapDraw_ThinkGeoV6
             Next JLat
 
             ' Settings are 1-based; this makes them 0-based array indexes, clamped at 0.
-            ClrTimeInXYZ = EvacScenario(CircleAreaColor).Response - 1
-            If ClrTimeInXYZ < 0 Then ClrTimeInXYZ = 0
-            ClrTimeInXY = EvacScenario(CircleAreaColor).Occupancy - 1
-            If ClrTimeInXY < 0 Then ClrTimeInXY = 0
-            ClrTimeInGroup = EvacScenario(CircleAreaColor).UserSSCat - 1
-            If ClrTimeInGroup < 0 Then ClrTimeInGroup = 0
+            ResponseIndex = EvacScenario(EvacIndex).Response - 1
+            If ResponseIndex < 0 Then ResponseIndex = 0
+            OccupancyIndex = EvacScenario(EvacIndex).Occupancy - 1
+            If OccupancyIndex < 0 Then OccupancyIndex = 0
+            CategoryIndex = EvacScenario(EvacIndex).UserSSCat - 1
+            If CategoryIndex < 0 Then CategoryIndex = 0
 
-            ClrTimeNotMinPreDecArc = EvacScenario(CircleAreaColor).Facility
-            If ClrTimeNotMinPreDecArc = True Then
-                CEFnum = EvacScenario(CircleAreaColor).FacilityNumber
+            IsFacility = EvacScenario(EvacIndex).Facility
+            If IsFacility = True Then
+                CEFnum = EvacScenario(EvacIndex).FacilityNumber
                 ' The +0.01 stops CShort's round-half-to-even from pulling x.5 down. Example: 2.5
                 ' becomes 2.51, which gives 3 instead of 2.
-                MobilizeTime = CShort(FacilityData(CEFnum).MobilizeTime(ClrTimeInGroup) + 0.01)
-                If UseEvacBuffer Then MobilizeTime = CShort(CInt(FacilityData(CEFnum).MobilizeTime(ClrTimeInGroup) + 0.01) + EvacScenario(CircleAreaColor).BufferHrs)
-                EvacTime = CShort(FacilityData(CEFnum).EvacTime(ClrTimeInXYZ, ClrTimeInXY, ClrTimeInGroup) + 0.01)
-                CloseTime = CShort(FacilityData(CEFnum).CloseTime(ClrTimeInGroup) + 0.01)
+                MobilizeTime = CShort(FacilityData(CEFnum).MobilizeTime(CategoryIndex) + 0.01)
+                If UseEvacBuffer Then MobilizeTime = CShort(CInt(FacilityData(CEFnum).MobilizeTime(CategoryIndex) + 0.01) + EvacScenario(EvacIndex).BufferHrs)
+                EvacTime = CShort(FacilityData(CEFnum).EvacTime(ResponseIndex, OccupancyIndex, CategoryIndex) + 0.01)
+                CloseTime = CShort(FacilityData(CEFnum).CloseTime(CategoryIndex) + 0.01)
 
                 CntyLat = 40.65
                 CntyLon = 74.0#
@@ -187,14 +186,14 @@ Partial Public Class mapDraw_ThinkGeoV6
                     Case 220 To 360
                         AnglePos = 5
                 End Select
-                FloodHours = CShort(FacilityData(CEFnum).FloodHrsBefore(AnglePos, ClrTimeInGroup) + 0.01)
+                FloodHours = CShort(FacilityData(CEFnum).FloodHrsBefore(AnglePos, CategoryIndex) + 0.01)
                 IsWindZone = FacilityData(CEFnum).AffectedType = 2 OrElse FacilityData(CEFnum).AffectedType = 1
                 ' For affected types 1 and 2, CloseTime now includes FloodHours. The legend
                 ' subtracts FloodHours again so it shows the close time alone.
                 If IsWindZone Then CloseTime = CShort(CloseTime + FloodHours)
             Else
-                ClearanceHours = CInt(EvacScenario(CircleAreaColor).ClrTime(ClrTimeInXYZ, ClrTimeInXY, ClrTimeInGroup) + 0.01)
-                If UseEvacBuffer Then ClearanceHours = CInt(EvacScenario(CircleAreaColor).ClrTime(ClrTimeInXYZ, ClrTimeInXY, ClrTimeInGroup) + 0.01) + EvacScenario(CircleAreaColor).BufferHrs
+                ClearanceHours = CInt(EvacScenario(EvacIndex).ClrTime(ResponseIndex, OccupancyIndex, CategoryIndex) + 0.01)
+                If UseEvacBuffer Then ClearanceHours = CInt(EvacScenario(EvacIndex).ClrTime(ResponseIndex, OccupancyIndex, CategoryIndex) + 0.01) + EvacScenario(EvacIndex).BufferHrs
 
             End If
 
@@ -209,9 +208,9 @@ Partial Public Class mapDraw_ThinkGeoV6
                 Storm34KtExtent = AngleNum34Kt
                 StormMiles = CurrentTotMiles + Storm34KtExtent
                 ' Goes negative once the 34-kt extent has passed the location.
-                If CircleAreaColor = ChosenEvacLocation Then DirectDistanceTo34Kt(JLat) = CollinearDist - StormMiles
+                If EvacIndex = ChosenEvacLocation Then DirectDistanceTo34Kt(JLat) = CollinearDist - StormMiles
                 If StormMiles >= CollinearDist Then
-                    EvacScenario(CircleAreaColor).ArriveHr34Kt = JLat
+                    EvacScenario(EvacIndex).ArriveHr34Kt = JLat
                     Exit Do
                 End If
                 JLat = JLat + 1
@@ -247,7 +246,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
             DecArcNum = DecArcNum + 1
 
-            If EvacScenario(CircleAreaColor).Facility Then
+            If EvacScenario(EvacIndex).Facility Then
                 ' Facilities always get four arcs.
                 If FacilityData(CEFnum).AffectedType = 2 Then EveryOtherDecArc = 4 Else EveryOtherDecArc = 4
                 Select Case DecArcNum
@@ -296,22 +295,22 @@ Partial Public Class mapDraw_ThinkGeoV6
                 ' Dividing by 60 turns the arc distance into degrees of latitude. Longitudes here
                 ' are positive west, so subtracting the sine puts index 9 (90 degrees) to the
                 ' east. The signs are flipped when plotted.
-                Lon(AngleNumber) = CSng(GcLon - (System.Math.Sin(AngleNumber * 10 * 0.0174533F) * (DecArcSpeedSum / 60) * AzimuthArray(AngleNumber)))
+                Lon(AngleNumber) = CSng(GcLon - (System.Math.Sin(AngleNumber * 10 * RADIANFACTOR) * (DecArcSpeedSum / 60) * AzimuthArray(AngleNumber)))
                 ' Longitudes are kept from going below 0.
                 If Lon(AngleNumber) < 0 Then Lon(AngleNumber) = 0
-                Lat(AngleNumber) = CSng(GcLat + (System.Math.Cos(AngleNumber * 10 * 0.0174533F) * (DecArcSpeedSum / 60)))
+                Lat(AngleNumber) = CSng(GcLat + (System.Math.Cos(AngleNumber * 10 * RADIANFACTOR) * (DecArcSpeedSum / 60)))
             Next AngleNumber
 
             ' Added to inform that at least one error cone has been computed.. and must be displayed based on the main screen
             DecArcComputed = True
 
-            If Map.Overlays.Contains(SettingsFilename) Then
-                myLayerOverlay = CType(Map.Overlays(SettingsFilename), DesktopEdition.LayerOverlay)
+            If Map.Overlays.Contains(overlayName) Then
+                myLayerOverlay = CType(Map.Overlays(overlayName), DesktopEdition.LayerOverlay)
             Else
                 myLayerOverlay = New DesktopEdition.LayerOverlay
             End If
             TextLayer = New InMemoryFeatureLayer
-            myLayerOverlay.Name = SettingsFilename
+            myLayerOverlay.Name = overlayName
 
             ' This routine plots the dot for DirectHit
 
@@ -328,8 +327,6 @@ Partial Public Class mapDraw_ThinkGeoV6
             myLayerOverlay.Layers.Add(TextLayer)
 
             ' Now place the circles
-            GeoRing = New RingShape
-
             Dim pointCollection As New LatLonPointCollection
 
             For AngleNumber = 1 To 36
@@ -349,13 +346,13 @@ Partial Public Class mapDraw_ThinkGeoV6
 
             ' end of creating the error cone mult-polygon
 
-            If Not Map.Overlays.Contains(SettingsFilename) Then Map.Overlays.Add(SettingsFilename, myLayerOverlay)
+            If Not Map.Overlays.Contains(overlayName) Then Map.Overlays.Add(overlayName, myLayerOverlay)
 
             ' County legends get one line per arc, facilities get a single line.
-            If Not EvacScenario(CircleAreaColor).Facility Then DecArcNumberOfLines = DecArcNum Else DecArcNumberOfLines = 1
+            If Not EvacScenario(EvacIndex).Facility Then DecArcNumberOfLines = DecArcNum Else DecArcNumberOfLines = 1
 
             ' Time to do the labels
-            If EvacScenario(CircleAreaColor).Facility Then
+            If EvacScenario(EvacIndex).Facility Then
                 If FacilityData(CEFnum).AffectedType = 2 Then
                     DecArcMessage(1) = "FLOOD ARCS (use EYE) for: " & DAlocation & " - Hours: Mobilize " & Str(MobilizeTime)
                     DecArcMessage(1) &= " Evac" & Str(EvacTime) & "  Close" & Str(CloseTime - FloodHours) & "  Pre-Eye Flood" & Str(FloodHours)
@@ -386,7 +383,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             End If
 
             tmpString = ""
-            If EvacScenario(CircleAreaColor).Facility Then ' facitilies get the label of mob, evac, close
+            If EvacScenario(EvacIndex).Facility Then ' facitilies get the label of mob, evac, close
                 Select Case DecArcNum
                     Case 1
                         If MobilizeTime > 0 Then tmpString = "Mob"
@@ -438,27 +435,27 @@ Partial Public Class mapDraw_ThinkGeoV6
     ''' and alternate track.
     ''' </summary>
     Protected Sub ShowErrorCone(ByVal theAdvisory As Advisory)
-        Dim SettingsFilename As String
+        Dim overlayName As String
         Dim StormErrorConeEXTlayer, StormErrorConelayer As InMemoryFeatureLayer
         Dim myLayerOverlay As DesktopEdition.LayerOverlay
         Dim pointCollectionAsWkt, wktString As String
 
-        SettingsFilename = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_ErrorCone"
+        overlayName = theAdvisory.Storm.Name & "_" & theAdvisory.AdvisoryNumber & "_ErrorCone"
 
         Select Case AlternateTrackSelection
             Case AlternateTrack.directHit
-                SettingsFilename = SettingsFilename & "_directHit_" & SelectedCounty.ToString
+                overlayName = overlayName & "_directHit_" & SelectedCounty.ToString
             Case AlternateTrack.Left
-                SettingsFilename = SettingsFilename & "_left"
+                overlayName = overlayName & "_left"
             Case AlternateTrack.Right
-                SettingsFilename = SettingsFilename & "_right"
+                overlayName = overlayName & "_right"
         End Select
 
         ' Already built for this key, so it is moved to position 4 and shown again instead of
         ' being rebuilt.
-        If Map.Overlays.Contains(SettingsFilename) Then
-            Map.Overlays.MoveTo(SettingsFilename, 4)
-            Map.Overlays(SettingsFilename).IsVisible = True
+        If Map.Overlays.Contains(overlayName) Then
+            Map.Overlays.MoveTo(overlayName, 4)
+            Map.Overlays(overlayName).IsVisible = True
             Exit Sub
         End If
         myLayerOverlay = New DesktopEdition.LayerOverlay
@@ -495,8 +492,8 @@ Partial Public Class mapDraw_ThinkGeoV6
         End If
 
         If myLayerOverlay.Layers.Count > 0 Then
-            myLayerOverlay.Name = SettingsFilename
-            Map.Overlays.Add(SettingsFilename, myLayerOverlay)
+            myLayerOverlay.Name = overlayName
+            Map.Overlays.Add(overlayName, myLayerOverlay)
         End If
 
     End Sub
