@@ -313,10 +313,8 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' point with the same text already exists.
         Dim dictDataPoints As Dictionary(Of String, Double)
         dictDataPoints = ChangePointDataToString(windProjs)
-        Dim i As Integer = 0
 
-        Dim bIsNW As Boolean = False 'NorthWest
-        'Determine if the NW quadrant exists in the windProjs
+        ' The four corners of the box.
         If Not dictDataPoints.ContainsKey(minLon & ";" & maxLat.ToString) Then
             dictDataPoints.Add(minLon.ToString & ";" & maxLat.ToString, 0)
         End If
@@ -329,15 +327,11 @@ Partial Public Class mapDraw_ThinkGeoV6
         If Not dictDataPoints.ContainsKey(minLon & ";" & minLat.ToString) Then
             dictDataPoints.Add(minLon.ToString & ";" & minLat.ToString, 0)
         End If
-        ' i = 1 makes every step below exactly one buffer width (5 degrees). Setting bIsNW to True
-        ' makes the test below hold only when both longitude bounds are negative.
-        i = 1
-        bIsNW = True
-
-        If (bIsNW = (minLon < 0 AndAlso maxLon < 0)) Then
+        ' The top and bottom edges are filled only when both longitude bounds are negative.
+        If minLon < 0 AndAlso maxLon < 0 Then
             ' Fills the top and bottom edges every 5 degrees. The loop runs only when maxLon is
             ' not below minLon.
-            For j As Decimal = maxLon To minLon Step -surroundingPointsBuffer * i
+            For j As Decimal = maxLon To minLon Step -surroundingPointsBuffer
                 If Not dictDataPoints.ContainsKey(j.ToString & ";" & maxLat.ToString) Then
                     dictDataPoints.Add(j.ToString & ";" & maxLat.ToString, 0)
                 End If
@@ -349,7 +343,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
         ' Fills the left and right edges from maxLat down to minLat. For example, 35 down to 20
         ' adds points at 35, 30, 25 and 20.
-        For j As Decimal = maxLat To minLat Step -surroundingPointsBuffer * i
+        For j As Decimal = maxLat To minLat Step -surroundingPointsBuffer
             If Not dictDataPoints.ContainsKey(maxLon.ToString & ";" & j.ToString) Then
                 dictDataPoints.Add(maxLon.ToString & ";" & j.ToString, 0)
             End If
