@@ -246,11 +246,11 @@ Partial Public Class mapDraw_ThinkGeoV6
         If (Map.Overlays.Contains(overlayName)) Then
             Map.Overlays(overlayName).IsVisible = True
         Else
-            Dim countTo As Integer
+            Dim countFrom As Integer
             If (theAdvisory.IsALTAdvisory) Then
-                countTo = theAdvisory.OrigionalAdvisoryCount
+                countFrom = theAdvisory.OrigionalAdvisoryCount
             Else
-                countTo = theAdvisory.AdvisoryCountPosition
+                countFrom = theAdvisory.AdvisoryCountPosition
             End If
             Dim theActualOverlay As New LayerOverlay
             Dim currentLoc As LatLonPoint = Nothing
@@ -318,11 +318,10 @@ Partial Public Class mapDraw_ThinkGeoV6
             ' The first segment joins the given advisory's location to the first advisory in the
             ' loop. Each later segment joins an advisory to the one before it.
             currentLoc = theAdvisory.CurrentLocation
-            Dim countFrom As Integer = countTo
-            Dim countToo As Integer = theAdvisory.Storm.Advisories.Count - 1
+            Dim countTo As Integer = theAdvisory.Storm.Advisories.Count - 1
             ' If countFrom is past the last index, the loop adds no features. The empty overlay is
             ' still added under overlayName.
-            For i As Integer = countFrom To countToo
+            For i As Integer = countFrom To countTo
                 Dim theAdv As Advisory = theAdvisory.Storm.Advisories(i)
                 If currentLoc IsNot Nothing Then
                     'Actual Track line
