@@ -65,56 +65,50 @@ Partial Public Class mapDraw_ThinkGeoV6
 #Region "Map and Map Events"
 
     Private Sub Map_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Dim linenum As String = ""
+        Dim ClickFile As String = ""
         Dim erasenum As Short
         Dim erasedist As Single
         Dim erasedistLon As Single
         Dim erasedistLat As Single
         Dim ThisLat, ThisLon As Single
         Dim iCountHeight As Integer
-        Dim PixPerLatDegree As Single
+        Dim DegreesPerPixelLat As Single
         Dim iCountWidth As Integer
-        Dim PixPerLonDegree As Single
+        Dim DegreesPerPixelLon As Single
         Dim FirstPoint As Short
-        Dim SecondPoint As Short
         Dim FirstLat As Single
         Dim FirstLon As Single
         Dim SecondLat As Single
         Dim SecondLon As Single
-        Dim ViewPopOut As Boolean
-        Dim ATPreviousSegNauticalText As String = ""
+        Dim ClickLine As String = ""
 
         _mouseClickLocation = e
 
-        If e.Button = MouseButtons.Right Then
-            ViewPopOut = True
-        End If
-
         iCountHeight = Map.Height
-        ' Despite the name, this is degrees per pixel, not pixels per degree. For example, a
-        ' 40-degree span over an 800-pixel map gives 0.05 degrees per pixel.
-        PixPerLatDegree = LatitudeHeight / iCountHeight
+        ' Degrees per pixel. For example, a 40-degree span over an 800-pixel map gives 0.05
+        ' degrees per pixel.
+        DegreesPerPixelLat = LatitudeHeight / iCountHeight
 
         iCountWidth = Map.Width
-        PixPerLonDegree = LongitudeWidth / iCountWidth
+        DegreesPerPixelLon = LongitudeWidth / iCountWidth
 
         ' Screen Y grows downward, so latitude is counted down from the top edge while longitude
         ' is counted right from the left edge.
-        LastClickedMapPosition.Lat = CSng(Map.CurrentExtent.UpperLeftPoint.Y - (e.Location.Y * PixPerLatDegree))
-        LastClickedMapPosition.Lon = CSng(Map.CurrentExtent.LowerLeftPoint.X + (e.Location.X * PixPerLonDegree))
+        LastClickedMapPosition.Lat = CSng(Map.CurrentExtent.UpperLeftPoint.Y - (e.Location.Y * DegreesPerPixelLat))
+        LastClickedMapPosition.Lon = CSng(Map.CurrentExtent.LowerLeftPoint.X + (e.Location.X * DegreesPerPixelLon))
         LastClickedMapPosition.PctLat = CSng(e.Location.Y / iCountHeight)  'used for the custom text pct placement
         LastClickedMapPosition.PctLon = CSng(e.Location.X / iCountWidth)  'used for the custom text pct placement
 
         If RecordingClicksToLatLonFile Then
             Try
                 'create a lat-lon file to be used with the canned track capability
-                linenum = Folders.HurrevacAppDataDirectory & "\latslons.txt"
+                ClickFile = Folders.HurrevacAppDataDirectory & "\latslons.txt"
                 ' Append mode adds one "lat,lon" line per click. If writing fails, the click falls
                 ' through to the modes below instead of exiting.
-                FileOpen(4, linenum, OpenMode.Append)
-                ATPreviousSegNauticalText = Format(LastClickedMapPosition.Lat, "##.##")
-                ATPreviousSegNauticalText = ATPreviousSegNauticalText & "," + Format(LastClickedMapPosition.Lon, "###.##")
-                PrintLine(4, ATPreviousSegNauticalText)
+                FileOpen(4, ClickFile, OpenMode.Append)
+                ClickLine = Format(LastClickedMapPosition.Lat, "##.##")
+                ClickLine = ClickLine & "," + Format(LastClickedMapPosition.Lon, "###.##")
+                PrintLine(4, ClickLine)
                 ' With no arguments, FileClose closes every file opened through FileOpen, not just
                 ' file 4.
                 FileClose()
