@@ -23,7 +23,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         If windPoly Is Nothing OrElse windPoly.Points.Count = 0 Then Return probLayer
 
         probLayer.InternalFeatures.Add(New Feature(windPoly))
-        probLayer.Transparency = wind_prob_transparancy
+        probLayer.Transparency = wind_prob_transparency
         probLayer.DrawingQuality = DrawingQuality.HighQuality
 
         Dim sizeCalc As Decimal

@@ -77,7 +77,7 @@ Partial Public Class mapDraw_ThinkGeoV6
     Public Shared FLOODS_POSSIBLE_COLOR As Core.GeoColor = Core.GeoColor.FromArgb(255, 238, 238, 0) 'Yellow
 
     Private degree_Divides As Storm.WindProbabilityDetail = Storm.WindProbabilityDetail.Maximum
-    Private wind_prob_transparancy As Integer = 150
+    Private wind_prob_transparency As Integer = 150
 
     Private _mapSettings As MapSettings
 
