@@ -193,7 +193,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 If lastPoint IsNot Nothing Then
                     ' Each segment runs from this advisory back to the previous point. The negated
                     ' longitude is written first, as the WKT x coordinate.
-                    Dim advStr As String = "LINESTRING (" & -adv.CurrentLocation.Lon.ToString() & " " & adv.CurrentLocation.Lat & ", " & -lastPoint.Lon & " " & lastPoint.Lat & ")"
+                    Dim advStr As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -adv.CurrentLocation.Lon, adv.CurrentLocation.Lat, -lastPoint.Lon, lastPoint.Lat)
                     ' Insert(0) prepends, so features end up in reverse of walk order.
                     trackLine.InternalFeatures.Insert(0, New ThinkGeo.MapSuite.Core.Feature(New ThinkGeo.MapSuite.Core.LineShape(advStr)))
                 End If
@@ -224,7 +224,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
             ' This final segment joins the last earlier point to the current position. It is drawn
             ' only if at least one earlier advisory was found.
-            Dim advStr As String = "LINESTRING (" & -theAdvisory.CurrentLocation.Lon.ToString() & " " & theAdvisory.CurrentLocation.Lat & ", " & -lastPoint.Lon.ToString() & " " & lastPoint.Lat.ToString() & ")"
+            Dim advStr As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -theAdvisory.CurrentLocation.Lon, theAdvisory.CurrentLocation.Lat, -lastPoint.Lon, lastPoint.Lat)
             trackLine.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Color = GeoColor.SimpleColors.DarkBlue
             trackLine.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20
             trackLine.InternalFeatures.Insert(0, New ThinkGeo.MapSuite.Core.Feature(New ThinkGeo.MapSuite.Core.LineShape(advStr)))

@@ -86,7 +86,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         ' Each segment runs from the previous position to this one, so the first position only
         ' sets the start point.
         If x > 1 Then
-          stormPath = New LineShape("LINESTRING (" & A_PublicSubs.ExerWizard3Lons(x).ToString & " " & A_PublicSubs.ExerWizard3Lats(x).ToString & ", " & startPoint.Lon.ToString & " " & startPoint.Lat.ToString & ")")
+          stormPath = New LineShape(String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", A_PublicSubs.ExerWizard3Lons(x), A_PublicSubs.ExerWizard3Lats(x), startPoint.Lon, startPoint.Lat))
           Dim aLine As New Feature(stormPath)
           lineLayer.InternalFeatures.Add(aLine)
         End If
@@ -135,7 +135,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         aPoint = New Feature(New PointShape(A_PublicSubs.ExerWizard4Fcsts(A_PublicSubs.ExerciseThisAdvisory, x).Lon, A_PublicSubs.ExerWizard4Fcsts(A_PublicSubs.ExerciseThisAdvisory, x).Lat))
         lineLayer.InternalFeatures.Add(aPoint)
         If x > 0 Then
-          stormPath = New LineShape("LINESTRING (" & A_PublicSubs.ExerWizard4Fcsts(A_PublicSubs.ExerciseThisAdvisory, x).Lon.ToString & " " & A_PublicSubs.ExerWizard4Fcsts(A_PublicSubs.ExerciseThisAdvisory, x).Lat.ToString & ", " & startPoint.Lon.ToString & " " & startPoint.Lat.ToString & ")")
+          stormPath = New LineShape(String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", A_PublicSubs.ExerWizard4Fcsts(A_PublicSubs.ExerciseThisAdvisory, x).Lon, A_PublicSubs.ExerWizard4Fcsts(A_PublicSubs.ExerciseThisAdvisory, x).Lat, startPoint.Lon, startPoint.Lat))
           Dim aLine As New Feature(stormPath)
           lineLayer.InternalFeatures.Add(aLine)
         End If
@@ -217,7 +217,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             ' The square extends FORECAST_POINT_SIZE (0.05 degrees) each side of the position, so
             ' it is 0.1 degrees wide.
             aPoint = New Feature(New RectangleShape(-forecast.LatLon.Lon - FORECAST_POINT_SIZE, forecast.LatLon.Lat + FORECAST_POINT_SIZE, -forecast.LatLon.Lon + FORECAST_POINT_SIZE, forecast.LatLon.Lat - FORECAST_POINT_SIZE))
-            Dim areaString As String = "LINESTRING (" & -forecast.LatLon.Lon.ToString & " " & forecast.LatLon.Lat & ", " & -startPoint.Lon & " " & startPoint.Lat & ")"
+            Dim areaString As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -forecast.LatLon.Lon, forecast.LatLon.Lat, -startPoint.Lon, startPoint.Lat)
             stormPath = New LineShape(areaString)
             Dim aLine As New Feature(stormPath)
 
@@ -232,7 +232,7 @@ Partial Public Class mapDraw_ThinkGeoV6
 
             startPoint = forecast.LatLon
           Else
-            Dim aString As String = "LINESTRING (" & -forecast.LatLon.Lon.ToString & " " & forecast.LatLon.Lat & ", " & -startPoint.Lon & " " & startPoint.Lat & ")"
+            Dim aString As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -forecast.LatLon.Lon, forecast.LatLon.Lat, -startPoint.Lon, startPoint.Lat)
             aPoint = New Feature(New LineShape(aString))
             stormLayer.Open()
             stormLayer.EditTools.BeginTransaction()
@@ -246,7 +246,7 @@ Partial Public Class mapDraw_ThinkGeoV6
         'create layer for the currentfull advisory
         aPoint = New Feature(New PointShape(-forecast.LatLon.Lon, forecast.LatLon.Lat))
         aPoint.ColumnValues("advisoryNumber") = theAdvisory.AdvisoryNumber
-        Dim areaString As String = "LINESTRING (" & -forecast.LatLon.Lon.ToString & " " & forecast.LatLon.Lat & ", " & -startPoint.Lon & " " & startPoint.Lat & ")"
+        Dim areaString As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -forecast.LatLon.Lon, forecast.LatLon.Lat, -startPoint.Lon, startPoint.Lat)
         stormPath = New LineShape(areaString)
         Dim aLine As New Feature(stormPath)
 
