@@ -190,10 +190,10 @@ Partial Public Class mapDraw_ThinkGeoV6
                 End If
             Next oneTag
 
-            ' The overlay is named before it is added so the Contains check above finds it on
+            ' The overlay is added under its name as key so the Contains check above finds it on
             ' later calls.
             lo.Name = layerName
-            Map.Overlays.Add(lo)
+            Map.Overlays.Add(layerName, lo)
         End If
     End Sub
 
