@@ -224,4 +224,26 @@ Public Class GisTests
             h.Close()
         End Try
     End Sub
+
+    ' Job 47: a maps folder whose pictures are no county map (the weather service's window maps) still
+    ' opens the graphics viewer, which lists NONE.
+    <Fact>
+    Public Sub RasterViewerOpensWithoutACountyMap()
+        _host.MainForm()
+        Dim maps As String = Path.Combine(_host.DataRoot, "windowmaps")
+        Directory.CreateDirectory(maps)
+        Using b As New Bitmap(4, 4)
+            b.Save(Path.Combine(maps, "TXS_WINDOW_20050824.png"), Imaging.ImageFormat.Png)
+        End Using
+        Dim kept As String = Global.Ellaza.A_PublicSubs.Folders.MapsFileDirectory
+        Global.Ellaza.A_PublicSubs.Folders.MapsFileDirectory = maps
+        Dim v As Global.Ellaza.RasterMapViewerForm = Global.Ellaza.My.MyProject.Forms.RasterMapViewerForm
+        Try
+            v.Show()
+            Assert.Equal({"NONE"}, v.MapsCombo.Items.Cast(Of Object).Select(Function(x) x.ToString()).ToArray())
+        Finally
+            v.Close()
+            Global.Ellaza.A_PublicSubs.Folders.MapsFileDirectory = kept
+        End Try
+    End Sub
 End Class

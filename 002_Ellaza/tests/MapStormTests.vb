@@ -447,4 +447,28 @@ Public Class MapStormTests
         f.txtSpecificHour.TextBox.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtSpecificHour.TextBox, {New KeyEventArgs(Keys.Return)})
         Assert.Equal(hour, P.activeStorms.SelectedStorm.SelectedAdvisory.CurrentHour)
     End Sub
+
+    ' Job 17: a speed that Adjust Speed refuses (over 60 kt) and that is then cancelled is not kept; the
+    ' dialog offers what it offered before.
+    <Fact>
+    Public Sub RefusedAndCancelledArcSpeedIsNotKept()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveSettingsTreeView.Nodes, "Adjust Speed...")
+        Dim offered As New List(Of String)
+        For Each typed As String In {"99", Nothing}
+            Using TestTools.WhenShown(Of Global.Ellaza.DecArcSpeedForm)(Sub(d)
+                                                                         offered.Add(d.AssumedSpeedText.Text)
+                                                                         If typed IsNot Nothing Then
+                                                                             d.AssumedSpeedText.Text = typed
+                                                                             d.OKButton.PerformClick()
+                                                                         End If
+                                                                         d.CancelBtn.PerformClick()
+                                                                     End Sub)
+                f.ActiveSettingsTreeView.SelectedNode = n
+            End Using
+            f.ActiveSettingsTreeView.SelectedNode = n.Parent
+        Next
+        Assert.Equal(offered(0), offered(1))
+        Assert.Contains("No forward speeds greater than 60kt!", _host.Messages)
+    End Sub
 End Class
