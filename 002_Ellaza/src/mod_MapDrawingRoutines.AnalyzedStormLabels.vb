@@ -116,7 +116,7 @@ Partial Module mod_MapDrawingRoutines
         Dim OldIndex As Short
         Dim MapHeight As Short
         Dim MapWidth As Short
-        Dim CharWidth As Short
+        Dim PlotInterval As Short
 
 
         EdgeBufferSize = 0
@@ -124,9 +124,8 @@ Partial Module mod_MapDrawingRoutines
 
         MapHeight = CShort(My.Forms.Ellaza.StormMap.Height)
         MapWidth = CShort(My.Forms.Ellaza.StormMap.Width)
-        ' CharWidth holds the plot interval, not a character width. It steps forecast indices and
-        ' scales HourDay.
-        CharWidth = AdvisoryLabelsWanted.PlotInterval
+        ' The plot interval steps forecast indices and scales HourDay.
+        PlotInterval = AdvisoryLabelsWanted.PlotInterval
         NumberPastAdvisories = AdvisoryLabelsWanted.PlotInterval \ 6
         ' This is a threshold in degrees, compared with the distance from the point to a cell
         ' corner.
@@ -499,13 +498,13 @@ NextStormLabelTypeStartHere2:
                             ' 4th at 24 or less below 120; every 8th at 48 or less below 240.
                             ' Anything else is not labelled.
                             If LongitudeWidth < 30 Then
-                                If CharWidth = 6 Then
+                                If PlotInterval = 6 Then
                                     PlotPastLabel = True
                                     GoTo EndofLONGdegree
                                 End If
                             End If
                             If NumberPastLabelsThisRecord / 2 = Int(NumberPastLabelsThisRecord / 2) Then
-                                If CharWidth <= 12 Then
+                                If PlotInterval <= 12 Then
                                     If LongitudeWidth < 60 Then
                                         PlotPastLabel = True
                                         GoTo EndofLONGdegree
@@ -513,7 +512,7 @@ NextStormLabelTypeStartHere2:
                                 End If
                             End If
                             If NumberPastLabelsThisRecord / 4 = Int(NumberPastLabelsThisRecord / 4) Then
-                                If CharWidth <= 24 Then
+                                If PlotInterval <= 24 Then
                                     If LongitudeWidth < 120 Then
                                         PlotPastLabel = True
                                         GoTo EndofLONGdegree
@@ -521,7 +520,7 @@ NextStormLabelTypeStartHere2:
                                 End If
                             End If
                             If NumberPastLabelsThisRecord / 8 = Int(NumberPastLabelsThisRecord / 8) Then
-                                If CharWidth <= 48 Then
+                                If PlotInterval <= 48 Then
                                     If LongitudeWidth < 240 Then
                                         PlotPastLabel = True
                                     End If
@@ -738,16 +737,16 @@ DoForecastLabels:
 
             ' The first pass is diverted to index 0, the current position. After it is labelled or
             ' skipped, the code jumps back with the start index restored, so the step sequence is
-            ' unchanged. For example, CharWidth 12 and RightIndex 2 give indices 0, 7, 19, 31 …
+            ' unchanged. For example, PlotInterval 12 and RightIndex 2 give indices 0, 7, 19, 31 …
             ' 115.
-            For NewIndex = CShort(CharWidth - (3 + RightIndex)) To 117 - RightIndex Step CharWidth
-                If NewIndex = CharWidth - (3 + RightIndex) Then
+            For NewIndex = CShort(PlotInterval - (3 + RightIndex)) To 117 - RightIndex Step PlotInterval
+                If NewIndex = PlotInterval - (3 + RightIndex) Then
                     DoFiveDayPoint = True
                     NewIndex = 0
                     PlotPastLabel = True
                 End If
 traverseLoopandDoFive:
-                ' A negative start index (CharWidth less than 3 + RightIndex) is skipped. Index 0
+                ' A negative start index (PlotInterval less than 3 + RightIndex) is skipped. Index 0
                 ' was still handled, because the check at the loop head runs first.
                 If NewIndex < 0 Then GoTo NextMapPoint
                 'the following checks is for 5-day advisories
@@ -768,9 +767,9 @@ traverseLoopandDoFive:
                 BestFcstLabelCount = BestFcstLabelCount + 1
                 If BestFcstLabelCount = 1 Then FirstFcstLat = FcstLat(NewIndex)
                 ' HourDay comes from the count of accepted points, not from NewIndex. For example,
-                ' CharWidth 12 at the third accepted point gives 36. Points skipped below have
+                ' PlotInterval 12 at the third accepted point gives 36. Points skipped below have
                 ' already been counted, so later hours keep advancing.
-                HourDay = CharWidth * BestFcstLabelCount
+                HourDay = PlotInterval * BestFcstLabelCount
                 If AnalyzedStorm_WantedItems.BriefingDisplayTypeLessSpecific = True Then
                     ' Hours 72, 96 and 120 are dropped in the less specific briefing display, but
                     ' they were already counted.
@@ -781,7 +780,7 @@ traverseLoopandDoFive:
                 ' for each tier.
                 If HourDay / 6 = Int(HourDay / 6) Then
                     TempInt3 = 30
-                    If CharWidth <= 6 Then
+                    If PlotInterval <= 6 Then
                         If LongitudeWidth < TempInt3 Then
                             PlotPastLabel = True
                             GoTo EndofDegree
@@ -790,7 +789,7 @@ traverseLoopandDoFive:
                 End If
                 If HourDay / 12 = Int(HourDay / 12) Then
                     TempInt3 = 60
-                    If CharWidth <= 12 Then
+                    If PlotInterval <= 12 Then
                         If LongitudeWidth < TempInt3 Then
                             PlotPastLabel = True
                             GoTo EndofDegree
@@ -799,7 +798,7 @@ traverseLoopandDoFive:
                 End If
                 If HourDay / 24 = Int(HourDay / 24) Then
                     TempInt3 = 120
-                    If CharWidth <= 24 Then
+                    If PlotInterval <= 24 Then
                         If LongitudeWidth < TempInt3 Then
                             PlotPastLabel = True
                             GoTo EndofDegree
@@ -808,7 +807,7 @@ traverseLoopandDoFive:
                 End If
                 If HourDay / 48 = Int(HourDay / 48) Then
                     TempInt3 = 240
-                    If CharWidth <= 48 Then
+                    If PlotInterval <= 48 Then
                         If LongitudeWidth < TempInt3 Then
                             PlotPastLabel = True
                         End If
@@ -971,7 +970,7 @@ NextMapPoint:
                 ' would step from 0 instead of from the start index.
                 If DoFiveDayPoint = True Then
                     DoFiveDayPoint = False
-                    NewIndex = CShort(CharWidth - (3 + RightIndex))
+                    NewIndex = CShort(PlotInterval - (3 + RightIndex))
                     GoTo traverseLoopandDoFive
                 End If
             Next NewIndex
