@@ -97,7 +97,7 @@ Partial Module mod_MapDrawingRoutines
         Dim HourDay As Single
         Dim CurrentColor As Short
         Dim TempInt1 As Short
-        Dim TempInt3 As Short
+        Dim WidthLimit As Short
         Dim RightIndex As Short
         Dim BestFcstLabelCount As Short
         Dim TempFcstIndex As Short
@@ -533,7 +533,7 @@ NextStormLabelTypeStartHere2:
                             End If
                         End If
 EndofLONGdegree:
-                        TempInt3 = 240
+                        WidthLimit = 240
                         If Not PlotPastLabel Then GoTo DontLabel
                         ' Advisories outside the view have already been counted, so the thinning
                         ' pattern stays fixed to the track and does not shift with panning.
@@ -776,45 +776,45 @@ traverseLoopandDoFive:
                     If HourDay = 72 OrElse HourDay = 96 OrElse HourDay = 120 Then GoTo NextMapPoint
                 End If
 
-                ' This uses the same thinning table as past labels. TempInt3 holds the width limit
-                ' for each tier.
+                ' This uses the same thinning table as past labels, with the width limit of each
+                ' tier.
                 If HourDay / 6 = Int(HourDay / 6) Then
-                    TempInt3 = 30
+                    WidthLimit = 30
                     If PlotInterval <= 6 Then
-                        If LongitudeWidth < TempInt3 Then
+                        If LongitudeWidth < WidthLimit Then
                             PlotPastLabel = True
                             GoTo EndofDegree
                         End If
                     End If
                 End If
                 If HourDay / 12 = Int(HourDay / 12) Then
-                    TempInt3 = 60
+                    WidthLimit = 60
                     If PlotInterval <= 12 Then
-                        If LongitudeWidth < TempInt3 Then
+                        If LongitudeWidth < WidthLimit Then
                             PlotPastLabel = True
                             GoTo EndofDegree
                         End If
                     End If
                 End If
                 If HourDay / 24 = Int(HourDay / 24) Then
-                    TempInt3 = 120
+                    WidthLimit = 120
                     If PlotInterval <= 24 Then
-                        If LongitudeWidth < TempInt3 Then
+                        If LongitudeWidth < WidthLimit Then
                             PlotPastLabel = True
                             GoTo EndofDegree
                         End If
                     End If
                 End If
                 If HourDay / 48 = Int(HourDay / 48) Then
-                    TempInt3 = 240
+                    WidthLimit = 240
                     If PlotInterval <= 48 Then
-                        If LongitudeWidth < TempInt3 Then
+                        If LongitudeWidth < WidthLimit Then
                             PlotPastLabel = True
                         End If
                     End If
                 End If
 EndofDegree:
-                TempInt3 = 240
+                WidthLimit = 240
                 If Not PlotPastLabel Then GoTo NextMapPoint
 
                 GetAdvyStatsThisHour(NewIndex, TempText1)
