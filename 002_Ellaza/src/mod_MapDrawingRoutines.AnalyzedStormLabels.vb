@@ -96,12 +96,12 @@ Partial Module mod_MapDrawingRoutines
         Dim PastHourDay As Short
         Dim HourDay As Single
         Dim CurrentColor As Short
-        Dim TempInt1 As Short
+        Dim AdvisoryHour As Short
         Dim WidthLimit As Short
-        Dim RightIndex As Short
+        Dim FcstHourOffset As Short
         Dim BestFcstLabelCount As Short
         Dim TempFcstIndex As Short
-        Dim TempString As String
+        Dim FcstHourOffsets As String
         Dim TempTextString As String
         Dim TempPrevText As String
         Dim TempText As String
@@ -723,12 +723,12 @@ DoForecastLabels:
             TempText1 = ""
             TempText2 = ""
 
-            ' TempInt1 is taken from the last two characters of the advisory date-time string; a
+            ' The hour is taken from the last two characters of the advisory date-time string; a
             ' non-numeric value gives 0. Value n selects characters 2n+1 and 2n+2 of the
             ' 48-character table. Beyond n = 23, Mid returns an empty string and Val gives 0.
-            TempInt1 = CShort(Val(Right(Advisory1(CurrentStormThisRecord).AdvyDateTimeZString, 2)))
-            TempString = "030405000102030405000102030405000102030405000102"
-            RightIndex = CShort(Val(Mid(TempString, TempInt1 * 2 + 1, 2)))
+            AdvisoryHour = CShort(Val(Right(Advisory1(CurrentStormThisRecord).AdvyDateTimeZString, 2)))
+            FcstHourOffsets = "030405000102030405000102030405000102030405000102"
+            FcstHourOffset = CShort(Val(Mid(FcstHourOffsets, AdvisoryHour * 2 + 1, 2)))
             BestFcstLabelCount = 0
 
             If AdvisoryLabelsWanted.AdvisoryLabelsOn = False Then GoTo DontDoForecast
@@ -737,17 +737,17 @@ DoForecastLabels:
 
             ' The first pass is diverted to index 0, the current position. After it is labelled or
             ' skipped, the code jumps back with the start index restored, so the step sequence is
-            ' unchanged. For example, PlotInterval 12 and RightIndex 2 give indices 0, 7, 19, 31 …
-            ' 115.
-            For NewIndex = CShort(PlotInterval - (3 + RightIndex)) To 117 - RightIndex Step PlotInterval
-                If NewIndex = PlotInterval - (3 + RightIndex) Then
+            ' unchanged. For example, PlotInterval 12 and FcstHourOffset 2 give indices 0, 7, 19,
+            ' 31 … 115.
+            For NewIndex = CShort(PlotInterval - (3 + FcstHourOffset)) To 117 - FcstHourOffset Step PlotInterval
+                If NewIndex = PlotInterval - (3 + FcstHourOffset) Then
                     DoFiveDayPoint = True
                     NewIndex = 0
                     PlotPastLabel = True
                 End If
 traverseLoopandDoFive:
-                ' A negative start index (PlotInterval less than 3 + RightIndex) is skipped. Index 0
-                ' was still handled, because the check at the loop head runs first.
+                ' A negative start index (PlotInterval less than 3 + FcstHourOffset) is skipped.
+                ' Index 0 was still handled, because the check at the loop head runs first.
                 If NewIndex < 0 Then GoTo NextMapPoint
                 'the following checks is for 5-day advisories
                 If NewIndex > 69 Then
@@ -970,7 +970,7 @@ NextMapPoint:
                 ' would step from 0 instead of from the start index.
                 If DoFiveDayPoint = True Then
                     DoFiveDayPoint = False
-                    NewIndex = CShort(PlotInterval - (3 + RightIndex))
+                    NewIndex = CShort(PlotInterval - (3 + FcstHourOffset))
                     GoTo traverseLoopandDoFive
                 End If
             Next NewIndex
