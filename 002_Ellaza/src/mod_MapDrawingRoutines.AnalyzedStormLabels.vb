@@ -325,11 +325,9 @@ Partial Module mod_MapDrawingRoutines
             'measure the width of a label
             TempTextString = ""
             If AdvisoryLabelsWanted.FontBold Then
-                Dim TempFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Bold)
-                PastCharFont = TempFont
+                PastCharFont = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Bold)
             Else
-                Dim TempFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular)
-                PastCharFont = TempFont
+                PastCharFont = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular)
             End If
             GetInitAdvyStats(1, TempTextString)
             Dim TextSize As System.Drawing.SizeF
@@ -474,11 +472,9 @@ NextStormLabelTypeStartHere2:
             If AdvisoryLabelsWanted.LabelPastAdvisories = True AndAlso AnalyzedStorm_WantedItems.BriefingDisplay = False Then
                 If PastCharFont IsNot Nothing Then PastCharFont.Dispose()
                 If AdvisoryLabelsWanted.FontBold Then
-                    Dim TempFont As New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
-                    PastCharFont = TempFont
+                    PastCharFont = New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
                 Else
-                    Dim TempFont As New Drawing.Font("Arial", 8, Drawing.FontStyle.Regular)
-                    PastCharFont = TempFont
+                    PastCharFont = New Drawing.Font("Arial", 8, Drawing.FontStyle.Regular)
                 End If
                 For NewIndex = 1 To CurrentStormThisRecord
                     ' Only advisories of type 2 or below, plus the current one, advance the count,
@@ -676,11 +672,9 @@ EndofLONGdegree:
                         PastLabelData(NumberOfPastLabels).OriginalLocation.Lat = LabelLat
                         If PastCharFont IsNot Nothing Then PastCharFont.Dispose()
                         If AdvisoryLabelsWanted.FontBold Then
-                            Dim TempFont As New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
-                            PastCharFont = TempFont
+                            PastCharFont = New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
                         Else
-                            Dim TempFont As New Drawing.Font("Arial", 8, Drawing.FontStyle.Regular)
-                            PastCharFont = TempFont
+                            PastCharFont = New Drawing.Font("Arial", 8, Drawing.FontStyle.Regular)
                         End If
                         PastHourDay = 0
 
@@ -926,11 +920,9 @@ EndofDegree:
 
                 If PastCharFont IsNot Nothing Then PastCharFont.Dispose()
                 If AdvisoryLabelsWanted.FontBold = True Then
-                    Dim TempFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Bold)
-                    PastCharFont = TempFont
+                    PastCharFont = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Bold)
                 Else
-                    Dim TempFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular)
-                    PastCharFont = TempFont
+                    PastCharFont = New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular)
                 End If
 
                 If AdvisoryLabelsWanted.FcstLabelsMasked Then
