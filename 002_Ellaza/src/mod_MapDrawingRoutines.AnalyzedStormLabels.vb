@@ -92,7 +92,7 @@ Partial Module mod_MapDrawingRoutines
         Dim PrevFcstLon As Single
         Dim FirstFcstLat As Single
         Dim DoFiveDayPoint As Boolean
-        Dim PlotPastLabel As Boolean
+        Dim PlotLabel As Boolean
         Dim PastHourDay As Short
         Dim HourDay As Single
         Dim CurrentColor As Short
@@ -486,23 +486,23 @@ NextStormLabelTypeStartHere2:
                         If NewIndex = CurrentStormThisRecord Then
                             ' When forecast labels are on, the current advisory gets no past
                             ' label.
-                            If AdvisoryLabelsWanted.LabelForecastPoints = False Then PlotPastLabel = True Else PlotPastLabel = False
+                            If AdvisoryLabelsWanted.LabelForecastPoints = False Then PlotLabel = True Else PlotLabel = False
                         Else
-                            PlotPastLabel = False
+                            PlotLabel = False
                             ' These are the thinning rules: every label at interval 6 below 30
                             ' degrees of width; every 2nd at interval 12 or less below 60; every
                             ' 4th at 24 or less below 120; every 8th at 48 or less below 240.
                             ' Anything else is not labelled.
                             If LongitudeWidth < 30 Then
                                 If PlotInterval = 6 Then
-                                    PlotPastLabel = True
+                                    PlotLabel = True
                                     GoTo EndofLONGdegree
                                 End If
                             End If
                             If NumberPastLabelsThisRecord / 2 = Int(NumberPastLabelsThisRecord / 2) Then
                                 If PlotInterval <= 12 Then
                                     If LongitudeWidth < 60 Then
-                                        PlotPastLabel = True
+                                        PlotLabel = True
                                         GoTo EndofLONGdegree
                                     End If
                                 End If
@@ -510,7 +510,7 @@ NextStormLabelTypeStartHere2:
                             If NumberPastLabelsThisRecord / 4 = Int(NumberPastLabelsThisRecord / 4) Then
                                 If PlotInterval <= 24 Then
                                     If LongitudeWidth < 120 Then
-                                        PlotPastLabel = True
+                                        PlotLabel = True
                                         GoTo EndofLONGdegree
                                     End If
                                 End If
@@ -518,19 +518,19 @@ NextStormLabelTypeStartHere2:
                             If NumberPastLabelsThisRecord / 8 = Int(NumberPastLabelsThisRecord / 8) Then
                                 If PlotInterval <= 48 Then
                                     If LongitudeWidth < 240 Then
-                                        PlotPastLabel = True
+                                        PlotLabel = True
                                     End If
                                 End If
                             Else
                                 ' A count that is not a multiple of 8 is skipped here. A multiple
-                                ' of 8 that fails the tests falls through with PlotPastLabel
+                                ' of 8 that fails the tests falls through with PlotLabel
                                 ' False.
                                 GoTo DontLabel
                             End If
                         End If
 EndofLONGdegree:
                         WidthLimit = 240
-                        If Not PlotPastLabel Then GoTo DontLabel
+                        If Not PlotLabel Then GoTo DontLabel
                         ' Advisories outside the view have already been counted, so the thinning
                         ' pattern stays fixed to the track and does not shift with panning.
                         If Advisory1(NewIndex).InitLat > TopLatitude Or Advisory1(NewIndex).InitLat < BottomLatitude Then GoTo DontLabel
@@ -737,7 +737,7 @@ DoForecastLabels:
                 If NewIndex = PlotInterval - (3 + FcstHourOffset) Then
                     DoFiveDayPoint = True
                     NewIndex = 0
-                    PlotPastLabel = True
+                    PlotLabel = True
                 End If
 traverseLoopandDoFive:
                 ' A negative start index (PlotInterval less than 3 + FcstHourOffset) is skipped.
@@ -757,7 +757,7 @@ traverseLoopandDoFive:
                 PrevFcstLat = FcstLat(NewIndex)
 
 
-                PlotPastLabel = False
+                PlotLabel = False
                 BestFcstLabelCount = BestFcstLabelCount + 1
                 If BestFcstLabelCount = 1 Then FirstFcstLat = FcstLat(NewIndex)
                 ' HourDay comes from the count of accepted points, not from NewIndex. For example,
@@ -776,7 +776,7 @@ traverseLoopandDoFive:
                     WidthLimit = 30
                     If PlotInterval <= 6 Then
                         If LongitudeWidth < WidthLimit Then
-                            PlotPastLabel = True
+                            PlotLabel = True
                             GoTo EndofDegree
                         End If
                     End If
@@ -785,7 +785,7 @@ traverseLoopandDoFive:
                     WidthLimit = 60
                     If PlotInterval <= 12 Then
                         If LongitudeWidth < WidthLimit Then
-                            PlotPastLabel = True
+                            PlotLabel = True
                             GoTo EndofDegree
                         End If
                     End If
@@ -794,7 +794,7 @@ traverseLoopandDoFive:
                     WidthLimit = 120
                     If PlotInterval <= 24 Then
                         If LongitudeWidth < WidthLimit Then
-                            PlotPastLabel = True
+                            PlotLabel = True
                             GoTo EndofDegree
                         End If
                     End If
@@ -803,13 +803,13 @@ traverseLoopandDoFive:
                     WidthLimit = 240
                     If PlotInterval <= 48 Then
                         If LongitudeWidth < WidthLimit Then
-                            PlotPastLabel = True
+                            PlotLabel = True
                         End If
                     End If
                 End If
 EndofDegree:
                 WidthLimit = 240
-                If Not PlotPastLabel Then GoTo NextMapPoint
+                If Not PlotLabel Then GoTo NextMapPoint
 
                 GetAdvyStatsThisHour(NewIndex, TempText1)
                 TempPrevText = TempText1
