@@ -348,11 +348,11 @@ Partial Module mod_MapDrawingRoutines
         Dim SmallLabel As String
         Dim LargeLabel As String
         Dim ThisYear As String
-        Dim ItemExists As Boolean
+        Dim MainTimerEnabled As Boolean
 
         ' The timer state is saved and the timer is stopped while shapes load. The saved state is
         ' put back at the end, so a timer that was off stays off.
-        ItemExists = My.Forms.Ellaza.MainTimer.Enabled
+        MainTimerEnabled = My.Forms.Ellaza.MainTimer.Enabled
         My.Forms.Ellaza.MainTimer.Enabled = False
         My.Forms.Ellaza.WaitCursorOn()
 
@@ -471,7 +471,7 @@ NextStormIndex:
             My.Forms.Ellaza.DoArchiveYearLabel(False)
         End If
 
-        If ItemExists Then
+        If MainTimerEnabled Then
             My.Forms.Ellaza.MainTimer.Enabled = True
         Else
             My.Forms.Ellaza.MainTimer.Enabled = False
