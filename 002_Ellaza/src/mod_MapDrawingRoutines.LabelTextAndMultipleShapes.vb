@@ -591,8 +591,8 @@ NextStormIndex:
             Dim CatLabel As String = " "
             'Pull out the hour of the latest advisory.
             Dim Hour As Short = 0
-            Dim SSWanted As String = " "
-            Dim ForecastPointsWanted As Short = 0
+            Dim FcstHourOffsets As String = " "
+            Dim FcstHourOffset As Short = 0
             Dim CurrentAdvyII As Short = 0
             Dim LabelStr As String = " "
 
@@ -600,35 +600,35 @@ NextStormIndex:
             ' The hour is taken from the last two characters of the latest DateTimeZ. A
             ' non-numeric value gives 0.
             Hour = CShort(Val(Right$(AdvisoryStats(i, StormStats(i).NumberOfAdvisories).DateTimeZ, 2)))
-            SSWanted = "030405000102030405000102030405000102030405000102"
-            ' Each hour reads one two-digit entry from SSWanted: hour 0 reads characters 1 and 2
-            ' ("03"), and hour 21 reads characters 43 and 44 ("00"). Hours from 24 up read past
-            ' the end, so Mid returns "" and the offset becomes 0.
-            ForecastPointsWanted = CShort(Val(Mid$(SSWanted, (Hour * 2) + 1, 2)))
+            FcstHourOffsets = "030405000102030405000102030405000102030405000102"
+            ' Each hour reads one two-digit entry from FcstHourOffsets: hour 0 reads characters 1
+            ' and 2 ("03"), and hour 21 reads characters 43 and 44 ("00"). Hours from 24 up read
+            ' past the end, so Mid returns "" and the offset becomes 0.
+            FcstHourOffset = CShort(Val(Mid$(FcstHourOffsets, (Hour * 2) + 1, 2)))
             If (AdvisoryLabelsWanted.AdvisoryLabelsOn = True) And _
                 (AdvisoryLabelsWanted.LabelForecastPoints = True) Then
                 ' This gives five hours counting down by 24. With an offset of 0 they are 117, 93,
                 ' 69, 45 and 21; with 3 they are 114, 90, 66, 42 and 18. FcstHourDateTimeString
                 ' must cover every one of them.
-                For J = (117 - ForecastPointsWanted) To (21 - ForecastPointsWanted) Step -24
+                For J = (117 - FcstHourOffset) To (21 - FcstHourOffset) Step -24
 
                     ' Every loop value matches exactly one case, so CatLabel is always refreshed.
                     ' The hours map to forecast points 2, 4, 5, 6 and 7 in turn; point 3 is not
                     ' labelled.
                     Select Case J
-                        Case (21 - ForecastPointsWanted)
+                        Case (21 - FcstHourOffset)
                             CurrentAdvyII = 2
                             CatLabel = " cat " & Str$(StormCat(CShort(FcstPoints(i, CurrentAdvyII).MaxWnd)))
-                        Case (45 - ForecastPointsWanted)
+                        Case (45 - FcstHourOffset)
                             CurrentAdvyII = 4
                             CatLabel = " cat " & Str$(StormCat(CShort(FcstPoints(i, CurrentAdvyII).MaxWnd)))
-                        Case (69 - ForecastPointsWanted)
+                        Case (69 - FcstHourOffset)
                             CurrentAdvyII = 5
                             CatLabel = " cat " & Str$(StormCat(CShort(FcstPoints(i, CurrentAdvyII).MaxWnd)))
-                        Case (93 - ForecastPointsWanted)
+                        Case (93 - FcstHourOffset)
                             CurrentAdvyII = 6
                             CatLabel = " cat " & Str$(StormCat(CShort(FcstPoints(i, CurrentAdvyII).MaxWnd)))
-                        Case (117 - ForecastPointsWanted)
+                        Case (117 - FcstHourOffset)
                             CurrentAdvyII = 7
                             CatLabel = " cat " & Str$(StormCat(CShort(FcstPoints(i, CurrentAdvyII).MaxWnd)))
 
