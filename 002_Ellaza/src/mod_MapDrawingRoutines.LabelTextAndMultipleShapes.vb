@@ -9,13 +9,13 @@ Partial Module mod_MapDrawingRoutines
     Private Sub GetArchiveStormLabeling(ByVal StormNum As Integer, ByVal AdvyIndex As Integer, ByRef SmallLabel As String, ByRef LargeLabel As String)
         ' SmallLabel gets only the storm name. LargeLabel gets three CRLF-separated lines: type,
         ' name, advisory number and time; then position; then wind in mph and category.
-        Dim TmpStr As String = ""
+        Dim StrmType As String = ""
         Dim ArcStormName As String = "blank"
         Dim AdvyNum As String = "0"
         Dim AdvyTime As String = "0/0/0"
         Dim AdvyLat As String
         Dim AdvyLon As String
-        Dim A As String
+        Dim DateTimeLabel As String
         Dim ThisMaxWnd As Integer = 0
         Dim ThisMaxKt As String = "0"
         Dim ThisMaxMph As String = "0"
@@ -24,7 +24,7 @@ Partial Module mod_MapDrawingRoutines
         AdvyLat = "0.0N"
         AdvyLon = "0.0W"
 
-        TmpStr = ArchiveStormStats(StormNum).StormType
+        StrmType = ArchiveStormStats(StormNum).StormType
         ' The name keeps its first letter as stored and lowercases the rest, so "KATRINA" becomes
         ' "Katrina". An empty StormName makes the Mid length -1, which Mid rejects with an
         ' exception.
@@ -33,8 +33,8 @@ Partial Module mod_MapDrawingRoutines
         AdvyNum = ArchiveAdvisoryStats(StormNum, AdvyIndex).AdvisoryNumber
         AdvyTime = ArchiveAdvisoryStats(StormNum, AdvyIndex).DateTimeZ
         'Format into local time
-        A = " "
-        GetDateTimeConversion(AdvyTime, A)
+        DateTimeLabel = " "
+        GetDateTimeConversion(AdvyTime, DateTimeLabel)
         ThisMaxWnd = ArchiveAdvisoryStats(StormNum, AdvyIndex).MaxWindKts
         ThisMaxKt = Str(ThisMaxWnd) & "kt"
         ' 1.1508 converts knots to mph, and CInt rounds half to even. For example, 100 kt gives
@@ -54,7 +54,7 @@ Partial Module mod_MapDrawingRoutines
         If (ArchiveAdvisoryStats(StormNum, AdvyIndex).PastPoints.Lon > 180.0!) Then
             AdvyLon = Str(360.0! - ArchiveAdvisoryStats(StormNum, AdvyIndex).PastPoints.Lon) & "E"
         End If
-        LargeLabel = TmpStr & " " & ArcStormName & " Advy " & AdvyNum & vbCrLf & A
+        LargeLabel = StrmType & " " & ArcStormName & " Advy " & AdvyNum & vbCrLf & DateTimeLabel
         LargeLabel = LargeLabel & vbCrLf & "Lat" & AdvyLat & " " & AdvyLon & vbCrLf
         LargeLabel = LargeLabel & "Wind " & ThisMaxMph & " Cat" & Str(ThisMaxSS)
     End Sub
