@@ -338,24 +338,24 @@ End_of_Ellipse:
 
                 Dim LineColor As Color
                 Dim BrushColor As Color
-                Dim LabelIndex As Short = 0
+                Dim LineAlpha As Short = 0
                 For WindSpeed = 1 To 3
                     Dim NumPolys As Short
                     Select Case WindSpeed
                         Case 1 'CHANGE IN NEW WW FOR 34Kts
                             LineColor = Current34KtColor
                             NumPolys = Num34KtPolygonsDone
-                            LabelIndex = 40
+                            LineAlpha = 40
                         Case 2
                             LineColor = Current50KtColor
                             NumPolys = Num50KtPolygonsDone
-                            LabelIndex = 60
+                            LineAlpha = 60
                         Case 3
                             LineColor = Current64KtColor
                             NumPolys = Num64KtPolygonsDone
-                            LabelIndex = 80
+                            LineAlpha = 80
                     End Select
-                    LineColor = Color.FromArgb(LabelIndex, LineColor)
+                    LineColor = Color.FromArgb(LineAlpha, LineColor)
                     BrushColor = Color.FromArgb(150, LineColor)
                     For PolyIndex = 1 To NumPolys
                         Select Case WindSpeed
