@@ -267,7 +267,7 @@ NextArc:
             ' arctangent turns that by up to 90 degrees. Dividing by 10 and adding 18 turns the
             ' bearing half way round, and the wrap leaves an index from 1 to 36. For example, 90 +
             ' 45 = 135 becomes 14, then 32.
-            EdgeCoordBearingAngle = TotalHrsAtMph + Atan(DistanceInDegreesLatitude / LonDistToEdgeCoordMiles) * 180 / 3.1416!
+            EdgeCoordBearingAngle = TotalHrsAtMph + Atan(DistanceInDegreesLatitude / LonDistToEdgeCoordMiles) * 180 / PI
             EdgeCoordBearingAngle = CInt(EdgeCoordBearingAngle / 10)
             EdgeCoordBearingAngle = EdgeCoordBearingAngle + 18
             If EdgeCoordBearingAngle > 36 Then EdgeCoordBearingAngle = EdgeCoordBearingAngle - 36
@@ -446,9 +446,9 @@ jjj:
             ' Indices step 10 degrees clockwise from north. Longitude is west positive, so
             ' subtracting the sine moves the first half of the circle east, and a negative result
             ' is held at 0.
-            LineStartLon(M) = DecArcTempLon - (Sin(M * 10 * 0.0174533!) * (Avg34knot / 60) * multiplier(M))
+            LineStartLon(M) = DecArcTempLon - (Sin(M * 10 * RADIANFACTOR) * (Avg34knot / 60) * multiplier(M))
             If LineStartLon(M) < 0 Then LineStartLon(M) = 0
-            LineStartLat(M) = DecArcTempLat + (Cos(M * 10 * 0.0174533!) * (Avg34knot / 60))
+            LineStartLat(M) = DecArcTempLat + (Cos(M * 10 * RADIANFACTOR) * (Avg34knot / 60))
         Next M
         DecArcComputed = True
 
