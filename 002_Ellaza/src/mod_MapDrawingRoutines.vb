@@ -177,7 +177,7 @@ Partial Module mod_MapDrawingRoutines
         'It uses a straight line, distance from the storm.
         'It does not use the shoreline.
 
-        Dim HourlyDirectionIndex, HourlyEdgeCoordBearingAngle As Short
+        Dim HourlyDirectionIndex, EvacPointDistanceMinutes As Short
         Dim LonDistToEdgeCoordMiles, LatDistToEdgeCoordMiles, EdgeCoordBearingAngle As Single
         Dim TempEdgeCoordsNumber, CountyIndex, NumLine As Short
         Dim EdgeCoordLat, EdgeCoordLon As Single
@@ -292,7 +292,7 @@ NextArc:
                 ' The nearest distance is kept in minutes, so 5 degrees becomes 300. It is the
                 ' target the 34-kt walk below must reach, and the bearing index of the same point
                 ' picks the 34-kt radius.
-                HourlyEdgeCoordBearingAngle = CoordinateDistanceIn60ths * 60 'distance*60 for minutes; then convert to lat/lon degrees, send that point
+                EvacPointDistanceMinutes = CoordinateDistanceIn60ths * 60 'distance*60 for minutes; then convert to lat/lon degrees, send that point
                 HourlyDirectionIndex = EdgeCoordBearingAngle
             End If
         Next ClosestEdgeCoordinateIndex
@@ -370,8 +370,8 @@ NextArc:
             Speed34Kt = Fcst34Kt(KtSpeedType, HourlyDirectionIndex)
             EndMinutesOfLineIndex = Speed34Kt
             TotalHrsAtMph = KtEndInMinutesIndex + EndMinutesOfLineIndex
-            If EvacLocationIndex = ChosenEvacLocation Then DirectDistanceTo34Kt(KtSpeedType) = HourlyEdgeCoordBearingAngle - TotalHrsAtMph 'send the extra miles back to storm center for hurricane winds
-            If TotalHrsAtMph >= HourlyEdgeCoordBearingAngle Then
+            If EvacLocationIndex = ChosenEvacLocation Then DirectDistanceTo34Kt(KtSpeedType) = EvacPointDistanceMinutes - TotalHrsAtMph 'send the extra miles back to storm center for hurricane winds
+            If TotalHrsAtMph >= EvacPointDistanceMinutes Then
                 EvacScenario(EvacLocationIndex).ArriveHr34Kt = KtSpeedType
                 Exit For
             End If
