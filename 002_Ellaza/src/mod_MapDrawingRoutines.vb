@@ -198,7 +198,7 @@ Partial Module mod_MapDrawingRoutines
         Dim Speed34Kt, KtEndInMinutesIndex, KtSpeedType As Short
         Dim NumLines As Short
         Dim FirstTime As Short
-        Dim Avg34knot As Short
+        Dim ArcRadius As Short
         Dim TmpStr As String
         ' Static values outlive the call, so the lock branch below can reuse DecArcAvgForwardSpeed
         ' from an earlier call.
@@ -414,21 +414,21 @@ jjj:
                     ' Each radius is hours times knots, so 6 mobilize + 10 evac + 4 closure hours
                     ' at 15 kt give 300, which becomes 5 degrees below. Later passes shrink
                     ' inward, down to flood time alone.
-                    Avg34knot = (MobilizeHrsIndex + EvacHrsIndex + ClosureHrsIndex) * DecArcAvgForwardSpeed
+                    ArcRadius = (MobilizeHrsIndex + EvacHrsIndex + ClosureHrsIndex) * DecArcAvgForwardSpeed
                 Case 2
-                    Avg34knot = (EvacHrsIndex + ClosureHrsIndex) * DecArcAvgForwardSpeed
+                    ArcRadius = (EvacHrsIndex + ClosureHrsIndex) * DecArcAvgForwardSpeed
                 Case 3
-                    Avg34knot = ClosureHrsIndex * DecArcAvgForwardSpeed
+                    ArcRadius = ClosureHrsIndex * DecArcAvgForwardSpeed
                 Case 4
-                    Avg34knot = FloodTime * DecArcAvgForwardSpeed
+                    ArcRadius = FloodTime * DecArcAvgForwardSpeed
             End Select
         Else
             NumLines = NumberDecArcs
-            Avg34knot = ClearanceTime * DecArcAvgForwardSpeed
+            ArcRadius = ClearanceTime * DecArcAvgForwardSpeed
 
         End If
         ' Keeps the arc from collapsing to a point when the hours or the speed are zero.
-        If Avg34knot < 1 Then Avg34knot = 1
+        If ArcRadius < 1 Then ArcRadius = 1
         GetLonLatRatio(DecArcTempLat)
         Dim TideMultiplier As Single
         ' The longitude stretch is 1 due north and south and rises in nine equal steps to 1 /
@@ -446,9 +446,9 @@ jjj:
             ' Indices step 10 degrees clockwise from north. Longitude is west positive, so
             ' subtracting the sine moves the first half of the circle east, and a negative result
             ' is held at 0.
-            LineStartLon(M) = DecArcTempLon - (Sin(M * 10 * RADIANFACTOR) * (Avg34knot / 60) * multiplier(M))
+            LineStartLon(M) = DecArcTempLon - (Sin(M * 10 * RADIANFACTOR) * (ArcRadius / 60) * multiplier(M))
             If LineStartLon(M) < 0 Then LineStartLon(M) = 0
-            LineStartLat(M) = DecArcTempLat + (Cos(M * 10 * RADIANFACTOR) * (Avg34knot / 60))
+            LineStartLat(M) = DecArcTempLat + (Cos(M * 10 * RADIANFACTOR) * (ArcRadius / 60))
         Next M
         DecArcComputed = True
 
