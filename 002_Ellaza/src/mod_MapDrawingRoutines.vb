@@ -430,17 +430,17 @@ jjj:
         ' Keeps the arc from collapsing to a point when the hours or the speed are zero.
         If ArcRadius < 1 Then ArcRadius = 1
         GetLonLatRatio(DecArcTempLat)
-        Dim TideMultiplier As Single
+        Dim StretchStep As Single
         ' The longitude stretch is 1 due north and south and rises in nine equal steps to 1 /
         ' LonToLatRatio due east and west. With a ratio of 0.8 the step is about 0.028 and the
         ' east and west values are 1.25.
-        TideMultiplier = (1 / LonToLatRatio - 1) / 9  '1/ LonToLatRatio = lon degrees for 1 lat degree
+        StretchStep = (1 / LonToLatRatio - 1) / 9  '1/ LonToLatRatio = lon degrees for 1 lat degree
         multiplier(0) = 1 : multiplier(36) = 1 : multiplier(18) = 1 'lets get south and north first
         For FirstTime = 1 To 9
-            multiplier(FirstTime) = 1 + (FirstTime * TideMultiplier)
-            multiplier(36 - FirstTime) = 1 + (FirstTime * TideMultiplier)
-            multiplier(18 - FirstTime) = 1 + (FirstTime * TideMultiplier)
-            multiplier(18 + FirstTime) = 1 + (FirstTime * TideMultiplier)
+            multiplier(FirstTime) = 1 + (FirstTime * StretchStep)
+            multiplier(36 - FirstTime) = 1 + (FirstTime * StretchStep)
+            multiplier(18 - FirstTime) = 1 + (FirstTime * StretchStep)
+            multiplier(18 + FirstTime) = 1 + (FirstTime * StretchStep)
         Next FirstTime
         For M = 1 To 36
             ' Indices step 10 degrees clockwise from north. Longitude is west positive, so
