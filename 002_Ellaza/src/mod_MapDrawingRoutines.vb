@@ -21,17 +21,17 @@ Partial Module mod_MapDrawingRoutines
         Dim extX, extY, extTopY As Double, NameColumn As System.Data.DataColumn
         Dim dt As DataTable
         Dim r As DataRow
-        Dim LabelHeight As Single
-        Dim UnitsPerPixel As Single
+        Dim MapPixelHeight As Single
+        Dim PixelsPerDegree As Single
 
         extX = My.Forms.Ellaza.StormMap.CurrentExtent.LowerLeftPoint.X
         extY = My.Forms.Ellaza.StormMap.CurrentExtent.LowerLeftPoint.Y
         extTopY = My.Forms.Ellaza.StormMap.CurrentExtent.UpperLeftPoint.Y
 
-        LabelHeight = My.Forms.Ellaza.StormMap.Height
+        MapPixelHeight = My.Forms.Ellaza.StormMap.Height
         LatitudeHeight = My.Forms.Ellaza.StormMap.CurrentExtent.UpperLeftPoint.Y - My.Forms.Ellaza.StormMap.CurrentExtent.LowerLeftPoint.Y
         ' This is pixels per degree of latitude: a 600-pixel map showing 20 degrees gives 30.
-        UnitsPerPixel = LabelHeight / LatitudeHeight
+        PixelsPerDegree = MapPixelHeight / LatitudeHeight
 
         Select Case TopOrBottom
             Case "bottom"
