@@ -26,7 +26,7 @@ Public Class RasterMapViewerForm
         Dim MapFilname As String = ""
         Dim MapTypeInitial As String = ""
         Dim Temp As String = ""
-        Dim TimesRan As Short
+        Dim StatePosition As Short
         Dim FoundIt As Boolean
         Dim TempString As String = ""
 
@@ -48,12 +48,12 @@ Public Class RasterMapViewerForm
 
         MapFilname = UCase(Strings.Left(TempString, 2))
         MapTypeInitial = UCase(Mid(TempString, 6, 1))
-        TimesRan = InStr("TXOKARLATNMSALGAFLSCNCVAWVKYMDDEPANJNYCTRIMAVTNHMEPRVIHI", MapFilname)
+        StatePosition = InStr("TXOKARLATNMSALGAFLSCNCVAWVKYMDDEPANJNYCTRIMAVTNHMEPRVIHI", MapFilname)
         ' InStr returns the 1-based position of the two-letter prefix in the code list. Only odd
         ' positions line up with a whole code: 3 gives (3-1)/2 = 1, which is accepted; 2 gives 0.5
         ' and is skipped. A prefix not in the list gives 0, and (0-1)/2 = -0.5 against Int = -1,
         ' so it is skipped as well.
-        If ((TimesRan - 1) / 2) <> Int((TimesRan - 1) / 2) Then
+        If ((StatePosition - 1) / 2) <> Int((StatePosition - 1) / 2) Then
             ' do nothing, this is because the nws creates maps for FCST and OBS  timesteps
         Else
             ' If not S E or T then do nothing
@@ -98,9 +98,9 @@ SkipAhead:
 
             MapFilname = UCase(Strings.Left(TempString, 2))
             MapTypeInitial = UCase(Mid(TempString, 6, 1))
-            TimesRan = InStr("TXOKARLATNMSALGAFLSCNCVAWVKYMDDEPANJNYCTRIMAVTNHMEPRVIHI", MapFilname)
+            StatePosition = InStr("TXOKARLATNMSALGAFLSCNCVAWVKYMDDEPANJNYCTRIMAVTNHMEPRVIHI", MapFilname)
             ' Same alignment rule as the first file. Even positions and no match are skipped.
-            If ((TimesRan - 1) / 2) <> Int((TimesRan - 1) / 2) Then
+            If ((StatePosition - 1) / 2) <> Int((StatePosition - 1) / 2) Then
                 ' do nothing, this is because the nws creates maps for FCST and OBS  timesteps
             Else
                 ' If not S E or T then do nothing
