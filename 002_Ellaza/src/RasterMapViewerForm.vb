@@ -22,7 +22,7 @@ Public Class RasterMapViewerForm
 
         Dim I As Short
         Dim MapType As String = ""
-        Dim County As String = ""
+        Dim MapEntry As String = ""
         Dim MapFilname As String = ""
         Dim MapTypeInitial As String = ""
         Dim Temp As String = ""
@@ -72,20 +72,20 @@ Public Class RasterMapViewerForm
                 MapType = "Transp. Routes"
             End If
             MapFileCount += 1
-            County = UCase(TempString)
+            MapEntry = UCase(TempString)
 
-            Temp = County
+            Temp = MapEntry
 
             ' The first 5 characters of the file name are matched against CountyFIPS to build the
             ' display text. With no match, the entry is just the upper-cased file name.
             For I = 0 To NumCountiesWithWindsComputed - 1
-                If UCase(EdgeCoordsArray(I).CountyFIPS) = UCase(Strings.Left(County, 5)) Then
-                    County = UCase(TempString) & " - " & Strings.Left(EdgeCoordsArray(I).CountyFIPS, 2) & " " & EdgeCoordsArray(I).CountyName & " " & MapType
+                If UCase(EdgeCoordsArray(I).CountyFIPS) = UCase(Strings.Left(MapEntry, 5)) Then
+                    MapEntry = UCase(TempString) & " - " & Strings.Left(EdgeCoordsArray(I).CountyFIPS, 2) & " " & EdgeCoordsArray(I).CountyName & " " & MapType
                     Exit For
                 End If
             Next
 
-            MapsCombo.Items.Add(County)
+            MapsCombo.Items.Add(MapEntry)
 
         End If
 SkipAhead:
@@ -119,15 +119,15 @@ SkipAhead:
                     MapType = "Transp. Routes"
                 End If
                 MapFileCount += 1
-                County = UCase(TempString)
+                MapEntry = UCase(TempString)
                 For I = 0 To NumCountiesWithWindsComputed - 1
                     If UCase(EdgeCoordsArray(I).CountyFIPS) = UCase(Strings.Left(TempString, 5)) Then
-                        County = UCase(TempString) & " - " & Strings.Left(EdgeCoordsArray(I).CountyFIPS, 2) & " " & EdgeCoordsArray(I).CountyName & " " & MapType
+                        MapEntry = UCase(TempString) & " - " & Strings.Left(EdgeCoordsArray(I).CountyFIPS, 2) & " " & EdgeCoordsArray(I).CountyName & " " & MapType
                         Exit For
                     End If
                 Next
 
-                MapsCombo.Items.Add(County)
+                MapsCombo.Items.Add(MapEntry)
             End If
 SkipAhead2:
         Loop
