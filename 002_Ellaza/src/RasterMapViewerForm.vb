@@ -74,8 +74,6 @@ Public Class RasterMapViewerForm
             MapFileCount += 1
             MapEntry = UCase(TempString)
 
-            Temp = MapEntry
-
             ' The first 5 characters of the file name are matched against CountyFIPS to build the
             ' display text. With no match, the entry is just the upper-cased file name.
             For I = 0 To NumCountiesWithWindsComputed - 1
