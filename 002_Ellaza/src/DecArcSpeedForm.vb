@@ -15,9 +15,7 @@ Public Class DecArcSpeedForm
         Dim enteredSpeed As Integer = Math.Abs(CInt(Val(AssumedSpeedText.Text)))
         ' Above 60 the dialog stays open for another entry.
         If enteredSpeed > 60 Then
-            Dim msgstring1 As String
-            msgstring1 = "No forward speeds greater than 60kt!"
-            MsgBox(msgstring1)
+            MsgBox("No forward speeds greater than 60kt!")
         Else
             DecArcCustomSpeedOn = True
             DecArcCustomSpeed = enteredSpeed
