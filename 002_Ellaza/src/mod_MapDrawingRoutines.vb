@@ -474,7 +474,7 @@ jjj:
                 DecArcMessage(1) = DecArcMessage(1) & " (Avg Speed" & Str(CInt(DecArcAvgForwardSpeed)) & " kt)"
             Else
                 DecArcMessage(1) = "WIND ARCS (use 34Kt Ring) for: " & TabLabel & " " & ScenarioShortLabel & " - Hours: Mobilize" & Str(MobilizeHrsIndex)
-                DecArcMessage(1) = DecArcMessage(1) & "  Evac" & Str(EvacHrsIndex) & "  Close" & Str(ClosureHrsIndex - FloodTime) & " Elevation Adjust" & Str(FloodTime)
+                DecArcMessage(1) = DecArcMessage(1) & "  Evac" & Str(EvacHrsIndex) & "  Close" & Str(ClosureHrsIndex - If(FacilityData(FacilityNumber).AffectedType = 1, FloodTime, 0)) & " Elevation Adjust" & Str(FloodTime)
                 DecArcMessage(1) = DecArcMessage(1) & " (Avg Speed" & Str(CInt(DecArcAvgForwardSpeed)) & " kt)"
             End If
         Else
