@@ -471,4 +471,30 @@ Public Class MapStormTests
         Assert.Equal(offered(0), offered(1))
         Assert.Contains("No forward speeds greater than 60kt!", _host.Messages)
     End Sub
+
+    ' Job 8 in a day-first locale (en-GB): the month/day dates of the storm file (TALON 3: 12/13/2026
+    ' 03Z) read as anywhere else, so the storm is drawn at its positions and timed from its advisory,
+    ' with no error alert.
+    <Fact>
+    Public Sub CurrentStormIsDrawnTheSameInADayFirstLocale()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            ' The storm file is fetched and read again, as at a start.
+            File.Delete(Path.Combine(_host.AppData, "STMFiles", "Atlantic", "TALON_2026.stm"))
+            Dim n As TreeNodeAdv = TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON")
+            Dim logged As Integer = TestTools.LogLines().Count
+            f.ActiveTreeView.SelectedNode = n.Parent
+            f.ActiveTreeView.SelectedNode = n
+            SetChecked(f.ActiveTreeView, "TALON", False)
+            SetChecked(f.ActiveTreeView, "TALON", True)
+            Assert.True(HasVertexNear(Features(f.StormMap, "TALON_3_ForecastTrack"), 30.4, -85.5, 0.06))
+            Assert.Equal(New Date(2026, 12, 13, 3, 0, 0), P.activeStorms.SelectedStorm.SelectedAdvisory.DateTimeUTC)
+            Assert.Equal(New Date(2026, 12, 13, 3, 0, 0), P.FcstHourDateTimeZ(0))
+            Assert.Empty(TestTools.LogLines().Skip(logged))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Class

@@ -486,4 +486,14 @@ Public Class ReportTests
             P.AnalysisSortType = sortType
         End Try
     End Sub
+
+    ' The storm statistics list gives the past advisories' times with their zone's initial, as it
+    ' gives the forecast hours'.
+    <Fact>
+    Public Sub StormStatisticsGiveEachTimeItsZone()
+        Dim rows As List(Of String()) = Cells(Grid(RunReport(Talon(_host), "Storm Statistics")))
+        Dim zone As String = rows.First(Function(r) r(1) = "0 hr fcst")(0).Substring(11)
+        Assert.NotEqual("", zone)
+        Assert.All(rows.Where(Function(r) r(1).StartsWith("Advisory")), Sub(r) Assert.Equal(zone, r(0).Substring(11)))
+    End Sub
 End Class
