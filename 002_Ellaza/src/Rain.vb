@@ -105,7 +105,6 @@ Public Class Rain
                 Exit Sub
             End If
             _rainFile = TestStr
-            'civ_1044 - 1.3.2.3
             QPFOldDataUsed = InStr(UCase(TestStr), "LATEST") > 0
 
             ' Shapes are replaced before parsing, so an error part way through leaves only the
