@@ -378,8 +378,6 @@ Module mod_StormPlots
         Dim EdgeIndex, _
             StartEdge As Short
         Dim SwathCoordList(36) As LatLon
-        Dim TempEdgeIndex, _
-            TempBasin As Short
         Dim i34Kt, _
             i50Kt, _
             i64Kt, _
@@ -393,19 +391,11 @@ Module mod_StormPlots
         Try
 
             EdgeIndex = 0
-            TempEdgeIndex = 0
             StartEdge = 0
 
             Num34KtPolygonsDone = 0
             Num50KtPolygonsDone = 0
             Num64KtPolygonsDone = 0
-
-            TempBasin = 0
-
-            'Get max forecast winds
-            For i = 0 To 72
-                If MaxWind(i) > TempBasin Then TempBasin = MaxWind(i)
-            Next
 
             ' A run starts when the previous hour reaches the threshold. It ends at the first hour
             ' below the threshold, or at hour 72. Winds of 34 kt or more over hours 0 to 10, with
@@ -455,12 +445,10 @@ Module mod_StormPlots
             For NumWindRegions = 1 To 3
 
                 StartEdge = 0
-                TempEdgeIndex = -1
 
                 For Hour = 0 To 72
 
                     QuadrantAdder = -1
-                    TempEdgeIndex += 1
 
                     ' Edge points 36 down to 1 go into slots 0 to 35, and slot 36 repeats slot 0.
                     ' Copying slots 1 to 36 therefore stores edges 35 down to 1, then edge 36: a
@@ -503,7 +491,6 @@ Module mod_StormPlots
                             ' end hour is also the start of the next run.
                             EdgeIndex = Hour - StartEdge
                             CreateWindSwathPolygons(StartEdge, EdgeIndex, NumWindRegions)
-                            TempEdgeIndex = -1
                             StartEdge = Hour
                         End If
                     End If
@@ -513,7 +500,6 @@ Module mod_StormPlots
                         If Wind50KtEndPoint(Hour) Then
                             EdgeIndex = Hour - StartEdge
                             CreateWindSwathPolygons(StartEdge, EdgeIndex, NumWindRegions)
-                            TempEdgeIndex = -1
                             StartEdge = Hour
                         End If
                     End If
@@ -525,7 +511,6 @@ Module mod_StormPlots
                         If Wind64KtEndPoint(Hour) Then
                             EdgeIndex = Hour - StartEdge
                             CreateWindSwathPolygons(StartEdge, EdgeIndex, NumWindRegions)
-                            TempEdgeIndex = -1
                             StartEdge = Hour
                         End If
                     End If
