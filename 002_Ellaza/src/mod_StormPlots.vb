@@ -534,8 +534,8 @@ Module mod_StormPlots
     ''' </summary>
     Private Sub CreateWindSwathPolygons(ByVal PolygonStartHour As Short, ByVal NumberOfHours As Short, ByVal WindCategory As Short)
 
-        Dim VarLat38 As Single
-        Dim VarLon38 As Single
+        Dim ReferenceLat As Single
+        Dim ReferenceLon As Single
         Dim NumPerimeterPoints As Integer
         Dim WindGridTimeInc As Short = 10
         Dim EndWindPolyHour As Short
@@ -586,8 +586,8 @@ Module mod_StormPlots
 
                 If WindCategory = 1 Then
                     If MaxWind(OtherWindCenterHour) >= 34 And CheckWindCenter Then
-                        VarLat38 = FcstLat(OtherWindCenterHour)
-                        VarLon38 = FcstLon(OtherWindCenterHour)
+                        ReferenceLat = FcstLat(OtherWindCenterHour)
+                        ReferenceLon = FcstLon(OtherWindCenterHour)
                         OtherWindCenter = True
                         Num34KtPolygonsDone += 1
                         Exit For
@@ -596,8 +596,8 @@ Module mod_StormPlots
 
                 If WindCategory = 2 Then
                     If MaxWind(OtherWindCenterHour) >= 50 And CheckWindCenter Then
-                        VarLat38 = FcstLat(OtherWindCenterHour)
-                        VarLon38 = FcstLon(OtherWindCenterHour)
+                        ReferenceLat = FcstLat(OtherWindCenterHour)
+                        ReferenceLon = FcstLon(OtherWindCenterHour)
                         OtherWindCenter = True
                         Num50KtPolygonsDone += 1
                         Exit For
@@ -606,8 +606,8 @@ Module mod_StormPlots
 
                 If WindCategory = 3 Then
                     If MaxWind(OtherWindCenterHour) >= 64 And CheckWindCenter Then
-                        VarLat38 = FcstLat(OtherWindCenterHour)
-                        VarLon38 = FcstLon(OtherWindCenterHour)
+                        ReferenceLat = FcstLat(OtherWindCenterHour)
+                        ReferenceLon = FcstLon(OtherWindCenterHour)
                         OtherWindCenter = True
                         Num64KtPolygonsDone += 1
                         Exit For
@@ -618,16 +618,16 @@ Module mod_StormPlots
             If Not OtherWindCenter Then Exit Sub
 
             ' Negated to match the X = -Lon scale of the region.
-            VarLon38 = -VarLon38
+            ReferenceLon = -ReferenceLon
 
-            GetBoundaryPoints(VarLat38, VarLon38, GISWindSwathRegion, NumPerimeterPoints)
+            GetBoundaryPoints(ReferenceLat, ReferenceLon, GISWindSwathRegion, NumPerimeterPoints)
             ' When no outline comes back, three copies of the reference point are stored, so the
             ' polygon still has three points.
             If NumPerimeterPoints = 0 Then
                 NumPerimeterPoints = 3
                 For m = 0 To CInt(NumPerimeterPoints - 1)
-                    BoundaryArray(m).Lat = VarLat38
-                    BoundaryArray(m).Lon = VarLon38
+                    BoundaryArray(m).Lat = ReferenceLat
+                    BoundaryArray(m).Lon = ReferenceLon
                 Next
             End If
 
