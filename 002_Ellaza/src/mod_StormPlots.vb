@@ -537,37 +537,37 @@ Module mod_StormPlots
         Dim ReferenceLat As Single
         Dim ReferenceLon As Single
         Dim NumPerimeterPoints As Integer
-        Dim WindGridTimeInc As Short = 10
+        Dim SwathZoomFactor As Short = 10
         Dim EndWindPolyHour As Short
-        Dim GISWindCenterGridNumber As Short
+        Dim RingHour As Short
         Dim k, _
             m, _
             OtherWindCenterHour As Short
         Dim OtherWindCenter As Boolean
         ' Seeded with a 1 × 1 rectangle at the start hour's centre, in the same ×10 scale with
         ' negated longitude. This is needed because a Region built with no shape is infinite.
-        Dim GISWindCenterRect As New RectangleF(-FcstLon(PolygonStartHour) * WindGridTimeInc, FcstLat(PolygonStartHour) * WindGridTimeInc, 1, 1)
+        Dim GISWindCenterRect As New RectangleF(-FcstLon(PolygonStartHour) * SwathZoomFactor, FcstLat(PolygonStartHour) * SwathZoomFactor, 1, 1)
         Dim GISWindSwathRegion As New Region(GISWindCenterRect)
 
         Try
 
             EndWindPolyHour = PolygonStartHour + NumberOfHours
 
-            For GISWindCenterGridNumber = PolygonStartHour To EndWindPolyHour
+            For RingHour = PolygonStartHour To EndWindPolyHour
                 Dim GISWindSwathPolygon As New Drawing.Drawing2D.GraphicsPath
                 Dim SwathCoordA As New PointF
                 Dim SwathCoordB As New PointF
                 For m = 1 To 35
-                    SwathCoordA.X = -WindSwathPlot(GISWindCenterGridNumber * 36 + m - 1).Lon * WindGridTimeInc
-                    SwathCoordA.Y = WindSwathPlot(GISWindCenterGridNumber * 36 + m - 1).Lat * WindGridTimeInc
-                    SwathCoordB.X = -WindSwathPlot(GISWindCenterGridNumber * 36 + m).Lon * WindGridTimeInc
-                    SwathCoordB.Y = WindSwathPlot(GISWindCenterGridNumber * 36 + m).Lat * WindGridTimeInc
+                    SwathCoordA.X = -WindSwathPlot(RingHour * 36 + m - 1).Lon * SwathZoomFactor
+                    SwathCoordA.Y = WindSwathPlot(RingHour * 36 + m - 1).Lat * SwathZoomFactor
+                    SwathCoordB.X = -WindSwathPlot(RingHour * 36 + m).Lon * SwathZoomFactor
+                    SwathCoordB.Y = WindSwathPlot(RingHour * 36 + m).Lat * SwathZoomFactor
                     GISWindSwathPolygon.AddLine(SwathCoordA, SwathCoordB)
                 Next m
                 GISWindSwathPolygon.CloseFigure()
                 GISWindSwathRegion.Union(GISWindSwathPolygon)
                 GISWindSwathPolygon.Dispose()
-            Next GISWindCenterGridNumber
+            Next RingHour
 
             OtherWindCenter = False
 
