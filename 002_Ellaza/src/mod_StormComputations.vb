@@ -2386,20 +2386,13 @@ NextState:
     ''' </summary>
     Private Sub GetAllDateTimes()
         Dim CurrentAdvisoryToCompute As Short
-        Dim Month20, Date20 As Short
         Dim StartDTG As String
         Dim NewTime As New DateTime
         Dim tempTime As DateTime
         Dim StandardTimeZoneName As String
         Dim DayLightTimeZoneName As String
-        Dim StormIsUsing As String
         Dim CurrentTimeZone As TimeZoneInfo
         Dim CurrentUtcOffset As TimeSpan
-        Dim TimeAbbreviation As String
-        Dim TimeAbbreviationDaylightSavings As String
-        Dim TimeAbbreviationStandard As String
-        Dim TimeAbbreviationFixed As String
-        Dim TimeZonezulu As String
         Dim TotalfcstZhours As Short
         Dim DSTZLineNumber As Short
         Dim IsDaylightSavings As Boolean
@@ -2414,15 +2407,7 @@ NextState:
 
         Dim tz As Short
 
-        Month20 = 0
-        Date20 = 0
-        StormIsUsing = " "
-        TimeZonezulu = " "
         StartDTG = " " 'clear date time group
-        TimeAbbreviation = Nothing
-        TimeAbbreviationDaylightSavings = Nothing
-        TimeAbbreviationStandard = Nothing
-        TimeAbbreviationFixed = " "
 
         Try
             'determine the current advisory
