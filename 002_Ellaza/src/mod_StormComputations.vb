@@ -2438,19 +2438,11 @@ NextState:
                     CurrentTimeZone = UserSelectedTimeZone
                 End If
 
-                IsDaylightSavings = CurrentTimeZone.IsDaylightSavingTime(FcstHourDateTimeZ(tz))
                 CurrentUtcOffset = CurrentTimeZone.GetUtcOffset(FcstHourDateTimeZ(tz))
                 TotalfcstZhours = CShort(CurrentUtcOffset.Hours)
                 ' Local hour n is hour 0 Z plus n plus that hour's whole-hour offset.
                 FcstHourDateTime(tz) = DateAdd("h", CShort(tz + TotalfcstZhours), FcstHourDateTimeZ(0))
-                If IsDaylightSavings Then
-                    FcstHourSuffix(tz) = TimeZoneAbbreviation(FcstHourDateTime(tz))
-                    If TotalfcstZhours = -10 Then
-                        FcstHourSuffix(tz) = TimeZoneAbbreviation(FcstHourDateTime(tz))
-                    End If
-                Else
-                    FcstHourSuffix(tz) = TimeZoneAbbreviation(FcstHourDateTime(tz))
-                End If
+                FcstHourSuffix(tz) = TimeZoneAbbreviation(FcstHourDateTime(tz))
 
             Next tz
 
