@@ -1316,40 +1316,40 @@ NextState:
     ''' </summary>
     Function MaxPublicWindMPH(ByVal MaxWindKts As Short) As Integer
         ' Given max wind in kts, find the public max wind in mph rounded to the nearest 5
-        Dim MaxKt As Integer
+        Dim PublicMPH As Integer
         Dim MaxWindDecade As Short
         Dim BestValue As Single
         Dim BankRange1, BankRange2 As Short
-        Dim SurgeHeight As Single
+        Dim WindMPH As Single
 
-        SurgeHeight = 0
+        WindMPH = 0
         MaxWindDecade = 0
         BankRange1 = 0
         BankRange2 = 0
 
         Try
-            SurgeHeight = CType(MaxWindKts * 1.1508, Single)
-            MaxWindDecade = CShort(Int(SurgeHeight / 10) * 10)
+            WindMPH = CType(MaxWindKts * 1.1508, Single)
+            MaxWindDecade = CShort(Int(WindMPH / 10) * 10)
             BankRange1 = CShort(MaxWindDecade + 5)
             BankRange2 = CShort(MaxWindDecade + 10)
             BestValue = 10000
-            If Math.Abs(SurgeHeight - MaxWindDecade) < BestValue Then
-                BestValue = SurgeHeight - MaxWindDecade
-                MaxKt = MaxWindDecade
+            If Math.Abs(WindMPH - MaxWindDecade) < BestValue Then
+                BestValue = WindMPH - MaxWindDecade
+                PublicMPH = MaxWindDecade
             End If
-            If Math.Abs(SurgeHeight - BankRange1) < BestValue Then
-                BestValue = SurgeHeight - BankRange1
-                MaxKt = BankRange1
+            If Math.Abs(WindMPH - BankRange1) < BestValue Then
+                BestValue = WindMPH - BankRange1
+                PublicMPH = BankRange1
             End If
-            If Math.Abs(SurgeHeight - BankRange2) < BestValue Then
-                BestValue = SurgeHeight - BankRange2
-                MaxKt = BankRange2
+            If Math.Abs(WindMPH - BankRange2) < BestValue Then
+                BestValue = WindMPH - BankRange2
+                PublicMPH = BankRange2
             End If
 
         Catch ex As Exception
             TimedAlert("There was an error generated in ComputeAzRanLatLon routine")
         End Try
-        Return MaxKt
+        Return PublicMPH
     End Function
 
     ''' <summary>
