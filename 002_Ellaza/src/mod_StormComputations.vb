@@ -2330,31 +2330,31 @@ NextState:
     ''' </summary>
     Private Sub ComputeTidalFlooding(ByVal State As String, ByVal County As String, ByVal Location As String, ByVal EvacLoc As Short)
         Dim HarmonicsFileNum As Short
-        Dim TideWaterLevel, StormSurge, SurgeIncrement, TotalWaterLevel As Single
-        Dim ForecastedHoursItemLoop, HourLoop, HourOffset As Short
+        Dim HeightFactor, StormSurge, SurgeIncrement, TotalWaterLevel As Single
+        Dim StationIndex, HourLoop, HourOffset As Short
 
         Try
             ' compute tides based on station
 
-            For ForecastedHoursItemLoop = 1 To TotalInundationLocations
-                If TidalInundationLocation(ForecastedHoursItemLoop).State = State Then
-                    If UCase(Trim(TidalInundationLocation(ForecastedHoursItemLoop).County)) = UCase(Trim(County)) Then
+            For StationIndex = 1 To TotalInundationLocations
+                If TidalInundationLocation(StationIndex).State = State Then
+                    If UCase(Trim(TidalInundationLocation(StationIndex).County)) = UCase(Trim(County)) Then
                         ' A station matches on state, on county (ignoring case and surrounding
                         ' spaces) and on trimmed location. Any scenario index of 0 or more skips
                         ' the location test.
-                        If Trim(TidalInundationLocation(ForecastedHoursItemLoop).Location) = Location Or EvacLoc > -1 Then
-                            HarmonicsFileNum = CShort(TidalInundationLocation(ForecastedHoursItemLoop).HarmonicFileNum)
-                            HourOffset = CShort(TidalInundationLocation(ForecastedHoursItemLoop).HighTideTimeOffset)
-                            TideWaterLevel = TidalInundationLocation(ForecastedHoursItemLoop).HighTideHeightFactor
-                            ComputeTides(HarmonicsFileNum, HourOffset, TideWaterLevel)
+                        If Trim(TidalInundationLocation(StationIndex).Location) = Location Or EvacLoc > -1 Then
+                            HarmonicsFileNum = CShort(TidalInundationLocation(StationIndex).HarmonicFileNum)
+                            HourOffset = CShort(TidalInundationLocation(StationIndex).HighTideTimeOffset)
+                            HeightFactor = TidalInundationLocation(StationIndex).HighTideHeightFactor
+                            ComputeTides(HarmonicsFileNum, HourOffset, HeightFactor)
                             If EvacLoc > -1 Then 'ADDED 11/11/2009
                                 For HourLoop = 0 To 72
                                     ' The surge rises linearly, with FudgeFactor spread over 24
                                     ' hours. Example: 6 gives 0.25 per hour, or 3 by hour 12.
-                                    StormSurge = CType(TidalInundationLocation(ForecastedHoursItemLoop).FudgeFactor / 24, Single)
+                                    StormSurge = CType(TidalInundationLocation(StationIndex).FudgeFactor / 24, Single)
                                     SurgeIncrement = StormSurge * HourLoop
-                                    TotalWaterLevel = TotalTideValue(HourLoop) + TidalInundationLocation(ForecastedHoursItemLoop).TideAnomaly + SurgeIncrement
-                                    If TotalWaterLevel >= TidalInundationLocation(ForecastedHoursItemLoop).Elevation Then
+                                    TotalWaterLevel = TotalTideValue(HourLoop) + TidalInundationLocation(StationIndex).TideAnomaly + SurgeIncrement
+                                    If TotalWaterLevel >= TidalInundationLocation(StationIndex).Elevation Then
                                         If EvacScenario(EvacLoc).ArriveHr34Kt > HourLoop Then
                                             EvacScenario(EvacLoc).HasTideProblem = True
                                             ' Exit For leaves only the hour loop. Later stations
@@ -2373,7 +2373,7 @@ NextState:
                         End If
                     End If
                 End If
-            Next ForecastedHoursItemLoop
+            Next StationIndex
 
         Catch
             TimedAlert("There was an error generated in ComputeTidalFlooding")
