@@ -2393,12 +2393,12 @@ Public Class Storm
 
         If LonRange < 0 Then LonRangeLimit = 270 Else LonRangeLimit = 90
 
-        ' Heading in 10-degree sectors, using 3.1416 for pi. Atan gives -90 to 90 degrees, so a
+        ' Heading in 10-degree sectors, using PI (3.1416). Atan gives -90 to 90 degrees, so a
         ' positive LonRange yields 0 to 180 and a negative one 180 to 360. Dividing by 10 and
         ' adding 18 (half a turn) then wrapping above 36 leaves CurrentDirection in 0 to 36, which
         ' keeps DF(CInt(CurrentDirection)) inside DF(0 To 36). Example: Latdif 0 with a positive
         ' LonRange gives 90, then 9, then 27.
-        CurrentDirection = CSng(LonRangeLimit + (Math.Atan(Latdif / LonRange) * 180 / 3.1416F))
+        CurrentDirection = CSng(LonRangeLimit + (Math.Atan(Latdif / LonRange) * 180 / PI))
         CurrentDirection = CurrentDirection / 10
         CurrentDirection += 18
         If CurrentDirection > 36 Then
@@ -2463,12 +2463,12 @@ Public Class Storm
             ' knots over 12 hours asks for 120. If the first pass covers 100, i.e. 8.33 per hour,
             ' the second pass uses 120 × 10 / 8.33 = 144.
             Do
-                ' CurrentDirection × 10 turns the sector back into degrees, and 0.0174533 converts
+                ' CurrentDirection × 10 turns the sector back into degrees, and RADIANFACTOR converts
                 ' degrees to radians. Longitude is reduced as the sine grows. Negative results are
                 ' clamped to 0, as is latitude below.
-                tempLatLon(i).Lon = CSng(tempLatLon(i - 1).Lon - (Math.Sin(CurrentDirection * 10 * 0.0174533F) * (DistanceBetweenPoint / 60)) * DF(CInt(CurrentDirection)))
+                tempLatLon(i).Lon = CSng(tempLatLon(i - 1).Lon - (Math.Sin(CurrentDirection * 10 * RADIANFACTOR) * (DistanceBetweenPoint / 60)) * DF(CInt(CurrentDirection)))
                 If tempLatLon(i).Lon < 0 Then tempLatLon(i).Lon = 0
-                tempLatLon(i).Lat = CSng(tempLatLon(i - 1).Lat + (Math.Cos(CurrentDirection * 10 * 0.0174533F) * (DistanceBetweenPoint / 60)))
+                tempLatLon(i).Lat = CSng(tempLatLon(i - 1).Lat + (Math.Cos(CurrentDirection * 10 * RADIANFACTOR) * (DistanceBetweenPoint / 60)))
                 If tempLatLon(i).Lat < 0 Then tempLatLon(i).Lat = 0
 
                 If DirectHit Then Exit Do
