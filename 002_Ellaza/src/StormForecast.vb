@@ -804,12 +804,12 @@ Public Class StormForecast
 
             For i As Integer = 0 To 35
                 theLLP = New LatLonPoint
-                ' 0.0174533 converts degrees to radians. Dividing by 60 gives one degree per 60
+                ' RADIANFACTOR converts degrees to radians. Dividing by 60 gives one degree per 60
                 ' units of radius, the nautical miles in a degree of latitude. Index 0 moves along
                 ' +Lat and index 9 along -Lon. Example: 60 at index 0 is 1 degree of latitude, and
                 ' at index 9 with correction 2 it is 2 degrees of longitude.
-                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * 0.0174533F) * CDbl(CompassPoint64k(i) / 60) * theDegreeCorrection(i))
-                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * 0.0174533F) * CDbl(CompassPoint64k(i) / 60))
+                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * RADIANFACTOR) * CDbl(CompassPoint64k(i) / 60) * theDegreeCorrection(i))
+                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * RADIANFACTOR) * CDbl(CompassPoint64k(i) / 60))
                 WindEdge64k.Add(theLLP)
             Next
             ' Copies the last point over the first, so the outline begins and ends at the same
@@ -819,8 +819,8 @@ Public Class StormForecast
 
             For i As Integer = 0 To 35
                 theLLP = New LatLonPoint
-                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * 0.0174533F) * CDbl(CompassPoint50k(i) / 60) * theDegreeCorrection(i))
-                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * 0.0174533F) * CDbl(CompassPoint50k(i) / 60))
+                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * RADIANFACTOR) * CDbl(CompassPoint50k(i) / 60) * theDegreeCorrection(i))
+                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * RADIANFACTOR) * CDbl(CompassPoint50k(i) / 60))
                 WindEdge50k.Add(theLLP)
             Next
             WindEdge50k(0).Lat = WindEdge50k(WindEdge50k.Count - 1).Lat
@@ -828,8 +828,8 @@ Public Class StormForecast
 
             For i As Integer = 0 To 35
                 theLLP = New LatLonPoint
-                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * 0.0174533F) * CDbl(CompassPoint34k(i) / 60) * theDegreeCorrection(i))
-                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * 0.0174533F) * CDbl(CompassPoint34k(i) / 60))
+                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * RADIANFACTOR) * CDbl(CompassPoint34k(i) / 60) * theDegreeCorrection(i))
+                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * RADIANFACTOR) * CDbl(CompassPoint34k(i) / 60))
                 WindEdge34k.Add(theLLP)
             Next
             WindEdge34k(0).Lat = WindEdge34k(WindEdge34k.Count - 1).Lat
@@ -839,8 +839,8 @@ Public Class StormForecast
                 theLLP = New LatLonPoint
                 ' BasinErrorDegree is added to the radius before the /60 conversion, so it must be
                 ' in the radius' units.
-                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * 0.0174533F) * ((CSng(CompassPoint34k(i)) + BasinErrorDegree) / 60) * theDegreeCorrection(i))
-                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * 0.0174533F) * ((CSng(CompassPoint34k(i)) + BasinErrorDegree) / 60))
+                theLLP.Lon = CSng(LatLon.Lon - Math.Sin(i * 10 * RADIANFACTOR) * ((CSng(CompassPoint34k(i)) + BasinErrorDegree) / 60) * theDegreeCorrection(i))
+                theLLP.Lat = CSng(LatLon.Lat + Math.Cos(i * 10 * RADIANFACTOR) * ((CSng(CompassPoint34k(i)) + BasinErrorDegree) / 60))
                 WindEdge34kAverageError.Add(theLLP)
             Next
             WindEdge34kAverageError(0).Lat = WindEdge34kAverageError(WindEdge34kAverageError.Count - 1).Lat
