@@ -805,7 +805,7 @@ SkipRangeCompute:
                         ' 18 turns it by 180 degrees, and the wrap keeps the result in 1..36,
                         ' which are the bins InterpolateWindRanges fills. Example: a raw 200
                         ' becomes 20, then 38, then 2.
-                        PctFcstHour = StormDirec + Math.Atan(EndDistLat / EndDistLon) * 180 / 3.1416F 'deg from fcst point
+                        PctFcstHour = StormDirec + Math.Atan(EndDistLat / EndDistLon) * 180 / PI 'deg from fcst point
                         PctFcstHour = CInt(PctFcstHour / 10)
                         PctFcstHour = PctFcstHour + 18
                         If PctFcstHour > 36 Then PctFcstHour = PctFcstHour - 36
@@ -1302,8 +1302,8 @@ NextState:
             LonToLatRatioArrayPosition = CShort(CInt(Az / 10))
             ' Sine moves the longitude and cosine moves the latitude, so azimuth 0 changes only
             ' the latitude.
-            Lo = CType(InitLo - Math.Sin(Az * 0.0174533F) * Range * LonToLatRatioArray(LonToLatRatioArrayPosition), Single)
-            La = CType(InitLa + Math.Cos(Az * 0.0174533F) * Range, Single)
+            Lo = CType(InitLo - Math.Sin(Az * RADIANFACTOR) * Range * LonToLatRatioArray(LonToLatRatioArrayPosition), Single)
+            La = CType(InitLa + Math.Cos(Az * RADIANFACTOR) * Range, Single)
 
         Catch ex As Exception
             TimedAlert("There was an error generated in ComputeAzRanLatLon routine")
@@ -2310,7 +2310,7 @@ NextState:
                     ' yearly epoch, minus the station epoch. Mod keeps a negative sign, which the
                     ' cosine does not mind.
                     TideArgument = TideArgument Mod 360
-                    TideArgument = TideArgument * 3.1416F / 180
+                    TideArgument = TideArgument * PI / 180
                     TideValue(I) = TideAmplitude(I) * Multiplier * Math.Cos(TideArgument)
                     TotalTideValue(ForecastedHoursItemLoop) = TotalTideValue(ForecastedHoursItemLoop) + TideValue(I)
                 Next I
@@ -2608,24 +2608,24 @@ NextState:
 
                 '64 Kt Winds
                 For K = 1 To 36
-                    WindEdge64Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * 0.0174533F) * (Fcst64Kt(j, K) / 60) * LonToLatRatioArray(K), Single)
-                    WindEdge64Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * 0.0174533F) * (Fcst64Kt(j, K) / 60), Single)
+                    WindEdge64Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * RADIANFACTOR) * (Fcst64Kt(j, K) / 60) * LonToLatRatioArray(K), Single)
+                    WindEdge64Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * RADIANFACTOR) * (Fcst64Kt(j, K) / 60), Single)
                 Next K
 
                 WindEdge64Kt(j, 0).Lon = WindEdge64Kt(j, 36).Lon
                 WindEdge64Kt(j, 0).Lat = WindEdge64Kt(j, 36).Lat
                 '50 Kt Winds
                 For K = 1 To 36
-                    WindEdge50Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * 0.0174533F) * (Fcst50Kt(j, K) / 60) * LonToLatRatioArray(K), Single)
-                    WindEdge50Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * 0.0174533F) * (Fcst50Kt(j, K) / 60), Single)
+                    WindEdge50Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * RADIANFACTOR) * (Fcst50Kt(j, K) / 60) * LonToLatRatioArray(K), Single)
+                    WindEdge50Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * RADIANFACTOR) * (Fcst50Kt(j, K) / 60), Single)
                 Next K
 
                 WindEdge50Kt(j, 0).Lon = WindEdge50Kt(j, 36).Lon
                 WindEdge50Kt(j, 0).Lat = WindEdge50Kt(j, 36).Lat
                 '34 Kt Winds
                 For K = 1 To 36
-                    WindEdge34Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * 0.0174533F) * (Fcst34Kt(j, K) / 60) * LonToLatRatioArray(K), Single)
-                    WindEdge34Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * 0.0174533F) * (Fcst34Kt(j, K) / 60), Single)
+                    WindEdge34Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * RADIANFACTOR) * (Fcst34Kt(j, K) / 60) * LonToLatRatioArray(K), Single)
+                    WindEdge34Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * RADIANFACTOR) * (Fcst34Kt(j, K) / 60), Single)
                 Next K
 
                 WindEdge34Kt(j, 0).Lon = WindEdge34Kt(j, 36).Lon
@@ -2634,8 +2634,8 @@ NextState:
                 '34Kt Error Windage
                 For K = 1 To 36
                     ' The error value is added to the radius as it is, before the /60 conversion.
-                    WindEdgeAvgError34Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * 0.0174533F) * ((Fcst34Kt(j, K) + BasinHrlyErrorDeg(j)) / 60) * LonToLatRatioArray(K), Single)
-                    WindEdgeAvgError34Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * 0.0174533F) * ((Fcst34Kt(j, K) + BasinHrlyErrorDeg(j)) / 60), Single)
+                    WindEdgeAvgError34Kt(j, K).Lon = CType(FcstLon(j) - System.Math.Sin(K * 10 * RADIANFACTOR) * ((Fcst34Kt(j, K) + BasinHrlyErrorDeg(j)) / 60) * LonToLatRatioArray(K), Single)
+                    WindEdgeAvgError34Kt(j, K).Lat = CType(FcstLat(j) + System.Math.Cos(K * 10 * RADIANFACTOR) * ((Fcst34Kt(j, K) + BasinHrlyErrorDeg(j)) / 60), Single)
                 Next K
 
                 WindEdgeAvgError34Kt(j, 0).Lon = WindEdgeAvgError34Kt(j, 36).Lon
