@@ -106,18 +106,18 @@ Module mod_StormPlots
 
                 'Here we have to do the last 12-hours
 
-                AvgErrPlotEXT(1764).Lat = TempFcstLat(69) + Math.Cos(EllipseSegments * 10 * 0.0174533F) * BasinHrlyErrorDeg(69)
+                AvgErrPlotEXT(1764).Lat = TempFcstLat(69) + Math.Cos(EllipseSegments * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(69)
                 ' Longitude is negated for X when drawn, so the sign of the sine term here goes
                 ' together with that negation; changing one mirrors the shapes east to west.
                 ' Corners 1764 and 1765 sit either side of the slot-69 point, and 1766 and 1767
                 ' either side of the Hour point.
-                AvgErrPlotEXT(1764).Lon = TempFcstLon(69) - Math.Sin(EllipseSegments * 10 * 0.0174533F) * BasinHrlyErrorDeg(69) * FourHrlyTempCoef(CInt(EllipseSegments))
-                AvgErrPlotEXT(1765).Lat = TempFcstLat(69) + Math.Cos(EndEllipseAngle * 10 * 0.0174533F) * BasinHrlyErrorDeg(69)
-                AvgErrPlotEXT(1765).Lon = TempFcstLon(69) - Math.Sin(EndEllipseAngle * 10 * 0.0174533F) * BasinHrlyErrorDeg(69) * FourHrlyTempCoef(CInt(EndEllipseAngle))
-                AvgErrPlotEXT(1766).Lat = TempFcstLat(Hour) + Math.Cos(EndEllipseAngle * 10 * 0.0174533F) * BasinHrlyErrorDeg(Hour)
-                AvgErrPlotEXT(1766).Lon = TempFcstLon(Hour) - Math.Sin(EndEllipseAngle * 10 * 0.0174533F) * BasinHrlyErrorDeg(Hour) * FourHrlyTempCoef(CInt(EndEllipseAngle))
-                AvgErrPlotEXT(1767).Lat = TempFcstLat(Hour) + Math.Cos(EllipseSegments * 10 * 0.0174533F) * BasinHrlyErrorDeg(Hour)
-                AvgErrPlotEXT(1767).Lon = TempFcstLon(Hour) - Math.Sin(EllipseSegments * 10 * 0.0174533F) * BasinHrlyErrorDeg(Hour) * FourHrlyTempCoef(CInt(EllipseSegments))
+                AvgErrPlotEXT(1764).Lon = TempFcstLon(69) - Math.Sin(EllipseSegments * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(69) * FourHrlyTempCoef(CInt(EllipseSegments))
+                AvgErrPlotEXT(1765).Lat = TempFcstLat(69) + Math.Cos(EndEllipseAngle * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(69)
+                AvgErrPlotEXT(1765).Lon = TempFcstLon(69) - Math.Sin(EndEllipseAngle * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(69) * FourHrlyTempCoef(CInt(EndEllipseAngle))
+                AvgErrPlotEXT(1766).Lat = TempFcstLat(Hour) + Math.Cos(EndEllipseAngle * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(Hour)
+                AvgErrPlotEXT(1766).Lon = TempFcstLon(Hour) - Math.Sin(EndEllipseAngle * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(Hour) * FourHrlyTempCoef(CInt(EndEllipseAngle))
+                AvgErrPlotEXT(1767).Lat = TempFcstLat(Hour) + Math.Cos(EllipseSegments * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(Hour)
+                AvgErrPlotEXT(1767).Lon = TempFcstLon(Hour) - Math.Sin(EllipseSegments * 10 * RADIANFACTOR) * BasinHrlyErrorDeg(Hour) * FourHrlyTempCoef(CInt(EllipseSegments))
             End If
 
             ' Builds 49 ellipses, one per hour from 70. The centre clamps at 117 - InitFcstOffset
@@ -155,11 +155,11 @@ Module mod_StormPlots
                     ' With the flag set, the 34-kt radius for that direction, divided by 60 like
                     ' the error, widens each ellipse point.
                     If Not DoAvgErrorPlus34Kt Then
-                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lat = TempFcstLat(Hour) + Math.Cos(EllipseAngle * 10 * 0.0174533F) * (BasinHrlyErrorDeg(FourHrlyHour))
-                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lon = TempFcstLon(Hour) - Math.Sin(EllipseAngle * 10 * 0.0174533F) * (BasinHrlyErrorDeg(FourHrlyHour)) * FourHrlyTempCoef(CInt(EllipseAngle))
+                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lat = TempFcstLat(Hour) + Math.Cos(EllipseAngle * 10 * RADIANFACTOR) * (BasinHrlyErrorDeg(FourHrlyHour))
+                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lon = TempFcstLon(Hour) - Math.Sin(EllipseAngle * 10 * RADIANFACTOR) * (BasinHrlyErrorDeg(FourHrlyHour)) * FourHrlyTempCoef(CInt(EllipseAngle))
                     Else
-                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lat = TempFcstLat(Hour) + Math.Cos(EllipseAngle * 10 * 0.0174533F) * (BasinHrlyErrorDeg(FourHrlyHour) + Fcst34Kt(Hour, CInt(EllipseAngle)) / 60)
-                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lon = TempFcstLon(Hour) - Math.Sin(EllipseAngle * 10 * 0.0174533F) * (BasinHrlyErrorDeg(FourHrlyHour) + Fcst34Kt(Hour, CInt(EllipseAngle)) / 60) * FourHrlyTempCoef(CInt(EllipseAngle))
+                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lat = TempFcstLat(Hour) + Math.Cos(EllipseAngle * 10 * RADIANFACTOR) * (BasinHrlyErrorDeg(FourHrlyHour) + Fcst34Kt(Hour, CInt(EllipseAngle)) / 60)
+                        AvgErrPlotEXT(CInt(n * 36 + EllipseSegments - 1)).Lon = TempFcstLon(Hour) - Math.Sin(EllipseAngle * 10 * RADIANFACTOR) * (BasinHrlyErrorDeg(FourHrlyHour) + Fcst34Kt(Hour, CInt(EllipseAngle)) / 60) * FourHrlyTempCoef(CInt(EllipseAngle))
                     End If
                 Next
             Next
