@@ -1090,26 +1090,10 @@ Public Class Advisory
 
         Dim uc(), aStrength() As Double
         Dim f As Short
-        Dim lastLon As Decimal = 9999
-        Dim lastLat As Decimal = 9999
         Dim cc As Integer
         Dim dupPoints As Short
         Dim duplicates(), controlHour() As Integer
         Dim controlLat() As Double
-        Dim dupNo As Integer = 0
-
-        ' This counts the official forecasts, skipping any that repeat the previous position. The
-        ' 9999 start values make sure the first one always counts.
-        For Each sf As StormForecast In theForecasts.OfficialForecasts
-
-            If CSng(lastLon) = sf.LatLon.Lon AndAlso CSng(lastLat) = sf.LatLon.Lat Then
-                Continue For
-            End If
-            dupNo += 1
-            lastLon = CDec(sf.LatLon.Lon)
-            lastLat = CDec(sf.LatLon.Lat)
-        Next
-
 
         dupPoints = CShort(theForecasts.OfficialForecasts.Count) ' The total number of points (official forecast) in the forecast
         ' At least two control points are needed for a segment, so a single point is treated as
@@ -1118,8 +1102,7 @@ Public Class Advisory
 
         ' dimensioned arrays
         ReDim controlLat(dupPoints - 1)
-        ' Control slots are filled by index from OfficialForecasts. They are not the deduplicated
-        ' points counted above, and at most 8 slots are set.
+        ' Control slots are filled by index from OfficialForecasts, and at most 8 slots are set.
         ReDim controlHour(dupPoints - 1)
         ReDim aStrength(dupPoints - 1)
 
