@@ -1091,50 +1091,50 @@ Public Class Advisory
         Dim uc(), aStrength() As Double
         Dim f As Short
         Dim cc As Integer
-        Dim dupPoints As Short
+        Dim controlPoints As Short
         Dim duplicates(), controlHour() As Integer
         Dim controlLat() As Double
 
-        dupPoints = CShort(theForecasts.OfficialForecasts.Count) ' The total number of points (official forecast) in the forecast
+        controlPoints = CShort(theForecasts.OfficialForecasts.Count) ' The total number of points (official forecast) in the forecast
         ' At least two control points are needed for a segment, so a single point is treated as
         ' two.
-        If dupPoints = 1 Then dupPoints = 2
+        If controlPoints = 1 Then controlPoints = 2
 
         ' dimensioned arrays
-        ReDim controlLat(dupPoints - 1)
+        ReDim controlLat(controlPoints - 1)
         ' Control slots are filled by index from OfficialForecasts, and at most 8 slots are set.
-        ReDim controlHour(dupPoints - 1)
-        ReDim aStrength(dupPoints - 1)
+        ReDim controlHour(controlPoints - 1)
+        ReDim aStrength(controlPoints - 1)
 
-        If dupPoints >= 1 Then
+        If controlPoints >= 1 Then
             controlLat(0) = theForecasts.OfficialForecasts(0).LatLon.Lat
             controlHour(0) = theForecasts.OfficialForecasts(0).Hour
         End If
-        If dupPoints >= 2 Then
+        If controlPoints >= 2 Then
             controlLat(1) = theForecasts.OfficialForecasts(1).LatLon.Lat
             controlHour(1) = theForecasts.OfficialForecasts(1).Hour
         End If
-        If dupPoints >= 3 Then
+        If controlPoints >= 3 Then
             controlLat(2) = theForecasts.OfficialForecasts(2).LatLon.Lat
             controlHour(2) = theForecasts.OfficialForecasts(2).Hour
         End If
-        If dupPoints >= 4 Then
+        If controlPoints >= 4 Then
             controlLat(3) = theForecasts.OfficialForecasts(3).LatLon.Lat
             controlHour(3) = theForecasts.OfficialForecasts(3).Hour
         End If
-        If dupPoints >= 5 Then
+        If controlPoints >= 5 Then
             controlLat(4) = theForecasts.OfficialForecasts(4).LatLon.Lat
             controlHour(4) = theForecasts.OfficialForecasts(4).Hour
         End If
-        If dupPoints >= 6 Then
+        If controlPoints >= 6 Then
             controlLat(5) = theForecasts.OfficialForecasts(5).LatLon.Lat
             controlHour(5) = theForecasts.OfficialForecasts(5).Hour
         End If
-        If dupPoints >= 7 Then
+        If controlPoints >= 7 Then
             controlLat(6) = theForecasts.OfficialForecasts(6).LatLon.Lat
             controlHour(6) = theForecasts.OfficialForecasts(6).Hour
         End If
-        If dupPoints >= 8 Then
+        If controlPoints >= 8 Then
             controlLat(7) = theForecasts.OfficialForecasts(7).LatLon.Lat
             controlHour(7) = theForecasts.OfficialForecasts(7).Hour
         End If
@@ -1144,7 +1144,7 @@ Public Class Advisory
         ReDim duplicates(theForecasts.Count - 1)
         ReDim uc(theForecasts.Count - 1)
 
-        For f = 0 To dupPoints - 1
+        For f = 0 To controlPoints - 1
             aStrength(f) = 0
         Next f
         ' The spline is evaluated at x = f, so the control hours must equal list indices for the
@@ -1161,35 +1161,35 @@ Public Class Advisory
         Next f
         ' The same arrays are reused for longitude. Akima below recomputes the strengths, so
         ' nothing from the latitude pass carries over.
-        If dupPoints >= 1 Then
+        If controlPoints >= 1 Then
             controlLat(0) = theForecasts.OfficialForecasts(0).LatLon.Lon
             controlHour(0) = theForecasts.OfficialForecasts(0).Hour
         End If
-        If dupPoints >= 2 Then
+        If controlPoints >= 2 Then
             controlLat(1) = theForecasts.OfficialForecasts(1).LatLon.Lon
             controlHour(1) = theForecasts.OfficialForecasts(1).Hour
         End If
-        If dupPoints >= 3 Then
+        If controlPoints >= 3 Then
             controlLat(2) = theForecasts.OfficialForecasts(2).LatLon.Lon
             controlHour(2) = theForecasts.OfficialForecasts(2).Hour
         End If
-        If dupPoints >= 4 Then
+        If controlPoints >= 4 Then
             controlLat(3) = theForecasts.OfficialForecasts(3).LatLon.Lon
             controlHour(3) = theForecasts.OfficialForecasts(3).Hour
         End If
-        If dupPoints >= 5 Then
+        If controlPoints >= 5 Then
             controlLat(4) = theForecasts.OfficialForecasts(4).LatLon.Lon
             controlHour(4) = theForecasts.OfficialForecasts(4).Hour
         End If
-        If dupPoints >= 6 Then
+        If controlPoints >= 6 Then
             controlLat(5) = theForecasts.OfficialForecasts(5).LatLon.Lon
             controlHour(5) = theForecasts.OfficialForecasts(5).Hour
         End If
-        If dupPoints >= 7 Then
+        If controlPoints >= 7 Then
             controlLat(6) = theForecasts.OfficialForecasts(6).LatLon.Lon
             controlHour(6) = theForecasts.OfficialForecasts(6).Hour
         End If
-        If dupPoints >= 8 Then
+        If controlPoints >= 8 Then
             controlLat(7) = theForecasts.OfficialForecasts(7).LatLon.Lon
             controlHour(7) = theForecasts.OfficialForecasts(7).Hour
         End If
