@@ -1092,7 +1092,7 @@ Public Class Advisory
         Dim f As Short
         Dim cc As Integer
         Dim controlPoints As Short
-        Dim duplicates(), controlHour() As Integer
+        Dim controlHour() As Integer
         Dim controlLat() As Double
 
         controlPoints = CShort(theForecasts.OfficialForecasts.Count) ' The total number of points (official forecast) in the forecast
@@ -1141,7 +1141,6 @@ Public Class Advisory
 
         ReDim FcstAkimaLat(theForecasts.Count - 1)
         ReDim FcstAkimaLon(theForecasts.Count - 1)
-        ReDim duplicates(theForecasts.Count - 1)
         ReDim uc(theForecasts.Count - 1)
 
         For f = 0 To controlPoints - 1
@@ -1149,9 +1148,6 @@ Public Class Advisory
         Next f
         ' The spline is evaluated at x = f, so the control hours must equal list indices for the
         ' output to line up with the forecasts.
-        For f = 0 To theForecasts.Count - 1
-            duplicates(f) = f
-        Next f
         'solve for "strength" of each point
         Akima(controlHour, controlLat, aStrength)
         'output values for each point along spline
@@ -1195,9 +1191,6 @@ Public Class Advisory
         End If
 
 
-        For f = 0 To theForecasts.Count - 1
-            duplicates(f) = f
-        Next f
         'solve for "strength" of each point
         Akima(controlHour, controlLat, aStrength)
         'output values for each point along spline
