@@ -358,4 +358,49 @@ NNNN
         Global.Ellaza.mod_MapRoutines.GetAdvisoryData(stm)
         Assert.Equal({209.8, 211.0}, {Math.Round(CDbl(Advisory1(1).InitLon), 2), Math.Round(CDbl(Advisory1(1).F12HrLon), 2)})
     End Sub
+
+    <Fact>
+    Public Sub ExerciseWizardKeepsTheStartTimeAndWritesEveryForecastRadius()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Dim stm As String = AppFile("ExerciseSTMFiles/Atlantic/XV_2026.stm")
+        File.Delete(stm)
+        TestTools.Choose(f.ActiveSettingsTreeView, "Exercise Wizard")
+        ' Start 20 Aug 2026 at the second time of day; step 2 is left back to step 1 and reached again.
+        With Global.Ellaza.My.MyProject.Forms.ExerciseForm1
+            .MonthList.SelectedIndex = 7 : .DateList.SelectedIndex = 19 : .YearList.SelectedIndex = 26 : .TimeList.SelectedIndex = 1
+            .LatText.Text = "25" : .LonText.Text = "70"
+            .NextBtn.PerformClick()
+        End With
+        Global.Ellaza.My.MyProject.Forms.ExerciseForm2.PrevBtn.PerformClick()
+        Global.Ellaza.My.MyProject.Forms.ExerciseForm1.NextBtn.PerformClick()
+        ' The end, two days later at the fourth time of day: step 2 lists each month once.
+        With Global.Ellaza.My.MyProject.Forms.ExerciseForm2
+            Assert.Equal(12, .MonthList.Items.Count)
+            .MonthList.SelectedIndex = 7 : .DateList.SelectedIndex = 21 : .YearList.SelectedIndex = 26 : .TimeList.SelectedIndex = 3
+            .LatText.Text = "30" : .LonText.Text = "80"
+            .NextBtn.PerformClick()
+        End With
+        ' The first advisory is named by the start's time of day.
+        With Global.Ellaza.My.MyProject.Forms.ExerciseForm3
+            Assert.EndsWith(ExerciseTimeGrp(1), .AdvisoryLabel.Text)
+            .NextStepBtn.PerformClick()
+        End With
+        Global.Ellaza.My.MyProject.Forms.ExerciseForm4.NextStepBtn.PerformClick()
+        _host.Answer = "Yes"
+        Try
+            With Global.Ellaza.My.MyProject.Forms.ExerciseForm5
+                .StormNameText.Text = "Vera"
+                .SaveBtn.PerformClick()
+            End With
+        Finally
+            _host.Answer = Nothing
+        End Try
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(stm)
+        ' The 96 and 120 hour points, of the 72 hour point's category and heading, carry its twelve radii.
+        With Advisory1(1)
+            Dim at72 As Short() = {.F72Hr64NE, .F72Hr64SE, .F72Hr64SW, .F72Hr64NW, .F72Hr50NE, .F72Hr50SE, .F72Hr50SW, .F72Hr50NW, .F72Hr34NE, .F72Hr34SE, .F72Hr34SW, .F72Hr34NW}
+            Assert.Equal(at72, {.F96Hr64NE, .F96Hr64SE, .F96Hr64SW, .F96Hr64NW, .F96Hr50NE, .F96Hr50SE, .F96Hr50SW, .F96Hr50NW, .F96Hr34NE, .F96Hr34SE, .F96Hr34SW, .F96Hr34NW})
+            Assert.Equal(at72, {.F120Hr64NE, .F120Hr64SE, .F120Hr64SW, .F120Hr64NW, .F120Hr50NE, .F120Hr50SE, .F120Hr50SW, .F120Hr50NW, .F120Hr34NE, .F120Hr34SE, .F120Hr34SW, .F120Hr34NW})
+        End With
+    End Sub
 End Class
