@@ -496,4 +496,18 @@ Public Class ReportTests
         Assert.NotEqual("", zone)
         Assert.All(rows.Where(Function(r) r(1).StartsWith("Advisory")), Sub(r) Assert.Equal(zone, r(0).Substring(11)))
     End Sub
+
+    <Fact>
+    Public Sub CountyDialogListsTheCountiesOfTheStatePickedWithTheKeys()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' The dialog opens on Florida; Alabama is reached with the arrow keys, without a click.
+        P.DefaultSingleLocStateItem = 1 : P.DefaultSingleLocCountyItem = 0
+        WhenOpen("SelectCountyForm", Sub(d)
+            Dim c As Global.Ellaza.SelectCountyForm = CType(d, Global.Ellaza.SelectCountyForm)
+            c.StateList.SelectedIndex = c.StateList.FindString("Alabama")
+            c.CountyList.SelectedIndex = 0
+            c.OKButton.PerformClick()
+        End Sub)
+        Assert.Equal("Wind Timing (Charlie, AL)", RunReport(f, "Wind Timing for Single Location").Text)
+    End Sub
 End Class
