@@ -26,7 +26,6 @@ Public Class FacilityFilterForm
         Dim Owner As String = ""
         Dim Type As String = ""
         Dim TypeString As String = ""
-        Dim HazardString As String = ""
 
         LoadingForm = True
 
@@ -69,13 +68,11 @@ JurisdictionAlreadyAdded:
 
         Dim S2 As Short
         Dim o2 As Short
-        Dim AddedO1 As String = ""
 
         For i = 1 To TotalFacilities
             Owner = Trim(FacilityData(i - 1).OwnerUsageName)
-            AddedO1 = Trim(FacilityData(i - 1).OwnerUsageName)
             If OwnerListBox.Items.Contains(Owner) Then GoTo OwnerAlreadyAdded
-            OwnerListBox.Items.Add(AddedO1)
+            OwnerListBox.Items.Add(Owner)
             o2 = o2 + 1
             If HasEntry(FacilityFilter.SelectedOwner, Owner) Or FacilityFilter.SelectedOwner = "" Then
                 Me.OwnerListBox.SetItemChecked(OwnerListBox.Items.Count - 1, True)
@@ -151,10 +148,6 @@ TypeAlreadyAdded:
         Dim Owner As String = ""
         Dim Unchecked As Boolean
         Dim Answer As MsgBoxResult
-        Dim Type As String = ""
-        Dim TypeString As String = ""
-        Dim HazardString As String = ""
-        Dim HazardTypeList As String = ""
 
         ' AtLeastOneIsChecked reads inverted. It stays True only while no item in any of the three
         ' lists is checked, and only that case prompts below.
