@@ -19,8 +19,8 @@ Public Class FacilityFilterForm
     Private Sub FacilityFilterForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim i As Short
-        Dim S1 As Short
-        Dim o1 As Short
+        Dim JurisdictionsChecked As Short
+        Dim JurisdictionsListed As Short
         Dim AddedJurisdictions As String = ""
         Dim Jurisdiction As String = ""
         Dim Owner As String = ""
@@ -50,60 +50,60 @@ Public Class FacilityFilterForm
             If InStr(AddedJurisdictions, "/" & Jurisdiction & "/") > 0 Then GoTo JurisdictionAlreadyAdded
             AddedJurisdictions = AddedJurisdictions & "/" & Jurisdiction & "/"
             JurisdictionListBox.Items.Add(Jurisdiction)
-            o1 = o1 + 1
+            JurisdictionsListed = JurisdictionsListed + 1
             ' An empty saved filter checks every jurisdiction.
             If InStr(FacilityFilter.SelectedJurisdiction, "/" & Jurisdiction & "/") > 0 Or FacilityFilter.SelectedJurisdiction = "" Then
                 Me.JurisdictionListBox.SetItemChecked(JurisdictionListBox.Items.Count - 1, True)
-                S1 = S1 + 1
+                JurisdictionsChecked = JurisdictionsChecked + 1
             End If
 JurisdictionAlreadyAdded:
         Next i
 
         ' With no facilities both counts are 0, so Select All starts checked.
-        If S1 = o1 Then
+        If JurisdictionsChecked = JurisdictionsListed Then
             Me.SelectAllJurisdictions.Checked = True
         Else
             Me.SelectAllJurisdictions.Checked = False
         End If
 
-        Dim S2 As Short
-        Dim o2 As Short
+        Dim OwnersChecked As Short
+        Dim OwnersListed As Short
 
         For i = 1 To TotalFacilities
             Owner = Trim(FacilityData(i - 1).OwnerUsageName)
             If OwnerListBox.Items.Contains(Owner) Then GoTo OwnerAlreadyAdded
             OwnerListBox.Items.Add(Owner)
-            o2 = o2 + 1
+            OwnersListed = OwnersListed + 1
             If HasEntry(FacilityFilter.SelectedOwner, Owner) Or FacilityFilter.SelectedOwner = "" Then
                 Me.OwnerListBox.SetItemChecked(OwnerListBox.Items.Count - 1, True)
-                S2 = S2 + 1
+                OwnersChecked = OwnersChecked + 1
             End If
 OwnerAlreadyAdded:
         Next
 
-        If S2 = o2 Then
+        If OwnersChecked = OwnersListed Then
             Me.SelectAllOwners.Checked = True
         Else
             Me.SelectAllOwners.Checked = False
         End If
 
-        Dim S3 As Short
-        Dim o3 As Short
+        Dim TypesChecked As Short
+        Dim TypesListed As Short
 
         For i = 1 To TotalFacilities
             Type = Trim(FacilityData(i - 1).TypeAbbrev)
             If InStr(TypeString, "/" & Type & "/") > 0 Then GoTo TypeAlreadyAdded
             TypeString = TypeString & "/" & Type & "/"
             FacilityTypeListBox.Items.Add(Type)
-            o3 = o3 + 1
+            TypesListed = TypesListed + 1
             If InStr(FacilityFilter.SelectedFacilityType, "/" & Type & "/") > 0 Or FacilityFilter.SelectedFacilityType = "" Then
                 Me.FacilityTypeListBox.SetItemChecked(FacilityTypeListBox.Items.Count - 1, True)
-                S3 = S3 + 1
+                TypesChecked = TypesChecked + 1
             End If
 TypeAlreadyAdded:
         Next i
 
-        If S3 = o3 Then
+        If TypesChecked = TypesListed Then
             Me.SelectAllTypes.Checked = True
         Else
             Me.SelectAllTypes.Checked = False
@@ -142,22 +142,22 @@ TypeAlreadyAdded:
         Dim Value As String
         Dim Items As String = ""
         Dim ItemChecked As Boolean
-        Dim AtLeastOneIsChecked As Boolean
+        Dim NoItemIsChecked As Boolean
 
         Dim Jurisdiction As String = ""
         Dim Owner As String = ""
         Dim Unchecked As Boolean
         Dim Answer As MsgBoxResult
 
-        ' AtLeastOneIsChecked reads inverted. It stays True only while no item in any of the three
-        ' lists is checked, and only that case prompts below.
-        AtLeastOneIsChecked = True
+        ' NoItemIsChecked stays True only while no item in any of the three lists is checked, and
+        ' only that case prompts below.
+        NoItemIsChecked = True
 
         For i = 1 To JurisdictionListBox.Items.Count
             ItemChecked = JurisdictionListBox.GetItemChecked(i - 1)
             If ItemChecked = True Then
                 Items = Items + ("/" + JurisdictionListBox.Items(i - 1) + "/")
-                AtLeastOneIsChecked = False
+                NoItemIsChecked = False
             Else
                 Unchecked = True
             End If
@@ -170,7 +170,7 @@ TypeAlreadyAdded:
             ItemChecked = OwnerListBox.GetItemChecked(i - 1)
             If ItemChecked = True Then
                 Items = Items + ("/" + OwnerListBox.Items(i - 1) + "/")
-                AtLeastOneIsChecked = False
+                NoItemIsChecked = False
             Else
                 Unchecked = True
             End If
@@ -183,7 +183,7 @@ TypeAlreadyAdded:
             ItemChecked = FacilityTypeListBox.GetItemChecked(i - 1)
             If ItemChecked = True Then
                 Items = Items + ("/" + FacilityTypeListBox.Items(i - 1) + "/")
-                AtLeastOneIsChecked = False
+                NoItemIsChecked = False
             Else
                 Unchecked = True
             End If
@@ -201,7 +201,7 @@ TypeAlreadyAdded:
         ' saved as List ALL.
         If Unchecked = False Then Me.UseAllButton.Checked = True
 
-        If AtLeastOneIsChecked = True Then
+        If NoItemIsChecked = True Then
             Value = "No items are checked...continue?"
             Answer = MsgBox(Value, MsgBoxStyle.YesNo)
             If Answer = MsgBoxResult.No Then Exit Sub
