@@ -12,8 +12,6 @@ Partial Public Class ManualEntryForm
         Dim firstWarning As String
         Dim secondWarning As String
         Dim messageWarning As String
-        Dim dummyStr As String
-        Dim dummyStr2 As String
         Dim filenameLookupString As String
         Dim folderFileString As String
         Dim TestValues(4, 8) As Integer
@@ -22,8 +20,8 @@ Partial Public Class ManualEntryForm
         Dim windProbRatio(4) As Single
         Dim windProbRatioReverse(4) As Single
         Dim DidWeChange As Boolean
-        Dim WindProbs2003 As Boolean
-        Dim WindProbs As Boolean
+        Dim RangesOutOfOrder As Boolean
+        Dim NewAdvisory As Boolean
         Dim FileExists As String
         Dim Max50kt As Short
         Dim Max34kt As Short
@@ -43,8 +41,6 @@ Partial Public Class ManualEntryForm
         firstWarning = ""
         secondWarning = ""
         messageWarning = ""
-        dummyStr = ""
-        dummyStr2 = ""
         filenameLookupString = ""
         folderFileString = ""
 
@@ -52,8 +48,8 @@ Partial Public Class ManualEntryForm
 
         warningText = ""
         SpeedOK = True
-        WindProbs2003 = False
-        WindProbs = True
+        RangesOutOfOrder = False
+        NewAdvisory = True
 
         If AdvisoryNumberCombo.Enabled = True Then
             TestAdvyNum = Val(AdvisoryNumberCombo.Text)
@@ -162,7 +158,7 @@ Partial Public Class ManualEntryForm
             End If
         Next placer
 
-        WindProbs2003 = False
+        RangesOutOfOrder = False
         DidWeChange = False
         For placer = 1 To 6
             For rows = 1 To 4
@@ -196,9 +192,9 @@ Partial Public Class ManualEntryForm
 
                 ' Equal radii pass. A positive 50kt radius over a blank 34kt with no known ratio
                 ' fails this check.
-                If TestValues50kt(rows, placer) > TestValues(rows, placer) Then WindProbs2003 = True
-                If TestValues64kt(rows, placer) > TestValues50kt(rows, placer) Then WindProbs2003 = True
-                If WindProbs2003 = True And badRow = 0 Then badRow = placer
+                If TestValues50kt(rows, placer) > TestValues(rows, placer) Then RangesOutOfOrder = True
+                If TestValues64kt(rows, placer) > TestValues50kt(rows, placer) Then RangesOutOfOrder = True
+                If RangesOutOfOrder = True And badRow = 0 Then badRow = placer
 
             Next rows
         Next placer
@@ -211,7 +207,7 @@ Partial Public Class ManualEntryForm
             If EditResponse = MsgBoxResult.No Then Exit Sub
         End If
         ' Any radius ordering failure stops the save entirely.
-        If WindProbs2003 = True Then
+        If RangesOutOfOrder = True Then
             MsgBox("In Row " + Str(badRow) + " RANGES for 34kt winds must be larger than RANGES for 50kt (in the same quadrant). Also 50kt ranges must be larger than 64kt ranges")
         Else
             For placer = 1 To 6
@@ -247,21 +243,21 @@ Partial Public Class ManualEntryForm
             Next placer
 
             ' If an existing record has the same number and type, that record is edited in place
-            ' (WindProbs False). Otherwise a new record is inserted (WindProbs True).
+            ' (NewAdvisory False). Otherwise a new record is inserted (NewAdvisory True).
             For placer = 1 To CurrentStormTotalRecords
                 If TestAdvyNum = AdvisoryTemp(placer).AdvyNumber Then
                     If TestAdvyType = AdvisoryTemp(placer).AdvyType Then
                         TestRecordNumber = placer
-                        WindProbs = False
+                        NewAdvisory = False
                         Exit For
                     Else
-                        WindProbs = True
+                        NewAdvisory = True
                     End If
                 End If
             Next placer
 
 
-            If WindProbs = False Then
+            If NewAdvisory = False Then
                 For placer = 1 To CurrentStormTotalRecords
                     If TestAdvyNum = AdvisoryTemp(placer).AdvyNumber Then
                         If TestAdvyType = AdvisoryTemp(placer).AdvyType Then
@@ -341,7 +337,7 @@ Partial Public Class ManualEntryForm
             folderFileString = CurrentDataDir + "\" + filenameLookupString
             FileExists = Dir(folderFileString)
 
-            If WindProbs = True Then
+            If NewAdvisory = True Then
 
                 CurrentStormTotalRecords = CurrentStormTotalRecords + 1
                 ' The new last slot needs its member arrays sized before records are shifted or
