@@ -5,7 +5,6 @@ Imports System.Math
 
 Public Class ExerciseForm2
     Inherits HurrevacBaseForm
-    Private ActiveButtonClicked As Boolean
     Private WithEvents _mapMaster As mapDraw_ThinkGeoV6
 
     ''' <summary>
@@ -33,8 +32,6 @@ Public Class ExerciseForm2
 
 
     Private Sub NextBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextBtn.Click
-
-        Dim TestStr As String = ""
 
         ' This is set before the checks, so it stays True after any early Return.
         A_PublicSubs.MovingBetweenExerWizardForms = True
@@ -79,7 +76,7 @@ Public Class ExerciseForm2
         ' ok now to validate the rest of the entries
 
         Dim DateStr As String
-        Dim ExerciseNumberOfAdvisories As Integer
+        Dim ExerciseHours As Integer
         Dim InitialAdvYear As Int16
         Dim InitialAdvMonth As Int16
         Dim InitialAdvDay As Int16
@@ -88,7 +85,6 @@ Public Class ExerciseForm2
         Dim daysInMonth As Int16
         Dim AdjZerothTime As Int16
         Dim AdvisorySteps As Integer
-        Dim Errormsg As String = ""
         Dim MessageStr As String
 
         InitialAdvMonth = CType(MonthList.SelectedIndex, Int16)
@@ -139,12 +135,11 @@ Public Class ExerciseForm2
 
         ExerciseEndDate = DateAdd("h", AdjZerothTime, tmpInitialDate)
 
-        ' This is the number of hours from ExerciseBeginDate, despite the name.
-        ExerciseNumberOfAdvisories = CType(DateDiff("h", ExerciseBeginDate, ExerciseEndDate), Integer)
+        ExerciseHours = CType(DateDiff("h", ExerciseBeginDate, ExerciseEndDate), Integer)
 
         ' Counts whole 6-hour advisory steps. Under 6 hours either way gives 0, and 120 steps is
         ' 720 hours, or 30 days.
-        AdvisorySteps = CType((ExerciseNumberOfAdvisories \ 6), Integer)
+        AdvisorySteps = ExerciseHours \ 6
 
         Select Case AdvisorySteps
 
@@ -219,9 +214,9 @@ Public Class ExerciseForm2
         Dim DateStr As String = ""
         Dim TimeStr As String = ""
         Dim YearStr As String = ""
-        Dim tmp As Int16
+        Dim LSTHour As Int16
         Dim i As Short
-        Dim IBeginDate As Int16
+        Dim LDTHour As Int16
 
         MovingBetweenExerWizardForms = True
         ExerciseWizardActivePanel = 2
@@ -252,9 +247,9 @@ Public Class ExerciseForm2
         ' Picks the advisory hour that falls under 6 after the offset. VB Mod keeps the sign, so
         ' an offset of -5 gives -2, 4, 10, 16, and the later 4 wins.
         For i = 3 To 21 Step 6
-            tmp = CType(((i + ZtoStandardOffset) Mod 24), Int16)
-            If tmp < 6 Then
-                ZeroAdv = tmp
+            LSTHour = CType(((i + ZtoStandardOffset) Mod 24), Int16)
+            If LSTHour < 6 Then
+                ZeroAdv = LSTHour
             End If
         Next
 
@@ -276,11 +271,11 @@ Public Class ExerciseForm2
         ' Builds four times 6 hours apart. With ZeroAdv 4 and a one-hour daylight difference, the
         ' first reads "  04 LST / 05 LDT)".
         For i = 0 To 3
-            tmp = CType(((ZeroAdv + (i * 6)) Mod 24), Int16)
-            IBeginDate = CType(((tmp + (ZtoDaylightOffset - ZtoStandardOffset)) Mod 24), Int16)
+            LSTHour = CType(((ZeroAdv + (i * 6)) Mod 24), Int16)
+            LDTHour = CType(((LSTHour + (ZtoDaylightOffset - ZtoStandardOffset)) Mod 24), Int16)
 
-            TimeStr = "  " & Strings.Right("0" & LTrim(Str(tmp)), 2) & " LST / " _
-            & Strings.Right("0" & LTrim(Str(IBeginDate)), 2) & " LDT)"
+            TimeStr = "  " & Strings.Right("0" & LTrim(Str(LSTHour)), 2) & " LST / " _
+            & Strings.Right("0" & LTrim(Str(LDTHour)), 2) & " LDT)"
             TimeList.Items.Add(TimeStr)
         Next
 
