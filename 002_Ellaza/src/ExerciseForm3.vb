@@ -4,7 +4,6 @@
 ''' </summary>
 Public Class ExerciseForm3
     Inherits HurrevacBaseForm
-    Dim ActiveButtonClicked As Boolean
     Private WithEvents _mapMaster As mapDraw_ThinkGeoV6
 
     Public Property mapConnector() As mapDraw_ThinkGeoV6
