@@ -6,7 +6,6 @@ Imports Ellaza.mapEngineCore
 ''' </summary>
 Public Class ExerciseForm5
 #Region " Class Variables"
-    Dim StormSaved As Boolean
     Private WithEvents _mapMaster As mapDraw_ThinkGeoV6
 #End Region
     ''' <summary>
@@ -119,7 +118,6 @@ Public Class ExerciseForm5
         End If
 
         ' This also runs when the user answers No, so the wizard ends without saving in that case.
-        StormSaved = True
         ExerciseWizardOn = False
         Me.Close()
 
