@@ -78,7 +78,7 @@ Public Class ExerciseForm5
 
         Dim Answer As MsgBoxResult
         Dim SaveBasin As Short
-        Dim NowYear As String = ""
+        Dim ExerciseYear As String = ""
 
         ' The name is trimmed and uppercased before use. Only its first letter goes into the file
         ' name, so two storms with the same initial and year map to the same file.
@@ -89,8 +89,8 @@ Public Class ExerciseForm5
         mod_Miscellaneous.GetFileBasin(ExerWizard4Fcsts(1, 0).Lat, ExerWizard4Fcsts(1, 0).Lon, Basin5, BasinPath, BasinNum)
         ' Str puts a leading space before positive numbers, which LTrim removes. For example, 15 +
         ' 2000 gives "2015".
-        NowYear = LTrim(Str(ExerWizard1IntParams(3) + 2000))
-        FileName = "X" & Strings.Left(ExerciseStormName, 1) & "_" & NowYear & ".stm"
+        ExerciseYear = LTrim(Str(ExerWizard1IntParams(3) + 2000))
+        FileName = "X" & Strings.Left(ExerciseStormName, 1) & "_" & ExerciseYear & ".stm"
         FilePathName = BasinPath & "\" & FileName
         QuestionToAsk = "File will be saved in the Exercise folder under Archives Tab as " & UCase(FileName) & "." & "  Continue??"
 
