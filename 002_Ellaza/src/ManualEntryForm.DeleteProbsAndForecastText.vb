@@ -290,24 +290,6 @@ AllDone:
 		Dim ThisRecord As Short
 		Dim ThisRecorder As Short
 
-		' use this to waste 3 hours when writing to the FA file.
-		Dim WasteTime As Date
-
-		Dim RefTime0 As Date
-		Dim RefTime6 As Date
-		Dim RefTime15 As Date
-		Dim RefTime27 As Date
-		Dim RefTime39 As Date
-		Dim RefTime51 As Date
-		Dim RefTime75 As Date
-		Dim RefTime99 As Date
-		Dim FArefDate As Date
-
-		Dim BPOS As Short
-		Dim k As Short
-		Dim Altfile As String
-		Dim k2 As Short
-
 		Dim current As String = ""
 		Dim newtext As String = ""
 		Dim after As String = ""
@@ -315,17 +297,6 @@ AllDone:
 		Dim IRow As Short
 		Dim ICol As Short
 		Dim Lett As String = ""
-
-		Dim FileDate As Date
-		Dim FileYear As String
-		Dim BlankLineCount As Short
-		Dim TemplateLines(10) As String
-
-
-		Dim TargetFile As String
-		Dim FirstWrite As Boolean
-
-		Dim DisplayFilename As String
 
 		Try
 
@@ -358,20 +329,6 @@ AllDone:
 						PrintLine(1, "XFA" & Strings.Right("00" & LTrim(Str(.AdvyNumber)), 2))
 
 						ActiveStormYear = LTrim(Str(.AdvyYear))
-						FileDate = DateSerial(.AdvyYear, .AdvyMonth, .AdvyDate)
-
-						Nxt = Advisory1(ThisRecorder).AdvyTimeZ
-
-						WasteTime = DateAdd("h", Nxt, FileDate)
-						RefTime0 = DateAdd("h", -3, WasteTime)
-						RefTime6 = DateAdd("h", 9, WasteTime)
-						RefTime15 = DateAdd("h", 21, WasteTime)
-						RefTime27 = DateAdd("h", 33, WasteTime)
-						RefTime39 = DateAdd("h", 45, WasteTime)
-						RefTime51 = DateAdd("h", 69, WasteTime)
-						RefTime75 = DateAdd("h", 93, WasteTime)
-						RefTime99 = DateAdd("h", 117, WasteTime)
-						FArefDate = DateAdd("h", 6, WasteTime)
 
 						For ThisRecord = 1 To CurrentLine
 							newtext = tempStrArray(ThisRecord)
