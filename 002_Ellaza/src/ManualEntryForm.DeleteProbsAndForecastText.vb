@@ -287,8 +287,8 @@ AllDone:
 		Dim tmpstr As String = ""
 		Dim Nxt As Short
 
+		Dim TemplateLine As Short
 		Dim ThisRecord As Short
-		Dim ThisRecorder As Short
 
 		Dim current As String = ""
 		Dim newtext As String = ""
@@ -321,8 +321,8 @@ AllDone:
 				Nxt = Nxt + 1
 			Loop
 
-			For ThisRecorder = 1 To CurrentStormTotalRecords
-				With Advisory1(ThisRecorder)
+			For ThisRecord = 1 To CurrentStormTotalRecords
+				With Advisory1(ThisRecord)
 					' Only type 1 advisories are written.
 					If .AdvyType = 1 Then '***********2 changes v 411102
 						' Keeps the last two digits: 7 gives XFA07, 123 gives XFA23.
@@ -330,8 +330,8 @@ AllDone:
 
 						ActiveStormYear = LTrim(Str(.AdvyYear))
 
-						For ThisRecord = 1 To CurrentLine
-							newtext = tempStrArray(ThisRecord)
+						For TemplateLine = 1 To CurrentLine
+							newtext = tempStrArray(TemplateLine)
 							current = newtext
 NextFA1:
 							' Each four-character bracket token is replaced and the line rescanned
@@ -344,7 +344,7 @@ NextFA1:
 								If Len(current) > Locator + 3 Then
 									after = Strings.Right(current, Len(current) - (Locator + 3))
 								End If
-								GetReplacement(ThisRecorder, Lett, Replacement)
+								GetReplacement(ThisRecord, Lett, Replacement)
 								current = Strings.Left(current, Locator - 1) & Replacement & after
 								GoTo NextFA1
 							End If
@@ -376,7 +376,7 @@ NextFA2:
 								End If
 							End If
 
-						Next ThisRecord
+						Next TemplateLine
 						' Each advisory ends with NNNN and six blank lines.
 						PrintLine(1, "NNNN")
 						Nxt = 1
@@ -388,7 +388,7 @@ NextFA2:
 					End If
 				End With
 
-			Next ThisRecorder
+			Next ThisRecord
 
 			FileClose()
 
