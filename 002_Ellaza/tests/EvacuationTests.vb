@@ -354,4 +354,52 @@ Public Class EvacuationTests
         Assert.Contains("There was an error generated in LoadRiskProfile routine", Log())
         Assert.Contains("garisk.rsk", Log())
     End Sub
+
+    <Fact>
+    Public Sub StateHoursToLandfallCountFromTheFirstHourInTheState()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' For a while a made-up FL profile whose one state criterion asks for the hours to landfall.
+        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
+        Dim was As String = File.ReadAllText(rsk)
+        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1", """Hours to landfall"",""STATECPAHOURSTOLANDFALL"",""FL"",1",
+            """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",2", "counties,2", """FL"",""Alpha""", """FL"",""Bravo""",
+            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""})
+        Try
+            RunReport(f, "Risk Profile for FL")
+            ' Talon's track, tested against the counties at a tenth of a degree, is inside Alpha from hour 29 to 31.
+            Assert.Equal(" 29 hrs", P.StateResultAmount(1, 1))
+        Finally
+            File.WriteAllText(rsk, was)
+            ReadSetup()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CountyProfileRatesTheCountysOwnWarningsAndProbabilities()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' For a while a made-up FL profile: Alpha's coast runs from 1.5 to 3.5, and a made-up AL Alpha comes first
+        ' in the probability list.
+        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
+        Dim was As String = File.ReadAllText(rsk)
+        Dim any As String = """Any"","">=0"","""",""green"",0"
+        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1", """Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", any,
+            "local,1", """County"",2", """Watch or warning"",""COUNTYINWATCHORWARN"",""FL"",1", any, """Strike probability"",""COUNTYSTRIKEPROBRELATIVE"",""FL"",1", any,
+            "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha""", "watchwarncounties,1", """FL"",""Alpha"",1.5,3.5",
+            "probcounties,2", """AL"",""Alpha"",2,2,100", """FL"",""Alpha"",1,1,100",
+            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""})
+        Try
+            Dim tab As Control = RunReport(f, "Risk Profile for FL")
+            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
+            list.SelectedIndex = list.FindString("FL Alpha")
+            _host.Pump()
+            ' The last advisory's hurricane warning from 2 to 3 lies wholly on Alpha's coast, between the tropical
+            ' storm warnings that cross its ends.
+            Assert.Equal(" Hurricane Warning", P.LocalResultAmount(1, 1))
+            ' FL Alpha's point 1 holds the highest probability; AL Alpha's point 2 holds none.
+            Assert.Equal(" Red =Very High", P.LocalResultAmount(1, 2))
+        Finally
+            File.WriteAllText(rsk, was)
+            ReadSetup()
+        End Try
+    End Sub
 End Class
