@@ -418,7 +418,7 @@ GoodCriteriaFound:
         Dim _rect As New RectangleF(FcstLon(0) * m, TempFcstLat(0) * m, 0.1, 0.1)
         Dim _reg As New Region(_rect)
         Try
-            Dim cpamiles, x, y As Single
+            Dim LandfallHour, x, y As Single
             Dim ThatCounty, EdgeIndex, ThisEdge As Short
             Dim pth As Drawing2D.GraphicsPath
             Dim pnt1, pnt2 As PointF
@@ -458,40 +458,40 @@ NextCounty:
 
             ' 73 is one past the last forecast hour and marks that no forecast point fell inside
             ' the region.
-            cpamiles = 73
+            LandfallHour = 73
 
             For ThatCounty = 0 To 72
                 x = (-FcstLon(ThatCounty)) * m
                 y = FcstLat(ThatCounty) * m
-                ' Only the first hit is kept, so cpamiles ends up holding the first forecast hour
+                ' Only the first hit is kept, so LandfallHour ends up holding the first forecast hour
                 ' from 0 to 72 whose point lies inside the state region.
-                If cpamiles > 72 AndAlso _reg.IsVisible(x, y) Then
-                    cpamiles = ThatCounty
+                If LandfallHour > 72 AndAlso _reg.IsVisible(x, y) Then
+                    LandfallHour = ThatCounty
                 End If
             Next
-            If cpamiles > 72 Then
+            If LandfallHour > 72 Then
                 NoLandfall = True
-                cpamiles = 73
+                LandfallHour = 73
             Else
                 ' Example: a first inside hour of 30 with an RPRealTimeDiff of 3 gives 27.
-                cpamiles = cpamiles - RPRealTimeDiff
+                LandfallHour = LandfallHour - RPRealTimeDiff
             End If
             ' CPAHoursToLandfall is set before the DontWantResults exit, so callers that only need
             ' the hour still get it. In that case no result is written and
             ' StateCPAHoursToLandfallDone stays false.
-            CPAHoursToLandfall = CInt(cpamiles)
+            CPAHoursToLandfall = CInt(LandfallHour)
             If DontWantResults Then
                 Exit Sub
             End If
             If RPLocalOrState = "Local" Then
-                GetAmountCategory(cpamiles)
+                GetAmountCategory(LandfallHour)
                 If NoLandfall Then
                     LocalResultAmount(RPGroup, RPCriteria) = " >72 hrs or not in " & RiskStateAbbrev
                 Else
                     LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) & " hrs"
                 End If
             Else
-                GetAmountCategoryState(cpamiles)
+                GetAmountCategoryState(LandfallHour)
                 If NoLandfall Then
                     StateResultAmount(RPGroup, RPCriteria) = " >72 hrs or not in " & RiskStateAbbrev
                 Else
