@@ -512,44 +512,44 @@ Partial Module RiskProfile
       Dim Lon2 As Single
       Dim Lat2 As Single
       Dim R As Region
-      Dim CHarray() As Single
-      Dim CVarray() As Single
-      Dim Outside1000 As Boolean
+      Dim CoastLat() As Single
+      Dim CoastLon() As Single
+      Dim NoLandfall As Boolean
       Dim TotalPoints As Short
       TotalPoints = 13
       ' ReDim sets the upper bound to 13, giving 14 slots, but only 0 to 12 are filled and read.
-      ReDim CHarray(TotalPoints), CVarray(TotalPoints)
+      ReDim CoastLat(TotalPoints), CoastLon(TotalPoints)
       Dim OldArrayVA(TotalPoints) As LatLon
-      CHarray(0) = 39.4
-      CVarray(0) = 78.3
-      CHarray(1) = 38.9
-      CVarray(1) = 77
-      CHarray(2) = 37.95
-      CVarray(2) = 75.4
-      CHarray(3) = 36.57
-      CVarray(3) = 75.9
-      CHarray(4) = 35.7
-      CVarray(4) = 75.5
-      CHarray(5) = 35.2
-      CVarray(5) = 75.5
-      CHarray(6) = 34.6
-      CVarray(6) = 76.5
-      CHarray(7) = 34.5
-      CVarray(7) = 77.45
-      CHarray(8) = 33.92 'cape fear
-      CVarray(8) = 77.95
-      CHarray(9) = 33.86
-      CVarray(9) = 78.53
-      CHarray(10) = 34.76
-      CVarray(10) = 79.66
-      CHarray(11) = 35.03
-      CVarray(11) = 84.26
-      CHarray(12) = 36.55
-      CVarray(12) = 83.66
+      CoastLat(0) = 39.4
+      CoastLon(0) = 78.3
+      CoastLat(1) = 38.9
+      CoastLon(1) = 77
+      CoastLat(2) = 37.95
+      CoastLon(2) = 75.4
+      CoastLat(3) = 36.57
+      CoastLon(3) = 75.9
+      CoastLat(4) = 35.7
+      CoastLon(4) = 75.5
+      CoastLat(5) = 35.2
+      CoastLon(5) = 75.5
+      CoastLat(6) = 34.6
+      CoastLon(6) = 76.5
+      CoastLat(7) = 34.5
+      CoastLon(7) = 77.45
+      CoastLat(8) = 33.92 'cape fear
+      CoastLon(8) = 77.95
+      CoastLat(9) = 33.86
+      CoastLon(9) = 78.53
+      CoastLat(10) = 34.76
+      CoastLon(10) = 79.66
+      CoastLat(11) = 35.03
+      CoastLon(11) = 84.26
+      CoastLat(12) = 36.55
+      CoastLon(12) = 83.66
       '**************************************
       For intX = 0 To TotalPoints - 1
-        OldArrayVA(intX).Lon = CVarray(intX)
-        OldArrayVA(intX).Lat = CHarray(intX)
+        OldArrayVA(intX).Lon = CoastLon(intX)
+        OldArrayVA(intX).Lat = CoastLat(intX)
       Next
       Dim GP As New System.Drawing.Drawing2D.GraphicsPath
       Dim OldPoint As PointF
@@ -581,7 +581,7 @@ Partial Module RiskProfile
       ' A loop that never exits early leaves intX at 73, so this means no forecast position fell
       ' inside.
       If intX > 72 Then
-        Outside1000 = True
+        NoLandfall = True
         ' 73 is the no-landfall sentinel and is not reduced by RPRealTimeDiff.
         total = 73
       Else
@@ -594,14 +594,14 @@ Partial Module RiskProfile
       End If
       If RPLocalOrState = "Local" Then
         GetAmountCategory(total)
-        If Outside1000 Then
+        If NoLandfall Then
           LocalResultAmount(RPGroup, RPCriteria) = " Greater than 72 hours "
         Else
           LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) & " hrs"
         End If
       Else
         GetAmountCategoryState(total)
-        If Outside1000 Then
+        If NoLandfall Then
           StateResultAmount(RPGroup, RPCriteria) = " Greater than 72 hours "
         Else
           StateResultAmount(RPGroup, RPCriteria) = " " & StateResultAmount(RPGroup, RPCriteria) & " hrs"
