@@ -27,9 +27,9 @@ Partial Module RiskProfile
         Dim FcstLatDifference As Single
         Dim FcstLonDifference As Single
         Dim FcstLatCtr As Single
-        Dim FirstThreeDigits As Short
+        Dim ProbTimeToCPA As Short
         Dim FcstProbMinutes As Short
-        Dim Others As Short
+        Dim ProbHour As Short
         Dim PeakPctMax1 As Short ' PeakPctMax as of second element
         Dim PeakPctMaxnum1 As Short
         Dim PeakPctMaxnumBegin1 As Short
@@ -79,38 +79,38 @@ Partial Module RiskProfile
                 FcstProbMinutes = CInt(FcstLonDifference / AngleCosine * 60)
 
                 ProbMinutes = 0
-                FirstThreeDigits = 0
+                ProbTimeToCPA = 0
                 ' Adds the StormSpeed steps until the running sum reaches the distance.
-                ' FirstThreeDigits becomes the 1-based step where it first does.
-                For Others = 1 To 72
-                    ProbMinutes = ProbMinutes + StormSpeed(Others)
+                ' ProbTimeToCPA becomes the 1-based step where it first does.
+                For ProbHour = 1 To 72
+                    ProbMinutes = ProbMinutes + StormSpeed(ProbHour)
                     If ProbMinutes >= FcstProbMinutes Then
-                        FirstThreeDigits = Others
+                        ProbTimeToCPA = ProbHour
                         Exit For
                     End If
-                Next Others
+                Next ProbHour
                 ' If the distance is never reached in 72 steps, the step is held at 72, which
                 ' falls in the smallest radius band.
                 If ProbMinutes < FcstProbMinutes Then
-                    FirstThreeDigits = 72
+                    ProbTimeToCPA = 72
                 End If
 
                 ' next choose wind diameter for probability forecast
-                Select Case FirstThreeDigits
+                Select Case ProbTimeToCPA
                     Case Is <= 0
                         MaxWindRadiusNM = 100
                     ' The radius shrinks linearly within each 12-step band: 60 at step 12, about
                     ' 57.9 at step 13, 47.5 at step 18, 35 at 24, 20 at 36, 13 at 48 and 11 at 60.
                     Case 1 To 12
-                        MaxWindRadiusNM = 60 + (12 - FirstThreeDigits) * (40 / 12)
+                        MaxWindRadiusNM = 60 + (12 - ProbTimeToCPA) * (40 / 12)
                     Case 13 To 24
-                        MaxWindRadiusNM = 35 + (24 - FirstThreeDigits) * (25 / 12)
+                        MaxWindRadiusNM = 35 + (24 - ProbTimeToCPA) * (25 / 12)
                     Case 25 To 36
-                        MaxWindRadiusNM = 20 + (36 - FirstThreeDigits) * (15 / 12)
+                        MaxWindRadiusNM = 20 + (36 - ProbTimeToCPA) * (15 / 12)
                     Case 37 To 48
-                        MaxWindRadiusNM = 13 + (48 - FirstThreeDigits) * (7 / 12)
+                        MaxWindRadiusNM = 13 + (48 - ProbTimeToCPA) * (7 / 12)
                     Case 49 To 60
-                        MaxWindRadiusNM = 11 + (60 - FirstThreeDigits) * (2 / 12)
+                        MaxWindRadiusNM = 11 + (60 - ProbTimeToCPA) * (2 / 12)
                     Case Is > 60
                         MaxWindRadiusNM = 10
                 End Select
