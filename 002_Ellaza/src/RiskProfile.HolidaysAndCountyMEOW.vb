@@ -4,10 +4,10 @@ Partial Module RiskProfile
 
     Public Sub StateSpecialEventsHolidaysFL()
         Dim JulyFourth, LaborDay As String
-        Dim LDWeek, i, CountWWChoices, CountDARWSW, SpecialEventInDays As Short
+        Dim FcstDay, FcstMonth As Short
         Dim SpecialEventCountInDays As Long
         Dim LDCandidateDate As String
-        Dim SpecialEventCandidateDayOfWeek, CountJulyWeek, CountLDStartWeek As Short
+        Dim SpecialEventCandidateDayOfWeek, SeptDay As Short
         Dim TextToAdd As String
         Dim ActualResult, ActualResult2 As Boolean
         LaborDay = ""
@@ -15,13 +15,8 @@ Partial Module RiskProfile
         Try
             LocalResult(RPGroup, RPCriteria) = 3
 
-            ' i holds the month and LDWeek the day of the forecast date. Only those two are
-            ' used in the tests below.
-            i = Month(FcstHourDateTime(0))
-            LDWeek = DateAndTime.Day(FcstHourDateTime(0))
-            CountWWChoices = Year(FcstHourDateTime(0))
-            CountDARWSW = Hour(FcstHourDateTime(0))
-            SpecialEventCandidateDayOfWeek = Weekday(FcstHourDateTime(0), vbSunday)
+            FcstMonth = Month(FcstHourDateTime(0))
+            FcstDay = DateAndTime.Day(FcstHourDateTime(0))
 
 
             ' GREEN is the default. This text has no TextToAdd suffix.
@@ -68,8 +63,8 @@ Partial Module RiskProfile
                 ' Labor Day is the first Monday of September. Weekday with vbSunday returns 2
                 ' for Monday. Exactly one of September 1–7 is a Monday, so LaborDay is always
                 ' set.
-                For CountJulyWeek = 1 To 7
-                    LDCandidateDate = CStr(DateSerial(CInt(ActiveStormYear), 9, CountJulyWeek))
+                For SeptDay = 1 To 7
+                    LDCandidateDate = CStr(DateSerial(CInt(ActiveStormYear), 9, SeptDay))
                     SpecialEventCandidateDayOfWeek = Weekday(CDate(LDCandidateDate), vbSunday)
                     If SpecialEventCandidateDayOfWeek = 2 Then 'Candidate is Monday
                         LaborDay = LDCandidateDate
@@ -89,10 +84,10 @@ Partial Module RiskProfile
                     ' This is reached only outside both holiday windows. October 20 onward,
                     ' and all of November and December, count. The RED result applies only to
                     ' Florida.
-                    If i = 10 And LDWeek >= 20 Then
+                    If FcstMonth = 10 And FcstDay >= 20 Then
                         ActualResult = True
                     End If
-                    If i > 10 Then
+                    If FcstMonth > 10 Then
                         ActualResult = True
                     End If
                     If ActualResult And RiskStateAbbrev = "FL" Then
@@ -107,12 +102,12 @@ Partial Module RiskProfile
                     Else 'Check for the period between July 4th week and Labor Day week
                         ' YELLOW covers only July and August. September dates after the Labor
                         ' Day window stay GREEN.
-                        Select Case i
+                        Select Case FcstMonth
 
                             Case 7  'After July 4th week
                                 ' Day 12 onward, because July 11 is the last day of the July
                                 ' 4th window.
-                                If LDWeek > 11 Then
+                                If FcstDay > 11 Then
                                     ActualResult2 = True
                                 End If
 
@@ -182,9 +177,7 @@ Partial Module RiskProfile
     Public Sub CountyMaxMEOWForce()
 
         Dim StateMEOWAreaAbbrev As String = ""
-        Dim MEOWAreaNum As Short
         Dim MEOWAdj As Short
-        Dim MEOWAdjusted As Short
         Dim MEOWAdjustment As Single
         Dim RiskMEOWForce As Short
         Dim RiskMEOWWindAdj As Short
