@@ -20,8 +20,6 @@ Partial Module RiskProfile2
         'to adequately store the varying results needed for the output text.
         'third the format is difficult to support
         Try
-            Dim iCounty As Short
-            Dim ICriteria As Short
             Dim LastRPGroup As Short
             Dim LastRPCriteria As Short
             ' Every EVACZONEUPONECAT entry is visited, but the call is skipped once
@@ -111,9 +109,7 @@ Partial Module RiskProfile2
         Dim i As Short
         Dim iTotal As Short
         Dim listreference As System.Windows.Forms.ListBox = Nothing
-        Dim replacetext As Short
         Dim iEvacCounty As Short
-        Dim RPCEvacs As Short
         Dim RPRiskArea As System.Windows.Forms.Button = Nothing
         Dim riskstormbutton As System.Windows.Forms.Button = Nothing
         Dim RPEvacCharacteristics As System.Windows.Forms.Button = Nothing
@@ -123,7 +119,6 @@ Partial Module RiskProfile2
         Dim j As Short
         Dim iFirstHyphen As Short
         Dim LogoImage As System.Windows.Forms.PictureBox
-        Dim replaceString As String = ""
 
         Dim ReferenceCombo As System.Windows.Forms.ComboBox = Nothing
         ' Uppercased so a lowercase file prefix still matches the logo cases below.
@@ -359,7 +354,6 @@ Partial Module RiskProfile2
             'code here to load up evacscenario array and find evac zone matches
             'there is just 1 evacscenario state array per risk profile state
             'just so if in future we may want to consider more than one evacscenario state file
-            Dim thisstate As String = ""
             For i = 0 To TotalEvacScenarios - 1
                 For j = 1 To RPCCounties
                     If UCase(RPCCountyStateAbbrev(j)) = UCase(EvacScenario(i).StateAbbrev) Then
