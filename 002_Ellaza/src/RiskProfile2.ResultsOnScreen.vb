@@ -12,10 +12,8 @@ Partial Module RiskProfile2
 
             Dim CriteriaRoutines As String = ""
             Dim CriteriaRoutine As String = ""
-            Dim CriteriaRoutineParmst As String = ""
             Dim CriteriaRoutineParm As String = ""
             Dim CriteriaRoutineParms As String = ""
-            Dim NumCriteriaRoutines As Short
             Dim CR As Short
             Dim RiskLoc As Single
             Dim EqNum As Short
@@ -302,8 +300,6 @@ Partial Module RiskProfile2
                         End Select
                 End Select
 
-                Dim ItemStartLoc As Short = 10
-                Dim OffsetY As Short = 5
 
 
                 Select Case RPLocalOrState
