@@ -194,10 +194,8 @@ Jump:
             Dim DecTOD As String = ""
             Dim DecDay As String = ""
             Dim milstime As Short
-            Dim j As Short
             Dim k As Short
             Dim h As Short
-            Dim i As Short
             Dim n As Short
             Dim dtd As Short
             Dim SaveRpGroup As Short
