@@ -189,7 +189,7 @@ Partial Module RiskProfile
             Dim EdgeCoordsIndex As Short
             Dim InxEdgec As Short
             Dim InxCounty As Short
-            Dim InxClosestDist As Short
+            Dim FcstHr As Short
             Dim AmountDbl As Single
 
             EdgeCoordsIndex = -1 'default
@@ -210,7 +210,7 @@ Partial Module RiskProfile
             If EdgeCoordsIndex = -1 Then Exit Sub
 
             CPATSWindHr = 999
-            InxClosestDist = 0
+            FcstHr = 0
 
             ' Steps through forecast indexes 0 to 72 inclusive and stops at the first one that
             ' reaches the county.
@@ -228,9 +228,9 @@ Partial Module RiskProfile
                     TrackLat = EdgeCoordsArray(EdgeCoordsIndex).Lat(InxEdgec)
                     TrackLon = EdgeCoordsArray(EdgeCoordsIndex).Lon(InxEdgec)
 
-                    Lat1 = TrackLat - FcstLat(InxClosestDist)
-                    Lon1 = TrackLon - FcstLon(InxClosestDist)
-                    Lat2 = (TrackLat + FcstLat(InxClosestDist)) / 2
+                    Lat1 = TrackLat - FcstLat(FcstHr)
+                    Lon1 = TrackLon - FcstLon(FcstHr)
+                    Lat2 = (TrackLat + FcstLat(FcstHr)) / 2
                     GetLonLatRatio(Lat2)
 
                     ' Nudging a zero Lon1 to 0.1 avoids division by zero and puts that point in
@@ -246,8 +246,8 @@ Partial Module RiskProfile
                     Heading = Heading + 18
                     If Heading > 36 Then Heading = Heading - 36
 
-                    LatDiff = System.Math.Abs(WindEdge34Kt(InxClosestDist, CInt(Heading)).Lat - FcstLat(InxClosestDist))
-                    LonDiff = System.Math.Abs(WindEdge34Kt(InxClosestDist, CInt(Heading)).Lon - FcstLon(InxClosestDist)) * LonToLatRatio
+                    LatDiff = System.Math.Abs(WindEdge34Kt(FcstHr, CInt(Heading)).Lat - FcstLat(FcstHr))
+                    LonDiff = System.Math.Abs(WindEdge34Kt(FcstHr, CInt(Heading)).Lon - FcstLon(FcstHr)) * LonToLatRatio
                     If LonDiff = 0 Then LonDiff = 0.0001 'added to avoid / by 0 error
 
                     theta = System.Math.Atan(LatDiff / LonDiff)
@@ -273,14 +273,14 @@ Partial Module RiskProfile
                     If Math.Abs(TSSectorSmallestIndex - TSSector) >= 15 And Math.Abs(TSSectorSmallestIndex - TSSector) <= 21 Then
                         ZeroHrs = True
                         InsideFlag = True
-                        CPATSWindHr = InxClosestDist
+                        CPATSWindHr = FcstHr
                         SmallestBoxDistance = 0
                         Heading34kt = Heading
                     End If
 
                     'get perp dist from edge point to forecast
-                    LatDiff = Math.Abs(FcstLat(InxClosestDist) - TrackLat)
-                    LonDiff = Math.Abs(FcstLon(InxClosestDist) - TrackLon) * LonToLatRatio
+                    LatDiff = Math.Abs(FcstLat(FcstHr) - TrackLat)
+                    LonDiff = Math.Abs(FcstLon(FcstHr) - TrackLon) * LonToLatRatio
                     If LonDiff = 0 Then LonDiff = 0.0001
                     theta = Math.Atan(LatDiff / LonDiff)
                     CosTheta = Math.Cos(theta)
@@ -304,14 +304,14 @@ Partial Module RiskProfile
                     If PDR < DraggingDistance Then
                         ZeroHrs = True
                         InsideFlag = True
-                        CPATSWindHr = InxClosestDist
+                        CPATSWindHr = FcstHr
                     End If
 
                 Next InxEdgec
                 If InsideFlag = True Then Exit Do
-                InxClosestDist = InxClosestDist + 1
+                FcstHr = FcstHr + 1
 
-            Loop Until InxClosestDist > 72
+            Loop Until FcstHr > 72
 
             ' 73 marks no arrival within 72 hours. CountyCPAHoursToDecision tests for values above
             ' 72 against it.
@@ -342,15 +342,15 @@ Partial Module RiskProfile
     Public Sub CountyGetClearanceTime()
         Try
 
-            Dim LookUp As String = ""
-            Dim LookUp2 As String = "" 'extra text at end of results table if user input cat not same as cat used for clrtime
+            Dim BufferText As String = ""
+            Dim CatAdjustedText As String = "" 'extra text at end of results table if user input cat not same as cat used for clrtime
             Dim InxScen As Short
             Dim MaxClearance As Single
             Dim AdjResp, AdjOcc As Short
             Dim MaxZoneXsAffect As Short
             Dim HrsAdded As Boolean
             Dim DataHrs As Single
-            Dim MaxClearCatInx, MaxWindIndex As Short
+            Dim MaxClearCatInx, MaxClearCat As Short
             Dim ClrCatSingle As Single
             Dim TempclearanceText As String = ""
 
@@ -400,13 +400,13 @@ Partial Module RiskProfile
                             End If
 
                             ' Strict greater-than keeps the first of equal times. A time of 0 is
-                            ' never picked, which leaves MaxWindIndex at 0.
+                            ' never picked, which leaves MaxClearCat at 0.
                             If DataHrs > MaxClearance Then
                                 MaxClearance = DataHrs
                                 MaxClearCatInx = InxScen
-                                LookUp = ""
-                                If UseEvacBuffer = True And EvacScenario(InxScen).BufferHrs > 0 Then LookUp = "(includes" & Str(EvacScenario(InxScen).BufferHrs) & " hrs buffer)"
-                                MaxWindIndex = MaxZoneXsAffect + 1 'back into scenario indexes from 0 based arrays to 1 based scenarios
+                                BufferText = ""
+                                If UseEvacBuffer = True And EvacScenario(InxScen).BufferHrs > 0 Then BufferText = "(includes" & Str(EvacScenario(InxScen).BufferHrs) & " hrs buffer)"
+                                MaxClearCat = MaxZoneXsAffect + 1 'back into scenario indexes from 0 based arrays to 1 based scenarios
                             End If
 
                         End If
@@ -428,10 +428,10 @@ Partial Module RiskProfile
             GetAmountCategory(ClrCatSingle)
 
             ' extra text when the cat used for the clearance time is not the SS cat
-            If MaxWindIndex = RPMaxAdjustedCat Then
-                LookUp2 = ""
+            If MaxClearCat = RPMaxAdjustedCat Then
+                CatAdjustedText = ""
             Else
-                LookUp2 = " (Cat adjusted by user)"
+                CatAdjustedText = " (Cat adjusted by user)"
             End If
 
             TempclearanceText = OccupancyTitle(EvacScenario(MaxClearCatInx).Occupancy) & " Occ. / " & ResponseTitle(EvacScenario(MaxClearCatInx).Response) & " Resp."
@@ -441,7 +441,7 @@ Partial Module RiskProfile
             ElseIf MaxClearance = 0 Then
                 LocalResultAmount(RPGroup, RPCriteria) = " No clearance time for county"
             Else
-                LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) & " hrs for Cat" & Str(MaxWindIndex) & " " & TempclearanceText & " " & LookUp2 & " " & LookUp
+                LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) & " hrs for Cat" & Str(MaxClearCat) & " " & TempclearanceText & " " & CatAdjustedText & " " & BufferText
             End If
 
             CountyGetClearanceTimeDone = True
