@@ -6,19 +6,18 @@ Partial Module RiskProfile
     Public Sub StateMaxClearanceTimeInErrorCone()
 
         Dim i As Short
-        Dim ccat As Short
+        Dim InxScen As Short
         Dim MaxClrCat As Short
         Dim Number As Single
         Dim MaxClrHours As Single
         Dim MaxSheltOcc As Short
         Dim SheltOcc As Short
-        Dim c As Single
-        Dim Res As Short
+        Dim ClrHrs As Single
+        Dim InxCounty As Short
         Dim ServResponse, ServOccupancy As Short
         Dim CatAdjustedByUser As String
         Dim cFoundEvacZoneUpOneCat As Boolean
         Dim MaxCat As Short
-        Dim TempClrHours(73) As Long
         CatAdjustedByUser = ""
         Dim ccrit As Short
         Dim ccritHold As Short, cgrpHold As Short
@@ -58,38 +57,38 @@ Partial Module RiskProfile
                 Next
             Next i
 
-            For ccat = 0 To TotalEvacScenarios - 1
+            For InxScen = 0 To TotalEvacScenarios - 1
                 ' MaxCat is a zero-based category index. A scenario whose category the user
                 ' changed uses UserSSCat instead, and the index is floored at 0.
                 MaxCat = RPMaxAdjustedCat - 1
-                If EvacScenario(ccat).RPCatChanged Then
-                    MaxCat = EvacScenario(ccat).UserSSCat - 1
+                If EvacScenario(InxScen).RPCatChanged Then
+                    MaxCat = EvacScenario(InxScen).UserSSCat - 1
                 End If
                 If MaxCat < 0 Then MaxCat = 0
-                For Res = 1 To RPCCounties
+                For InxCounty = 1 To RPCCounties
                     ' Values below 73 mean the county enters the cone by hour 72. 121 means it
                     ' never does within 120 hours.
-                    If RPCCountyInErrorCone(Res) < 73 Then
-                        If InStr(StateCriteriaRoutineStatesAllowed, UCase(RPCCountyStateAbbrev(Res))) > 0 Then
-                            If UCase(RPCCountyName(Res)) = UCase(RTrim(EvacScenario(ccat).CountyName)) Then
+                    If RPCCountyInErrorCone(InxCounty) < 73 Then
+                        If InStr(StateCriteriaRoutineStatesAllowed, UCase(RPCCountyStateAbbrev(InxCounty))) > 0 Then
+                            If UCase(RPCCountyName(InxCounty)) = UCase(RTrim(EvacScenario(InxScen).CountyName)) Then
                                 ' Response and Occupancy are one-based. They become zero-based
                                 ' ClrTime indexes, floored at 0.
-                                ServResponse = EvacScenario(ccat).Response - 1
-                                ServOccupancy = EvacScenario(ccat).Occupancy - 1
+                                ServResponse = EvacScenario(InxScen).Response - 1
+                                ServOccupancy = EvacScenario(InxScen).Occupancy - 1
                                 If ServResponse < 0 Then ServResponse = 0
                                 If ServOccupancy < 0 Then ServOccupancy = 0
-                                c = EvacScenario(ccat).ClrTime(ServResponse, ServOccupancy, MaxCat)
+                                ClrHrs = EvacScenario(InxScen).ClrTime(ServResponse, ServOccupancy, MaxCat)
                                 ' MaxClrHours starts at 0, so only a positive clearance time is
                                 ' recorded. A strict comparison keeps the first scenario on ties.
-                                If c > MaxClrHours Then
-                                    MaxClrHours = c
+                                If ClrHrs > MaxClrHours Then
+                                    MaxClrHours = ClrHrs
                                     MaxClrCat = MaxCat + 1
-                                    MaxClearanceCounty = RPCCountyName(Res)
+                                    MaxClearanceCounty = RPCCountyName(InxCounty)
                                 End If
-                                If c > CountyMaxClearanceHrs(Res) Then
-                                    CountyMaxClearanceHrs(Res) = c
+                                If ClrHrs > CountyMaxClearanceHrs(InxCounty) Then
+                                    CountyMaxClearanceHrs(InxCounty) = ClrHrs
                                 End If
-                                SheltOcc = EvacScenario(ccat).Occupancy
+                                SheltOcc = EvacScenario(InxScen).Occupancy
                                 If SheltOcc > MaxSheltOcc Then MaxSheltOcc = SheltOcc
                                 ' Each scenario matches at most one county, the first with the
                                 ' same name.
@@ -98,8 +97,8 @@ Partial Module RiskProfile
 
                         End If
                     End If
-                Next Res
-            Next ccat
+                Next InxCounty
+            Next InxScen
 
             Number = MaxClrHours
             ' A winning category that differs from RPMaxAdjustedCat came from a user-changed
