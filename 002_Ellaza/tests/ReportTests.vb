@@ -510,4 +510,14 @@ Public Class ReportTests
         End Sub)
         Assert.Equal("Wind Timing (Charlie, AL)", RunReport(f, "Wind Timing for Single Location").Text)
     End Sub
+
+    <Fact>
+    Public Sub SingleLocationWindIsAtLeastTropicalStormInsideThe34KtArea()
+        ' Bravo lies in the 34-kt area from 14 UTC of the 13th, outside the 64-kt area until 04 UTC of the 14th.
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ChooseCounty("Bravo")
+        Dim rows As List(Of String()) = Cells(Grid(RunReport(f, "Wind Timing for Single Location")))
+        Assert.Contains(rows, Function(r) r(3) = "0 miles" AndAlso r(5) <> "0 miles")
+        Assert.DoesNotContain(rows, Function(r) r(3) = "0 miles" AndAlso r(1) = "less than 34kt")
+    End Sub
 End Class
