@@ -271,6 +271,30 @@ Public Class PrintTests
         Assert.False(File.Exists(pdf))
         Assert.Contains(_host.Messages, Function(m) m.StartsWith("An error occurred saving the PDF file"))
     End Sub
+
+    <Fact>
+    Public Sub SummaryWindTimesHoldWhereTheDayComesFirst()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim pdf As String = Path.Combine(_host.DataRoot, "talon-gb.pdf")
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim said As String
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        EO.Pdf.Runtime.Licensed = True
+        Try
+            CreateSummary(f, pdf, Sub(d)
+                                      ChooseCounty("Bravo")
+                                      Mouse(d.txtTimingReportLocation, "OnClick")
+                                      d.chkWindTiming.Checked = True
+                                  End Sub)
+            ' Bravo's winds peak at 70 kt at 06 UTC of 14 December.
+            Dim peak As Date = New Date(2026, 12, 14, 6, 0, 0, DateTimeKind.Utc).ToLocalTime()
+            said = "peak at 70kt/80mph around " & peak.ToShortTimeString & " on " & peak.ToLongDateString
+        Finally
+            EO.Pdf.Runtime.Licensed = False
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Contains(said, System.Text.RegularExpressions.Regex.Replace(ToolOutput("pdftotext", """" & pdf & """ -"), "\s+", " "))
+    End Sub
 End Class
 
 ''' <summary>Help, shrinking the main window, the error-ellipse explanation (jobs 54-56).</summary>
