@@ -40,13 +40,13 @@ Partial Module mod_ReportsGraph
         ' hour (i+1)*6, as in the single-location report, these are 12, 24, 36, 48, 72, 96 and 120
         ' hours.
         ReDim tempLocalCCCPointsDictList(19)
-        Dim tempLocalCCCPointsDictList_34(19) As Dictionary(Of String, Double)
+        Dim tempLocalCCCPointsDictList_50(19) As Dictionary(Of String, Double)
         Dim tempLocalCCCPointsDictList_64(19) As Dictionary(Of String, Double)
 
         For i As Integer = 0 To 19
 
             tempLocalCCCPointsDictList(i) = New Dictionary(Of String, Double)
-            tempLocalCCCPointsDictList_34(i) = New Dictionary(Of String, Double)
+            tempLocalCCCPointsDictList_50(i) = New Dictionary(Of String, Double)
             tempLocalCCCPointsDictList_64(i) = New Dictionary(Of String, Double)
 
         Next
@@ -75,8 +75,6 @@ Partial Module mod_ReportsGraph
 
         Next
 
-        ' These 50 kt results are stored in tempLocalCCCPointsDictList_34, which is the second
-        ' array handed to LoadWindProbsAllAffected.
         For i As Integer = 0 To tempLocalCCCPointsDictList34.Length - 1
 
             Select Case i
@@ -91,7 +89,7 @@ Partial Module mod_ReportsGraph
                     Next
 
                     ' - County Points
-                    tempLocalCCCPointsDictList_34(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.StrongTropicalStorm)
+                    tempLocalCCCPointsDictList_50(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.StrongTropicalStorm)
             End Select
 
         Next
@@ -115,7 +113,7 @@ Partial Module mod_ReportsGraph
 
         Next
 
-        LoadWindProbsAllAffected(theGrid, tempLocalCCCPointsDictList, tempLocalCCCPointsDictList_34, tempLocalCCCPointsDictList_64)
+        LoadWindProbsAllAffected(theGrid, tempLocalCCCPointsDictList, tempLocalCCCPointsDictList_50, tempLocalCCCPointsDictList_64)
 
     End Sub
 
