@@ -57,20 +57,20 @@ Partial Module mod_ReportsGraph
 
             Select Case i
                 Case 1, 3, 5, 7, 11, 15, 19
-                    Dim tempTS_WindProbsDictAt24_A As New Dictionary(Of String, Double)
-                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList34(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
+                    Dim windProbsByLocation As New Dictionary(Of String, Double)
+                    Dim windProbsAtHour As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList34(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
 
-                    For Each aWindProbPoint In tempWindProbsData_02Rounded_B
+                    For Each aWindProbPoint In windProbsAtHour
                         ' Several points can give the same "Y X" text; the first value is kept and
                         ' later ones are dropped. The text follows the current culture's number
                         ' format.
-                        If Not tempTS_WindProbsDictAt24_A.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
-                            tempTS_WindProbsDictAt24_A.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
+                        If Not windProbsByLocation.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
+                            windProbsByLocation.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
                         End If
                     Next
 
                     ' - County Points
-                    tempLocalCCCPointsDictList(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.TropicalStorm)
+                    tempLocalCCCPointsDictList(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, windProbsByLocation, WindStrenghKts.TropicalStorm)
             End Select
 
         Next
@@ -79,17 +79,17 @@ Partial Module mod_ReportsGraph
 
             Select Case i
                 Case 1, 3, 5, 7, 11, 15, 19
-                    Dim tempTS_WindProbsDictAt24_A As New Dictionary(Of String, Double)
-                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList50(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
+                    Dim windProbsByLocation As New Dictionary(Of String, Double)
+                    Dim windProbsAtHour As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList50(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
 
-                    For Each aWindProbPoint In tempWindProbsData_02Rounded_B
-                        If Not tempTS_WindProbsDictAt24_A.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
-                            tempTS_WindProbsDictAt24_A.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
+                    For Each aWindProbPoint In windProbsAtHour
+                        If Not windProbsByLocation.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
+                            windProbsByLocation.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
                         End If
                     Next
 
                     ' - County Points
-                    tempLocalCCCPointsDictList_50(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.StrongTropicalStorm)
+                    tempLocalCCCPointsDictList_50(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, windProbsByLocation, WindStrenghKts.StrongTropicalStorm)
             End Select
 
         Next
@@ -98,17 +98,17 @@ Partial Module mod_ReportsGraph
 
             Select Case i
                 Case 1, 3, 5, 7, 11, 15, 19
-                    Dim tempTS_WindProbsDictAt24_A As New Dictionary(Of String, Double)
-                    Dim tempWindProbsData_02Rounded_B As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList64(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
+                    Dim windProbsByLocation As New Dictionary(Of String, Double)
+                    Dim windProbsAtHour As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(tempLocalCCCPointsDictList64(i), Storm.WindProbabilityDetail.Maximum, 0.1D)
 
-                    For Each aWindProbPoint In tempWindProbsData_02Rounded_B
-                        If Not tempTS_WindProbsDictAt24_A.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
-                            tempTS_WindProbsDictAt24_A.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
+                    For Each aWindProbPoint In windProbsAtHour
+                        If Not windProbsByLocation.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
+                            windProbsByLocation.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
                         End If
                     Next
 
                     ' - County Points
-                    tempLocalCCCPointsDictList_64(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, tempTS_WindProbsDictAt24_A, WindStrenghKts.Hurricane)
+                    tempLocalCCCPointsDictList_64(i) = FindAllDefaultCountiesInWindProbsForecast(tempLocalCCCPointsList, windProbsByLocation, WindStrenghKts.Hurricane)
             End Select
 
         Next
@@ -153,8 +153,8 @@ Partial Module mod_ReportsGraph
         ' index.
         For i As Integer = 0 To wind34Data.Length - 1
             Dim temp34DataPt As New Dictionary(Of String, Double)
-            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind34Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
-            For Each aWindProbPoint In tempTS_WindProbsDictAt24
+            Dim windProbsAtHour As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind34Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
+            For Each aWindProbPoint In windProbsAtHour
                 If Not temp34DataPt.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
                     temp34DataPt.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
                 End If
@@ -165,8 +165,8 @@ Partial Module mod_ReportsGraph
 
         For i As Integer = 0 To wind50Data.Length - 1
             Dim temp50DataPt As New Dictionary(Of String, Double)
-            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind50Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
-            For Each aWindProbPoint In tempTS_WindProbsDictAt24
+            Dim windProbsAtHour As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind50Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
+            For Each aWindProbPoint In windProbsAtHour
                 If Not temp50DataPt.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
                     temp50DataPt.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
                 End If
@@ -177,8 +177,8 @@ Partial Module mod_ReportsGraph
 
         For i As Integer = 0 To wind64Data.Length - 1
             Dim temp64DataPt As New Dictionary(Of String, Double)
-            Dim tempTS_WindProbsDictAt24 As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind64Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
-            For Each aWindProbPoint In tempTS_WindProbsDictAt24
+            Dim windProbsAtHour As Dictionary(Of PointShape, Double) = InterpolateWindProjectionsForReports(wind64Data(i), Storm.WindProbabilityDetail.Maximum, 0.1D, ccPoint)
+            For Each aWindProbPoint In windProbsAtHour
                 If Not temp64DataPt.ContainsKey(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString) Then
                     temp64DataPt.Add(aWindProbPoint.Key.Y.ToString & " " & aWindProbPoint.Key.X.ToString, aWindProbPoint.Value)
                 End If
