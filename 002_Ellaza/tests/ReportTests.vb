@@ -520,4 +520,21 @@ Public Class ReportTests
         Assert.Contains(rows, Function(r) r(3) = "0 miles" AndAlso r(5) <> "0 miles")
         Assert.DoesNotContain(rows, Function(r) r(3) = "0 miles" AndAlso r(1) = "less than 34kt")
     End Sub
+
+    <Fact>
+    Public Sub TimelineRowKeepsAnActionWhoseFirstWordFillsTheColumn()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim line As Global.Ellaza.TimeLineItem = P.UserSetupSetting.TimeLines(0), action As String = line.Action
+        line.Action = "Notifications to the made-up shelters"
+        Try
+            ChooseCounty("Alpha")
+            Dim tab As TabPageAdv = RunReport(f, "Wind Timing for Single Location")
+            CType(tab.Controls("bottombuttontimeline"), Button).PerformClick()
+            Dim row As String() = Cells(Grid(tab)).First(Function(r) r(0).EndsWith("hrs -->"))
+            Assert.Equal("notifications to the made-up shelters", String.Join(" ", row.Skip(1).Where(Function(c) c <> "")))
+        Finally
+            line.Action = action
+            P.TimeLineOn = False
+        End Try
+    End Sub
 End Class
