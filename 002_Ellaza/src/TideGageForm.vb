@@ -128,7 +128,7 @@ Public Class TideGageForm
                     ' station epoch. Mod can leave a negative result, and cosine gives the same
                     ' value for it.
                     TempNumVal = (StrTime * Speed(J) + TideYearlyEpoch(J, WhichYear) - Epoch(J)) Mod 360
-                    TempNumVal = TempNumVal * 3.1416F / 180
+                    TempNumVal = TempNumVal * PI / 180
                     Cos(J) = Amp(J) * Math.Cos(TempNumVal)
 
                     TotalDALMELIATideValue(M) = TotalDALMELIATideValue(M) + Cos(J)
