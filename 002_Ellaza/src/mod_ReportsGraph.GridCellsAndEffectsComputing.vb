@@ -174,7 +174,7 @@ We_Loop_Back_Here:
               ' Angle of the county point around the centre, in degrees: east 90, north about 180,
               ' south 0, west 270. A zero OldLon was raised to 0.1 above, so a point on the
               ' centre's meridian counts as just east of it and the Atan never divides by zero.
-              AngleDiffer = StartAngle + Math.Atan(OldLat / OldLon) * 180 / 3.1416F
+              AngleDiffer = StartAngle + Math.Atan(OldLat / OldLon) * 180 / PI
               ' Turns the angle into a sector index in 1..36. For a point due east: 90 -> 9 -> 27.
               ' For due north: 180 -> 18 -> 36. Index 0 of the WindEdge arrays is never read here.
               AngleDiffer = CInt(AngleDiffer / 10)
