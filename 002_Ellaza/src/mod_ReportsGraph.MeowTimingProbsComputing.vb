@@ -220,11 +220,10 @@ Partial Module mod_ReportsGraph
                         Else
                             StartAzimuth = 90
                         End If
-                        ' Bearing from the storm point to the county point in degrees. Dividing by
-                        ' 3.1416 stands in for pi. East of the center starts at 90 and west at
-                        ' 270. Example: 1 degree north and 1 degree east gives Atan(1) = 45
-                        ' degrees, so 90 + 45 = 135.
-                        Azimuth34kt = StartAzimuth + Math.Atan(Lat34 / LoNet34) * 180 / 3.1416F
+                        ' Bearing from the storm point to the county point in degrees. East of the
+                        ' center starts at 90 and west at 270. Example: 1 degree north and 1 degree
+                        ' east gives Atan(1) = 45 degrees, so 90 + 45 = 135.
+                        Azimuth34kt = StartAzimuth + Math.Atan(Lat34 / LoNet34) * 180 / PI
                         ' Converts the bearing to a 10-degree bin. CInt rounds halves to even, so
                         ' 13.5 becomes 14. East-side bins come out 18 to 36 after the +18 shift.
                         ' West-side bins come out 36 to 54, which the wrap below turns into 1 to
