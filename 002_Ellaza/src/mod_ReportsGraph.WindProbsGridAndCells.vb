@@ -85,8 +85,8 @@ Partial Module mod_ReportsGraph
                 row.Cells(7).Value = "X (X)"
 
                 ' Because these are declared with initialisers inside the loop, they reset to zero
-                ' for every row. display11 holds the previous period's cumulative value,
-                ' unrounded.
+                ' for every row. display11 holds the previous period's cumulative value, which
+                ' the county search stores rounded.
                 Dim display38 As Decimal = 0.0F
                 Dim display11 As Decimal = 0.0F
                 Dim SumDisplays As Decimal = 0.0F
@@ -105,10 +105,8 @@ Partial Module mod_ReportsGraph
                             End If
                         Next
 
-                        ' The increment is the rounded cumulative value minus the unrounded
-                        ' previous one. For example, with 12.4 before and 20.6 now, 21 - 12.4 =
-                        ' 8.6, which rounds to 9. Math.Round rounds halves to even, so 2.5 becomes
-                        ' 2.
+                        ' The increment is the rounded cumulative value minus the previous one.
+                        ' Math.Round rounds halves to even, so 2.5 becomes 2.
                         display38 = Round(probval.Value) - display11
                         ' Only the upper end is capped. If the cumulative value falls, the
                         ' increment is negative; it is shown as it is and is never highlighted.
