@@ -2192,7 +2192,7 @@ Public Class Storm
         ' going by the Advisory1 field names. OfficialForecasts(0) keeps its position.
         ' AlternateTrack is 1 for left and 2 for right.
         If (left) Then
-            AlternateTrack = 1
+            AlternateTrack = AlternateTrackType.atErrorLeft
             idString = "_ALTleft"
             altAdvisory.OfficialForecasts(1).LatLon.Lat = AvgErrorTrack(2).LatLeft
             altAdvisory.OfficialForecasts(1).LatLon.Lon = AvgErrorTrack(2).lonLeft
@@ -2226,7 +2226,7 @@ Public Class Storm
             Advisory1(index).F120HrLat = AvgErrorTrack(8).LatLeft
             Advisory1(index).F120HrLon = AvgErrorTrack(8).lonLeft
         Else
-            AlternateTrack = 2
+            AlternateTrack = AlternateTrackType.atErrorRight
             idString = "_ALTright"
             altAdvisory.OfficialForecasts(1).LatLon.Lat = AvgErrorTrack(2).LatRight
             altAdvisory.OfficialForecasts(1).LatLon.Lon = AvgErrorTrack(2).lonRight
