@@ -367,9 +367,9 @@ NextCounty:
             ' Str puts a leading space before positive numbers, so 15 gives " 3 PM ".
             Select Case HWRF_Index
                 Case 0
-                    wtstring = "12 AM "
+                    wtstring = " 12 AM "
                 Case 12
-                    wtstring = "noon "
+                    wtstring = " noon "
                 Case Is > 12
                     wtstring = Str(HWRF_Index - 12) + " PM "
                 Case Else
