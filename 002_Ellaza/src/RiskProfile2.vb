@@ -191,13 +191,13 @@ Partial Module RiskProfile2
             NewDate = Format(DTGThisAdvy, "MM/dd/yy")
 
             z2 = Hour(DTGThisAdvy)
-            ' Hour 0 prints "12 AM", 12 prints "noon" and 15 prints " 3 PM ". Str adds a leading
-            ' space for positive numbers.
+            ' Hour 0 prints " 12 AM ", 12 prints " noon " and 15 prints " 3 PM ". Str adds a
+            ' leading space for positive numbers.
             Select Case z2
                 Case 0
-                    NewHr = "12 AM "
+                    NewHr = " 12 AM "
                 Case 12
-                    NewHr = "noon "
+                    NewHr = " noon "
                 Case Is > 12
                     NewHr = Str(z2 - 12) & " PM "
                 Case Else
@@ -400,9 +400,9 @@ Partial Module RiskProfile2
 
             Select Case z
                 Case 0
-                    NewHr = "12 AM "
+                    NewHr = " 12 AM "
                 Case 12
-                    NewHr = "noon "
+                    NewHr = " noon "
                 Case Is > 12
                     NewHr = Str(z - 12) & " PM "
                 Case Else
@@ -512,7 +512,6 @@ Partial Module RiskProfile2
         '************************************************************************************************************
 
         Dim CurrentActiveStormIndex As Short
-        Dim TestString As String = ""
         Dim AdvyDTG As Date
         Dim TestValue As Long
         Dim IsStandardDate As Boolean
@@ -520,28 +519,21 @@ Partial Module RiskProfile2
         Dim AdvyZ As Short
         Dim CurrentTime As Date
         Dim UtcOffset As Short
-        Dim StartTimeString = ""
-        Dim EndTimeString = ""
         Try
 
             CurrentActiveStormIndex = CurrentStormThisRecord
 
             ' Seems like it would be easier to se this to current archived storm, or compute from advy time and Now time.
-            TestString = Str(Advisory1(CurrentActiveStormIndex).AdvyMonth) & "/"
-            TestString = TestString & Str(Advisory1(CurrentActiveStormIndex).AdvyDate) & "/"
 
             ' If user runs this for two different storms with same name, and they are in different years, this big program
             '    won't know for some operations which advisory file to use.  This variable, ActiveStormYear, just keeps the name
             '    of the year from whatever advy file were read in and processed last.
             ActiveStormYear = LTrim(Str(Advisory1(1).AdvyYear))
-            StartTimeString = "01/01/2009"
-            EndTimeString = "06/01/2009"
             ' GetUtcOffset is given a summer day here and a winter day below, so the two values
             ' hold the local zone's daylight and standard offsets from UTC.
-            ZtoDaylightOffset = LocalTimeZone.GetUtcOffset(EndTimeString).Hours
-            ZtoStandardOffset = LocalTimeZone.GetUtcOffset(StartTimeString).Hours
-            TestString = TestString & Right(ActiveStormYear, 4)
-            AdvyDTG = CDate(TestString)
+            ZtoDaylightOffset = LocalTimeZone.GetUtcOffset(New Date(2009, 6, 1)).Hours
+            ZtoStandardOffset = LocalTimeZone.GetUtcOffset(New Date(2009, 1, 1)).Hours
+            AdvyDTG = DateSerial(CInt(ActiveStormYear), Advisory1(CurrentActiveStormIndex).AdvyMonth, Advisory1(CurrentActiveStormIndex).AdvyDate)
             AdvyZ = Advisory1(CurrentActiveStormIndex).AdvyTimeZ
             ' Adding the advisory hour in Z to midnight of the advisory date gives the advisory
             ' time in UTC.
