@@ -200,8 +200,8 @@ NextArea:   If TempBoolean Then
                             AscToTime = WatchWarnCountyEnd(TempCountyNum)
 
                             ' Segments may run in either direction. A county counts when its begin
-                            ' or end point lies strictly inside one. For example, 100 to 120
-                            ' covers 110, but not 100 or 120.
+                            ' or end point lies strictly inside one, or when one lies wholly within
+                            ' the county. For example, 100 to 120 covers 110, but not 100 or 120.
                             If FromLoc <= ToLoc Then
                                 If FromLoc < AscFromTime And ToLoc > AscFromTime Then MinWatchWarn = Advisory1(THour).WatchWarnType(f) '*****1=watch 2=warning
                                 If FromLoc < AscToTime And ToLoc > AscToTime Then MinWatchWarn = Advisory1(THour).WatchWarnType(f) '*****1=watch 2=warning
@@ -209,6 +209,7 @@ NextArea:   If TempBoolean Then
                                 If FromLoc > AscFromTime And ToLoc < AscFromTime Then MinWatchWarn = Advisory1(THour).WatchWarnType(f) '*****1=watch 2=warning
                                 If FromLoc > AscToTime And ToLoc < AscToTime Then MinWatchWarn = Advisory1(THour).WatchWarnType(f) '*****1=watch 2=warning
                             End If
+                            If (FromLoc - AscFromTime) * (FromLoc - AscToTime) <= 0 And (ToLoc - AscFromTime) * (ToLoc - AscToTime) <= 0 Then MinWatchWarn = Advisory1(THour).WatchWarnType(f)
 
                             '*****Below represents watches above warnings
                             If MinWatchWarn > 0 Then
