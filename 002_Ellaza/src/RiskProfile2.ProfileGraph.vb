@@ -38,20 +38,22 @@ Partial Module RiskProfile2
         End If
 
 
-        ' LoadingLocSpeedGraph blocks a nested call while the bitmap is being set up. It is
-        ' cleared again as the first step inside the Try, so it never stays set if drawing later
+        ' LoadingLocSpeedGraph is set only once the bitmap is attached and is cleared again as
+        ' the first step inside the Try, so it never stays set if making the bitmap or drawing
         ' fails.
         If LoadingLocSpeedGraph = True Then
             Exit Sub
         End If
-        LoadingLocSpeedGraph = True
 
         Dim riskbmp As Bitmap = New Bitmap(RiskGraphic.Width, RiskGraphic.Height)
         Dim riskg As Graphics = Graphics.FromImage(riskbmp)
         riskg.Clear(Color.White)
         ' The bitmap is attached before anything is drawn on it, so every later draw through riskg
         ' lands in the image this picture box shows.
+        Dim OldImage As Image = RiskGraphic.Image
         RiskGraphic.Image = riskbmp
+        If OldImage IsNot Nothing Then OldImage.Dispose()
+        LoadingLocSpeedGraph = True
 
         ' Runs only when the county differs from the one profiled last time.
         If RPCounty <> PreviousRPCounty Then
@@ -407,6 +409,8 @@ SubDone:
         Catch ex As Exception
             MsgBox("error in risk profile routine DoRiskProfile")
 
+        Finally
+            riskg.Dispose()
         End Try
 
     End Sub
