@@ -65,6 +65,7 @@ Partial Module RiskProfile
                             Next
                             myGraphicsPath.CloseFigure()
                             Dim myRegion As New System.Drawing.Region(myGraphicsPath)
+                            myGraphicsPath.Dispose()
                             For CurrentCounty = 1 To RPCCounties
                                 ' A county is used only when its uppercase state abbreviation
                                 ' occurs in StateCriteriaRoutineStatesAllowed; the empty branch
@@ -82,6 +83,7 @@ Partial Module RiskProfile
                                     Next
                                 End If
                             Next
+                            myRegion.Dispose()
                         End If
 
 
@@ -117,6 +119,7 @@ Partial Module RiskProfile
                             Next
                             myGraphicsPath.CloseFigure()
                             Dim myRegion As New System.Drawing.Region(myGraphicsPath)
+                            myGraphicsPath.Dispose()
                             For CurrentCounty = 1 To RPCCounties
                                 If InStr(StateCriteriaRoutineStatesAllowed, UCase(RPCCountyStateAbbrev(CurrentCounty))) = 0 Then
                                 Else
@@ -129,6 +132,7 @@ Partial Module RiskProfile
                                     Next
                                 End If
                             Next
+                            myRegion.Dispose()
                         End If
 
 
@@ -164,6 +168,7 @@ Partial Module RiskProfile
                             Next
                             myGraphicsPath.CloseFigure()
                             Dim myRegion As New System.Drawing.Region(myGraphicsPath)
+                            myGraphicsPath.Dispose()
                             For CurrentCounty = 1 To RPCCounties
                                 If InStr(StateCriteriaRoutineStatesAllowed, UCase(RPCCountyStateAbbrev(CurrentCounty))) = 0 Then
                                 Else
@@ -176,6 +181,7 @@ Partial Module RiskProfile
                                     Next
                                 End If
                             Next
+                            myRegion.Dispose()
                         End If
 
 
