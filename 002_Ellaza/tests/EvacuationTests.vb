@@ -402,4 +402,24 @@ Public Class EvacuationTests
             ReadSetup()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub StateProfileCountsACountyWhoseCoastHoldsAWholeHurricaneWarning()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' For a while a made-up FL profile whose one state criterion rates a landfall declaration; Alpha's coast runs
+        ' from 1.5 to 3.5.
+        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
+        Dim was As String = File.ReadAllText(rsk)
+        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1", """Landfall declaration"",""STATEPRELANDFALLDECLARATION"",""FL"",1",
+            """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha""",
+            "watchwarncounties,1", """FL"",""Alpha"",1.5,3.5"})
+        Try
+            RunReport(f, "Risk Profile for FL")
+            ' The last advisory's hurricane warning from 2 to 3 lies wholly on Alpha's coast.
+            Assert.Equal("Not likely.. 1 Counties with hurricane warning", P.StateResultAmount(1, 1))
+        Finally
+            File.WriteAllText(rsk, was)
+            ReadSetup()
+        End Try
+    End Sub
 End Class
