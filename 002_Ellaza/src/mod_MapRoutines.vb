@@ -2874,7 +2874,7 @@ OverLoop:       Next PointOffSet
             Dim MyRect1 As RectangleF
             ' The region starts as a 0.1 by 0.1 rectangle so the Union calls below have something
             ' to add to.
-            MyRect1 = New RectangleF(TempFcstLon(0) * 10, TempFcstLat(0) * 10, 0.1F, 0.1F)
+            MyRect1 = New RectangleF(-TempFcstLon(0) * 10, TempFcstLat(0) * 10, 0.1F, 0.1F)
             NewRegion = New Region(MyRect1)
             ' This must match GridTick in GetBoundaryPoints, which traces this region in the same
             ' tenth-degree units.
@@ -2937,11 +2937,11 @@ OverLoop:       Next PointOffSet
     End Sub
     ''' <summary>
     ''' Sets LonToLatRatio for the latitude in 5-degree bands, from 0.99 near the equator to 0.69 at
-    ''' 45 degrees and above. Negative latitudes get 0.99.
+    ''' 45 degrees and above. Negative latitudes use their absolute value.
     ''' </summary>
     Public Sub GetLonLatRatio(ByVal Lati As Single)
         Dim LatIn As Single
-        LatIn = Lati
+        LatIn = Math.Abs(Lati)
         'get the lon to lat ratio (so that lon degrees = lat degrees)
         If LatIn >= 0 AndAlso LatIn <= 15 Then
             ' 27.3 degrees falls in the 25 to 30 band and gives 0.92.
