@@ -52,8 +52,7 @@ Module mod_TextFunctions
             Case 4
 
                 ' Determine whether to use daylight or standard time.
-                Dim NonDateStr As String = "3/31/" & Right(LTrim(Str(iYear)), 2)
-                Dim DTStart As Date = CDate(NonDateStr)
+                Dim DTStart As Date = DateSerial(iYear, 3, 31)
                 MonIsodPtr = 0                        ' find first Sunday in April
                 While MonIsodPtr <= 7
                     DTStart = DateAdd("d", 1, DTStart) ' add a day to the date
@@ -73,8 +72,7 @@ Module mod_TextFunctions
             Case 10
 
                 ' Determine whether to use daylight or standard time.
-                Dim NonDateStr As String = "11/1/" & Right(LTrim(Str(iYear)), 2)
-                Dim DTStart As Date = CDate(NonDateStr)
+                Dim DTStart As Date = DateSerial(iYear, 11, 1)
                 MonIsodPtr = 0
                 While MonIsodPtr <= 7
                     DTStart = DateAdd("d", -1, DTStart) ' subtract one day from the Nov date
@@ -270,7 +268,7 @@ Module mod_TextFunctions
             End If
             DateString = Mid(ThisAdvyDateTime, 1, 6) & ModAdvyDateTime
 
-            Dim AdvyDayDateTime As Date = CDate(DateString)           ' uses Date String to make true date
+            Dim AdvyDayDateTime As Date = Date.Parse(DateString, System.Globalization.CultureInfo.InvariantCulture)           ' uses Date String to make true date
 
             Dim LocAdvyHour As Short = CShort(Val(Mid(ThisAdvyDateTime, 10, 2)))
             Dim LocalHours As Short = 0
@@ -323,7 +321,7 @@ Module mod_TextFunctions
                     Dim LocAdvyDateTimeZ As Date
 
                     Dim hr As Short = Advisory1(HeaderLogTimePtr).AdvyTimeZ
-                    LocAdvyDateTimeZ = DateAdd("h", hr, TestDTStr)
+                    LocAdvyDateTimeZ = DateAdd("h", hr, Date.Parse(TestDTStr, System.Globalization.CultureInfo.InvariantCulture))
 
                     Dim UseDST As Boolean = myTimeZoneInfo.IsDaylightSavingTime(LocAdvyDateTimeZ)
                     Dim UtcOffsset As TimeSpan = myTimeZoneInfo.GetUtcOffset(LocAdvyDateTimeZ)
