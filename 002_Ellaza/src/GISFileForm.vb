@@ -1436,7 +1436,7 @@ SkipOneQPFPolygon:
                 'PositDTG is initial date passed. Hurrevac passes all past positions
                 'and past windfields, with PositDTG(0) being the initial starting date of the forecast.
                 'all other positions are previously recorded.
-                PosDate = CDate(PositDTGString)
+                PosDate = Date.Parse(PositDTGString, System.Globalization.CultureInfo.InvariantCulture)
                 HourDiffToZule = Advisory1(Hr).AdvyTimeZ
                 ' The Z hour is added to midnight of the advisory date. For example, 21 gives
                 ' 21:00Z, and a daylight offset of -4 then gives 17:00.
