@@ -83,10 +83,10 @@ Public Class ExerciseForm1
         ExerWizard1IntParams(4) = StartHour
         ' This rounds to one decimal through text. For example, 25.46 becomes "25.5" and then
         ' 25.5.
-        ExerWizard1SngParams(1) = Val(Format(Val(LatText.Text), "##.#"))
+        ExerWizard1SngParams(1) = Val(Val(LatText.Text).ToString("##.#", System.Globalization.CultureInfo.InvariantCulture))
         ' The box always shows a positive longitude, so this stores the unsigned value even after
         ' a map click has stored a signed one.
-        ExerWizard1SngParams(2) = Val(Format(Val(LonText.Text), "##.#"))
+        ExerWizard1SngParams(2) = Val(Val(LonText.Text).ToString("##.#", System.Globalization.CultureInfo.InvariantCulture))
 
         'determine the correct number of days in each month
         Select Case (StartMonth + 1)
@@ -115,7 +115,7 @@ Public Class ExerciseForm1
         StartDateStr = StartDateStr & LTrim(Str(StartDate + 1) + "/")
         StartDateStr = StartDateStr & Strings.Right(Str(StartYear + 2000), 4)
 
-        StartDateTime = CDate(StartDateStr)
+        StartDateTime = Date.ParseExact(StartDateStr, "M/d/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         ' ExerciseTimeGrp entries are stored trimmed, so the first two characters are the
         ' standard-time hour. For example, "09 LST / 10 LDT)" gives 9 hours added to midnight of
@@ -210,8 +210,8 @@ Public Class ExerciseForm1
                 End If
             Next J
 
-            StartDateTime = "01/01/2009"
-            TestDateTime = "06/01/2009"
+            StartDateTime = New Date(2009, 1, 1)
+            TestDateTime = New Date(2009, 6, 1)
             ' A January date and a June date give the zone's standard and daylight UTC offsets.
             ' Only whole hours are kept, so any minutes in an offset are dropped.
             UTCOffset = LocalTimeZone.GetUtcOffset(TestDateTime)
@@ -248,7 +248,7 @@ Public Class ExerciseForm1
             YearList.SelectedIndex = ExerWizard1IntParams(3)
             TimeList.SelectedIndex = ExerWizard1IntParams(4)
             LatText.Text = Str(ExerWizard1SngParams(1))
-            LonText.Text = Math.Abs(Math.Round(ExerWizard1SngParams(2), 1)).ToString
+            LonText.Text = Math.Abs(Math.Round(ExerWizard1SngParams(2), 1)).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             ExerciseForm4FirstTimeThru = True
             ' The map is refreshed only on first entry into the wizard.
@@ -272,8 +272,8 @@ Public Class ExerciseForm1
         If Me.Visible = False Then
         Else
 
-            LatText.Text = Math.Round(_mapMaster.LastClickedPosition.Lat, 1).ToString
-            LonText.Text = Math.Abs(Math.Round(Math.Abs(_mapMaster.LastClickedPosition.Lon), 1)).ToString
+            LatText.Text = Math.Round(_mapMaster.LastClickedPosition.Lat, 1).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            LonText.Text = Math.Abs(Math.Round(Math.Abs(_mapMaster.LastClickedPosition.Lon), 1)).ToString(System.Globalization.CultureInfo.InvariantCulture)
             ExerWizard1SngParams(1) = Math.Round(_mapMaster.LastClickedPosition.Lat, 1)
             ExerWizard1SngParams(2) = Math.Round(_mapMaster.LastClickedPosition.Lon, 1)
 
