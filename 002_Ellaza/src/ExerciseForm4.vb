@@ -331,8 +331,8 @@ Public Class ExerciseForm4
                         ' not from the previous forecast point.
                         ComputeAzRanLatLon(AzMinusInterval, distLon, Lat1, Lon1, IntersectLat, IntersectLon)
 
-                        IntersectLat = Val(Format(IntersectLat, "##.#"))
-                        IntersectLon = Val(Format(IntersectLon, "###.#"))
+                        IntersectLat = Val(IntersectLat.ToString("##.#", System.Globalization.CultureInfo.InvariantCulture))
+                        IntersectLon = Val(IntersectLon.ToString("###.#", System.Globalization.CultureInfo.InvariantCulture))
                         ExerWizard4Fcsts(psn, j).Lat = IntersectLat
                         ExerWizard4Fcsts(psn, j).Lon = IntersectLon
 
@@ -361,8 +361,8 @@ Public Class ExerciseForm4
 
                         ComputeAzRanLatLon(AzMinusInterval, distLon, Lat1, Lon1, IntersectLat, IntersectLon)
 
-                        IntersectLat = Val(Format(IntersectLat, "##.#"))
-                        IntersectLon = Val(Format(IntersectLon, "###.#"))
+                        IntersectLat = Val(IntersectLat.ToString("##.#", System.Globalization.CultureInfo.InvariantCulture))
+                        IntersectLon = Val(IntersectLon.ToString("###.#", System.Globalization.CultureInfo.InvariantCulture))
                         ExerWizard4Fcsts(psn1, j).Lat = IntersectLat
                         ExerWizard4Fcsts(psn1, j).Lon = IntersectLon
                         ResetWizard4Fcsts(psn1, j).Lat = IntersectLat
