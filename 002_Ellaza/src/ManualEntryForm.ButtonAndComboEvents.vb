@@ -18,11 +18,11 @@ Partial Public Class ManualEntryForm
         BoxNumber = LCase(sender.name)
         If InStr(BoxNumber, "lat") > 0 Then
             BoxOutput = Val(Trim(sender.text))
-            sender.text = Format(BoxOutput, " ##.0")
+            sender.text = BoxOutput.ToString(" ##.0", System.Globalization.CultureInfo.InvariantCulture)
         End If
         If InStr(BoxNumber, "lon") > 0 Then
             BoxOutput = Val(Trim(sender.text))
-            sender.text = Format(BoxOutput, " ###.0")
+            sender.text = BoxOutput.ToString(" ###.0", System.Globalization.CultureInfo.InvariantCulture)
         End If
         If InStr(BoxNumber, "maxwind") > 0 Then
             BoxOutput = Val(Trim(sender.text))
