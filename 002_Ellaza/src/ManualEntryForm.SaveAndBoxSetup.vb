@@ -345,7 +345,6 @@ Partial Public Class ManualEntryForm
 
     Private Sub ComputeNext24Hours(ByVal Yr As Integer, ByVal Mon As Integer, ByVal Da As Integer, ByVal Tm As Integer)
 
-        Dim FakeDate1 As String
         Dim FakeDate2 As DateTime
 
 
@@ -425,15 +424,9 @@ Partial Public Class ManualEntryForm
 
         TimeSt = Trim(Str(Yr))
 
-        ' Str puts a leading space before positive numbers, e.g. month 8, day 5, year 2010 gives "
-        ' 8/ 5/ 2010".
-        FakeDate1 = Str(Mon) & "/"
-        FakeDate1 = FakeDate1 & Str(Da) & "/"
-
-        FakeDate1 = FakeDate1 & Str(Yr)
-        ' CDate parses with the current culture, so this month/day/year text reads correctly only
-        ' where month comes first; the day starts at midnight.
-        FakeDate2 = CDate(FakeDate1)
+        ' The date is built from its numeric month, day and year, so the current culture's date
+        ' order does not apply; the day starts at midnight.
+        FakeDate2 = DateSerial(Yr, Mon, Da)
         'calculate times in GMT first
 
         ZoneTms(0) = DateAdd("h", 0, FakeDate2)
