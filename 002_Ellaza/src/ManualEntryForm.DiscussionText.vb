@@ -17,7 +17,7 @@ Partial Public Class ManualEntryForm
         Dim LoopCnt As Short, NumWhiles As Short, TempString As String = ""
         Dim TempInt As Short, TCAIndex As Short, CurrentHour As Short, MonthDay As Short
         Dim WeekDayNum As Short, MonthNum As Short, YearNum As Short
-        Dim DateString As String = "", AMPMHour As String = "", AMPMHourCurrent As String = ""
+        Dim AMPMHour As String = "", AMPMHourCurrent As String = ""
         Dim CurHourSuffix As String = "", TCAField As String = "", BTStormType As String = ""
         Dim MonthString As String = "", CharString As String = ""
         Dim CurrentDate As Date, AdvyIntervalDate As Date, CurrentIntervalDate As Date
@@ -67,14 +67,11 @@ Partial Public Class ManualEntryForm
                 End If
                 ' Header carries a two-digit advisory number: 7 gives "07", and 123 gives "23".
                 PrintLine(1, "XDISCUSS" & Strings.Right("00" & LTrim(Str$(Advisory1(CurAdvyNo).AdvyNumber)), 2))
-                '* Build Initial CurrentDate String
-                DateString = Str$(Advisory1(CurAdvyNo).AdvyMonth) & "/"
-                DateString = DateString & Str$(Advisory1(CurAdvyNo).AdvyDate) & "/"
+                '* Build Initial CurrentDate
                 ' ActiveStormYear is not local, so the last discussion advisory's year stays set
                 ' after this routine.
                 ActiveStormYear = LTrim(Str$(Advisory1(CurAdvyNo).AdvyYear))
-                DateString = DateString & Strings.Right(ActiveStormYear, 4)
-                CurrentDate = CDate(DateString)
+                CurrentDate = DateSerial(Advisory1(CurAdvyNo).AdvyYear, Advisory1(CurAdvyNo).AdvyMonth, Advisory1(CurAdvyNo).AdvyDate)
                 AdvyIntervalOffset = Advisory1(CurAdvyNo).AdvyTimeZ
                 ' The date is built at midnight, then shifted by the advisory hour in Z time,
                 ' which may roll into the next day.
@@ -156,7 +153,7 @@ Partial Public Class ManualEntryForm
                                     WeekDayNum = Weekday(CurrentIntervalDate)
                                     ' WeekdayName follows the current culture, so the 3-letter
                                     ' abbreviation, for example "THU", is in that language.
-                                    TCAField = UCase(Strings.Left(WeekdayName(WeekDayNum), 3))
+                                    TCAField = UCase(Strings.Left(WeekdayName(WeekDayNum, False, FirstDayOfWeek.Sunday), 3))
                                 Case "[07]"
                                     MonthNum = Month(CurrentIntervalDate)
                                     MonthString = "JANFEBMARAPRMAYJUNJULAUGSEPOCTNOVDEC"
