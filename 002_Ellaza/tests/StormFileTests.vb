@@ -403,4 +403,26 @@ NNNN
             Assert.Equal(at72, {.F120Hr64NE, .F120Hr64SE, .F120Hr64SW, .F120Hr64NW, .F120Hr50NE, .F120Hr50SE, .F120Hr50SW, .F120Hr50NW, .F120Hr34NE, .F120Hr34SE, .F120Hr34SW, .F120Hr34NW})
         End With
     End Sub
+
+    ' Manual Edit in a decimal-comma locale (de-DE): a position typed with a point keeps its tenths when
+    ' the box is left, so the save stores it whole.
+    <Fact>
+    Public Sub ManualEditKeepsTheTenthsOfALeftPositionBoxInADecimalCommaLocale()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Dim lat As Double
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            ' The advisory's own latitude (27.1) is typed again.
+            SaveManualEdit(f, Sub(d)
+                                  lat = Val(d.InitLat.Text)
+                                  d.InitLat.Text = lat.ToString("0.0", Globalization.CultureInfo.InvariantCulture)
+                                  d.InitLat.GetType().GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d.InitLat, {EventArgs.Empty})
+                              End Sub)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
+        Assert.Equal(lat, CDbl(Advisory1(3).InitLat), 2)
+    End Sub
 End Class
