@@ -252,11 +252,11 @@ Partial Public Class ManualEntryForm
 
                 Case "[15]"
                     'Replace storm speed
-                    ak = .InitLat
+                    ak = Math.Abs(.InitLat)
                     ' The factor gets smaller as latitude rises, because a degree of longitude
                     ' spans less distance away from the equator. Bands meet at x.0001, so a
-                    ' latitude such as 15.00005, or any negative latitude, falls to the Else
-                    ' branch and gets 0.99.
+                    ' latitude such as 15.00005 falls to the Else branch and gets 0.99; a
+                    ' southern latitude is taken by its absolute value.
                     If ak >= 0 AndAlso ak <= 15 Then 'For latitudes closest to the equator
                         LonToLatRatio = 0.99
                     ElseIf ak >= 15.0001 AndAlso ak <= 20 Then
