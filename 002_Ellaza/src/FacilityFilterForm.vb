@@ -235,14 +235,13 @@ TypeAlreadyAdded:
         Me.Close()
     End Sub
 
-    Private Function HasEntry(ByVal List As String, ByVal Name As String) As Boolean
-        Dim Entry As String = "/" & Name & "/"
-        Dim p As Integer = InStr(List, Entry)
-        Do While p > 0
-            If (p = 1 OrElse Mid(List, p - 1, 1) = "/") AndAlso (p + Len(Entry) - 1 = Len(List) OrElse Mid(List, p + Len(Entry), 1) = "/") Then Return True
-            p = InStr(p + 1, List, Entry)
-        Loop
-        Return False
+    ''' <summary>
+    ''' True when Name is a whole entry of a filter list, whose entries are each written as
+    ''' "/name/". Names may hold a slash, so the list gets one more slash each side and
+    ''' "//name//" is sought: "A" is not an entry of "/A/B/".
+    ''' </summary>
+    Friend Shared Function HasEntry(ByVal List As String, ByVal Name As String) As Boolean
+        Return InStr("/" & List & "/", "//" & Name & "//") > 0
     End Function
 
     ''' <summary>

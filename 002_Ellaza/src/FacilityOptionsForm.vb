@@ -449,7 +449,7 @@ Public Class FacilityOptionsForm
                 If InStr(A_PublicSubs.FacilityFilter.SelectedJurisdiction, "/" & JurisdictionEntry & "/") <= 0 Then GoTo NextEvacCountry
 
                 JurisdictionEntry = Trim(A_PublicSubs.FacilityData(FacilityNumber).OwnerUsageName)
-                If InStr("/" & A_PublicSubs.FacilityFilter.SelectedOwner & "/", "//" & JurisdictionEntry & "//") <= 0 Then GoTo NextEvacCountry
+                If Not FacilityFilterForm.HasEntry(A_PublicSubs.FacilityFilter.SelectedOwner, JurisdictionEntry) Then GoTo NextEvacCountry
 
                 JurisdictionEntry = Trim(A_PublicSubs.FacilityData(FacilityNumber).TypeAbbrev)
                 If InStr(A_PublicSubs.FacilityFilter.SelectedFacilityType, "/" & JurisdictionEntry & "/") <= 0 Then GoTo NextEvacCountry

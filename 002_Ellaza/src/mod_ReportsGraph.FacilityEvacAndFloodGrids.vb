@@ -43,16 +43,15 @@ Partial Module mod_ReportsGraph
                     Facility = EvacScenario(Scenario).FacilityNumber
                     ' Each selected list is a slash-delimited string, and a value passes only if
                     ' "/value/" occurs in it. The slashes force a whole-entry match, so owner "A"
-                    ' does not pass on "/AB/". Owner names may hold a slash, so the owner list
-                    ' gets one more slash each side and "//value//" is sought: "A" does not pass
-                    ' on "/A/B/".
+                    ' does not pass on "/AB/". Owner names may hold a slash, so the owner is
+                    ' sought as FacilityFilterForm.HasEntry seeks it.
                     If FacilityFilter.ListSelectedOnly Then
                         FacType = Trim$(FacilityData(Facility).StateAbbrev) + " " + Trim$(FacilityData(Facility).County)
                         If InStr(FacilityFilter.SelectedJurisdiction, "/" + FacType + "/") <= 0 Then
                             Continue For
                         End If
                         FacType = Trim$(FacilityData(Facility).OwnerUsageName)
-                        If InStr("/" + FacilityFilter.SelectedOwner + "/", "//" + FacType + "//") <= 0 Then
+                        If Not FacilityFilterForm.HasEntry(FacilityFilter.SelectedOwner, FacType) Then
                             Continue For
                         End If
                         FacType = Trim$(FacilityData(Facility).TypeAbbrev)
