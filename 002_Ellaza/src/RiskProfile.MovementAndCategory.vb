@@ -357,10 +357,9 @@ GoodCriteriaFound:
             Next
 
             If Not StateCPAHoursToLandfallDone Then
-                Dim SaveDontWantResults As Boolean = DontWantResults
                 DontWantResults = True
                 StateCPAHoursToLandfall()
-                DontWantResults = SaveDontWantResults
+                DontWantResults = False
             End If
 
             AdvisoryCat = mod_TextFunctions.StormCat(Advisory1(CurrentStormthisrecord).InitMaxWind)
