@@ -39,12 +39,10 @@ Public Class Storm
     Private _stormFileDate As DateTime
 
     ''' <summary>
-    ''' Each flag records that the matching alternate property was read; the first of them to be
-    ''' read saves _regularSelectedAdvisory. RestoreStandardAdvisoryAsSelection clears all three.
+    ''' Records that an alternate property was read; the first of them to be read saves
+    ''' _regularSelectedAdvisory. RestoreStandardAdvisoryAsSelection clears it.
     ''' </summary>
-    Private _directHitAdvisorySelected As Boolean = False
-    Private _altRightAdvisorySelected As Boolean = False
-    Private _altLeftAdvisorySelected As Boolean = False
+    Private _regularAdvisorySaved As Boolean = False
     ''' <summary>
     ''' The advisory to return to from an alternate track.
     ''' </summary>
@@ -480,11 +478,9 @@ Public Class Storm
             _regularSelectedAdvisory = _selectedAdvisory
         End If
 
-        ' Clearing the flags makes the next read of an alternate property save a fresh clone of
+        ' Clearing the flag makes the next read of an alternate property save a fresh clone of
         ' the selection.
-        _directHitAdvisorySelected = False
-        _altLeftAdvisorySelected = False
-        _altRightAdvisorySelected = False
+        _regularAdvisorySaved = False
         _regularSelectedAdvisory.ReloadAdvisory()
         SelectedAdvisory = _regularSelectedAdvisory
         _regularSelectedAdvisory = Nothing
@@ -2123,14 +2119,14 @@ Public Class Storm
 
     ''' <summary>
     ''' Every read recomputes the direct-hit track and makes it SelectedAdvisory. The first read
-    ''' after the flags are cleared saves a clone of the selection, so
+    ''' after the flag is cleared saves a clone of the selection, so
     ''' RestoreStandardAdvisoryAsSelection can return to it.
     ''' </summary>
     Public ReadOnly Property DirectHitAdvisory() As Advisory
         Get
-            If Not (_directHitAdvisorySelected OrElse _altLeftAdvisorySelected OrElse _altRightAdvisorySelected) Then
+            If Not _regularAdvisorySaved Then
                 _regularSelectedAdvisory = SelectedAdvisory.Clone()
-                _directHitAdvisorySelected = True
+                _regularAdvisorySaved = True
             End If
             ComputeAlternateDirectHit()
             Return _directHitAdvisory
@@ -2142,9 +2138,9 @@ Public Class Storm
     ''' </summary>
     Public ReadOnly Property AlternateTrackLeftAdvisory() As Advisory
         Get
-            If Not (_directHitAdvisorySelected OrElse _altLeftAdvisorySelected OrElse _altRightAdvisorySelected) Then
+            If Not _regularAdvisorySaved Then
                 _regularSelectedAdvisory = SelectedAdvisory.Clone()
-                _altLeftAdvisorySelected = True
+                _regularAdvisorySaved = True
             End If
             ComputeAlteranteTrack(True)
             Return _alternateTrackLeftAdvisory
@@ -2156,9 +2152,9 @@ Public Class Storm
     ''' </summary>
     Public ReadOnly Property AlternateTrackRightAdvisory() As Advisory
         Get
-            If Not (_directHitAdvisorySelected OrElse _altLeftAdvisorySelected OrElse _altRightAdvisorySelected) Then
+            If Not _regularAdvisorySaved Then
                 _regularSelectedAdvisory = SelectedAdvisory.Clone()
-                _altRightAdvisorySelected = True
+                _regularAdvisorySaved = True
             End If
             ComputeAlteranteTrack(False)
             Return _alternateTrackRightAdvisory
