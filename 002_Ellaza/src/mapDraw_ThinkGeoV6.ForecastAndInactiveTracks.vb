@@ -235,7 +235,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                 ' Each segment runs from this position back to the previous one, so the first past
                 ' advisory gets a marker but no line.
                 If PreviousLocation IsNot Nothing Then
-                    thestring = "LINESTRING (" & (-theAdvPast.CurrentLocation.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & theAdvPast.CurrentLocation.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & (-PreviousLocation.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & PreviousLocation.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
+                    thestring = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -theAdvPast.CurrentLocation.Lon, theAdvPast.CurrentLocation.Lat, -PreviousLocation.Lon, PreviousLocation.Lat)
                     extendedpoints.InternalFeatures.Add(New Feature(New LineShape(thestring)))
                 End If
 
@@ -252,7 +252,7 @@ Partial Public Class mapDraw_ThinkGeoV6
             If PreviousLocation IsNot Nothing Then
                 Dim extendedpoints = New InMemoryFeatureLayer
                 Dim thestring As String
-                thestring = "LINESTRING (" & (-theAdvisory.CurrentLocation.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & theAdvisory.CurrentLocation.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & (-PreviousLocation.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & PreviousLocation.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
+                thestring = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -theAdvisory.CurrentLocation.Lon, theAdvisory.CurrentLocation.Lat, -PreviousLocation.Lon, PreviousLocation.Lat)
                 extendedpoints.ZoomLevelSet.ZoomLevel01.DefaultLineStyle.OuterPen.Color = GeoColor.StandardColors.DarkGray
 
                 extendedpoints.ZoomLevelSet.ZoomLevel01.ApplyUntilZoomLevel = ApplyUntilZoomLevel.Level20

@@ -328,7 +328,7 @@ Partial Public Class mapDraw_ThinkGeoV6
                     Dim loc1 As String
                     ' Longitudes are negated when placed on the map, for both the line and the
                     ' points. WKT LINESTRING takes "lon lat" pairs.
-                    loc1 = "LINESTRING (" & (-theAdv.CurrentLocation.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & theAdv.CurrentLocation.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & (-currentLoc.Lon).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & currentLoc.Lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
+                    loc1 = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", -theAdv.CurrentLocation.Lon, theAdv.CurrentLocation.Lat, -currentLoc.Lon, currentLoc.Lat)
                     ' Each feature is inserted at index 0, so the layers hold features newest
                     ' first.
                     theActualLayer.InternalFeatures.Insert(0, New Feature(New LineShape(loc1)))

@@ -729,7 +729,7 @@ Module mod_MapLinesBoxes
         ' A layer draws all its lines with one pen, so each colour and width gets its own layer. A
         ' line drawn again is kept once.
         Dim penName As String = "Pen" & LineColor.ToArgb() & "_" & LineWidth
-        Dim lineText As String = "LINESTRING (" & Lon1.ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Lat1.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & Lon2.ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Lat2.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
+        Dim lineText As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "LINESTRING ({0} {1}, {2} {3})", Lon1, Lat1, Lon2, Lat2)
         Dim linesOverlay As LayerOverlay = MapLinesOverlay()
         If Not linesOverlay.Layers.Contains(penName) Then
             Dim lineLayer As New InMemoryFeatureLayer
