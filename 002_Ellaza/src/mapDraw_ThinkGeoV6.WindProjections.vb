@@ -212,17 +212,17 @@ Partial Public Class mapDraw_ThinkGeoV6
 
 		' Every path after this point must reach ResumeLayout.
 		Map.SuspendLayout()
-		If Map.Overlays.Contains(overlaynamePart) Then
-			' This hides every overlay whose name contains "_WindProbabilities", including the
-			' current-forecast overlays and those from other archived folders. The chosen one is
-			' made visible again just after.
-			For Each ov As Overlay In Map.Overlays
-				If ov.Name IsNot Nothing Then
-					If ov.Name.Contains("_WindProbabilities") Then
-						ov.IsVisible = False
-					End If
+		' This hides every overlay whose name contains "_WindProbabilities", including the
+		' current-forecast overlays and those from other archived folders. The chosen one is
+		' made visible again, or built, just after.
+		For Each ov As Overlay In Map.Overlays
+			If ov.Name IsNot Nothing Then
+				If ov.Name.Contains("_WindProbabilities") Then
+					ov.IsVisible = False
 				End If
-			Next
+			End If
+		Next
+		If Map.Overlays.Contains(overlaynamePart) Then
 			Map.Overlays.MoveTo(overlaynamePart, 3)
 			Map.Overlays(overlaynamePart).IsVisible = True
 			Dim windProbsOverlay As LayerOverlay = CType(Map.Overlays(overlaynamePart), LayerOverlay)
@@ -260,11 +260,6 @@ Partial Public Class mapDraw_ThinkGeoV6
 			' The overlay name was built from the folder before this line, so it stays keyed by
 			' folder. Only the file read changes, e.g. folder & "\Latest_34k.csv" for speed 34.
 			probsFile = probsFile & "\Latest_" & speed.GetHashCode.ToString & "k.csv"
-			For Each ov As Overlay In Map.Overlays
-				If ov.Name IsNot Nothing AndAlso ov.Name.Contains("_WindProbabilities") Then
-					ov.IsVisible = False
-				End If
-			Next
 
 			Dim bPts() As Dictionary(Of PointShape, Double)
 			Select Case speed
