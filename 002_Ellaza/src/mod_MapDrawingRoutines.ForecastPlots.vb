@@ -363,8 +363,6 @@ End_of_Ellipse:
                             Case 2
                             Case 3
                         End Select
-                        Dim br As New SolidBrush(LineColor)
-                        br.Dispose()
                         Select Case WindSpeed
                             Case 1
                                 AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_34KtSwaths = AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_34KtSwaths + 1
@@ -406,7 +404,6 @@ End_of_Ellipse:
         Dim TitleOnly As Boolean
         Dim TitleString As String = ""
         Dim polycolor As Short
-        Dim myBrush As System.Drawing.SolidBrush
 
         Try
             ' NP is where polygon i starts in QPFPolygonPoints: the sum of the item counts of all
@@ -441,8 +438,6 @@ End_of_Ellipse:
 
                     For PointIndex = NP To (NP + NumItems) - 1
                     Next PointIndex
-                    myBrush = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(polycolor, 0, 220, 0))
-                    myBrush.Dispose()
                 End If
                 TitleString = QPFPolyRainAmount(i) + " " + """"
 

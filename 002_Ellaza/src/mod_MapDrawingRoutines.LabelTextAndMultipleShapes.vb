@@ -335,10 +335,6 @@ Partial Module mod_MapDrawingRoutines
         Dim NewRow As DataRow
         Dim BoxOffsettmp As Single
         Dim AdmCatColor As Color
-        Dim AdmCatBrush As SolidBrush
-        Dim WkgCatBrush As SolidBrush
-        Dim HighlightBrush As SolidBrush
-        Dim ClearBrush As SolidBrush
         Dim YY As Single
         Dim WkgCatOffset As Single
         Dim i As Integer
@@ -390,12 +386,8 @@ Partial Module mod_MapDrawingRoutines
                 If ArchiveStormStats(i).AdvisorySelected = "#" & ArchiveAdvisoryStats(i, J).AdvisoryNumber Then
                     If J <> ArchiveStormStats(i).NumberOfAdvisories Then
                         ICurrentAdvNum = J
-                        HighlightBrush = New SolidBrush(Color.FromArgb(200, 255, 255, 255))
-                        HighlightBrush.Dispose()
                         ArchiveStormStats(i).AdvisoryHighlightDisplayed = True
                         YY = 0.05!
-                        ClearBrush = New SolidBrush(Color.FromArgb(0, 255, 255, 255))
-                        ClearBrush.Dispose()
                     End If
                 End If
             Next J
@@ -415,13 +407,9 @@ Partial Module mod_MapDrawingRoutines
                 ElseIf WkgCat >= 34 Then
                     AdmCatColor = Color.Blue
                 End If
-                If WkgCatBrush IsNot Nothing Then WkgCatBrush.Dispose()
-                WkgCatBrush = New SolidBrush(AdmCatColor)
                 WkgCatOffset = 0.05!
             Next J
 
-            AdmCatBrush = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
-            AdmCatBrush.Dispose()
 
             NewTable = New DataTable
             NewColumn = New DataColumn("Name")
@@ -456,7 +444,6 @@ Partial Module mod_MapDrawingRoutines
 NextStormIndex:
 
         Next i
-        If WkgCatBrush IsNot Nothing Then WkgCatBrush.Dispose()
 
         ' The year label is shown first and then cleared again if an analysis display was turned
         ' on during the loop.
@@ -490,9 +477,6 @@ NextStormIndex:
     Private Sub LoadMultipleStormShapes()
         Dim HrNow As Short
         Dim AdmCatColor As Color
-        Dim AdmCatBrush As SolidBrush
-        Dim WkgCatBrush As SolidBrush
-        Dim HighlightBrush As SolidBrush
         Dim BoxOffsettmp As Single
         Dim YY As Single
         Dim i As Integer
@@ -529,8 +513,6 @@ NextStormIndex:
                 Do
                     HrNow = HrNow + 1
                 Loop While HrNow <= 36
-                HighlightBrush = New SolidBrush(Color.FromArgb(0, 255, 255, 255))
-                HighlightBrush.Dispose()
                 J = J + 1
             Loop While J <= 7
             If StormStats(i).NumberOfAdvisories > 1 Then
@@ -549,8 +531,6 @@ NextStormIndex:
                     AdmCatColor = Color.White
                 End If
 
-                WkgCatBrush = New SolidBrush(AdmCatColor)
-                WkgCatBrush.Dispose()
                 YY = 0.05!
             Next J
 
@@ -564,8 +544,6 @@ NextStormIndex:
 
             Do
                 AdmCatColor = Color.Transparent
-                AdmCatBrush = New SolidBrush(AdmCatColor)
-                AdmCatBrush.Dispose()
                 J = J + 1
             Loop While J <= 7
 

@@ -34,11 +34,9 @@ Partial Module mod_MapDrawingRoutines
         Dim ThisRow As DataRow
         Dim Value As String, sValue As String
         Dim RecordSpacing As Integer
-        Dim SolidBrush As SolidBrush
         Dim Pen As Pen
         Dim DashBrush As SolidBrush
         Dim GEEllipseFudgeFactor As Single
-        Dim PenBrush As SolidBrush
         Dim LabelSize As Single
         Dim PenPoint As Pen
         Dim LabelFont As Font
@@ -71,7 +69,6 @@ Partial Module mod_MapDrawingRoutines
         Dim PlayBackWasOn As Boolean
         Dim FcstPoint As Short
         Dim FcstPointColor As Color
-        Dim FcstPointbrush As SolidBrush
         Dim FcstPointSize As Single
         Dim StartingFcstAdvy As Integer
         Dim Switchcolor As Short
@@ -132,8 +129,6 @@ Partial Module mod_MapDrawingRoutines
                 A_PublicSubs.AnalyzedStorm_DisplayedItems.StormSymbol = True
             End If
         Else
-            SolidBrush = New SolidBrush(Color.FromArgb(255, 0, 0, 0))
-            SolidBrush.Dispose()
             A_PublicSubs.AnalyzedStorm_DisplayedItems.StormSymbol = True
         End If
 
@@ -180,8 +175,6 @@ Partial Module mod_MapDrawingRoutines
                         Case Else
                             Thiscolor = Color.Transparent
                     End Select
-                    SolidBrush = New SolidBrush(Thiscolor)
-                    SolidBrush.Dispose()
                     SizeX = 0.07
                 Next
                 A_PublicSubs.AnalyzedStorm_DisplayedItems.FutureTrackAhead = True
@@ -201,8 +194,6 @@ Partial Module mod_MapDrawingRoutines
                     Case Else
                         Thiscolor = Color.Transparent
                 End Select
-                PenBrush = New SolidBrush(Thiscolor)
-                PenBrush.Dispose()
                 LabelSize = 0.07
                 'Set Analyzed Storm track items to all points
                 A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_Points = A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_Points + 1
@@ -242,8 +233,6 @@ Partial Module mod_MapDrawingRoutines
                             Case 5
                                 FcstColor = Color.DarkGoldenrod
                         End Select
-                        FcstPointbrush = New SolidBrush(FcstColor)
-                        FcstPointbrush.Dispose()
                         FcstBeginBrushSize = FcstPointSize
                         A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_AdvyOverlays = A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_AdvyOverlays + 1
                         ' After the loop, Lon and Lat hold the last non-empty forecast point, and
@@ -330,8 +319,6 @@ Partial Module mod_MapDrawingRoutines
                     Thiscolor = Color.Black
                 End If
             End If
-            SolidBrush = New SolidBrush(Thiscolor)
-            SolidBrush.Dispose()
             PenSize = FcstPointSize
             ' Points skipped by the GoTo above are not counted.
             A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_FcstPoints = A_PublicSubs.AnalyzedStorm_DisplayedItems.NumberOfAnalyzedStorm_FcstPoints + 1

@@ -96,7 +96,6 @@ Partial Module mod_MapDrawingRoutines
         Dim WidthScaleFactor As Single
         Dim LatFrom, LonFrom, LatTo, LonTo As Double
         Dim LineI As Short
-        Dim DottedBrush As SolidBrush
 
 
         Try
@@ -143,16 +142,12 @@ Partial Module mod_MapDrawingRoutines
                 NumberCoordinatesMeasurementLineShapes = NumberCoordinatesMeasurementLineShapes + 1
                 DrawLine(LonFrom, LatFrom, LonTo, LatTo, 2, Color.Red)
 
-                DottedBrush = New SolidBrush(Color.FromArgb(50, 255, 0, 0))
-                DottedBrush.Dispose()
                 NumberCoordinatesMeasurementCircleShapes = NumberCoordinatesMeasurementCircleShapes + 1
 
                 ' The last segment adds one more circle, so a full loop leaves one more circle
                 ' than lines.
                 If LineI = CoordinatesMeasurementLines - 1 Then
                     'put a hole in it
-                    Dim HoleBrush As SolidBrush = New SolidBrush(Color.FromArgb(120, 255, 255, 255))
-                    HoleBrush.Dispose()
                     NumberCoordinatesMeasurementCircleShapes = NumberCoordinatesMeasurementCircleShapes + 1
                 End If
 
