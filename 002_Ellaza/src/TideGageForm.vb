@@ -1030,14 +1030,7 @@ SkipRedHighlightedBox:
         Catch E As Exception
 
         Finally
-            If BitMapGrphics IsNot Nothing Then BitMapGrphics.Dispose()
-            If PressureGraph IsNot Nothing Then PressureGraph.Dispose()
-            If blackpen IsNot Nothing Then blackpen.Dispose()
-            If bluepen IsNot Nothing Then bluepen.Dispose()
-            If redpen IsNot Nothing Then redpen.Dispose()
-            If CamBlueFont IsNot Nothing Then CamBlueFont.Dispose()
-            If ArialFont IsNot Nothing Then ArialFont.Dispose()
-            If RightBlackFont IsNot Nothing Then RightBlackFont.Dispose()
+            DisposeGraphItems(BitMapGrphics, PressureGraph, blackpen, bluepen, redpen, CamBlueFont, ArialFont, RightBlackFont)
         End Try
 
     End Sub

@@ -400,7 +400,7 @@ SkipMovementLine:
         End Try
     End Sub
 
-    Private Sub DisposeGraphItems(ByVal ParamArray Items() As IDisposable)
+    Friend Sub DisposeGraphItems(ByVal ParamArray Items() As IDisposable)
         For Each Item As IDisposable In Items
             If Item IsNot Nothing Then Item.Dispose()
         Next Item
