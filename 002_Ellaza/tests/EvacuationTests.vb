@@ -317,13 +317,12 @@ Public Class EvacuationTests
     Public Sub CountyProfileNamesTheScenarioOfTheLongestClearance()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         ' For a while a made-up FL profile: two state groups, and one county group that asks for the clearance time.
-        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
-        Dim was As String = File.ReadAllText(rsk), buffer As Boolean = P.UseEvacBuffer
+        Dim buffer As Boolean = P.UseEvacBuffer
         Dim category() As String = {"""Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", """Any"","">=0"","""",""green"",0"}
-        File.WriteAllLines(rsk, {"statename,""Florida""", "state,2", """Statewide"",1", """Storm"",1"}.Concat(category).Concat(category).Concat({
+        WithRiskProfile({"statename,""Florida""", "state,2", """Statewide"",1", """Storm"",1"}.Concat(category).Concat(category).Concat({
             "local,1", """County"",1", """Clearance time"",""COUNTYGETCLEARANCETIME"",""FL"",1", """Any"","">=0"","""",""green"",0",
             "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Bravo""", "watchwarncounties,1", """FL"",""Bravo"",2.5,3.5",
-            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""}))
+            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""}), Sub()
         Try
             ' Zone A set to Worst / Slow with a 1 hour buffer has the longest time; the later Zones A and B, set to
             ' Low / Immediate with a 4 hour buffer, stays shorter.
@@ -342,9 +341,8 @@ Public Class EvacuationTests
             Assert.EndsWith(" (includes 1 hrs buffer)", P.LocalResultAmount(1, 1))
         Finally
             P.UseEvacBuffer = buffer
-            File.WriteAllText(rsk, was)
-            ReadSetup()
         End Try
+        End Sub)
     End Sub
 
     <Fact>
@@ -359,19 +357,13 @@ Public Class EvacuationTests
     Public Sub StateHoursToLandfallCountFromTheFirstHourInTheState()
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         ' For a while a made-up FL profile whose one state criterion asks for the hours to landfall.
-        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
-        Dim was As String = File.ReadAllText(rsk)
-        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1", """Hours to landfall"",""STATECPAHOURSTOLANDFALL"",""FL"",1",
+        WithRiskProfile({"statename,""Florida""", "state,1", """Statewide"",1", """Hours to landfall"",""STATECPAHOURSTOLANDFALL"",""FL"",1",
             """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",2", "counties,2", """FL"",""Alpha""", """FL"",""Bravo""",
-            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""})
-        Try
+            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""}, Sub()
             RunReport(f, "Risk Profile for FL")
             ' Talon's track, tested against the counties at a tenth of a degree, is inside Alpha from hour 29 to 31.
             Assert.Equal(" 29 hrs", P.StateResultAmount(1, 1))
-        Finally
-            File.WriteAllText(rsk, was)
-            ReadSetup()
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
@@ -379,15 +371,12 @@ Public Class EvacuationTests
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         ' For a while a made-up FL profile: Alpha's coast runs from 1.5 to 3.5, and a made-up AL Alpha comes first
         ' in the probability list.
-        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
-        Dim was As String = File.ReadAllText(rsk)
         Dim any As String = """Any"","">=0"","""",""green"",0"
-        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1", """Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", any,
+        WithRiskProfile({"statename,""Florida""", "state,1", """Statewide"",1", """Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", any,
             "local,1", """County"",2", """Watch or warning"",""COUNTYINWATCHORWARN"",""FL"",1", any, """Strike probability"",""COUNTYSTRIKEPROBRELATIVE"",""FL"",1", any,
             "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha""", "watchwarncounties,1", """FL"",""Alpha"",1.5,3.5",
             "probcounties,2", """AL"",""Alpha"",2,2,100", """FL"",""Alpha"",1,1,100",
-            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""})
-        Try
+            "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""}, Sub()
             Dim tab As Control = RunReport(f, "Risk Profile for FL")
             Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
             list.SelectedIndex = list.FindString("FL Alpha")
@@ -397,10 +386,7 @@ Public Class EvacuationTests
             Assert.Equal(" Hurricane Warning", P.LocalResultAmount(1, 1))
             ' FL Alpha's point 1 holds the highest probability; AL Alpha's point 2 holds none.
             Assert.Equal(" Red =Very High", P.LocalResultAmount(1, 2))
-        Finally
-            File.WriteAllText(rsk, was)
-            ReadSetup()
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
@@ -408,15 +394,23 @@ Public Class EvacuationTests
         Dim f As Global.Ellaza.Ellaza = Talon(_host)
         ' For a while a made-up FL profile whose one state criterion rates a landfall declaration; Alpha's coast runs
         ' from 1.5 to 3.5.
-        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
-        Dim was As String = File.ReadAllText(rsk)
-        File.WriteAllLines(rsk, {"statename,""Florida""", "state,1", """Statewide"",1", """Landfall declaration"",""STATEPRELANDFALLDECLARATION"",""FL"",1",
+        WithRiskProfile({"statename,""Florida""", "state,1", """Statewide"",1", """Landfall declaration"",""STATEPRELANDFALLDECLARATION"",""FL"",1",
             """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha""",
-            "watchwarncounties,1", """FL"",""Alpha"",1.5,3.5"})
-        Try
+            "watchwarncounties,1", """FL"",""Alpha"",1.5,3.5"}, Sub()
             RunReport(f, "Risk Profile for FL")
             ' The last advisory's hurricane warning from 2 to 3 lies wholly on Alpha's coast.
             Assert.Equal("Not likely.. 1 Counties with hurricane warning", P.StateResultAmount(1, 1))
+        End Sub)
+    End Sub
+
+    ''' <summary>Runs the action with a made-up FL risk profile of these lines, then puts the data host's profile back
+    ''' and reads the setup again.</summary>
+    Private Sub WithRiskProfile(ByVal lines As IEnumerable(Of String), ByVal action As Action)
+        Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
+        Dim was As String = File.ReadAllText(rsk)
+        File.WriteAllLines(rsk, lines)
+        Try
+            action()
         Finally
             File.WriteAllText(rsk, was)
             ReadSetup()
