@@ -298,6 +298,18 @@ namespace App.Tests
 			Assert.Equal(ErrorCode.InvalidDirectory, Assert.Throws<ZipException>(() => archive.Add(P("nofolder", "*.txt"))).ErrorCode);
 			Assert.Equal(ErrorCode.DestinationEmpty, Assert.Throws<ZipException>(() => archive.Zip("")).ErrorCode);
 		}
+
+		[Fact]
+		public void Read_of_an_archive_with_no_items_gives_an_empty_zip()
+		{
+			var archive = new Archive();
+			var zip = new MemoryStream();
+			var buffer = new byte[8192];
+			int n;
+			while ((n = archive.Read(buffer, 0, buffer.Length)) > 0) zip.Write(buffer, 0, n);
+			zip.Position = 0;
+			Assert.Empty(ReadWithFramework(zip));
+		}
 	}
 
 	public class LicenceTests

@@ -156,7 +156,7 @@ namespace Briderix.CalriTo.Zip
 		int readItemIndex = 0;
 		int readPosition = 0;
 		MemoryStream readBuffer = null;
-		ArrayList readCentralEntries;
+		ArrayList readCentralEntries = new ArrayList();
 		bool writeFinished = false;
 		bool writeStarted = false;
 
@@ -212,14 +212,12 @@ namespace Briderix.CalriTo.Zip
 					readBuffer = new MemoryStream();
 					ZipEntryHeader endCentralFileRec = new ZipEntryHeader();
 					endCentralFileRec.HeaderType = HeaderType.CentralDirEndRecord;
-					endCentralFileRec.CDEndRecord.CentralDirOffset = -1;
+					// The central directory starts at the running count of bytes handed out so far,
+					// right after the last item (0 with no items).
+					endCentralFileRec.CDEndRecord.CentralDirOffset = readPosition;
 					endCentralFileRec.ArchiveComment = comment;
 					foreach (ZipEntryHeader scfr in readCentralEntries)
 					{
-						// The central directory offset is captured at the first entry written,
-						// which equals readPosition at that moment; with no items the loop body
-						// never runs and the offset stays -1.
-						if (endCentralFileRec.CDEndRecord.CentralDirOffset == -1) endCentralFileRec.CDEndRecord.CentralDirOffset = readPosition;
 						scfr.Build(readBuffer);
 						endCentralFileRec.CDEndRecord.CentralDirSize += scfr.HeaderSize;
 						endCentralFileRec.CDEndRecord.EntriesOnDisk += 1;
