@@ -354,13 +354,13 @@ Public Class Advisory
     End Property
 
     ''' <summary>
-    ''' Index 63 of the probability list holds the next-cycle flag. A list shorter than 64 entries
-    ''' counts as no flag.
+    ''' Index 62 of the probability list (line position 173, the last of the 63 entries) holds the
+    ''' next-cycle flag. A list shorter than 63 entries counts as no flag.
     ''' </summary>
     Public ReadOnly Property ForecastOnNextCycle() As Boolean
         Get
-            If Probabilities.Count < 64 Then Return False
-            Return Probabilities(63) = 1
+            If Probabilities.Count < 63 Then Return False
+            Return Probabilities(62) = 1
         End Get
     End Property
 

@@ -425,4 +425,16 @@ NNNN
         Global.Ellaza.mod_MapRoutines.GetAdvisoryData(AppFile("STMFiles/Atlantic/TALON_2026.stm"))
         Assert.Equal(lat, CDbl(Advisory1(3).InitLat), 2)
     End Sub
+
+    ' Position 173 of an advisory line holds the next-cycle flag ("!" is 1), the last of the 63 values from
+    ' position 111. TALON's first advisory is issued at 15Z, the start of its cycle: its track is offset 3
+    ' hours, or 0 when the flag moves it back a cycle (the earliest the offset goes).
+    <Fact>
+    Public Sub AdvisoryFlaggedForTheNextCycleMovesItsTrackBackACycle()
+        _host.MainForm()
+        Dim line As String = File.ReadAllLines(Path.Combine(_host.RepoRoot, "stubs/datahost/site/STMFiles/Atlantic/TALON_2026.stm"))(1)
+        Dim storm As New Global.Ellaza.Storm(CType(Nothing, Global.Ellaza.IStormRenderHelper))
+        Assert.Equal(3, New Global.Ellaza.Advisory("TALON", 2026, line, storm).Forecasts(0).IssuanceOffset)
+        Assert.Equal(0, New Global.Ellaza.Advisory("TALON", 2026, Left(line, 172) & "!" & Mid(line, 174), storm).Forecasts(0).IssuanceOffset)
+    End Sub
 End Class
