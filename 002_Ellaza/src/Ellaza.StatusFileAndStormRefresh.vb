@@ -74,8 +74,8 @@ Partial Public Class Ellaza
         GetStatusFromFilesizesFile()
 
 ' Retry jumps back into the Try only. GetStatusFromFilesizesFile is not called again, and the
-' switched ErrFileName affects only the FileCopy below. A second failure closes all open files and
-' returns before the timer line at the end.
+' switched ErrFileName affects only the FileCopy below. A second failure closes all open files,
+' puts the timer back and returns.
 Retry:
         Try
 
@@ -166,6 +166,7 @@ Retry:
             End If
 
             FileClose()
+            MainTimer.Enabled = origTimerEnabled
             Exit Sub
         End Try
 

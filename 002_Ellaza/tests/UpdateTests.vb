@@ -328,4 +328,22 @@ Public Class UpdateTests
         Assert.EndsWith("filesizes.txt", shown)
         Assert.NotNull(TestTools.NodeWith(f.ActiveTreeView.Nodes, "TALON"))
     End Sub
+
+    <Fact>
+    Public Sub StatusFileThatCannotBeReadLeavesTheTimerAsItWas()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim status As String = AppFile("GISStatus.txt")
+        Dim kept As String = File.ReadAllText(status)
+        ' Neither the status file nor its backup is there: the load and its retry on the backup both fail.
+        File.Delete(status)
+        File.Delete(AppFile("GISStatus.bak"))
+        f.MainTimer.Enabled = True
+        Try
+            f.ReloadActiveStorms()
+            Assert.True(f.MainTimer.Enabled)
+        Finally
+            f.MainTimer.Enabled = False
+            File.WriteAllText(status, kept)
+        End Try
+    End Sub
 End Class
