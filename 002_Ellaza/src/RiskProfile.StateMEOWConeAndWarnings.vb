@@ -350,10 +350,10 @@ World_NextRegion:
         'get the range of windfield
         'for each criteria, find a match
         'assign value based on match
-        Dim MinStart As Int16 = 10000
-        Dim MaxEnd As Int16 = 0
-        Dim tempBegin As Int16
-        Dim tempEnd As Int16
+        Dim MinStart As Single = 10000
+        Dim MaxEnd As Single = 0
+        Dim tempBegin As Single
+        Dim tempEnd As Single
         Dim WatchWarn As Int16
         Dim CurrentCounty As Int16
         Dim TempWatchWarnType As Int16
@@ -403,17 +403,17 @@ World_NextRegion:
                     ' lower to the higher location.
                     If CountyStart < CountyEnd Then
                         For CurrentCounty = CountyStart To CountyEnd
-                            ' The bounds are exclusive, so a location equal to MinStart or MaxEnd
-                            ' does not count. If no county passed the state filter, MinStart stays
+                            ' The bounds are inclusive, so a location equal to MinStart or MaxEnd
+                            ' counts. If no county passed the state filter, MinStart stays
                             ' 10000 and MaxEnd stays 0, nothing matches, and the result is 5
                             ' (none).
-                            If CurrentCounty > MinStart And CurrentCounty < MaxEnd Then
+                            If CurrentCounty >= MinStart And CurrentCounty <= MaxEnd Then
                                 TempWatchWarnType = Advisory1(j).WatchWarnType(i)
                             End If
                         Next
                     Else
                         For CurrentCounty = CountyEnd To CountyStart
-                            If CurrentCounty > MinStart And CurrentCounty < MaxEnd Then
+                            If CurrentCounty >= MinStart And CurrentCounty <= MaxEnd Then
                                 TempWatchWarnType = Advisory1(j).WatchWarnType(i)
                             End If
                         Next

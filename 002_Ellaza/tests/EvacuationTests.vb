@@ -416,4 +416,18 @@ Public Class EvacuationTests
             ReadSetup()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub StateProfileFindsAWarningOnTheEdgesOfItsOneCounty()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' For a while a made-up FL profile whose one state criterion asks for watches and warnings; Alpha's coast runs
+        ' from 2 to 3.
+        WithRiskProfile({"statename,""Florida""", "state,1", """Statewide"",1", """Watch or warning"",""STATEINWATCHORWARN"",""FL"",1",
+            """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha""",
+            "watchwarncounties,1", """FL"",""Alpha"",2,3"}, Sub()
+            RunReport(f, "Risk Profile for FL")
+            ' The last advisory's hurricane warning runs from 2 to 3, Alpha's own ends.
+            Assert.Equal(" Hurricane Warning", P.StateResultAmount(1, 1))
+        End Sub)
+    End Sub
 End Class
