@@ -111,11 +111,13 @@ Partial Module RiskProfile
                         r2bin = Int(movebin)
                         ' When the first and current edge points fall about half a circle of bins
                         ' apart (15 to 21 bins), the center lies between them. The county is then
-                        ' taken as inside the wind field, and the hour search ends after this
-                        ' hour.
+                        ' taken as inside the wind field from this hour, and the hour search ends
+                        ' after this hour.
                         If Math.Abs(r1bin - r2bin) >= 15 And Math.Abs(r1bin - r2bin) <= 21 Then
                             zerohrs = -1
                             insideflag = -1
+                            cpatswindhrs = fcsthr
+                            CountyCPAWindHours(ii) = fcsthr
                             mintrackdist = 0
                             shbin = movebin
                         End If

@@ -430,4 +430,20 @@ Public Class EvacuationTests
             Assert.Equal(" Hurricane Warning", P.StateResultAmount(1, 1))
         End Sub)
     End Sub
+
+    <Fact>
+    Public Sub StateWindHoursCountACountyThatTheCentreCrossesBetweenItsEdgePoints()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' For a while a made-up FL profile whose one state criterion asks for the hours to tropical storm winds.
+        WithRiskProfile({"statename,""Florida""", "state,1", """Statewide"",1", """Hours to winds"",""STATECPATROPSTORMWINDHOURS"",""FL"",1",
+            """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha"""}, Sub()
+            ' Alpha made a long thin county across Talon's inland track, its ends farther from the centre than the
+            ' 34 kt radius: the centre comes between its ends at hour 57.
+            Dim alpha As Integer = Array.FindIndex(P.EdgeCoordsArray, Function(c) Trim(c.CountyName) = "Alpha")
+            P.EdgeCoordsArray(alpha).Lat = {33.9F, 32.1F, 32.0F, 33.8F, 33.9F}
+            P.EdgeCoordsArray(alpha).Lon = {84.53F, 82.39F, 82.5F, 84.65F, 84.53F}
+            RunReport(f, "Risk Profile for FL")
+            Assert.Equal(" 57 hrs in Alpha", P.StateResultAmount(1, 1))
+        End Sub)
+    End Sub
 End Class
