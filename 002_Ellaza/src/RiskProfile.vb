@@ -412,11 +412,11 @@ Partial Module RiskProfile
         Dim x As Short
 
         Try
-            For count = 0 To 72
+            For count = 0 To 120
                 ' Once the storm has stopped, every later hour keeps the error radius of the last
                 ' hour before the stop.
                 If count > StormStoppedThisHour Then
-                    For i = count To 72
+                    For i = count To 120
                         NHCHrlyErrorDeg(i) = NHCHrlyErrorDeg(count - 1)
                     Next i
                     Exit For
@@ -447,6 +447,13 @@ Partial Module RiskProfile
                     Case 70 To 72
                         'interpolate from error table - for hours 70 - 72
                         NHCHrlyErrorDeg(count) = BasinErrorMiles72 + (((BasinErrorMiles72Plus3 - BasinErrorMiles72) / 3) * (count - 69))
+                    ' Hours 73 to 120 take the state routine's bands.
+                    Case 73 To 93
+                        NHCHrlyErrorDeg(count) = BasinErrorMiles72 + (((BasinErrorMiles96 - BasinErrorMiles72) / 24) * (count - 69))
+                    Case 94 To 117
+                        NHCHrlyErrorDeg(count) = BasinErrorMiles96 + (((BasinErrorMiles120 - BasinErrorMiles96) / 24) * (count - 93))
+                    Case 118 To 120
+                        NHCHrlyErrorDeg(count) = BasinErrorMiles120 + (((BasinErrorMiles120Plus3 - BasinErrorMiles120) / 3) * (count - 117))
                 End Select
                 ' Divides by 60, the nautical miles in a degree of latitude, so the radius is in
                 ' the same units as the distances below.

@@ -446,4 +446,26 @@ Public Class EvacuationTests
             Assert.Equal(" 57 hrs in Alpha", P.StateResultAmount(1, 1))
         End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CountyErrorConeHoursReachPastHour72()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ' For a while a made-up FL profile whose one county criterion asks for the hours to the error cone.
+        WithRiskProfile({"statename,""Florida""", "state,1", """Statewide"",1", """Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1",
+            """Any"","">=0"","""",""green"",0", "local,1", """County"",1", """Hours in error cone"",""COUNTYINERRORCONEHOURS"",""FL"",1",
+            """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha""",
+            "watchwarncounties,1", """FL"",""Alpha"",1.5,2.5"}, Sub()
+            ' Alpha moved inland onto Talon's track after hour 72; the error radii are as at a start, when no state
+            ' profile has yet filled them.
+            Dim alpha As Integer = Array.FindIndex(P.EdgeCoordsArray, Function(c) Trim(c.CountyName) = "Alpha")
+            P.EdgeCoordsArray(alpha).Lat = {36.5F, 36.7F, 36.7F, 36.5F, 36.5F}
+            P.EdgeCoordsArray(alpha).Lon = {78.6F, 78.6F, 78.4F, 78.4F, 78.6F}
+            Array.Clear(P.NHCHrlyErrorDeg, 0, P.NHCHrlyErrorDeg.Length)
+            Dim tab As Control = RunReport(f, "Risk Profile for FL")
+            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
+            list.SelectedIndex = list.FindString("FL Alpha")
+            _host.Pump()
+            Assert.Equal("  82 hours", P.LocalResultAmount(1, 1))
+        End Sub)
+    End Sub
 End Class
