@@ -321,11 +321,10 @@ Partial Public Class ManualEntryForm
         ' On a computation error the form stays open and the record position is left untouched.
         If ErrorFoundInStormComputation Then Exit Sub
         FcstHour = 0
-        ' Net effect of these three lines: any record above 1 stays the same, and 1 or less
-        ' becomes 2. Example: 5 goes to 4 and back to 5; 1 goes to 0, is clamped to 1, then
-        ' becomes 2.
+        ' Net effect of these three lines: any record of 1 or more stays the same, and 0 or less
+        ' becomes 1. Example: 5 goes to 4 and back to 5; 1 goes to 0 and back to 1.
         CurrentStormThisRecord = CurrentStormThisRecord - 1     'hover through storm display list
-        If CurrentStormThisRecord < 1 Then CurrentStormThisRecord = 1
+        If CurrentStormThisRecord < 0 Then CurrentStormThisRecord = 0
         CurrentStormThisRecord = CurrentStormThisRecord + 1
         Ellaza.StormMap.Refresh()
         If ActiveStormShapesAreLoaded Then SelectedStorm.AdvisoryNumber = AdvisoryStats(SelectedStorm.ActiveIndex, CurrentStormThisRecord).AdvisoryNumber

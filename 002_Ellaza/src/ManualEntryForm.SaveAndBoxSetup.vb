@@ -49,10 +49,10 @@ Partial Public Class ManualEntryForm
             End If
 
             FcstHour = 0
-            ' The decrement, clamp and increment together leave a record of 2 or more unchanged
-            ' and raise 0 or 1 to 2, e.g. 5 becomes 4, then 5; 1 becomes 0, then 1, then 2.
+            ' The decrement, clamp and increment together leave a record of 1 or more unchanged
+            ' and raise 0 or less to 1, e.g. 5 becomes 4, then 5; 1 becomes 0, then 1 again.
             CurrentStormThisRecord -= 1
-            If (CurrentStormThisRecord < 1) Then CurrentStormThisRecord = 1
+            If (CurrentStormThisRecord < 0) Then CurrentStormThisRecord = 0
 
             CurrentStormThisRecord += 1
             ' With the active storms shown, they are read again from their files and the status and

@@ -437,4 +437,29 @@ NNNN
         Assert.Equal(3, New Global.Ellaza.Advisory("TALON", 2026, line, storm).Forecasts(0).IssuanceOffset)
         Assert.Equal(0, New Global.Ellaza.Advisory("TALON", 2026, Left(line, 172) & "!" & Mid(line, 174), storm).Forecasts(0).IssuanceOffset)
     End Sub
+
+    ' Manual Edit of an archived storm of one advisory (ZELDA #12, the decoder's exercise storm): after the
+    ' save the storm stays at its one advisory, record 1, and shows its number.
+    <Fact>
+    Public Sub ManualEditOfAOneAdvisoryStormStaysAtThatAdvisory()
+        Dim f As Global.Ellaza.Ellaza = ShowTalon()
+        Dim text As String = Path.Combine(_host.DataRoot, "zelda12.txt")
+        ' The advisory's radii stand at its two forecast points too, so that the save's checks pass.
+        Dim at As Integer = ForecastAdvisory.IndexOf(vbLf & "64 KT")
+        Dim radii As String = ForecastAdvisory.Substring(at, ForecastAdvisory.IndexOf(vbLf & vbLf, at) - at)
+        File.WriteAllText(text, ForecastAdvisory.Replace("115 KT.", "115 KT." & radii).Replace("120 KT.", "120 KT." & radii).Replace(vbLf, vbCrLf))
+        File.Delete(AppFile("ExerciseSTMFiles/Atlantic/Z_2026.STM"))
+        Decode(f, text)
+        f.ActiveAndArchiveTab.SelectedIndex = 1
+        Try
+            SetChecked(f.ArchiveTreeView, "Exercise", True)
+            SetChecked(f.ArchiveTreeView, "Zelda", True)
+            SaveManualEdit(f, Sub(d) d.MaxWindInit.Text = "95")
+            Assert.Equal({1, 12}, {CInt(CurrentStormThisRecord), CInt(SelectedStorm.AdvisoryNumber)})
+        Finally
+            SetChecked(f.ArchiveTreeView, "Zelda", False)
+            SetChecked(f.ArchiveTreeView, "Exercise", False)
+            BackToCurrentStorm(f)
+        End Try
+    End Sub
 End Class
