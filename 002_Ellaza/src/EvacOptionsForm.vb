@@ -274,7 +274,7 @@ Public Class EvacOptionsForm
                 Next Temp
             Next index2
 
-            If DefaultEvacOptionsListItem <= EvacOptionsGrid.RowCount Then
+            If DefaultEvacOptionsListItem >= 0 And DefaultEvacOptionsListItem < EvacOptionsGrid.RowCount Then
                 EvacOptionsGrid.Rows(DefaultEvacOptionsListItem).Selected = True
             End If
             If DefaultEvacOptionsListItem > EvacOptionsGrid.RowCount Then
@@ -406,7 +406,7 @@ Public Class EvacOptionsForm
             If DefaultEvacOptionsListItem < 1 Then DefaultEvacOptionsListItem = 1
             rowIndex = DefaultEvacOptionsListItem
             If rowIndex < 1 Then Exit Sub
-            If rowIndex > EvacOptionsGrid.RowCount Then
+            If rowIndex >= EvacOptionsGrid.RowCount Then
                 rowIndex = EvacOptionsGrid.RowCount - 1
             End If
 

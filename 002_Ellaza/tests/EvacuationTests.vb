@@ -468,4 +468,27 @@ Public Class EvacuationTests
             Assert.Equal("  82 hours", P.LocalResultAmount(1, 1))
         End Sub)
     End Sub
+
+    ' The options open on the stored default row; OK with no row selected stores -1, and a stored row can be one past
+    ' the last. Either way the form opens with no plugin error.
+    <Fact>
+    Public Sub EvacOptionsOpenWithNoStoredRowOrOnePastTheLast()
+        Talon(_host)
+        Dim was As Short = P.DefaultEvacOptionsListItem
+        P.DefaultEvacOptionsListItem = -1
+        Try
+            For Each pass As Integer In {1, 2}
+                _host.Messages.Clear()
+                Using d As New EvacOptionsForm
+                    d.Show()
+                    _host.Pump()
+                    Assert.DoesNotContain(_host.Messages, Function(m) m.StartsWith("There are either no Evacuation Data plugins"))
+                    P.DefaultEvacOptionsListItem = CShort(d.EvacOptionsGrid.RowCount)
+                    d.EvacOptionsCancelBtn.PerformClick()
+                End Using
+            Next
+        Finally
+            P.DefaultEvacOptionsListItem = was
+        End Try
+    End Sub
 End Class
