@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Edits the shared FacilityFilter. Each list's choice is stored as "/item/" entries joined
-''' together, e.g. "/NY Queens//NY Bronx/". An empty string means no filter has been saved yet, so
-''' every item in that list starts checked.
+''' together, e.g. "/NY Queens//NY Bronx/". Nothing means no filter has been saved yet, so every
+''' item in that list starts checked; a saved empty string means every item was left unchecked.
 ''' </summary>
 Public Class FacilityFilterForm
 
@@ -51,8 +51,8 @@ Public Class FacilityFilterForm
             AddedJurisdictions = AddedJurisdictions & "/" & Jurisdiction & "/"
             JurisdictionListBox.Items.Add(Jurisdiction)
             JurisdictionsListed = JurisdictionsListed + 1
-            ' An empty saved filter checks every jurisdiction.
-            If InStr(FacilityFilter.SelectedJurisdiction, "/" & Jurisdiction & "/") > 0 Or FacilityFilter.SelectedJurisdiction = "" Then
+            ' A filter never saved checks every jurisdiction.
+            If InStr(FacilityFilter.SelectedJurisdiction, "/" & Jurisdiction & "/") > 0 Or FacilityFilter.SelectedJurisdiction Is Nothing Then
                 Me.JurisdictionListBox.SetItemChecked(JurisdictionListBox.Items.Count - 1, True)
                 JurisdictionsChecked = JurisdictionsChecked + 1
             End If
@@ -74,7 +74,7 @@ JurisdictionAlreadyAdded:
             If OwnerListBox.Items.Contains(Owner) Then GoTo OwnerAlreadyAdded
             OwnerListBox.Items.Add(Owner)
             OwnersListed = OwnersListed + 1
-            If HasEntry(FacilityFilter.SelectedOwner, Owner) Or FacilityFilter.SelectedOwner = "" Then
+            If HasEntry(FacilityFilter.SelectedOwner, Owner) Or FacilityFilter.SelectedOwner Is Nothing Then
                 Me.OwnerListBox.SetItemChecked(OwnerListBox.Items.Count - 1, True)
                 OwnersChecked = OwnersChecked + 1
             End If
@@ -96,7 +96,7 @@ OwnerAlreadyAdded:
             TypeString = TypeString & "/" & Type & "/"
             FacilityTypeListBox.Items.Add(Type)
             TypesListed = TypesListed + 1
-            If InStr(FacilityFilter.SelectedFacilityType, "/" & Type & "/") > 0 Or FacilityFilter.SelectedFacilityType = "" Then
+            If InStr(FacilityFilter.SelectedFacilityType, "/" & Type & "/") > 0 Or FacilityFilter.SelectedFacilityType Is Nothing Then
                 Me.FacilityTypeListBox.SetItemChecked(FacilityTypeListBox.Items.Count - 1, True)
                 TypesChecked = TypesChecked + 1
             End If
@@ -113,7 +113,7 @@ TypeAlreadyAdded:
         OwnerListBox.Sorted = True
         FacilityTypeListBox.Sorted = True
 
-        ' The hazard is matched by substring. An empty value checks both boxes, as before any
+        ' The hazard is matched by substring. A value never saved checks both boxes, as before any
         ' filter is applied.
         If InStr(UCase(Trim(FacilityFilter.SelectedHazardType)), "FLOOD") > 0 Then
             Me.FloodAffectedCheckBox.Checked = True
@@ -127,7 +127,7 @@ TypeAlreadyAdded:
             Me.WindAffectedCheckBox.Checked = False
         End If
 
-        If UCase(Trim(FacilityFilter.SelectedHazardType)) = "" Then
+        If FacilityFilter.SelectedHazardType Is Nothing Then
             Me.WindAffectedCheckBox.Checked = True
             Me.FloodAffectedCheckBox.Checked = True
         End If

@@ -256,7 +256,7 @@ Public Class EvacuationTests
                 Assert.Equal(If(keep, 1, 0), Cells(Grid(tab)).Where(Function(r) r(0) = "Alpha").Count())
             Next
         Finally
-            P.FacilityFilter.ListSelectedOnly = False : P.FacilityFilter.SelectedJurisdiction = ""
+            P.FacilityFilter.ListSelectedOnly = False : P.FacilityFilter.SelectedJurisdiction = Nothing
         End Try
     End Sub
 
@@ -489,6 +489,32 @@ Public Class EvacuationTests
             Next
         Finally
             P.DefaultEvacOptionsListItem = was
+        End Try
+    End Sub
+
+    ' A list left wholly unticked (the one jurisdiction, both hazards) while the owners stay ticked is shown so again.
+    <Fact>
+    Public Sub FacilityFilterKeepsAListLeftWhollyUnticked()
+        Dim tab As Control = RunReport(Talon(_host), "Facility Timing Details")
+        Dim ticked As Boolean() = Nothing
+        Try
+            For Each pass As Integer In {1, 2}
+                WhenOpen("FacilityFilterForm", Sub(d)
+                    Dim ff As FacilityFilterForm = CType(d, FacilityFilterForm)
+                    If pass = 1 Then
+                        ff.JurisdictionListBox.SetItemChecked(0, False)
+                        ff.FloodAffectedCheckBox.Checked = False
+                        ff.WindAffectedCheckBox.Checked = False
+                    End If
+                    ticked = {ff.JurisdictionListBox.GetItemChecked(0), ff.FloodAffectedCheckBox.Checked, ff.WindAffectedCheckBox.Checked, ff.OwnerListBox.GetItemChecked(0)}
+                    ff.ApplyButton.PerformClick()
+                End Sub)
+                CType(tab.Controls("bottombuttonfacilityfilter"), Button).PerformClick()
+                Rethrow()
+            Next
+            Assert.Equal({False, False, False, True}, ticked)
+        Finally
+            P.FacilityFilter = Nothing
         End Try
     End Sub
 End Class
