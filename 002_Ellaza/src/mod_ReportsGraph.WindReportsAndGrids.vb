@@ -279,15 +279,15 @@ Partial Module mod_ReportsGraph
                 PutOnGrid(ThisGrid, 0, ItemCnt, col, msg)
             Next ctr
 
-            If ItemCnt = 0 Then
+            If ItemCnt = -1 Then
                 col = 0
-                ItemCnt = 1
+                ItemCnt = 0
                 msg = "No Locals "
                 PutOnGrid(ThisGrid, 0, ItemCnt, col, msg)
                 col = 1
                 msg = " Set Up"
                 PutOnGrid(ThisGrid, 0, ItemCnt, col, msg)
-                ItemCnt = 0
+                ItemCnt = -1
             End If
 
         Catch ex As Exception

@@ -537,4 +537,23 @@ Public Class ReportTests
             P.TimeLineOn = False
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ClosestApproachLocalsOnlySaysWhenNoneIsSetUp()
+        Dim tab As TabPageAdv = RunReport(Talon(_host), "Closest Approach Of Storm Center")
+        Dim alpha As Integer = Array.FindIndex(P.EdgeCoordsArray, Function(c) Trim(c.CountyName) = "Alpha")
+        Dim logged As Integer = TestTools.LogLines().Count
+        Try
+            ' No local county: the notice fills the one row. Alpha alone: its row, with no error.
+            CType(tab.Controls("bottombuttonlocalscloseapchonly"), Button).PerformClick()
+            Assert.Equal({"No Locals", "Set Up"}, Cells(Grid(tab)).Single().Take(2))
+            P.EdgeCoordsArray(alpha).DefaultCounty = True
+            CType(tab.Controls("bottombuttonlocalscloseapchonly"), Button).PerformClick()
+            Assert.Equal({"FL Alpha"}, Cells(Grid(tab)).Select(Function(r) r(0)))
+        Finally
+            P.EdgeCoordsArray(alpha).DefaultCounty = False
+            CType(tab.Controls("bottombuttonallitems"), Button).PerformClick()
+        End Try
+        Assert.Empty(TestTools.LogLines().Skip(logged))
+    End Sub
 End Class
