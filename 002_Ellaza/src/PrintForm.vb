@@ -126,6 +126,7 @@ Public Class PrintForm
                 docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
+                RemoveHandler docToPrint.PrintPage, AddressOf document_PrintPage
                 Me.Close()
             Case TypeOfPrint.PrintAdvisoryText
                 If AdvisoryTextFile = "" Then
@@ -189,36 +190,42 @@ Public Class PrintForm
                 docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
+                RemoveHandler docToPrint.PrintPage, AddressOf statsdocument_PrintPage
                 Me.Close()
             Case TypeOfPrint.PrintRiskProfile
                 AddHandler docToPrint.PrintPage, AddressOf statsdocument_PrintPage
                 docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
+                RemoveHandler docToPrint.PrintPage, AddressOf statsdocument_PrintPage
                 Me.Close()
             Case TypeOfPrint.PrintRiverGageGraph
                 AddHandler docToPrint.PrintPage, AddressOf rivergagedocument_PrintPage
                 docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
+                RemoveHandler docToPrint.PrintPage, AddressOf rivergagedocument_PrintPage
                 Me.Close()
             Case TypeOfPrint.PrintRiverGageMap
                 AddHandler docToPrint.PrintPage, AddressOf rivergagemapdocument_PrintPage
                 docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
+                RemoveHandler docToPrint.PrintPage, AddressOf rivergagemapdocument_PrintPage
                 Me.Close()
             Case TypeOfPrint.PrintRasterViewerMap
                 AddHandler docToPrint.PrintPage, AddressOf rasterviewermapdocument_PrintPage
                 docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
+                RemoveHandler docToPrint.PrintPage, AddressOf rasterviewermapdocument_PrintPage
                 Me.Close()
             Case TypeOfPrint.PrintDALMELIATideGageGraph
                 AddHandler docToPrint.PrintPage, AddressOf noaatidegagedocument_PrintPage
                 docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                 docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                 docToPrint.Print()
+                RemoveHandler docToPrint.PrintPage, AddressOf noaatidegagedocument_PrintPage
                 Me.Close()
             Case TypeOfPrint.PrintClrTimeText
                 Dim pd As New PrintDocument()
@@ -1186,24 +1193,28 @@ Public Class PrintForm
                     docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                     PrintPreviewDialog1.Document = docToPrint
                     PrintPreviewDialog1.ShowDialog()
+                    RemoveHandler docToPrint.PrintPage, AddressOf rivergagedocument_PrintPage
                 Case TypeOfPrint.PrintRiverGageMap
                     AddHandler docToPrint.PrintPage, AddressOf rivergagemapdocument_PrintPage
                     docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                     docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                     PrintPreviewDialog1.Document = docToPrint
                     PrintPreviewDialog1.ShowDialog()
+                    RemoveHandler docToPrint.PrintPage, AddressOf rivergagemapdocument_PrintPage
                 Case TypeOfPrint.PrintRasterViewerMap
                     AddHandler docToPrint.PrintPage, AddressOf rasterviewermapdocument_PrintPage
                     docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                     docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                     PrintPreviewDialog1.Document = docToPrint
                     PrintPreviewDialog1.ShowDialog()
+                    RemoveHandler docToPrint.PrintPage, AddressOf rasterviewermapdocument_PrintPage
                 Case TypeOfPrint.PrintDALMELIATideGageGraph
                     AddHandler docToPrint.PrintPage, AddressOf noaatidegagedocument_PrintPage
                     docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                     docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                     PrintPreviewDialog1.Document = docToPrint
                     PrintPreviewDialog1.ShowDialog()
+                    RemoveHandler docToPrint.PrintPage, AddressOf noaatidegagedocument_PrintPage
                 Case Else
                     MsgBox("You need to select the text to print first...", MsgBoxStyle.OkOnly, "Text Not Found")
                     Exit Sub
@@ -1216,12 +1227,14 @@ Public Class PrintForm
                     docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                     PrintPreviewDialog1.Document = docToPrint
                     PrintPreviewDialog1.ShowDialog()
+                    RemoveHandler docToPrint.PrintPage, AddressOf document_PrintPage
                 Case TypeOfPrint.PrintReportGraph, TypeOfPrint.PrintRiskProfile
                     AddHandler docToPrint.PrintPage, AddressOf statsdocument_PrintPage
                     docToPrint.PrinterSettings = PageSetupDialog1.PrinterSettings
                     docToPrint.DefaultPageSettings = PageSetupDialog1.PageSettings
                     PrintPreviewDialog1.Document = docToPrint
                     PrintPreviewDialog1.ShowDialog()
+                    RemoveHandler docToPrint.PrintPage, AddressOf statsdocument_PrintPage
             End Select
         End If
 

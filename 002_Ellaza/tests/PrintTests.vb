@@ -373,4 +373,27 @@ Public Class MainWindowTests
         press()
         Assert.False(P.AnalyzedStorm_WantedItems.ErrorEllipse)
     End Sub
+
+    <Fact>
+    Public Sub MapPreviewDrawsOnlyThePageOfItsOwnPrintForm()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        f.TextAndMapTab.SelectedTab = f.StormMapTab
+        GetType(Control).GetMethod("OnEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.StormMapTab, {EventArgs.Empty})
+        ' The page handlers on the print forms' shared document while each preview shows: the second print form's only.
+        Dim handlers As New List(Of Integer)
+        For i As Integer = 1 To 2
+            PrintTests.Print(f, Sub(d)
+                                    Dim doc As Object = GetType(PrintForm).GetField("docToPrint", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                                    Dim page As FieldInfo = GetType(Printing.PrintDocument).GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).First(Function(x) x.FieldType Is GetType(Printing.PrintPageEventHandler))
+                                    WhenOpen("PrintPreviewDialog", Sub(v)
+                                                                       Dim h As [Delegate] = CType(page.GetValue(doc), [Delegate])
+                                                                       handlers.Add(If(h Is Nothing, 0, h.GetInvocationList().Length))
+                                                                       v.DialogResult = DialogResult.Cancel
+                                                                   End Sub)
+                                    d.PrintPreviewButton.PerformClick()
+                                    d.Close()
+                                End Sub)
+        Next
+        Assert.Equal({1, 1}, handlers)
+    End Sub
 End Class
