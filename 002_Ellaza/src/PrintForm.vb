@@ -641,9 +641,9 @@ Public Class PrintForm
                 For rowindex = 0 To x.Rows.Count - 1
                     strRecord = String.Empty
                     For colindex = 0 To x.Columns.Count - 1
-                        ' DBNull cells become empty fields, and every other value is trimmed
-                        ' before it is written.
-                        If Not TypeOf x.Item(colindex, rowindex).Value Is DBNull Then
+                        ' DBNull and empty (Nothing) cells become empty fields, and every other
+                        ' value is trimmed before it is written.
+                        If Not TypeOf x.Item(colindex, rowindex).Value Is DBNull AndAlso x.Item(colindex, rowindex).Value IsNot Nothing Then
                             outputline = x.Item(colindex, rowindex).Value.ToString.Trim
                         Else
                             outputline = String.Empty

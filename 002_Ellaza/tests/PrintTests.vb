@@ -396,4 +396,21 @@ Public Class MainWindowTests
         Next
         Assert.Equal({1, 1}, handlers)
     End Sub
+
+    <Fact>
+    Public Sub ReportSavedAsCsvKeepsRowsWithEmptyCells()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        ChooseCounty("Alpha")
+        Dim tab As TabPageAdv = RunReport(f, "Wind Timing for Single Location")
+        Dim csv As String = Path.Combine(_host.DataRoot, "timing.csv")
+        PrintTests.Print(f, Sub(d)
+                                d.PrintOutput2.Checked = True
+                                d.optCSV.Checked = True
+                                SaveAs(csv)
+                                d.OKButton.PerformClick()
+                                d.Close()
+                            End Sub)
+        ' The header and every row, those with blank cells too.
+        Assert.Equal(Grid(tab).RowCount + 1, File.ReadAllLines(csv).Length)
+    End Sub
 End Class
