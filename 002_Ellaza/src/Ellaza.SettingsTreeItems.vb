@@ -168,16 +168,20 @@ Partial Public Class Ellaza
             Case "error swath"
                 AnalyzedStorm_WantedItems.ErrorSwath = True
                 AnalyzedStorm_WantedItems.ErrorSwathEXT = True
+                AnalyzedStorm_WantedItems.ErrorSwathPlus34 = False
                 AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = False
                 AnalyzedStorm_WantedItems.WindSwath = False
                 _mapMaster.MapDisplaySettings.DisplayErrorCone = True
                 _mapMaster.MapDisplaySettings.DisplayErrorCone34k = False
                 _mapMaster.MapDisplaySettings.DisplayWindSwath = False
             Case "swath + winds"
-                _mapMaster.MapDisplaySettings.DisplayErrorCone = True
-                _mapMaster.MapDisplaySettings.DisplayErrorCone34k = True
-                AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = True
-                AnalyzedStorm_WantedItems.ErrorSwathPlus34 = True
+                ' Only the newly selected option turns the winds on, as for "colors" and "rings".
+                If clickedNode.Optioned Then
+                    _mapMaster.MapDisplaySettings.DisplayErrorCone = True
+                    _mapMaster.MapDisplaySettings.DisplayErrorCone34k = True
+                    AnalyzedStorm_WantedItems.ErrorEllipsePlus34 = True
+                    AnalyzedStorm_WantedItems.ErrorSwathPlus34 = True
+                End If
             Case "error ellipse"
                 If clickedNode.Optioned Then
                     ' With the parent unchecked, the choice stays only in the tree and is read by

@@ -497,4 +497,20 @@ Public Class MapStormTests
             Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
     End Sub
+
+    ' Job 11: moving "120-hr Error Swath" from "Swath + Winds" back to "Error Swath" drops the 34-kt
+    ' winds from the swath the program keeps (and lists for GIS export).
+    <Fact>
+    Public Sub ErrorSwathOptionDropsTheWinds()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim swath As TreeNodeAdv = TestTools.NodeWith(f.ActiveSettingsTreeView.Nodes, "120-hr Error Swath")
+        SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", True)
+        Try
+            Click(f.ActiveSettingsTreeView, TestTools.NodeWith(swath.Nodes, "Swath + Winds"))
+            Click(f.ActiveSettingsTreeView, TestTools.NodeWith(swath.Nodes, "Error Swath"))
+            Assert.False(P.AnalyzedStorm_WantedItems.ErrorSwathPlus34)
+        Finally
+            SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", False)
+        End Try
+    End Sub
 End Class
