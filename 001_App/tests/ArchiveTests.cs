@@ -310,6 +310,22 @@ namespace App.Tests
 			zip.Position = 0;
 			Assert.Empty(ReadWithFramework(zip));
 		}
+
+		[Fact]
+		public void Write_by_chunks_that_end_where_an_item_ends_keeps_every_item()
+		{
+			new Archive { IncludeSubs = true }.QuickZip(MakeSource(), P("two.zip"));
+			byte[] zip = File.ReadAllBytes(P("two.zip"));
+			// The first chunk ends with a.txt's data; the reused buffer holds zeros past it.
+			int end = 30 + BitConverter.ToUInt16(zip, 26) + BitConverter.ToUInt16(zip, 28) + BitConverter.ToInt32(zip, 18);
+			var buffer = new byte[zip.Length];
+			Array.Copy(zip, buffer, end);
+			var reader = new Archive { DestinationDirectory = P("chunks") };
+			reader.Write(buffer, 0, end);
+			reader.Write(zip, end, zip.Length - end);
+			Assert.Equal(new[] { "a.txt", "", "b.bin" }, reader.Items.Cast<ArchiveItem>().Select(i => i.Name));
+			Assert.Equal(binary, File.ReadAllBytes(P("chunks", "b.bin")));
+		}
 	}
 
 	public class LicenceTests

@@ -159,6 +159,8 @@ namespace Briderix.CalriTo.Zip
 		ArrayList readCentralEntries = new ArrayList();
 		bool writeFinished = false;
 		bool writeStarted = false;
+		// The bytes after an ended item when fewer than a signature's four, kept for the next chunk.
+		byte[] writeTail = null;
 
 		/// <summary>
 		/// Reads the compressed data (in zip format) of the archive to a given byte <see langword="Array"/>.
@@ -269,6 +271,13 @@ namespace Briderix.CalriTo.Zip
 			// Write treats a count of zero as the terminating call and ignores it. Any data after
 			// the central directory has been detected is also ignored.
 			if (writeFinished || count == 0) return;
+			if (writeTail != null)
+			{
+				byte[] joined = new byte[writeTail.Length + count];
+				writeTail.CopyTo(joined, 0);
+				Array.Copy(buffer, offset, joined, writeTail.Length, count);
+				buffer = joined; offset = 0; count = joined.Length;
+			}
 			// Incoming bytes are always decoded into the last item in the list, so an empty
 			// archive first gets a blank item to receive them.
 			if (archiveItems.Count == 0) archiveItems.Add(new ArchiveItem(this));
@@ -277,8 +286,11 @@ namespace Briderix.CalriTo.Zip
 				ArchiveItem item = this[archiveItems.Count - 1];
 				// WriteDecompressedChunk advances offset and count past the bytes it consumed. It
 				// returns true once the current item is complete.
-				if (item.WriteDecompressedChunk(buffer, ref offset, ref count))
+				if (writeTail != null || item.WriteDecompressedChunk(buffer, ref offset, ref count))
 				{
+					// With fewer than four bytes left in this chunk, the peek waits for the next one.
+					writeTail = null;
+					if (count < 4) { writeTail = new byte[count]; Array.Copy(buffer, offset, writeTail, 0, count); return; }
 					// The next four bytes are peeked through a copy of the offset, so the real
 					// offset is not moved by the peek. If the bytes equal the central directory
 					// signature, the item data has ended and the rest of the input is directory
