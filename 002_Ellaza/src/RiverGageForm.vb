@@ -799,8 +799,8 @@ Public Class RiverGageForm
         Dim ThisDaylightTimeZoneName As String
 
         'If TimeZone Is NOTHING then use the system Local timezone
-        ThisStandardTimeZoneName = IIf(A_PublicSubs.UserSelectedTimeZone Is Nothing, A_PublicSubs.LocalTimeZone.StandardName, A_PublicSubs.UserSelectedTimeZone.StandardName)
-        ThisDaylightTimeZoneName = IIf(A_PublicSubs.UserSelectedTimeZone Is Nothing, A_PublicSubs.LocalTimeZone.DaylightName, A_PublicSubs.UserSelectedTimeZone.DaylightName)
+        ThisStandardTimeZoneName = If(A_PublicSubs.UserSelectedTimeZone Is Nothing, A_PublicSubs.LocalTimeZone.StandardName, A_PublicSubs.UserSelectedTimeZone.StandardName)
+        ThisDaylightTimeZoneName = If(A_PublicSubs.UserSelectedTimeZone Is Nothing, A_PublicSubs.LocalTimeZone.DaylightName, A_PublicSubs.UserSelectedTimeZone.DaylightName)
 
         Dim ThisTZN_First As String, ThisDaylightTZN_First As String
         Dim ThisMinute As String = " "

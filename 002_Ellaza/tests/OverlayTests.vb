@@ -324,4 +324,22 @@ Public Class OverlayTests
             SetChecked(f.ActiveTreeView, "Wind Probabilities", False)
         End Try
     End Sub
+
+    ' With no time zone chosen the gage graph takes the machine's zone for its times, and draws.
+    <Fact>
+    Public Sub RiverGageGraphDrawsWithNoTimeZoneChosen()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim zone As TimeZoneInfo = Global.Ellaza.A_PublicSubs.UserSelectedTimeZone
+        SetChecked(f.ActiveTreeView, "River Gages", True)
+        Try
+            Global.Ellaza.A_PublicSubs.UserSelectedTimeZone = Nothing
+            _host.Messages.Clear()
+            ClickMap(f.StormMap, 30.4, -85.5)
+            Application.OpenForms.OfType(Of Global.Ellaza.RiverGageForm)().First().Close()
+            Assert.DoesNotContain(_host.Messages, Function(m) m.StartsWith("There was an error creating the river graph"))
+        Finally
+            Global.Ellaza.A_PublicSubs.UserSelectedTimeZone = zone
+            SetChecked(f.ActiveTreeView, "River Gages", False)
+        End Try
+    End Sub
 End Class
