@@ -2773,12 +2773,12 @@ OverLoop:       Next PointOffSet
             NS = TempFcstLat(BCNoh) - TempFcstLat(0)
             EW = TempFcstLon(BCNoh) - TempFcstLon(0)
             NS = NS * (1 / LonToLatRatio) * 0.92 'Convert the NS to degrees longitude
-            ' With no movement there is no heading, so fan slots 2592 to 2595 are set to the
+            ' With no movement there is no heading, so fan slots 2628 to 2631 are set to the
             ' initial position.
             If NS = 0 And EW = 0 Then
                 For HrsBeforeLdf = 0 To 3
-                    AvgErrPlot(2592 + HrsBeforeLdf).Lat = TempFcstLat(0)
-                    AvgErrPlot(2592 + HrsBeforeLdf).Lon = TempFcstLon(0)
+                    AvgErrPlot(2628 + HrsBeforeLdf).Lat = TempFcstLat(0)
+                    AvgErrPlot(2628 + HrsBeforeLdf).Lon = TempFcstLon(0)
                 Next
             Else
                 If EW = 0 Then EW = 0.0001 'avoids divide by zero error.

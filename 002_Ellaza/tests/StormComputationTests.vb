@@ -70,4 +70,23 @@ Public Class StormComputationTests
             SetChecked(t, "Alternate Track", False)
         End Try
     End Sub
+
+    ' Cone rule: a storm that does not move gets no fan ahead of it; the fan of the storm built before is not kept.
+    <Fact>
+    Public Sub StormThatDoesNotMoveKeepsNoFanOfTheStormBefore()
+        Talon(_host)
+        Dim lat() As Single = Global.Ellaza.A_PublicSubs.TempFcstLat, lon() As Single = Global.Ellaza.A_PublicSubs.TempFcstLon
+        Dim was() As Single = lat.Concat(lon).ToArray(), far As Short = Global.Ellaza.A_PublicSubs.ForecastedHours(2)
+        Try
+            For h As Integer = 0 To 120 : lat(h) = 20 + h * 0.5F : lon(h) = 60 : Next
+            Global.Ellaza.mod_MapRoutines.CreateAvgErrRegion()
+            For h As Integer = 0 To 120 : lat(h) = 10 : Next
+            Global.Ellaza.mod_MapRoutines.CreateAvgErrRegion()
+            ' Halfway along the first storm's fan, far outside every circle of the second.
+            Assert.False(Global.Ellaza.A_PublicSubs.AverageErrorRegion.IsVisible(-600.0F, 200 + far * 2.5F))
+        Finally
+            Array.Copy(was, lat, lat.Length) : Array.Copy(was, lat.Length, lon, 0, lon.Length)
+            Global.Ellaza.mod_MapRoutines.CreateAvgErrRegion()
+        End Try
+    End Sub
 End Class
