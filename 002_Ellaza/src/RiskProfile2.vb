@@ -157,7 +157,7 @@ Partial Module RiskProfile2
                         RPCriteria = s
 
                         ' If sorting for RiskSummary or manually running this one compute it now for use later
-                        If StateCPATropStormWindHoursDone = False Then
+                        If StateHrsDaylightAfterOneWaySetupDone = False Then
                             ' This sets OneWaySetupHoursToDecision, which is read below. RPGroup
                             ' and RPCriteria point at the daylight criterion during the call so
                             ' its result lands in its own slot. They are restored before this

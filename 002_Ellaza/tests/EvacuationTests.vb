@@ -517,4 +517,19 @@ Public Class EvacuationTests
             P.FacilityFilter = Nothing
         End Try
     End Sub
+
+    ' The one-way decision row reads the decision hours of the daylight row, which is listed after it and so is
+    ' never drawn: the decision row works them out though the wind hours row above has already run.
+    <Fact>
+    Public Sub OneWayDecisionWorksOutTheDaylightRowAfterTheWindHoursRow()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim any As String = """Any"","">=0"","""",""green"",0"
+        WithRiskProfile({"statename,""Florida""", "onewayhours,36", "state,1", """Statewide"",3", """Hours to winds"",""STATECPATROPSTORMWINDHOURS"",""FL"",1", any,
+            """One-way decision"",""STATECLOSETOONEWAYSETUP"",""FL"",1", any, """Daylight"",""STATEHRSDAYLIGHTAFTERONEWAYSETUP"",""FL"",1", any,
+            "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Alpha"""}, Sub()
+            RunReport(f, "Risk Profile for FL")
+            ' Winds at hour 12 leave no time for 36 setup hours, so the decision time has passed, whatever the time zone.
+            Assert.Matches("^ \d+ hrs past OneWay Decision time  at ", P.StateResultAmount(1, 2))
+        End Sub)
+    End Sub
 End Class
