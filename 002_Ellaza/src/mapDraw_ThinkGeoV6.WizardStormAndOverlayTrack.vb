@@ -240,6 +240,9 @@ Partial Public Class mapDraw_ThinkGeoV6
             stormLayer.EditTools.CommitTransaction()
             stormLayer.Close()
           End If
+        Else
+          ' The start point stays on the last full forecast, so the next one is joined to it.
+          Continue For
         End If
       Else
 
@@ -253,6 +256,8 @@ Partial Public Class mapDraw_ThinkGeoV6
         advisoryNumberLayer.Open()
         advisoryNumberLayer.EditTools.BeginTransaction()
         advisoryNumberLayer.EditTools.Add(aPoint)
+        ' The first position has no earlier one to join.
+        If startPoint.Lat <> 0 OrElse startPoint.Lon <> 0 Then advisoryNumberLayer.EditTools.Add(aLine)
         advisoryNumberLayer.EditTools.CommitTransaction()
         advisoryNumberLayer.Close()
 

@@ -513,4 +513,20 @@ Public Class MapStormTests
             SetChecked(f.ActiveSettingsTreeView, "120-hr Error Swath", False)
         End Try
     End Sub
+
+    ' Job 11: with hourly positions off, an advisory overlay still joins its full forecast positions
+    ' (TALON advisory 2: 0 h 26.2N 86.55W to 9 h 27.2N 86.45W).
+    <Fact>
+    Public Sub AdvisoryOverlayJoinsItsForecastPositions()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        SetChecked(f.ActiveSettingsTreeView, "Hourly Forecast Positions", False)
+        SetChecked(f.ActiveSettingsTreeView, "Advisory Overlays", True)
+        Try
+            Dim lines = Features(f.StormMap, "TALON_3_2_AdvisoryOverlays").Where(Function(x) TypeOf x.GetShape() Is LineShape)
+            Assert.Contains(lines, Function(x) HasVertexNear({x}, 26.2, -86.55) AndAlso HasVertexNear({x}, 27.2, -86.45))
+        Finally
+            SetChecked(f.ActiveSettingsTreeView, "Advisory Overlays", False)
+            SetChecked(f.ActiveSettingsTreeView, "Hourly Forecast Positions", True)
+        End Try
+    End Sub
 End Class
