@@ -353,10 +353,25 @@ Partial Module RiskProfile
             Dim MaxClearCatInx, MaxClearCat As Short
             Dim ClrCatSingle As Single
             Dim TempclearanceText As String = ""
+            Dim SaveRPGroup, SaveRPCriteria, InxCat, InxCrit As Short
 
             ' RPMaxAdjustedCat comes from EvacZoneUpOneCat, so these prerequisites must run first.
-            ' EvacZoneUpOneCat writes its answer into whichever cell RPGroup/RPCriteria currently
-            ' select.
+            ' Each writes its answer into whichever cell RPGroup/RPCriteria currently select, so
+            ' each with a criterion of its own runs pointed at that criterion. The pointers then
+            ' return to this routine's cell. One with no criterion runs below on this cell, whose
+            ' text this routine then replaces.
+            SaveRPGroup = RPGroup : SaveRPCriteria = RPCriteria
+            For InxCat = 1 To NumberLocalGroups
+                For InxCrit = 1 To NumLocalCriteria(InxCat)
+                    RPGroup = InxCat : RPCriteria = InxCrit
+                    Select Case UCase(LocalCriteriaRoutine(InxCat, InxCrit))
+                        Case "WITHINMPHOFNEXTCAT" : If WithinMPHOfNextCatDone = False Then WithinMPHOfNextCat()
+                        Case "STATECPAHOURSTOLANDFALL" : If StateCPAHoursToLandfallDone = False Then StateCPAHoursToLandfall()
+                        Case "EVACZONEUPONECAT" : If EvacZoneUpOneCatDone = False Then EvacZoneUpOneCat()
+                    End Select
+                Next
+            Next
+            RPGroup = SaveRPGroup : RPCriteria = SaveRPCriteria
             If WithinMPHOfNextCatDone = False Then
                 WithinMPHOfNextCat()
             End If

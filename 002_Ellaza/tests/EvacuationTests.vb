@@ -532,4 +532,24 @@ Public Class EvacuationTests
             Assert.Matches("^ \d+ hrs past OneWay Decision time  at ", P.StateResultAmount(1, 2))
         End Sub)
     End Sub
+
+    ' The clearance time, asked for first, runs the rows that decide the evacuation category; their answers go to
+    ' their own rows, not to the clearance time's.
+    <Fact>
+    Public Sub ClearanceTimeLeavesItsPrerequisitesInTheirOwnRows()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Dim any As String = """Any"","">=0"","""",""green"",0"
+        WithRiskProfile({"statename,""Florida""", "state,1", """Statewide"",1", """Current category of the storm"",""CURRENTCATOFSTORM"",""FL"",1", any,
+            "local,1", """County"",3", """Clearance time"",""COUNTYGETCLEARANCETIME"",""FL"",1", any, """Next category"",""WITHINMPHOFNEXTCAT"",""FL"",1", any,
+            """Zones up"",""EVACZONEUPONECAT"",""FL"",1", any, "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Bravo""",
+            "watchwarncounties,1", """FL"",""Bravo"",2.5,3.5"}, Sub()
+            Dim tab As Control = RunReport(f, "Risk Profile for FL")
+            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
+            list.SelectedIndex = list.FindString("FL Bravo")
+            _host.Pump()
+            Assert.Contains(" hrs for Cat", P.LocalResultAmount(1, 1))
+            Assert.Contains(" mph from Cat", P.LocalResultAmount(1, 2))
+            Assert.Contains("Evac Zones", P.LocalResultAmount(1, 3))
+        End Sub)
+    End Sub
 End Class
