@@ -449,7 +449,7 @@ Partial Module RiskProfile
                 CatAdjustedText = " (Cat adjusted by user)"
             End If
 
-            TempclearanceText = OccupancyTitle(EvacScenario(MaxClearCatInx).Occupancy) & " Occ. / " & ResponseTitle(EvacScenario(MaxClearCatInx).Response) & " Resp."
+            If MaxClearance > 0 Then TempclearanceText = OccupancyTitle(EvacScenario(MaxClearCatInx).Occupancy) & " Occ. / " & ResponseTitle(EvacScenario(MaxClearCatInx).Response) & " Resp."
 
             If HrsAdded = True Then
                 LocalResultAmount(RPGroup, RPCriteria) = " " & LocalResultAmount(RPGroup, RPCriteria) & " hrs used as standard evac time"

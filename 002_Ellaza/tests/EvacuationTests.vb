@@ -552,4 +552,20 @@ Public Class EvacuationTests
             Assert.Contains("Evac Zones", P.LocalResultAmount(1, 3))
         End Sub)
     End Sub
+
+    ' With no evacuation data read, the clearance time says that the county has none.
+    <Fact>
+    Public Sub ClearanceTimeWithNoEvacuationDataSaysThereIsNone()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        WithRiskProfile({"statename,""Florida""", "state,0", "local,1", """County"",1", """Clearance time"",""COUNTYGETCLEARANCETIME"",""FL"",1",
+            """Any"","">=0"","""",""green"",0", "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Bravo""",
+            "watchwarncounties,1", """FL"",""Bravo"",2.5,3.5"}, Sub()
+            Dim tab As Control = RunReport(f, "Risk Profile for FL")
+            ReDim P.EvacScenario(-1) : P.TotalEvacScenarios = 0
+            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
+            list.SelectedIndex = list.FindString("FL Bravo")
+            _host.Pump()
+            Assert.Equal(" No clearance time for county", P.LocalResultAmount(1, 1))
+        End Sub)
+    End Sub
 End Class
