@@ -353,7 +353,8 @@ DoneSavingFile:
             Case 10
                 DoAvgErrorPlus34Kt = False
                 CreateAvgErrRegion()
-                EllipseHr = FcstHour
+                ' AvgErrPlot ends at hour 72, so past it the 72-hour ellipse comes first.
+                EllipseHr = Math.Min(FcstHour, 72)
                 ReDim pnts(36)
                 For N = 0 To 35
                     ' Each hour owns 36 consecutive points. For example, hour 48 reads indices
@@ -361,7 +362,8 @@ DoneSavingFile:
                     pnts(N).Lat = AvgErrPlot(EllipseHr * 36 + N).Lat
                     pnts(N).Lon = AvgErrPlot(EllipseHr * 36 + N).Lon
                 Next N
-                Call WriteGISToFile(pnts, 36, "72", True, True)
+                ' Past hour 72 the extended ellipse below finishes the file.
+                Call WriteGISToFile(pnts, 36, "72", True, FcstHour <= 72)
                 DoAvgErrorPlus34Kt = False
                 Call CreateAvgErrEXTRegion()
                 If FcstHour > 72 Then
@@ -373,6 +375,8 @@ DoneSavingFile:
                         pnts(N).Lon = AvgErrPlotEXT(EllipseHr * 36 + N).Lon
                     Next N
                     Call WriteGISToFile(pnts, 36, "120", False, True)
+                    ' The map draws its ellipse at EllipseHr, so it goes back to the shown hour.
+                    EllipseHr = FcstHour
                 End If
 
             Case 8

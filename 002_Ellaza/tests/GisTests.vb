@@ -246,4 +246,31 @@ Public Class GisTests
             Global.Ellaza.A_PublicSubs.Folders.MapsFileDirectory = kept
         End Try
     End Sub
+
+    ' GIS rule: the error ellipse of an hour past 72 (TALON hour 96) exports the 72-hour and the
+    ' 120-hour ellipses into one file, and the map keeps its ellipse on the hour shown.
+    <Fact>
+    Public Sub ErrorEllipsePastHour72ExportsBothEllipses()
+        Dim f As Global.Ellaza.Ellaza = Talon(_host)
+        Using TestTools.WhenShown(Of Global.Ellaza.InfoForm1)(Sub(d) d.Close())
+            PressButton(f.ErrorEllipseButton)
+        End Using
+        Try
+            For i As Integer = 1 To 16
+                PressButton(f.TimeForwardButton, MouseButtons.Right)
+            Next
+            Dim target As String = ExportItem(f, "Average error ellipse from hour 96", Path.Combine(_host.DataRoot, "gisellipse", "ellipse.mif"))
+            Assert.Equal({"72", "120"}, File.ReadAllLines(Path.ChangeExtension(target, ".mid")))
+            ' A redraw afterwards still draws the ellipse of hour 96.
+            Click(f.ActiveSettingsTreeView, TestTools.NodeWith(f.ActiveSettingsTreeView.Nodes, "Past Track"))
+            Click(f.ActiveSettingsTreeView, TestTools.NodeWith(f.ActiveSettingsTreeView.Nodes, "Past Track"))
+            Dim ring As List(Of PointShape) = Vertices(Features(f.StormMap, "TALON_3_ErrorEllipse").Single().GetShape())
+            Assert.Equal(Global.Ellaza.A_PublicSubs.activeStorms.SelectedStorm.SelectedAdvisory.Forecasts(96).LatLon.Lat, (ring.Max(Function(v) v.Y) + ring.Min(Function(v) v.Y)) / 2, 0.2)
+        Finally
+            PressButton(f.ErrorEllipseButton)
+            For i As Integer = 1 To 16
+                PressButton(f.TimeBackButton, MouseButtons.Right)
+            Next
+        End Try
+    End Sub
 End Class
