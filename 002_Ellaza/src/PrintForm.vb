@@ -53,8 +53,9 @@ Public Class PrintForm
     End Sub
 
     ''' <summary>
-    ''' The map bitmap is drawn at its own pixel size from the page origin. The title is drawn
-    ''' afterwards at (60, 60) so it sits on top of the image.
+    ''' The map bitmap fills the margin width in portrait or the margin height in landscape, keeping
+    ''' the map's shape, from the top left margin corner. The title is drawn afterwards at (60, 60)
+    ''' so it sits on top of the image.
     ''' </summary>
     Private Sub document_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim message As String
@@ -71,7 +72,7 @@ Public Class PrintForm
             graphicsWidth = graphicsHeight * aspectRatio
         End If
 
-        e.Graphics.DrawImage(_mapBitMap, 0, 0, _mapBitMap.Width, _mapBitMap.Height)
+        e.Graphics.DrawImage(_mapBitMap, e.MarginBounds.Left, e.MarginBounds.Top, graphicsWidth, graphicsHeight)
         e.Graphics.DrawString(message, DrawFont, Brushes.Black, 60, 60)
     End Sub
 
