@@ -268,9 +268,7 @@ Public Class EvacuationTests
         Dim tab As Control = RunReport(f, "Risk Profile for FL", "ReportLocation2")
         Assert.Equal("risk profile", CStr(tab.Tag))
         Assert.Equal({"Florida", "1", "2", "2"}, {P.RiskStateFullName, CStr(P.NumberStateGroups), CStr(P.RPCCounties), CStr(P.NumberOfStateReferencesLoaded)})
-        Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
-        list.SelectedIndex = list.FindString("FL Alpha")
-        _host.Pump()
+        ChooseProfileCounty(tab, "FL Alpha")
         Dim pic As PictureBox = CType(tab.Controls("riskprofilegraph"), PictureBox)
         Dim drawn As Func(Of Boolean) = Function()
                 Dim bmp As Bitmap = CType(pic.Image, Bitmap)
@@ -333,9 +331,7 @@ Public Class EvacuationTests
             ' Each level shows a button for each of its groups: two at the state, one at a county.
             Dim buttons As Func(Of IEnumerable(Of Boolean)) = Function() {"riskareadefinition", "stormintensity", "evaccharacteristics", "otherconsiderations", "onewayconcerns"}.Select(Function(n) tab.Controls("riskprofilebutton" & n).Visible)
             Assert.Equal({True, True, False, False, False}, buttons())
-            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
-            list.SelectedIndex = list.FindString("FL Bravo")
-            _host.Pump()
+            ChooseProfileCounty(tab, "FL Bravo")
             Assert.Equal({True, False, False, False, False}, buttons())
             Assert.Contains(" Worst Occ. / Slow Resp.", P.LocalResultAmount(1, 1))
             Assert.EndsWith(" (includes 1 hrs buffer)", P.LocalResultAmount(1, 1))
@@ -378,9 +374,7 @@ Public Class EvacuationTests
             "probcounties,2", """AL"",""Alpha"",2,2,100", """FL"",""Alpha"",1,1,100",
             "references,1", """hurrevac"",""Clearance time browser"",""clrtimebrowser"""}, Sub()
             Dim tab As Control = RunReport(f, "Risk Profile for FL")
-            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
-            list.SelectedIndex = list.FindString("FL Alpha")
-            _host.Pump()
+            ChooseProfileCounty(tab, "FL Alpha")
             ' The last advisory's hurricane warning from 2 to 3 lies wholly on Alpha's coast, between the tropical
             ' storm warnings that cross its ends.
             Assert.Equal(" Hurricane Warning", P.LocalResultAmount(1, 1))
@@ -405,6 +399,13 @@ Public Class EvacuationTests
 
     ''' <summary>Runs the action with a made-up FL risk profile of these lines, then puts the data host's profile back
     ''' and reads the setup again.</summary>
+    ' Selects a county in the risk profile's list, which works out that county's rows.
+    Private Sub ChooseProfileCounty(ByVal tab As Control, ByVal county As String)
+        Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
+        list.SelectedIndex = list.FindString(county)
+        _host.Pump()
+    End Sub
+
     Private Sub WithRiskProfile(ByVal lines As IEnumerable(Of String), ByVal action As Action)
         Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
         Dim was As String = File.ReadAllText(rsk)
@@ -462,9 +463,7 @@ Public Class EvacuationTests
             P.EdgeCoordsArray(alpha).Lon = {78.6F, 78.6F, 78.4F, 78.4F, 78.6F}
             Array.Clear(P.NHCHrlyErrorDeg, 0, P.NHCHrlyErrorDeg.Length)
             Dim tab As Control = RunReport(f, "Risk Profile for FL")
-            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
-            list.SelectedIndex = list.FindString("FL Alpha")
-            _host.Pump()
+            ChooseProfileCounty(tab, "FL Alpha")
             Assert.Equal("  82 hours", P.LocalResultAmount(1, 1))
         End Sub)
     End Sub
@@ -544,9 +543,7 @@ Public Class EvacuationTests
             """Zones up"",""EVACZONEUPONECAT"",""FL"",1", any, "regions,1", """Made-up Coast"",""CST"",1", "counties,1", """FL"",""Bravo""",
             "watchwarncounties,1", """FL"",""Bravo"",2.5,3.5"}, Sub()
             Dim tab As Control = RunReport(f, "Risk Profile for FL")
-            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
-            list.SelectedIndex = list.FindString("FL Bravo")
-            _host.Pump()
+            ChooseProfileCounty(tab, "FL Bravo")
             Assert.Contains(" hrs for Cat", P.LocalResultAmount(1, 1))
             Assert.Contains(" mph from Cat", P.LocalResultAmount(1, 2))
             Assert.Contains("Evac Zones", P.LocalResultAmount(1, 3))
@@ -562,9 +559,7 @@ Public Class EvacuationTests
             "watchwarncounties,1", """FL"",""Bravo"",2.5,3.5"}, Sub()
             Dim tab As Control = RunReport(f, "Risk Profile for FL")
             ReDim P.EvacScenario(-1) : P.TotalEvacScenarios = 0
-            Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
-            list.SelectedIndex = list.FindString("FL Bravo")
-            _host.Pump()
+            ChooseProfileCounty(tab, "FL Bravo")
             Assert.Equal(" No clearance time for county", P.LocalResultAmount(1, 1))
         End Sub)
     End Sub
