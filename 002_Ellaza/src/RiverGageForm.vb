@@ -423,8 +423,8 @@ Public Class RiverGageForm
                 Dim TempAns As Single, TempAnsPos As Single
 
                 ' TopOFScale ends as the lowest positive stage and BottomOfScale as the highest,
-                ' so this is the spread of the data in feet.
-                TempAnsPos = BottomOfScale - TopOFScale
+                ' so this is the spread of the data in feet, to the hundredth as the Case ranges are.
+                TempAnsPos = CSng(Math.Round(BottomOfScale - TopOFScale, 2))
 
                 Select Case TempAnsPos
                     Case 0 To 1.0 : TempAns = 0.2

@@ -342,4 +342,31 @@ Public Class OverlayTests
             SetChecked(f.ActiveTreeView, "River Gages", False)
         End Try
     End Sub
+
+    ' A gage whose readings span 1.0 ft (3.3 to 4.3) gets the 0.4 ft grid step, so its observed
+    ' readings fill about half the graph box rather than a sliver of a 90 ft scale.
+    <Fact>
+    Public Sub RiverGageGraphScalesAOneFootSpread()
+        Dim f As Global.Ellaza.Ellaza = _host.MainForm()
+        Dim riv As String = Path.Combine(_host.AppData, "rivers", "latest.riv")
+        File.WriteAllText(riv, String.Join(vbCrLf, {"1", """ALFR1""", """12/13 03"""}.Concat(Enumerable.Repeat("4.3", 19)).Concat(Enumerable.Repeat("3.3", 18)).Concat({"6"}).Concat(Enumerable.Repeat("0", 21)).Concat({"0", "0", "0", "0", "0", "6", "0", "0", "0", "0"})))
+        SetChecked(f.ActiveTreeView, "River Gages", True)
+        Try
+            ClickMap(f.StormMap, 30.4, -85.5)
+            Dim w As Global.Ellaza.RiverGageForm = Application.OpenForms.OfType(Of Global.Ellaza.RiverGageForm)().First()
+            Dim b As Drawing.Bitmap = CType(w.RiverPicture.Image, Drawing.Bitmap)
+            Dim rows As New List(Of Integer)
+            For y = CInt(b.Height * 0.16) To CInt(b.Height * 0.78)
+                For x = 0 To b.Width - 1
+                    Dim c As Drawing.Color = b.GetPixel(x, y)
+                    If c.B > 200 AndAlso c.R < 80 AndAlso c.G < 80 Then rows.Add(y) : Exit For
+                Next
+            Next
+            w.Close()
+            Assert.True(rows.Max() - rows.Min() > b.Height * 0.62 / 4)
+        Finally
+            SetChecked(f.ActiveTreeView, "River Gages", False)
+            File.Delete(riv)
+        End Try
+    End Sub
 End Class
