@@ -222,9 +222,8 @@ Partial Module mod_ReportsGraph
                     If Not SSFlag Then DrawGraph.DrawString(DispMessage, TickFont, Drawing.Brushes.Black, leftside + (incr2 * Stats(sa).GraphPoint) - 16, topside + mydelta_y + 4)
 
                     DispMessage = LTrim(RTrim(Stats(sa).Time))
-                    ' Left throws if the trimmed Time is shorter than 2 characters, so every
-                    ' labelled record needs at least that much text.
-                    DispMessage = Left(DispMessage, Len(DispMessage) - 2)
+                    ' The hour and its zone's initial, as the statistics list gives them.
+                    DispMessage = Left(DispMessage, 3)
                     If Not SSFlag Then DrawGraph.DrawString(DispMessage, TickFont, Drawing.Brushes.Black, leftside + (incr2 * Stats(sa).GraphPoint) - 8, topside + mydelta_y + 14)
                 End If
             End If

@@ -556,4 +556,16 @@ Public Class ReportTests
         End Try
         Assert.Empty(TestTools.LogLines().Skip(logged))
     End Sub
+    ' Under each day line the statistics graph gives the hour with its zone's initial, as the statistics list does,
+    ' where the zone's name is one word too (as on this machine).
+    <Fact>
+    Public Sub StatisticsGraphGivesEachDaysHourWithItsZone()
+        Dim g As PictureBox = RunReport(Talon(_host), "Storm Statistics Graph").Controls.OfType(Of PictureBox)().First()
+        ' Below the first day line the date (five characters) inks rows 5 to 15 under the plot, the hour rows 16 to 27.
+        Dim bm As Bitmap = CType(g.Image, Bitmap), left As Integer = CInt(g.Width * 0.12), bottom As Integer = CInt(g.Height * 0.8)
+        Dim x As Integer = CInt(left + (CInt(g.Width * 0.9) - left) / P.GraphDays)
+        Dim inked As Func(Of Integer, Integer, Integer) = Function(top, rows) Enumerable.Range(x - 20, 50).Count(Function(c) Enumerable.Range(top, rows).Any(Function(r) bm.GetPixel(c, r).GetBrightness() < 0.5))
+        ' Three characters ink over half as many columns as five; the hour's first digit alone does not.
+        Assert.True(2 * inked(bottom + 16, 12) > inked(bottom + 5, 11))
+    End Sub
 End Class
