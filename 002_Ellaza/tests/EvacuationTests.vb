@@ -397,8 +397,6 @@ Public Class EvacuationTests
         End Sub)
     End Sub
 
-    ''' <summary>Runs the action with a made-up FL risk profile of these lines, then puts the data host's profile back
-    ''' and reads the setup again.</summary>
     ' Selects a county in the risk profile's list, which works out that county's rows.
     Private Sub ChooseProfileCounty(ByVal tab As Control, ByVal county As String)
         Dim list As ListBox = CType(tab.Controls("riskprofileboxcountylist"), ListBox)
@@ -406,6 +404,8 @@ Public Class EvacuationTests
         _host.Pump()
     End Sub
 
+    ''' <summary>Runs the action with a made-up FL risk profile of these lines, then puts the data host's profile back
+    ''' and reads the setup again.</summary>
     Private Sub WithRiskProfile(ByVal lines As IEnumerable(Of String), ByVal action As Action)
         Dim rsk As String = Path.Combine(_host.AppData, "evacdata", "flrisk.rsk")
         Dim was As String = File.ReadAllText(rsk)

@@ -556,6 +556,7 @@ Public Class ReportTests
         End Try
         Assert.Empty(TestTools.LogLines().Skip(logged))
     End Sub
+
     ' Under each day line the statistics graph gives the hour with its zone's initial, as the statistics list does,
     ' where the zone's name is one word too (as on this machine).
     <Fact>
